@@ -1,0 +1,227 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ctrl9_7A_AffectedNetworks
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.splitCompatibility = New System.Windows.Forms.SplitContainer()
+        Me.tableLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.lblCompatibility = New System.Windows.Forms.Label()
+        Me.btnCompatibilityRefresh = New System.Windows.Forms.Button()
+        Me.splitMain = New System.Windows.Forms.SplitContainer()
+        Me.lvData = New ctrlListViewExtended()
+        Me.toolMain = New System.Windows.Forms.ToolStrip()
+        Me.toolExport = New System.Windows.Forms.ToolStripSplitButton()
+        Me.toolExportText = New System.Windows.Forms.ToolStripMenuItem()
+        Me.toolExportCSV = New System.Windows.Forms.ToolStripMenuItem()
+        Me.toolSep = New System.Windows.Forms.ToolStripSeparator()
+        Me.toolBrowseData = New System.Windows.Forms.ToolStripButton()
+        Me.ctrlResult = New ctrlFreqResult()
+        CType(Me.splitCompatibility, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.splitCompatibility.Panel1.SuspendLayout()
+        Me.splitCompatibility.Panel2.SuspendLayout()
+        Me.splitCompatibility.SuspendLayout()
+        Me.tableLayout.SuspendLayout()
+        CType(Me.splitMain, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.splitMain.Panel1.SuspendLayout()
+        Me.splitMain.Panel2.SuspendLayout()
+        Me.splitMain.SuspendLayout()
+        Me.toolMain.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'splitCompatibility
+        '
+        Me.splitCompatibility.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.splitCompatibility.Location = New System.Drawing.Point(0, 0)
+        Me.splitCompatibility.Name = "splitCompatibility"
+        Me.splitCompatibility.Orientation = System.Windows.Forms.Orientation.Horizontal
+        '
+        'splitCompatibility.Panel1
+        '
+        Me.splitCompatibility.Panel1.Controls.Add(Me.tableLayout)
+        '
+        'splitCompatibility.Panel2
+        '
+        Me.splitCompatibility.Panel2.Controls.Add(Me.splitMain)
+        Me.splitCompatibility.Size = New System.Drawing.Size(975, 486)
+        Me.splitCompatibility.SplitterDistance = 147
+        Me.splitCompatibility.TabIndex = 0
+        '
+        'tableLayout
+        '
+        Me.tableLayout.ColumnCount = 1
+        Me.tableLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tableLayout.Controls.Add(Me.lblCompatibility, 0, 0)
+        Me.tableLayout.Controls.Add(Me.btnCompatibilityRefresh, 0, 1)
+        Me.tableLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tableLayout.Location = New System.Drawing.Point(0, 0)
+        Me.tableLayout.Name = "tableLayout"
+        Me.tableLayout.RowCount = 2
+        Me.tableLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tableLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tableLayout.Size = New System.Drawing.Size(975, 147)
+        Me.tableLayout.TabIndex = 1
+        '
+        'lblCompatibility
+        '
+        Me.lblCompatibility.AutoSize = True
+        Me.lblCompatibility.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lblCompatibility.Location = New System.Drawing.Point(3, 0)
+        Me.lblCompatibility.Name = "lblCompatibility"
+        Me.lblCompatibility.Size = New System.Drawing.Size(969, 73)
+        Me.lblCompatibility.TabIndex = 0
+        Me.lblCompatibility.Text = "<compatibility message>"
+        Me.lblCompatibility.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'btnCompatibilityRefresh
+        '
+        Me.btnCompatibilityRefresh.Anchor = System.Windows.Forms.AnchorStyles.Top
+        Me.btnCompatibilityRefresh.Location = New System.Drawing.Point(448, 76)
+        Me.btnCompatibilityRefresh.Name = "btnCompatibilityRefresh"
+        Me.btnCompatibilityRefresh.Size = New System.Drawing.Size(79, 23)
+        Me.btnCompatibilityRefresh.TabIndex = 0
+        Me.btnCompatibilityRefresh.Text = "Refresh"
+        Me.btnCompatibilityRefresh.UseVisualStyleBackColor = True
+        '
+        'splitMain
+        '
+        Me.splitMain.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.splitMain.Location = New System.Drawing.Point(0, 0)
+        Me.splitMain.Name = "splitMain"
+        '
+        'splitMain.Panel1
+        '
+        Me.splitMain.Panel1.Controls.Add(Me.lvData)
+        Me.splitMain.Panel1.Controls.Add(Me.toolMain)
+        '
+        'splitMain.Panel2
+        '
+        Me.splitMain.Panel2.Controls.Add(Me.ctrlResult)
+        Me.splitMain.Size = New System.Drawing.Size(975, 335)
+        Me.splitMain.SplitterDistance = 500
+        Me.splitMain.TabIndex = 0
+        '
+        'lvData
+        '
+        Me.lvData.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lvData.FullRowSelect = True
+        Me.lvData.GridLines = True
+        Me.lvData.HideSelection = False
+        Me.lvData.Location = New System.Drawing.Point(0, 25)
+        Me.lvData.MultiSelect = False
+        Me.lvData.Name = "lvData"
+        Me.lvData.Size = New System.Drawing.Size(500, 310)
+        Me.lvData.TabIndex = 2
+        Me.lvData.UseCompatibleStateImageBehavior = False
+        Me.lvData.View = System.Windows.Forms.View.Details
+        '
+        'toolMain
+        '
+        Me.toolMain.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.toolMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolExport, Me.toolSep, Me.toolBrowseData})
+        Me.toolMain.Location = New System.Drawing.Point(0, 0)
+        Me.toolMain.Name = "toolMain"
+        Me.toolMain.Size = New System.Drawing.Size(500, 25)
+        Me.toolMain.TabIndex = 1
+        Me.toolMain.Text = "ToolStrip1"
+        '
+        'toolExport
+        '
+        Me.toolExport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolExportText, Me.toolExportCSV})
+        Me.toolExport.Image = My.Resources.Resources.output_export
+        Me.toolExport.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.toolExport.Name = "toolExport"
+        Me.toolExport.Size = New System.Drawing.Size(72, 22)
+        Me.toolExport.Text = "Export"
+        '
+        'toolExportText
+        '
+        Me.toolExportText.Name = "toolExportText"
+        Me.toolExportText.Size = New System.Drawing.Size(134, 22)
+        Me.toolExportText.Text = "To Text File"
+        '
+        'toolExportCSV
+        '
+        Me.toolExportCSV.Name = "toolExportCSV"
+        Me.toolExportCSV.Size = New System.Drawing.Size(134, 22)
+        Me.toolExportCSV.Text = "To CSV File"
+        '
+        'toolSep
+        '
+        Me.toolSep.Name = "toolSep"
+        Me.toolSep.Size = New System.Drawing.Size(6, 25)
+        '
+        'toolBrowseData
+        '
+        Me.toolBrowseData.Image = My.Resources.Resources.database_browse
+        Me.toolBrowseData.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.toolBrowseData.Name = "toolBrowseData"
+        Me.toolBrowseData.Size = New System.Drawing.Size(109, 22)
+        Me.toolBrowseData.Text = "Browse To Data"
+        '
+        'ctrlResult
+        '
+        Me.ctrlResult.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ctrlResult.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ctrlResult.Location = New System.Drawing.Point(0, 0)
+        Me.ctrlResult.Name = "ctrlResult"
+        Me.ctrlResult.Size = New System.Drawing.Size(471, 335)
+        Me.ctrlResult.TabIndex = 4
+        '
+        'ctrl9_7B_AffectedNetworks
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.splitCompatibility)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Name = "ctrl9_7B_AffectedNetworks"
+        Me.Size = New System.Drawing.Size(975, 486)
+        Me.splitCompatibility.Panel1.ResumeLayout(False)
+        Me.splitCompatibility.Panel2.ResumeLayout(False)
+        CType(Me.splitCompatibility, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.splitCompatibility.ResumeLayout(False)
+        Me.tableLayout.ResumeLayout(False)
+        Me.tableLayout.PerformLayout()
+        Me.splitMain.Panel1.ResumeLayout(False)
+        Me.splitMain.Panel1.PerformLayout()
+        Me.splitMain.Panel2.ResumeLayout(False)
+        CType(Me.splitMain, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.splitMain.ResumeLayout(False)
+        Me.toolMain.ResumeLayout(False)
+        Me.toolMain.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents splitCompatibility As SplitContainer
+    Friend WithEvents tableLayout As TableLayoutPanel
+    Friend WithEvents lblCompatibility As Label
+    Friend WithEvents btnCompatibilityRefresh As Button
+    Friend WithEvents splitMain As SplitContainer
+    Friend WithEvents toolMain As ToolStrip
+    Friend WithEvents lvData As ctrlListViewExtended
+    Friend WithEvents toolBrowseData As ToolStripButton
+    Friend WithEvents toolExport As ToolStripSplitButton
+    Friend WithEvents toolExportText As ToolStripMenuItem
+    Friend WithEvents toolExportCSV As ToolStripMenuItem
+    Friend WithEvents toolSep As ToolStripSeparator
+    Friend WithEvents ctrlResult As ctrlFreqResult
+End Class

@@ -1,0 +1,54 @@
+Partial Class ctrlOutputTree
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents mnuSNLCDataSummary As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSRSAnalysisCI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAnalysisCIDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSBeam As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSBeamDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSFreq As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSFreqDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSSNLB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSExportNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSExportExisting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSRSSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSRSSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents flowLayoutTop As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents mnuSRSRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSAntenna As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAntenna As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAntennaDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSDBEdit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuSRSDBEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSRSSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents il As System.Windows.Forms.ImageList
+    Friend WithEvents mnuSRSAnalysisAP8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAnalysisAP8Dummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSAnalysisAP8 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents toolSRSAnalysisAP8Dummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSAnalysisAP30B_A4 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents toolSRSAnalysisAP30B_A4Dummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAnalysisAP30B_A4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAnalysisAP30B_A4Dummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolEditProperties As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditProperties As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents contextUCS As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuUCSDataSummary As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolUCS As System.Windows.Forms.ToolStrip
+    Friend WithEvents toolUCSNetwork As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuSRSAnalysisPFDDown As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSRSAnalysisPFDDownDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSRSAnalysisPFDDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents toolSRSAnalysisPFDDownDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents contextSpaceTrack As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuSpaceTrackTLE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSpaceTrack As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuSpaceTrackTLEDummy As System.Windows.Forms.ToolStripMenuItem
+End Class

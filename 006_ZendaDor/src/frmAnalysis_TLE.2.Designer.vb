@@ -1,0 +1,59 @@
+Partial Class frmAnalysis_TLE
+    Inherits frmDock
+    Implements frmDockInterface
+
+    Friend WithEvents splitCompatibility As System.Windows.Forms.SplitContainer
+    Friend WithEvents tableLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblCompatibility As System.Windows.Forms.Label
+    Friend WithEvents btnCompatibilityRefresh As System.Windows.Forms.Button
+    Friend WithEvents splitMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents status As System.Windows.Forms.StatusStrip
+    Friend WithEvents statusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents splitLeft As System.Windows.Forms.SplitContainer
+    Friend WithEvents timer As System.Windows.Forms.Timer
+    Friend WithEvents lv As ZendaDor.ctrlListViewExtended
+    Friend WithEvents tool As System.Windows.Forms.ToolStrip
+    Friend WithEvents il As System.Windows.Forms.ImageList
+    Friend WithEvents groupData As System.Windows.Forms.GroupBox
+    Friend WithEvents toolRemove As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolReport As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnuReportDefault As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReportCustom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSetTime As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnuSetTimeEpoch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSetTimeNow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolAdd As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnuAddTXT As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAddClipboard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tabRight As System.Windows.Forms.TabControl
+    Friend WithEvents tabBeam As System.Windows.Forms.TabPage
+    Friend WithEvents splitRight As System.Windows.Forms.SplitContainer
+    Friend WithEvents ctrlBeamPlot As ZendaDor.ctrlBeamViewer
+    Friend WithEvents groupAnimation As System.Windows.Forms.GroupBox
+    Friend WithEvents btnPause As System.Windows.Forms.Button
+    Friend WithEvents lblStepSize As System.Windows.Forms.Label
+    Friend WithEvents trackStepSize As System.Windows.Forms.TrackBar
+    Friend WithEvents lblRefreshRate As System.Windows.Forms.Label
+    Friend WithEvents trackRefreshRate As System.Windows.Forms.TrackBar
+    Friend WithEvents btnStop As System.Windows.Forms.Button
+    Friend WithEvents btnStart As System.Windows.Forms.Button
+    Friend WithEvents groupDisplay As System.Windows.Forms.GroupBox
+    Friend WithEvents picDateTime As System.Windows.Forms.PictureBox
+    Friend WithEvents lblOrbitsFuture As System.Windows.Forms.Label
+    Friend WithEvents numOrbitsFuture As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblOrbits As System.Windows.Forms.Label
+    Friend WithEvents numOrbitsPast As System.Windows.Forms.NumericUpDown
+    Friend WithEvents chkPlotLine As System.Windows.Forms.CheckBox
+    Friend WithEvents dtTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents chkRecentre As System.Windows.Forms.CheckBox
+    Friend WithEvents toolExport As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents toolExportText As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolExportCSV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolImportTLE As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnuImportTLELatest As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmAppendix8_Downlink
+    Inherits ZendaDor.frmDock
+
+End Class

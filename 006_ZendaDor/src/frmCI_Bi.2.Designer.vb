@@ -1,0 +1,52 @@
+Partial Class frmCI_Bi
+    Inherits frmDock
+
+    Friend WithEvents splitCompatibility As SplitContainer
+    Friend WithEvents tableLayout As TableLayoutPanel
+    Friend WithEvents lblCompatibility As Label
+    Friend WithEvents btnCompatibilityRefresh As Button
+    Friend WithEvents splitMain As SplitContainer
+    Friend WithEvents splitLeft As SplitContainer
+    Friend WithEvents splitInput As SplitContainer
+    Friend WithEvents groupVictim As GroupBox
+    Friend WithEvents pgInputVictim As PropertyGrid
+    Friend WithEvents groupInterferer As GroupBox
+    Friend WithEvents pgInputInterferer As PropertyGrid
+    Friend WithEvents groupResult As GroupBox
+    Friend WithEvents splitResult As SplitContainer
+    Friend WithEvents tableResultLayout As TableLayoutPanel
+    Friend WithEvents lblResultCompatibility As Label
+    Friend WithEvents btnResultCompatibilityRefresh As Button
+    Friend WithEvents pgResult As PropertyGrid
+    Friend WithEvents splitRight As SplitContainer
+    Friend WithEvents cBeamDataViewer As ctrlBeamDataViewer
+    Friend WithEvents freqPlot As ctrlFreqPlotViewer
+    Friend WithEvents tool As ToolStrip
+    Friend WithEvents toolReset As ToolStripButton
+    Friend WithEvents toolSep1 As ToolStripSeparator
+    Friend WithEvents toolUndo As ToolStripButton
+    Friend WithEvents toolRedo As ToolStripButton
+    Friend WithEvents toolSep2 As ToolStripSeparator
+    Friend WithEvents toolSep3 As ToolStripSeparator
+    Friend WithEvents toolFindESLocation As ToolStripDropDownButton
+    Friend WithEvents mnuWorstCaseESLocation As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationMargin As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationCI As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationC0I0 As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationCNI As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationC0N0I0 As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationIN As ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseESLocationI0N0 As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocation As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationMargin As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationCI As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationC0I0 As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationCNI As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationC0N0I0 As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationIN As ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationI0N0 As ToolStripMenuItem
+    Friend WithEvents toolSep4 As ToolStripSeparator
+    Friend WithEvents toolShowMap As ToolStripButton
+    Friend WithEvents toolMapAutoUpdate As ToolStripButton
+    Friend WithEvents toolSep5 As ToolStripSeparator
+End Class

@@ -1,0 +1,50 @@
+Partial Class frmFreqPlotter
+    Inherits ZendaDor.frmDock
+
+    Friend WithEvents contextDiagram As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuDiagramUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramDown As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDiagramRename As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramShowTitle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramShowMerged As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDiagramSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDiagramTransponder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents contextTransponders As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuTranspondersAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersAddSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersClear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTranspondersShowNames As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersHideNames As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTranspondersShowAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersUplink As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersDownlink As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTranspondersPosition As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersPosAuto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersPosUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersPosDown As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersFrequencyLabels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersFreqLabelsNone As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersFreqLabelsMaxMin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranspondersFreqLabelsAssBW As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramHide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiagramRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents contextTransponder As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuTransponderEditData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderDirection As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderUplink As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderDownlink As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTransponderShowName As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderPosition As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderPosAuto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderPosUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderPosDown As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderFreqLabel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransponderFreqLabelNone As System.Windows.Forms.ToolStripMenuItem
+End Class

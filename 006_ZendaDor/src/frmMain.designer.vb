@@ -1,0 +1,54 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnu As System.Windows.Forms.MenuStrip
+    Friend WithEvents tool As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents dockPanel As WeifenLuo.WinFormsUI.Docking.DockPanel
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowse As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileLoad As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSep As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileSaveLayout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuBrowseItems As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuBrowseSRS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuBrowseIFIC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseIFICSub1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseSPS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseSPSSub1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseAP30B As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseAP30BSub1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuBrowseDB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolFileSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolFileLoad As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolFileSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolFileSaveLayout As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolBrowse As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents toolSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolFileRename As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileRename As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuCalculation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileReOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnalysis As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBrowseSRSSub1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpViewHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpLookup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpLookupAdminNames As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnalysisItems As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuAnalysisAP8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnalysisAP30B_A4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnalysisCI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalculationItems As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuCalculationDownPFD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalculationAP8 As System.Windows.Forms.ToolStripMenuItem
+End Class

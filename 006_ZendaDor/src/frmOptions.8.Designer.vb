@@ -1,0 +1,63 @@
+Partial Class frmOptions
+    Inherits frmDock
+    Implements frmDockInterface
+
+    Friend WithEvents lblLicenceAP30B_A4FullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP30B_A4FullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP30B_A4Expiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP30B_A4ExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP8FullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP8FullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP8Expiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceAP8ExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicencePFDFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicencePFDFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicencePFDExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicencePFDExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceANTENNAFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceANTENNAFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceANTENNAExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceANTENNAExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceFREQFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceFREQFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceFREQExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceFREQExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMEFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMEFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMEExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMEExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMVFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMVFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMVExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceBEAMVExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceUCSFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceUCSFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceUCSExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceUCSExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceSNLFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceSNLFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceSNLExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceSNLExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceSNSFullExpiry As System.Windows.Forms.Label
+    Friend WithEvents lblLicenceSNSFullExpiryHeader As System.Windows.Forms.Label
+    Friend WithEvents btnLicenceDetails As System.Windows.Forms.Button
+    Friend WithEvents btnLicenceRequest As System.Windows.Forms.Button
+    Friend WithEvents btnLicenceQuotation As System.Windows.Forms.Button
+    Friend WithEvents err As System.Windows.Forms.ErrorProvider
+    Friend WithEvents pnlAnalysis As System.Windows.Forms.Panel
+    Friend WithEvents pnlAnalysisTop As System.Windows.Forms.Panel
+    Friend WithEvents lblAnalysisText As System.Windows.Forms.Label
+    Friend WithEvents lblAnalysisTitle As System.Windows.Forms.Label
+    Friend WithEvents picAnalysis As System.Windows.Forms.PictureBox
+    Friend WithEvents groupAnalysisAP8 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkAnalysisAP8Priority As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAnalysisAP8Polarisation As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAnalysisAP8ConfirmityRR As System.Windows.Forms.CheckBox
+    Friend WithEvents groupAnalysisAP30B_A4 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkAnalysisAP30B_A4ConfirmityRR As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAnalysisAP30B_A4Priority As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAnalysisAP30B_A4CR355ROP As System.Windows.Forms.CheckBox
+    Friend WithEvents groupAnalysisCI As System.Windows.Forms.GroupBox
+    Friend WithEvents picAnalysisCI As System.Windows.Forms.PictureBox
+    Friend WithEvents chkAnalysisCIConformityRR As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmPFD_Downlink
+    Inherits ZendaDor.frmDock
+
+    Friend WithEvents splitMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents splitLeft As System.Windows.Forms.SplitContainer
+    Friend WithEvents splitInput As System.Windows.Forms.SplitContainer
+    Friend WithEvents groupVictim As System.Windows.Forms.GroupBox
+    Friend WithEvents pgInputVictim As System.Windows.Forms.PropertyGrid
+    Friend WithEvents groupInterferer As System.Windows.Forms.GroupBox
+    Friend WithEvents pgInputInterferer As System.Windows.Forms.PropertyGrid
+    Friend WithEvents groupResult As System.Windows.Forms.GroupBox
+    Friend WithEvents splitResult As System.Windows.Forms.SplitContainer
+    Friend WithEvents tableLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblResultCompatibility As System.Windows.Forms.Label
+    Friend WithEvents btnResultCompatibilityRefresh As System.Windows.Forms.Button
+    Friend WithEvents pgResult As System.Windows.Forms.PropertyGrid
+    Friend WithEvents cBeamDataViewer As ZendaDor.ctrlBeamDataViewer
+    Friend WithEvents tool As System.Windows.Forms.ToolStrip
+    Friend WithEvents toolReset As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolUndo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolRedo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolFindESLocation As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuWorstCaseESLocation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolShowMap As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolMapAutoUpdate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSep5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolReport As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnuReportDefault As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReportCustom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblCompatibility As System.Windows.Forms.Label
+    Friend WithEvents btnCompatibilityRefresh As System.Windows.Forms.Button
+    Friend WithEvents toolLimit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuWorstCaseESLocationTP As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBestCaseESLocationTP As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSep7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolLockPowerPSD As System.Windows.Forms.ToolStripButton
+    Friend WithEvents contextVictim As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuVictimReset As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents contextInterferer As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuInterfererReset As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolSteerableBeamPointing As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mnuUseBeamPointing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBeamPointingLocation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorstCaseBeamPointing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBestCaseBeamPointing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolShow As System.Windows.Forms.ToolStripDropDownButton
+End Class
