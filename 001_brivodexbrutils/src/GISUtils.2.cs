@@ -1,6 +1,5 @@
 using System.Runtime.ExceptionServices;
 
-using MathUtils;
 
 namespace brivodex.br.utils
 {
@@ -19,6 +18,7 @@ namespace brivodex.br.utils
     IntersectMultiPolygons = 1,
     DifferenceBfromA = 2,
     Union = 3,
+    intersect = IntersectMultiPolygons, intersection = IntersectMultiPolygons, difference = DifferenceBfromA, union = Union, // names used by 002 and 003
   }
 
   /// <summary>
@@ -88,7 +88,9 @@ namespace brivodex.br.utils
     FromTruncatingByLongitude = 3,
     FromTruncatingByLatitude = 4,
     FromTatuk = 5,
-    FromSource = 6
+    FromSource = 6,
+    // 003's names: unknown; both = a vertex the overlay made; intersection = a source vertex, so 003 keeps the parts DecreaseResolution can rebuild
+    unknown = Unknown, both = FromTatuk, intersection = FromSource
   }
 
 } 

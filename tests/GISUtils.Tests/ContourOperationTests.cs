@@ -1,0 +1,104 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Text;
+using brivodex.br.sts;
+using brivodex.br.utils;
+using GISUtilsDll;
+using TatukGIS.NDK;
+using Xunit;
+
+namespace GISUtils.Tests
+{
+    /// <summary>
+    /// The three contour operations through C_GISUtils on the README's example file
+    /// (002_GISUtilsDll/example/contours.txt: squares 10..20 and 15..25 degrees), behind the
+    /// TatukGIS licence, which each test sets by its own call.
+    /// </summary>
+    public class ContourOperationTests
+    {
+        private const double ResolutionKm = 100;
+        private static readonly string Example = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "example", "contours.txt");
+
+        public ContourOperationTests()
+        {
+            TGIS_LicenseManager.Licensed = true;
+        }
+
+        private static GeoContourPartWithBearing SinglePart(string result)
+        {
+            Assert.False(result.StartsWith("ERROR:"), result);
+            var err = new StringBuilder();
+            var contours = brivodex.br.utils.GISUtils.ParseGeoContourFileWithBearing(result, "result", err, false);
+            Assert.Equal("", err.ToString());
+            return Assert.Single(Assert.Single(contours).Parts);
+        }
+
+        private static bool HasVertex(GeoContourPartWithBearing part, double lon, double lat)
+        {
+            return part.Points.Any(p => Math.Abs(p.LongitudeAsDegrees - lon) < 1e-9 && Math.Abs(p.LatitudeAsDegrees - lat) < 1e-9);
+        }
+
+        [Fact]
+        public void Intersect_ExampleFile_WritesTheOverlapBesideIt()
+        {
+            string resultFile = Path.Combine(Path.GetDirectoryName(Example), "contours.result.txt");
+            File.Delete(resultFile);
+
+            Assert.Equal("ok", new C_GISUtils().IntersectIntOp(Example, ResolutionKm));
+
+            // one corner of each square, and the crossings of their edges (which are great circles)
+            var part = SinglePart(File.ReadAllText(resultFile, Encoding.Default));
+            Assert.True(HasVertex(part, 15, 15) && HasVertex(part, 20, 20));
+            Assert.All(part.Points, p => Assert.True(p.LongitudeAsDegrees >= 15 && p.LongitudeAsDegrees <= 20 && p.LatitudeAsDegrees >= 15 && p.LatitudeAsDegrees < 20.1));
+        }
+
+        [Fact]
+        public void Difference_ExampleFile_ReturnsFirstLessSecond()
+        {
+            var part = SinglePart(new C_GISUtils().DifferenceIntOp2(Example, ResolutionKm));
+
+            Assert.True(HasVertex(part, 10, 10) && HasVertex(part, 15, 15));
+            Assert.False(HasVertex(part, 20, 20) || HasVertex(part, 25, 25));
+        }
+
+        [Fact]
+        public void Union_Text_ReturnsOneOutline()
+        {
+            var part = SinglePart(new C_GISUtils().UnionIntOp3(File.ReadAllText(Example), ResolutionKm));
+
+            Assert.True(HasVertex(part, 10, 10) && HasVertex(part, 25, 25));
+            Assert.False(HasVertex(part, 15, 15) || HasVertex(part, 20, 20));
+        }
+
+        [Fact]
+        public void Intersect_DuplicatePoint_ReturnsParserError()
+        {
+            string text = File.ReadAllText(Example).Replace("10;20;88.2861", "10;10;0");
+
+            string result = new C_GISUtils().IntersectIntOp3(text, ResolutionKm);
+
+            Assert.StartsWith("ERROR:", result);
+            Assert.Contains("duplicate point", result);
+        }
+    }
+
+    public class IdwmStandInTests
+    {
+        [Fact]
+        public void Geoppda_GivesGreatCircleDistanceAndAzimuth()
+        {
+            double d2r = Math.PI / 180, dist, azim;
+
+            // a quarter of the equator, due east
+            IdwmUtil.GEOPPDA(0, 0, 90 * d2r, 0, out dist, out azim);
+            Assert.Equal(Math.PI / 2 * 6371.0, dist, 6);
+            Assert.Equal(90, azim, 9);
+
+            // Paris to New York: about 5837 km, setting out west-north-west (about 292 degrees)
+            IdwmUtil.GEOPPDA(2.3522 * d2r, 48.8566 * d2r, -74.0060 * d2r, 40.7128 * d2r, out dist, out azim);
+            Assert.InRange(dist, 5830, 5845);
+            Assert.InRange(azim, 291, 293);
+        }
+    }
+}
