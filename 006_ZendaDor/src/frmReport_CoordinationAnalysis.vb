@@ -429,7 +429,7 @@ Public Class frmReport_CoordinationAnalysis
                 ' Trimmed and upper-cased so that "e " still counts as "E". Rows whose value is
                 ' neither "E" nor "R" are dropped.
                 Dim rowEmiRcp As String = row.Field(Of String)("emi_rcp").Trim.ToUpper
-                Dim objFreq As New Frequency(row.Field(Of Double)("freq_min").ToString, row.Field(Of Double)("freq_max").ToString, ZendaDor.Frequency.enumType.[Single])
+                Dim objFreq As New Frequency(row.Field(Of Double)("freq_min").ToString, row.Field(Of Double)("freq_max").ToString, ZendaDor.Frequency.enumType.MHz)
                 Select Case rowEmiRcp
                     Case "E" : tmpFreqUp.Add(objFreq)
                     Case "R" : tmpFreqDown.Add(objFreq)
@@ -444,10 +444,10 @@ Public Class frmReport_CoordinationAnalysis
                 For Each objFreq As Frequency In objUp.Data
                     ' "E" rows become EmitReceive and "R" rows become ReceiveEmit; all emission
                     ' entries come before all reception entries in the template.
-                    lstFrequencies.Add(New System.Tuple(Of Frequency, FilingData.BeamData.typEmissionDirection)(objFreq, FilingData.BeamData.typEmissionDirection.EmitReceive))
+                    lstFrequencies.Add(New System.Tuple(Of Frequency, FilingData.BeamData.typEmissionDirection)(objFreq, FilingData.BeamData.typEmissionDirection.Downlink))
                 Next
                 For Each objFreq As Frequency In objDown.Data
-                    lstFrequencies.Add(New System.Tuple(Of Frequency, FilingData.BeamData.typEmissionDirection)(objFreq, FilingData.BeamData.typEmissionDirection.ReceiveEmit))
+                    lstFrequencies.Add(New System.Tuple(Of Frequency, FilingData.BeamData.typEmissionDirection)(objFreq, FilingData.BeamData.typEmissionDirection.Uplink))
                 Next
                 ' The template is named after the network, and each import adds a new template
                 ' even if one for that network already exists.

@@ -1,0 +1,31 @@
+''' <summary>The SNL Part-B publications of the selected output.</summary>
+Public Class frmSNLB_DataSummary
+    Inherits frmDataSummaryBase
+
+    <Serializable()> Public Class InitObject
+        Inherits frmDataSummaryBase.InitObjectBase
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal _objDataSource As OutputTreeObjects.DataSourceItem, ByVal _objCriteria As SQL.Search.interfaceCriteria, ByVal _objData As DataTable)
+            MyBase.New(_objDataSource, _objCriteria, _objData)
+        End Sub
+    End Class
+
+    Protected Overrides ReadOnly Property LicenceModule As ModuleStatus
+        Get
+            Return MODULE_SNL
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property DataName As String
+        Get
+            Return "SNL Part-B"
+        End Get
+    End Property
+
+    Public Overrides Function RetrieveData(ByVal obj As InitObjectBase) As DataTable
+        Return QueryTable(obj.objDataSource, obj.objCriteria, "publication")
+    End Function
+End Class

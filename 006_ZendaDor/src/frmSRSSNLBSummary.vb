@@ -1,0 +1,32 @@
+''' <summary>The SNL Part-B publications (Main.DB_SNLB) of the filings of the selected output.</summary>
+Public Class frmSRSSNLBSummary
+    Inherits frmDataSummaryBase
+
+    <Serializable()> Public Class InitObject
+        Inherits frmDataSummaryBase.InitObjectBase
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal _objDataSource As OutputTreeObjects.DataSourceItem, ByVal _objCriteria As SQL.Search.interfaceCriteria, ByVal _objData As DataTable)
+            MyBase.New(_objDataSource, _objCriteria, _objData)
+        End Sub
+    End Class
+
+    Protected Overrides ReadOnly Property LicenceModule As ModuleStatus
+        Get
+            Return MODULE_SNL
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property DataName As String
+        Get
+            Return "SNL Part-B"
+        End Get
+    End Property
+
+    Public Overrides Function RetrieveData(ByVal obj As InitObjectBase) As DataTable
+        Dim objNotices As DataTable = QueryTable(obj.objDataSource, obj.objCriteria, "com_el")
+        Return MatchingRows(QueryTable(DB_SNLB.ToDataSourceItem, Nothing, "publication"), "ntc_id", objNotices, "ntc_id")
+    End Function
+End Class

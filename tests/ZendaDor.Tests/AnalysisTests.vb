@@ -1,0 +1,128 @@
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports ZendaDor
+
+''' <summary>
+''' The analysis, calculation and report jobs (issue 10): the overall Appendix 8 and aggregate
+''' Appendix 30B calculation forms, an analysis form fed from the sample SRS database behind its
+''' licence, and a report file written from that database. Each test sets the module status it needs
+''' by its own call and puts it back.
+''' </summary>
+Public Class AnalysisTests
+
+    Private Shared ReadOnly DataDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")
+    Private Shared ReadOnly SampleSRS As String = Path.Combine(DataDir, "Samples", "SRS_sample.mdb")
+
+    Private Shared Function SampleSource() As OutputTreeObjects.DataSourceItem
+        If Not Main.SCHEMAS.ContainsKey("SNS7_0") Then Main.SCHEMAS("SNS7_0") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNS7_0.schema.txt")))
+        Return New OutputTreeObjects.DataSourceItem("SRS sample", New Database.AccessDatabase(SampleSRS), "SNS7_0")
+    End Function
+
+    Private Shared Function WithModule(Of T)(ByVal objModule As Main.ModuleStatus, ByVal job As Func(Of T)) As T
+        Dim old As Main.ModuleStatus.enumStatus = objModule.Status
+        objModule.Status = Main.ModuleStatus.enumStatus.Purchased
+        Try
+            Return job()
+        Finally
+            objModule.Status = old
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub Appendix8OverallCaseI_KeepsTheBranchWithTheLargerDeltaToverT()
+        Dim init As New frmAppendix8_Overall_CaseI.InitObject
+        With init.currentData.Data
+            .DownlinkDeltaT = 60 : .UplinkDeltaT = 6
+            .NoiseTemperatureLow = 600 : .GainLow = 10        ' 6 x 10 + 60 = 120 K over 600 K = 20 %
+            .NoiseTemperatureHigh = 1500 : .GainHigh = 15     ' 6 x 31.6 + 60 = 249.7 K over 1500 K = 16.6 %
+        End With
+        Dim frm As New frmAppendix8_Overall_CaseI
+
+        frm.Initialize(init)
+        Assert.True(frm.IsLocked)                             ' no licence: locked
+        Dim res As frmAppendix8_Overall_CaseI.gResult = WithModule(Main.MODULE_AP8, Function()
+                                                                                   frm.UpdateLicence()
+                                                                                   Dim saved = CType(frm.SaveData, frmAppendix8_Overall_CaseI.InitObject)
+                                                                                   Return CType(frm.Result(saved.currentData.Data), frmAppendix8_Overall_CaseI.gResult)
+                                                                               End Function)
+        Assert.False(frm.IsLocked)
+        Assert.Equal(120.0, res.DeltaT, 3)
+        Assert.Equal(20.0, res.DeltaToverT, 3)
+        Assert.Equal(10.0, res.TransmissionGain, 3)
+        Assert.Equal(600, res.NoiseTemperature)
+    End Sub
+
+    <Fact>
+    Public Sub Appendix30BAggregate_DegradationAgainstTheReferenceAndReportVariables()
+        ' Reference min(21, C/N 26.99 + 7) = 21; C/I 25, 28 and 21 power-summed give 18.97, 2.03 dB below it.
+        Dim init As New frmAppendix30B_A4_Aggregate.InitObject
+        With init.currentData
+            .DownlinkCN = 30 : .UplinkCN = 30 : .DownlinkCI = 25 : .UplinkCI = 28
+        End With
+        Dim frm As New frmAppendix30B_A4_Aggregate
+        Dim res As frmAppendix30B_A4_Aggregate.gResult = WithModule(Main.MODULE_AP30B_A4, Function()
+                                                                                          frm.Initialize(init)
+                                                                                          Return CType(frm.Result(CType(frm.SaveData, frmAppendix30B_A4_Aggregate.InitObject).currentData), frmAppendix30B_A4_Aggregate.gResult)
+                                                                                      End Function)
+        Assert.Equal(21.0F, res.ReferenceValue, 3)
+        Assert.Equal(18.97F, res.CI, 2)
+        Assert.Equal(2.03F, res.Degradation, 2)
+        Assert.False(res.Pass)
+
+        Dim vars As Dictionary(Of String, String) = frmAppendix30B_A4_Aggregate.ConstructLocalVariables(init.currentData)
+        Assert.Equal(2.03.ToString("0.00"), vars("DEGRADATION"))
+        Assert.Equal("Fail", vars("PASS"))
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisForm_TakesFilingsOnlyBehindItsLicence_AndKeepsThemWithTheTab()
+        Dim frm As New frmAnalysis_CI
+        frm.Initialize(New frmAnalysis_CI.InitObject)
+        frm.AddVictimData("All", SampleSource(), Nothing)
+        Assert.True(frm.IsLocked)
+        Assert.Null(CType(frm.SaveData, frmAnalysis_CI.InitObject).vData)
+
+        Dim saved As frmAnalysis_CI.InitObject = WithModule(Main.MODULE_CI, Function()
+                                                                          frm.AddVictimData("All", SampleSource(), Nothing)
+                                                                          frm.AddInterfererData("All", SampleSource(), Nothing)
+                                                                          Dim rows As List(Of ctrlAnalysisResults.Row) = frm.Calculate()
+                                                                          Dim obj = CType(frm.SaveData, frmAnalysis_CI.InitObject)
+                                                                          Assert.Equal(rows.Count, obj.objResults.Rows.Count)
+                                                                          Return obj
+                                                                      End Function)
+        ' The five sample filings on each side, through a save to file and back as the tab does.
+        Assert.Equal(5, saved.vData.Nodes.Count)
+        Assert.Equal(5, saved.iData.Nodes.Count)
+        Dim reloaded As frmAnalysis_CI.InitObject
+        Using ms As New MemoryStream
+            Dim bf As New BinaryFormatter
+            bf.Serialize(ms, saved)
+            ms.Position = 0
+            reloaded = CType(bf.Deserialize(ms), frmAnalysis_CI.InitObject)
+        End Using
+        Assert.Equal(5, reloaded.vData.Nodes.Count)
+        Assert.Equal(saved.objResults.Rows.Count, reloaded.objResults.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub RegulatoryReport_ListsTheCoordinatedNetworksInTheTemplateBands()
+        Dim rep As New Reports.RegulatoryAnalysis
+        SampleSource()
+        rep.objDatabase = New Reports.DatabaseTemplate("SRS sample", "SNS7_0", SampleSRS, Nothing)
+        rep.objFrequency = Reports.FrequencyTemplate.DefaultTemplates().First(Function(t) t.Name = "Ku-Band (unplanned)")
+        rep.objArc = New Tuple(Of Single, Single)(0, 30)
+
+        Dim strFile As String = rep.CreateReport(Nothing)
+
+        Dim strText As String = File.ReadAllText(strFile)
+        Assert.StartsWith("{\rtf1", strText)
+        Assert.Contains("GSO/NGSO Regulatory Analysis", strText)
+        ' Coordination filings (ntf_rsn C) only: the 13E network (GSO, in the arc) before the LEO system.
+        Dim iGSO As Integer = strText.IndexOf("SAMPLESAT-13E | F | 100001 | G | 13.00")
+        Dim iNGSO As Integer = strText.IndexOf("SAMPLE-LEO | G | 200001 | N")
+        Assert.True(iGSO > 0 AndAlso iNGSO > iGSO)
+        Assert.Contains("Uplink 13750 - 14000 MHz", strText)
+        Assert.DoesNotContain("SAMPLESAT-45W", strText)    ' notified (N), not a coordination filing
+        Assert.Contains("2 network(s).", strText)
+        File.Delete(strFile)
+    End Sub
+End Class
