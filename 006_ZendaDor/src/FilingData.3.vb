@@ -42,7 +42,7 @@ Partial Public Class FilingData
                             If Not blnPopulatedFrequencyData Then PopulateFrequencyData(ODC)
                             If Not blnPopulatedFindingsData Then PopulateFindingsData(ODC)
                             If Not blnPopulatedCoordinationInformationData Then PopulateCoordinationInformationData(ODC)
-                        Case typNoticeType.ES, typNoticeType.ESTypical, typNoticeType.ESSpecific
+                        Case typNoticeType.SpecificES, typNoticeType.TypicalES, typNoticeType.SpecificES
                             If Not blnPopulatedEarthStationAntennaData Then PopulateEarthStationAntennaData(ODC)
                             If Not blnPopulatedGroupData Then PopulateGroupData(ODC)
                             If Not blnPopulatedFrequencyData Then PopulateFrequencyData(ODC)

@@ -101,6 +101,73 @@ Partial Public Class FilingData
             EarthExplorationPassive
             MSS_Aeronautical_R
             MSS_Aeronautical_OR
+            ' Services the analyses name that ClassType(stn_cls) does not return.
+            Ancillary_Broadcast_Feeder_Links
+            Art21Criteria
+            B
+            BC
+            BC_ALLOT
+            BC_FG
+            BS
+            BSS_AR
+            BSS_MO
+            BSS_Region1
+            BSS_Region3
+            BrillouinDownStream
+            Broadcast_Auxiliary
+            Broadcast_Contribution
+            Broadcast_Feeder_Links
+            Broadcast_Feeder_for_Digital_Broadcast_Service
+            Broadcasting
+            Broadcasting_1
+            Broadcasting_Satellite
+            Broadcasting_Satellite_Feeder_Links_for_Sound_Broadcasting
+            Digital_Audio_Broadcast
+            Digital_Broadcast_Service
+            E
+            EESS_EES_A
+            EESS_Pas_Earth_to_space
+            EESS_Pas_Space_to_Earth
+            ESS
+            F
+            FR23
+            FR25
+            FS_Space_to_Earth
+            FeederlinkDown30AB_Art7_AP30B_Mexico_US
+            FeederlinkDown30A_Art7_AP30B
+            Fixed
+            Fixed_0
+            ISM
+            ISN
+            ISR
+            ISS
+            LR_TRK_DNAV
+            LR_TRK_UPA
+            LR_TRK_UPAV
+            Land_Mobile
+            M
+            MOBILE
+            MS
+            MetAids_Earth
+            Meteorology_20
+            Mob_Except_Aero
+            Mob_Except_Aero_to_land
+            Naut_Mobile
+            Outside_Broadcast
+            R
+            RDSS_Gateway
+            RLS_Earth
+            ROS
+            RSM
+            RSR
+            RSS
+            SOS_SRS_A
+            SOS_SRS_P
+            SR
+            SRS_Passive
+            Satellite_News_Gathering
+            U
+            vsmall_letter_u
 
             ''' <summary>
             ''' Fixed at 255 so it keeps its value however many members are added before it.
@@ -136,7 +203,7 @@ Partial Public Class FilingData
         End Sub
 
         Public Function ToFreq() As Frequency
-            Return New Frequency(values("freq_min").ToString, values("freq_max").ToString, Frequency.enumType.Band)
+            Return New Frequency(values("freq_min").ToString, values("freq_max").ToString, Frequency.enumType.MHz)
         End Function
 
     End Class
@@ -290,6 +357,8 @@ Partial Public Class FilingData
             Typical 'all earth stations in the Network
             TestPoint 'used to detect the problem of EPFD
             Unknown 'some test cases return a letter not defined in the spec, this catches that
+            WorstCase
+            CentreOfCoverage
         End Enum
 
         Public Class AssociatedEarthStationTypeConverter

@@ -149,6 +149,26 @@ Partial Public Class FilingData
             RA = 2
             SpecificES = 3
             TypicalES = 4
+            ' Types that the analyses test for but that NoticeType(ntc_type) does not return.
+            Geo_MOD
+            NonGeo_MOD
+            NonGeo_RSL
+            Gso_Planned
+            Non_Gso_Area_served
+            Non_Gso_Circle
+            res873
+            AP30
+            ResA1
+            ResA4
+            ResS1
+            ResS3
+            ResS4
+            F
+            FX01
+            API
+            SpaceService
+            RES49
+            SpaceStationList
         End Enum
 
         ''' <summary>
@@ -249,6 +269,9 @@ Partial Public Class FilingData
             P
             U
             X
+            ' Reasons the analyses name that NotificationReason(ntf_rsn) does not return.
+            Null
+            S
         End Enum
 
         ''' <summary>

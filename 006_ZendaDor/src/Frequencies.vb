@@ -78,7 +78,7 @@
     Public Function Minimum(Optional type As Frequency.enumType = Frequency.enumType.MHz) As Decimal
         Dim iMin As Decimal? = Nothing
         For Each f In Data
-            If iMin Is Nothing OrElse f(type) < iMin Then iMin = f(type)
+            If iMin Is Nothing OrElse f.Minimum(type) < iMin Then iMin = f.Minimum(type)
         Next
         Return CDec(iMin)
     End Function

@@ -10,6 +10,7 @@
         kHz
         MHz
         GHz
+        ' Frequencies held in MHz, as in the freq table.
     End Enum
 
     ''' <summary>
@@ -28,6 +29,14 @@
     Public ReadOnly Property Maximum(Optional ByVal type As enumType = enumType.MHz) As Decimal
         Get
             Return Convert(Max, type)
+        End Get
+    End Property
+    ''' <summary>
+    ''' f(type) reads the lower edge, as Minimum(type).
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal type As enumType) As Decimal
+        Get
+            Return Minimum(type)
         End Get
     End Property
     Public ReadOnly Property Assigned(Optional ByVal type As enumType = enumType.MHz) As Decimal

@@ -117,7 +117,7 @@ Public Class RR9_11A
         ' This set is added to every footnote list below. A group holding any of TYPE10, TYPE11 or
         ' TYPE12 therefore matches every rule whose frequency and group conditions hold, whatever
         ' the footnote list is.
-        Dim F8 As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE10, FilingData.ServiceClassData.typClass.TYPE11, FilingData.ServiceClassData.typClass.TYPE12}
+        Dim F8 As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Tracking, FilingData.ServiceClassData.typClass.Space_Telemetry}
         Dim lst2 As List(Of FilingData.ServiceClassData.typClass)
 
         ' Enumerable.Intersect yields distinct values in the order they occur in iGroupSC. A class
@@ -160,7 +160,7 @@ Public Class RR9_11A
         ' The gaps between these ranges, 137.025 to 137.175 and 137.825 to 138, belong to Applies2
         ' with a shorter class list. A downlink overlap spanning 137 to 138 can yield two entries
         ' with different class sets.
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("137", "137.025", Frequency.enumType.Exclusive), New Frequency("137.175", "137.825", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("137", "137.025", Frequency.enumType.MHz), New Frequency("137.175", "137.825", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
@@ -172,7 +172,7 @@ Public Class RR9_11A
             ' Both groups must be downlink. A mixed pair, or two uplink groups, is skipped even
             ' when the bands overlap.
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE9, FilingData.ServiceClassData.typClass.TYPE4, FilingData.ServiceClassData.typClass.TYPE16, FilingData.ServiceClassData.typClass.TYPE22, FilingData.ServiceClassData.typClass.TYPE23}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Metereological, FilingData.ServiceClassData.typClass.SpaceResearch, FilingData.ServiceClassData.typClass.SpaceResearchActive, FilingData.ServiceClassData.typClass.SpaceResearchPassive}
                 ' Only iGroup's classes are tested. vGroup's classes play no part in any rule.
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
@@ -190,14 +190,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies2(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("137.025", "137.175", Frequency.enumType.Exclusive), New Frequency("137.825", "138", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("137.025", "137.175", Frequency.enumType.MHz), New Frequency("137.825", "138", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
 
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
@@ -214,14 +214,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies3(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("148", "149.9", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("148", "149.9", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
 
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
@@ -246,11 +246,11 @@ Public Class RR9_11A
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue Then
             ' The ranges are built only after the orbital-position test passes. A group with a
             ' position set costs no intersection here.
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("149.9", "150.5", Frequency.enumType.Exclusive), New Frequency("399.9", "400.05", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("149.9", "150.5", Frequency.enumType.MHz), New Frequency("399.9", "400.05", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
 
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
 
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
@@ -268,14 +268,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies5(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("312", "315", Frequency.enumType.Exclusive), New Frequency("387", "390", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("312", "315", Frequency.enumType.MHz), New Frequency("387", "390", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
 
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -291,14 +291,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies6(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("400.15", "401", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("400.15", "401", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE4, FilingData.ServiceClassData.typClass.TYPE16, FilingData.ServiceClassData.typClass.TYPE22, FilingData.ServiceClassData.typClass.TYPE23}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.Metereological, FilingData.ServiceClassData.typClass.SpaceResearch, FilingData.ServiceClassData.typClass.SpaceResearchActive, FilingData.ServiceClassData.typClass.SpaceResearchPassive}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -319,11 +319,11 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("454", "456", Frequency.enumType.Exclusive), New Frequency("459", "460", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("454", "456", Frequency.enumType.MHz), New Frequency("459", "460", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
                 If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                    Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                    Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                     GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                     If GSC.Count > 0 Then
                         lst.Add(New ResultData(F1, GSC))
@@ -341,7 +341,7 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies8(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1164", "1260", Frequency.enumType.Exclusive), New Frequency("1559", "1610", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1164", "1260", Frequency.enumType.MHz), New Frequency("1559", "1610", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
@@ -350,7 +350,7 @@ Public Class RR9_11A
             ' Both groups must have associated earth stations, or both must have none. A pair
             ' where only one side has them is skipped. Two empty lists count as a match.
             If (vGroup.AssociatedEarthStations.Count > 0 AndAlso iGroup.AssociatedEarthStations.Count > 0) OrElse (vGroup.AssociatedEarthStations.Count = 0 AndAlso iGroup.AssociatedEarthStations.Count = 0) Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE17, FilingData.ServiceClassData.typClass.TYPE19, FilingData.ServiceClassData.typClass.TYPE18}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.RadioNavigation, FilingData.ServiceClassData.typClass.MaritimeRadionavigation, FilingData.ServiceClassData.typClass.AeronauticalRadionavigation}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -367,13 +367,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies9(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1260", "1300", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1260", "1300", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE17, FilingData.ServiceClassData.typClass.TYPE19, FilingData.ServiceClassData.typClass.TYPE18, FilingData.ServiceClassData.typClass.TYPE24, FilingData.ServiceClassData.typClass.TYPE22}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.RadioNavigation, FilingData.ServiceClassData.typClass.MaritimeRadionavigation, FilingData.ServiceClassData.typClass.AeronauticalRadionavigation, FilingData.ServiceClassData.typClass.EarthExplorationActive, FilingData.ServiceClassData.typClass.SpaceResearchActive}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -388,13 +388,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies10(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5010", "5030", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5010", "5030", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE17, FilingData.ServiceClassData.typClass.TYPE19, FilingData.ServiceClassData.typClass.TYPE18, FilingData.ServiceClassData.typClass.TYPE26}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.RadioNavigation, FilingData.ServiceClassData.typClass.MaritimeRadionavigation, FilingData.ServiceClassData.typClass.AeronauticalRadionavigation, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -409,14 +409,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies11(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1518", "1525", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1518", "1525", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -432,14 +432,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies12(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1525", "1535", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1525", "1535", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE9}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.SpaceOperations}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -456,13 +456,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies13(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1535", "1559", Frequency.enumType.Exclusive), New Frequency("1626.5", "1660.5", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1535", "1559", Frequency.enumType.MHz), New Frequency("1626.5", "1660.5", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -477,7 +477,7 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies14(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1610", "1626.5", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1610", "1626.5", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
@@ -486,7 +486,7 @@ Public Class RR9_11A
             ' Both groups must have the same secondary status, either both secondary or both not.
             ' A mixed pair is skipped.
             If (iGroup.IsSecondaryService AndAlso vGroup.IsSecondaryService) OrElse (Not iGroup.IsSecondaryService AndAlso Not vGroup.IsSecondaryService) Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE15, FilingData.ServiceClassData.typClass.TYPE17, FilingData.ServiceClassData.typClass.TYPE18}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.RadioDetermination, FilingData.ServiceClassData.typClass.RadioNavigation, FilingData.ServiceClassData.typClass.AeronauticalRadionavigation}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -503,14 +503,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies15(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1613.8", "1626.5", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1613.8", "1626.5", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -526,14 +526,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies16(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1668", "1668.4", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1668", "1668.4", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE16, FilingData.ServiceClassData.typClass.TYPE22, FilingData.ServiceClassData.typClass.TYPE23}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.SpaceResearch, FilingData.ServiceClassData.typClass.SpaceResearchActive, FilingData.ServiceClassData.typClass.SpaceResearchPassive}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then lst.Add(New ResultData(F1, GSC))
             End If
@@ -548,14 +548,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies17(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1668.4", "1670", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1668.4", "1670", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -571,13 +571,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies18(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1670", "1675", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1670", "1675", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE4}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.Metereological}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -592,13 +592,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies19(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1980", "2010", Frequency.enumType.Exclusive), New Frequency("2170", "2200", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("1980", "2010", Frequency.enumType.MHz), New Frequency("2170", "2200", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -613,13 +613,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies20(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2010", "2025", Frequency.enumType.Exclusive), New Frequency("2160", "2170", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2010", "2025", Frequency.enumType.MHz), New Frequency("2160", "2170", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -634,14 +634,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies21(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2483.5", "2500", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2483.5", "2500", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE15, FilingData.ServiceClassData.typClass.TYPE17, FilingData.ServiceClassData.typClass.TYPE18}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.RadioDetermination, FilingData.ServiceClassData.typClass.RadioNavigation, FilingData.ServiceClassData.typClass.AeronauticalRadionavigation}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -657,14 +657,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies22(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2500", "2520", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2500", "2520", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE15, FilingData.ServiceClassData.typClass.TYPE17, FilingData.ServiceClassData.typClass.TYPE18, FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.RadioDetermination, FilingData.ServiceClassData.typClass.RadioNavigation, FilingData.ServiceClassData.typClass.AeronauticalRadionavigation, FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then lst.Add(New ResultData(F1, GSC))
             End If
@@ -678,14 +678,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies23(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2520", "2535", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2520", "2535", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE0, FilingData.ServiceClassData.typClass.TYPE1, FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -702,14 +702,14 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies24(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2630", "2655", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2630", "2655", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
             If vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE0, FilingData.ServiceClassData.typClass.TYPE1, FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -727,13 +727,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies25(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2655", "2670", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2655", "2670", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE0, FilingData.ServiceClassData.typClass.TYPE1, FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -748,13 +748,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies26(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2670", "2690", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("2670", "2690", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -769,13 +769,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies27(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5030", "5091", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5030", "5091", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE26}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -790,13 +790,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies28(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5091", "5150", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5091", "5150", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2, FilingData.ServiceClassData.typClass.TYPE26}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -815,10 +815,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5150", "5250", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5150", "5250", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -845,12 +845,12 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5216", "5250", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("5216", "5250", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             ' All conditions are joined with AndAlso. The direction tests run only after the band
             ' intersection has produced data.
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -872,10 +872,10 @@ Public Class RR9_11A
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
             ' No direction test, TYPE2 only.
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("6700", "7075", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("6700", "7075", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -895,10 +895,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("10700", "11700", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("10700", "11700", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -918,10 +918,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("11700", "12500", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("11700", "12500", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -941,10 +941,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("12500", "12750", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("12500", "12750", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2, FilingData.ServiceClassData.typClass.TYPE0, FilingData.ServiceClassData.typClass.TYPE1}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -964,10 +964,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("12750", "13250", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("12750", "13250", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -987,10 +987,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("13750", "14500", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("13750", "14500", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1010,10 +1010,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("15430", "15630", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("15430", "15630", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then lst.Add(New ResultData(F1, GSC))
             End If
@@ -1031,10 +1031,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("17300", "17800", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("17300", "17800", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2, FilingData.ServiceClassData.typClass.TYPE1, FilingData.ServiceClassData.typClass.TYPE0}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.BSS_Sound}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1054,10 +1054,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("17800", "18100", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("17800", "18100", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1077,10 +1077,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("18100", "18600", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("18100", "18600", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1097,13 +1097,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies41(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("18800", "19300", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("18800", "19300", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -1118,13 +1118,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies42A(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("19300", "19600", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("19300", "19600", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -1140,13 +1140,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies42B(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("19300", "19700", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("19300", "19700", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -1166,14 +1166,14 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("19700", "20200", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("19700", "20200", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             ' Secondary status here comes from each group's FindingsRemark through the shared
             ' FilingData.GroupData function, not from the IsSecondaryService property tested in
             ' Applies14. Both groups must be non-secondary; a secondary group on either side skips
             ' the rule.
             If F1.Data.Count > 0 AndAlso Not FilingData.GroupData.IsSecondaryService(vGroup.FindingsRemark) AndAlso Not FilingData.GroupData.IsSecondaryService(iGroup.FindingsRemark) AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6, FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1193,10 +1193,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("27500", "28600", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("27500", "28600", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1217,10 +1217,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("27500", "27501", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("27500", "27501", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1236,13 +1236,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies45(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("28600", "29100", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("28600", "29100", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -1257,13 +1257,13 @@ Public Class RR9_11A
     ''' </summary>
     Private Function Applies46(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
         Dim lst As New List(Of ResultData)
-        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29100", "29500", Frequency.enumType.Exclusive)}, False, 0L)
+        Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29100", "29500", Frequency.enumType.MHz)}, False, 0L)
         Dim F1 As Frequencies
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         F1 = gOverlap.Intersect(F)
         If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+            Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
             GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
             If GSC.Count > 0 Then
                 lst.Add(New ResultData(F1, GSC))
@@ -1283,10 +1283,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29500", "29900", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29500", "29900", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2, FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1306,10 +1306,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29900", "30000", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29900", "30000", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 AndAlso vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2, FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1330,10 +1330,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29900", "30000", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("29900", "30000", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2, FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1356,10 +1356,10 @@ Public Class RR9_11A
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
             ' An overlap that touches more than one of these ranges still gives a single entry. F1
             ' then holds every touched part.
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("37500", "42500", Frequency.enumType.Exclusive), New Frequency("47200", "50200", Frequency.enumType.Exclusive), New Frequency("50400", "51400", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("37500", "42500", Frequency.enumType.MHz), New Frequency("47200", "50200", Frequency.enumType.MHz), New Frequency("50400", "51400", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE2}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))
@@ -1380,10 +1380,10 @@ Public Class RR9_11A
         Dim GSC As List(Of FilingData.ServiceClassData.typClass)
 
         If Not vGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not iGroup.Parent.Parent.OrbitalPosition.HasValue Then
-            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("39500", "40500", Frequency.enumType.Exclusive)}, False, 0L)
+            Dim F As New Frequencies(New List(Of Frequency) From {New Frequency("39500", "40500", Frequency.enumType.MHz)}, False, 0L)
             F1 = gOverlap.Intersect(F)
             If F1.Data.Count > 0 Then
-                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.TYPE5, FilingData.ServiceClassData.typClass.TYPE7, FilingData.ServiceClassData.typClass.TYPE27, FilingData.ServiceClassData.typClass.TYPE26, FilingData.ServiceClassData.typClass.TYPE8, FilingData.ServiceClassData.typClass.TYPE6}
+                Dim serviceClasses As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime}
                 GSC = CheckApplies(serviceClasses, iGroup.ServiceClasses)
                 If GSC.Count > 0 Then
                     lst.Add(New ResultData(F1, GSC))

@@ -40,7 +40,7 @@ Public Class RR9_21
     ''' A new list is built on every call, so a caller that changes it does not affect later checks.
     ''' </summary>
     Private Function AssociatedSpaceOperations() As List(Of FilingData.ServiceClassData.typClass)
-        Return {FilingData.ServiceClassData.typClass.SpaceOperationTracking, FilingData.ServiceClassData.typClass.SpaceOperationTelemetry, FilingData.ServiceClassData.typClass.SpaceOperationTelecommand}.ToList
+        Return {FilingData.ServiceClassData.typClass.Space_Tracking, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Telecommand}.ToList
     End Function
 
     ''' <summary>
@@ -77,7 +77,7 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations}.ToList
             ' Only the interferer's service classes are tested. The victim takes part here only
             ' through its direction.
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
@@ -93,7 +93,7 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -107,10 +107,10 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceDeepSpace,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceNearEarth}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -126,12 +126,12 @@ Public Class RR9_21
         ' This band has no direction condition. Uplink, downlink and mixed pairs all qualify once
         ' the frequencies and classes match.
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteORService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteRService,
-                              FilingData.ServiceClassData.typClass.LandMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.MaritimeMobileSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_R,
+                              FilingData.ServiceClassData.typClass.MSS_Land,
+                              FilingData.ServiceClassData.typClass.MSS_Maritime}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -145,10 +145,10 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceDeepSpace,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceNearEarth}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -166,7 +166,7 @@ Public Class RR9_21
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 Not iGroup.IsSecondaryService AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MeteorologicalSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.Metereological}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -180,10 +180,10 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceDeepSpace,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceNearEarth}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -199,11 +199,11 @@ Public Class RR9_21
         ' No direction check here either. The class list differs from Applies4 in that it does not
         ' include AeronauticalMobileSatelliteRService.
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteORService,
-                              FilingData.ServiceClassData.typClass.LandMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.MaritimeMobileSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR,
+                              FilingData.ServiceClassData.typClass.MSS_Land,
+                              FilingData.ServiceClassData.typClass.MSS_Maritime}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -215,7 +215,7 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {New Frequency("1610", "1626.5", Frequency.enumType.MHz)}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioNavigationSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioNavigation}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -227,7 +227,7 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {New Frequency("1610", "1626.5", Frequency.enumType.MHz)}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteRService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -249,9 +249,9 @@ Public Class RR9_21
             If AfricanArabStates.Contains(iGroup.Parent.Parent.Admin) AndAlso
                     Not AfricanArabStates.Contains(vGroup.Parent.Parent.Admin) AndAlso
                     iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-                Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioDeterminationSatelliteService,
-                                  FilingData.ServiceClassData.typClass.RadioNavigationSatelliteService,
-                                  FilingData.ServiceClassData.typClass.RadioLocationSatelliteService}.ToList
+                Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioDetermination,
+                                  FilingData.ServiceClassData.typClass.RadioNavigation,
+                                  FilingData.ServiceClassData.typClass.RadioDetermination}.ToList
                 Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
                 If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
             End If
@@ -267,10 +267,10 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchService,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceDeepSpace,
-                              FilingData.ServiceClassData.typClass.SpaceResearchServiceNearEarth}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch,
+                              FilingData.ServiceClassData.typClass.SpaceResearch}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -282,7 +282,7 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {New Frequency("1770", "1790", Frequency.enumType.MHz)}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MeteorologicalSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.Metereological}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -296,9 +296,9 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioDeterminationSatelliteService,
-                              FilingData.ServiceClassData.typClass.RadioNavigationSatelliteService,
-                              FilingData.ServiceClassData.typClass.RadioLocationSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioDetermination,
+                              FilingData.ServiceClassData.typClass.RadioNavigation,
+                              FilingData.ServiceClassData.typClass.RadioDetermination}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -310,7 +310,7 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {New Frequency("2500", "2690", Frequency.enumType.MHz)}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.FixedSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.FSS}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -324,8 +324,8 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {New Frequency("2520", "2670", Frequency.enumType.MHz)}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.BroadcastingSatelliteService,
-                              FilingData.ServiceClassData.typClass.BroadcastingSatelliteServiceCORR}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.BSS_TV,
+                              FilingData.ServiceClassData.typClass.BSS_Sound}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -341,9 +341,9 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.LandMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.MaritimeMobileSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS,
+                              FilingData.ServiceClassData.typClass.MSS_Land,
+                              FilingData.ServiceClassData.typClass.MSS_Maritime}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -359,7 +359,7 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.AeronauticalRadioNavigationService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.AeronauticalRadionavigation}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -373,7 +373,7 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.AeronauticalRadioNavigationService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.AeronauticalRadionavigation}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -387,9 +387,9 @@ Public Class RR9_21
         ' Only the interferer's direction is tested here, so any victim direction passes.
         If FreqRef.Data.Count > 0 AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioDeterminationSatelliteService,
-                              FilingData.ServiceClassData.typClass.RadioNavigationSatelliteService,
-                              FilingData.ServiceClassData.typClass.RadioLocationSatelliteService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.RadioDetermination,
+                              FilingData.ServiceClassData.typClass.RadioNavigation,
+                              FilingData.ServiceClassData.typClass.RadioDetermination}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -407,7 +407,7 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperationService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.SpaceOperations}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -421,12 +421,12 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteORService,
-                              FilingData.ServiceClassData.typClass.LandMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.MaritimeMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteRService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR,
+                              FilingData.ServiceClassData.typClass.MSS_Land,
+                              FilingData.ServiceClassData.typClass.MSS_Maritime,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -440,12 +440,12 @@ Public Class RR9_21
         If FreqRef.Data.Count > 0 AndAlso
                 vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink AndAlso
                 iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteORService,
-                              FilingData.ServiceClassData.typClass.LandMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.MaritimeMobileSatelliteService,
-                              FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteRService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR,
+                              FilingData.ServiceClassData.typClass.MSS_Land,
+                              FilingData.ServiceClassData.typClass.MSS_Maritime,
+                              FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If
@@ -462,15 +462,15 @@ Public Class RR9_21
             If FreqRef.Data.Count > 0 AndAlso
                     vGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso
                     iGroup.Parent.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
-                Dim footnoteSC = {FilingData.ServiceClassData.typClass.FixedSatelliteService}.ToList
+                Dim footnoteSC = {FilingData.ServiceClassData.typClass.FSS}.ToList
                 Dim ascOperations = AssociatedSpaceOperations()
                 ' This repeats the class test in CheckApplies inline, because here the test must
                 ' only run after the victim's own classes and stations have been checked.
                 Dim SC = iGroup.ServiceClasses.Intersect(footnoteSC.Union(ascOperations)).ToList
                 If SC.Count > 0 Then
-                    Dim vSC = {FilingData.ServiceClassData.typClass.SpaceResearchService,
-                               FilingData.ServiceClassData.typClass.SpaceResearchServiceDeepSpace,
-                               FilingData.ServiceClassData.typClass.SpaceResearchServiceNearEarth}.ToList
+                    Dim vSC = {FilingData.ServiceClassData.typClass.SpaceResearch,
+                               FilingData.ServiceClassData.typClass.SpaceResearch,
+                               FilingData.ServiceClassData.typClass.SpaceResearch}.ToList
                     ' Unlike the other bands, this one also looks at the victim's service classes.
                     ' It needs at least one space research class, counting the deep-space and
                     ' near-Earth variants.
@@ -507,7 +507,7 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {New Frequency("5000", "5030", Frequency.enumType.MHz), New Frequency("5091", "5150", Frequency.enumType.MHz)}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         If FreqRef.Data.Count > 0 Then
-            Dim footnoteSC = {FilingData.ServiceClassData.typClass.AeronauticalMobileSatelliteRService}.ToList
+            Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS_Aeronautical_R}.ToList
             Dim SC = CheckApplies(footnoteSC, iGroup.ServiceClasses)
             If SC.Count > 0 Then result.Add(New ResultData(FreqRef, SC))
         End If

@@ -1,5 +1,5 @@
 Imports System.Globalization
-Imports _ITU = FilingData
+Imports _ITU = ZendaDor.FilingData
 Imports _IFIC = ZendaDor.IFIC_Processing
 Public Class ctrl9_11A_AffectedNetworks
     Implements IFIC_Processing.CoordinationRequirements

@@ -956,7 +956,7 @@ Public Class ctrl9_21_AffectedNetworks
 
                                 ' Can only appendix 8 analysis when both are NGSO
                                 Dim ntcInterferer As FilingData.NoticeData = Data.iNotice
-                                If ntcAffected.NoticeType = FilingData.NoticeData.typNoticeType.NGSO AndAlso ntcInterferer.NoticeType = FilingData.NoticeData.typNoticeType.NGSO Then
+                                If ntcAffected.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo AndAlso ntcInterferer.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo Then
                                     Dim itemCache As New ItemCacheC(index)
                                     _item.Tag = itemCache
 

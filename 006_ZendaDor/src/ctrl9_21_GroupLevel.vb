@@ -761,7 +761,7 @@ Public Class ctrl9_21_GroupLevel
                 ' breakdown by class (ItemCacheB) is built. Other provisions leave e.ctrl unset.
                 Select Case Me.Provision.Data
                     Case Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A
-                        If iNotice.NoticeType = FilingData.NoticeData.typNotice.SpaceService AndAlso e.iNotice.NoticeType = FilingData.NoticeData.typNotice.SpaceService Then
+                        If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.SpaceService AndAlso e.iNotice.NoticeType = FilingData.NoticeData.typNoticeType.SpaceService Then
                             Me.Cursor = Windows.Forms.Cursors.WaitCursor
 
                             Dim ctrlGenerated As New ctrlAppendix8ResultByCategory

@@ -673,7 +673,7 @@ Public Class ctrl9_52_1_AffectedNetworks
         objQueuePerformNetworkAnalysis = Nothing
         objPerformNetworkAnalysis = objItem
 
-        Dim prog As New Progress(Of ProgressEventArgs)
+        Dim prog As New Progress(Of Coordination.ProgressEventArgs)
         AddHandler prog.ProgressChanged, AddressOf ProgressChanged
 
         csCalculate = New CancellationTokenSource
@@ -737,7 +737,7 @@ Public Class ctrl9_52_1_AffectedNetworks
 
     End Sub
 
-    Private Sub ProgressChanged(sender As Object, e As ProgressEventArgs)
+    Private Sub ProgressChanged(sender As Object, e As Coordination.ProgressEventArgs)
         ' Progress reports that arrive after a cancel are dropped so they do not overwrite the
         ' panel reset by the cancel path.
         If Not csCalculate.IsCancellationRequested Then ctrlResult.ShowProgress(e.intPercent, e.strMessage)

@@ -477,27 +477,27 @@ Public Class ctrlAP30B_A4_AffectedNetworks
                                                 ' shows as "1.235", while the sort value keeps the
                                                 ' unrounded number.
                                                 If ap30ItemITITU IsNot Nothing AndAlso ap30ItemITITU.degUp.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(ap30ItemITITU.degUp, 3).ToString, ap30ItemITITU.degUp)
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITITU.degUp), 3).ToString, ap30ItemITITU.degUp)
                                                 ElseIf ap30ItemITCNES IsNot Nothing AndAlso ap30ItemITCNES.degUp.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(ap30ItemITCNES.degUp, 3).ToString, ap30ItemITCNES.degUp)
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITCNES.degUp), 3).ToString, ap30ItemITCNES.degUp)
                                                 Else
                                                     objSI = New ctrlListViewExtended.SubItem("", "")
                                                 End If
 
                                             Case enumDirectionCase.Downlink
                                                 If ap30ItemITITU IsNot Nothing AndAlso ap30ItemITITU.MaxDown.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(ap30ItemITITU.MaxDown, 3).ToString, ap30ItemITITU.MaxDown)
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITITU.MaxDown), 3).ToString, ap30ItemITITU.MaxDown)
                                                 ElseIf ap30ItemITCNES IsNot Nothing AndAlso ap30ItemITCNES.MaxDown.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(ap30ItemITCNES.MaxDown, 3).ToString, ap30ItemITCNES.MaxDown)
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITCNES.MaxDown), 3).ToString, ap30ItemITCNES.MaxDown)
                                                 Else
                                                     objSI = New ctrlListViewExtended.SubItem("", "")
                                                 End If
 
                                             Case enumDirectionCase.Aggregate
                                                 If ap30ItemITITU IsNot Nothing AndAlso ap30ItemITITU.degAgg.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(ap30ItemITITU.degAgg, 3).ToString, ap30ItemITITU.degAgg)
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITITU.degAgg), 3).ToString, ap30ItemITITU.degAgg)
                                                 ElseIf ap30ItemITCNES IsNot Nothing AndAlso ap30ItemITCNES.degAgg.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(ap30ItemITCNES.degAgg, 3).ToString, ap30ItemITCNES.degAgg)
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITCNES.degAgg), 3).ToString, ap30ItemITCNES.degAgg)
                                                 Else
                                                     objSI = New ctrlListViewExtended.SubItem("", "")
                                                 End If

@@ -643,7 +643,7 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
     ''' <summary>
     ''' Updates are dropped after cancellation so a cancelled run does not overwrite the pane.
     ''' </summary>
-    Private Sub ProgressChanged(sender As Object, e As ProgressEventArgs)
+    Private Sub ProgressChanged(sender As Object, e As Coordination.ProgressEventArgs)
         If Not Me.csCalculate.IsCancellationRequested Then
             Me.ctrlResult.ShowProgress(e.intPercent, e.strMessage)
 
@@ -704,7 +704,7 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
             Me.objQueuePerformNetworkAnalysis = Nothing
             Me.objPerformNetworkAnalysis = objItem
 
-            Dim progAP30_A1 As New Progress(Of ProgressEventArgs)
+            Dim progAP30_A1 As New Progress(Of Coordination.ProgressEventArgs)
             AddHandler progAP30_A1.ProgressChanged, AddressOf Me.ProgressChanged
             Me.csCalculate = New CancellationTokenSource
             Me.ctrlResult.ShowLoading(Me.csCalculate)

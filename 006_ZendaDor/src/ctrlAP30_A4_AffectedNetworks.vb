@@ -636,7 +636,7 @@ Public Class ctrlAP30_A4_AffectedNetworks
             End If
 
             'Only maintain the frequency with the highest interference to limit
-            If .Data.result.Limit().Delta(.Data.result.vGroup(), .Data.result.iEmiss().Parent(), .Data.result.Result()) > e.Result.Limit().Delta(e.Result.vGroup(), e.Result.iEmiss().Parent(), e.Result.Result()) Then
+            If .Data.result.Limit.Delta(.Data.result.vGroup, .Data.result.iEmiss.Parent, .Data.result.Result) > e.Result.Limit.Delta(e.Result.vGroup, e.Result.iEmiss.Parent, e.Result.Result) Then
                 .Data.result = e.Result
             End If
 

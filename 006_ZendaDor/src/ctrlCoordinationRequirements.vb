@@ -620,8 +620,8 @@ Public Class ctrlCoordinationRequirements
                 ' Group-level checks; each hit adds both the affected-networks tab and its
                 ' group-analysis tab.
                 Dim AffectedNetwork As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7), itemTag)
-                Dim AP3071Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_7_1), itemTag)
-                Dim AP30A71Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A_7_1), itemTag)
+                Dim AP3071Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP307_1), itemTag)
+                Dim AP30A71Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A7_1), itemTag)
 
                 If AffectedNetwork Then
                     tabData.TabPages.Add(tab97Networks)
@@ -660,7 +660,7 @@ Public Class ctrlCoordinationRequirements
                 ' Drives the AP30#4.2.3C tab from provision AP30_4_2_3Cmspace.
                 Dim SPSCaseExistsAP30A423Cmspace As Boolean = SPSNetworkCaseExists(itemTag) AndAlso SummaryCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_4_2_3Cmspace), itemTag)
                 Dim AffectedNetwork_E6 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3E6), itemTag)
-                Dim AffectedNetwork_E7 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_A4_2_3E7), itemTag)
+                Dim AffectedNetwork_E7 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3E7), itemTag)
                 Dim AffectedNetwork_F As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3F), itemTag)
                 ' The AP30A 14G and 17G tabs are separate, each reached through either its 4.1.1AB
                 ' provision or its band-only provision.
@@ -777,8 +777,8 @@ Public Class ctrlCoordinationRequirements
                 Dim AffectedNetworkCmSpace As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_41), itemTag)
                 Dim AffectedNetworkA As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7A), itemTag)
                 Dim AffectedNetworkG As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7B), itemTag)
-                Dim AP3071Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_7_1), itemTag)
-                Dim AP30A71Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A_7_1), itemTag)
+                Dim AP3071Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP307_1), itemTag)
+                Dim AP30A71Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A7_1), itemTag)
                 Dim CIGroupC As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_12), itemTag)
                 Dim CIGroupCA As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_12A), itemTag)
                 Dim CIGroupP As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_13), itemTag)
@@ -979,18 +979,18 @@ Public Class ctrlCoordinationRequirements
         If result IsNot Nothing Then
             Select Case result.GetType
                 Case GetType(Coordination.Appendix8.ResultCaseI_Downlink)
-                    frmInit = New frmAppendix8_Downlink.InitObject(result)
+                    frmInit = New frmAppendix8_Downlink.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseI_Downlink))
 
                     Return New frmAppendix8_Downlink()
 
                 Case GetType(Coordination.Appendix8.ResultCaseI_Uplink)
-                    frmInit = New frmAppendix8_Uplink.InitObject(result)
+                    frmInit = New frmAppendix8_Uplink.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseI_Uplink))
 
                     Return New frmAppendix8_Uplink()
 
 
                 Case GetType(Coordination.Appendix8.ResultCaseII)
-                    frmInit = New frmAppendix8_Bi.InitObject(result)
+                    frmInit = New frmAppendix8_Bi.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseII))
 
                     Return New frmAppendix8_Bi()
 
@@ -1001,27 +1001,27 @@ Public Class ctrlCoordinationRequirements
 
                 ' Annex 1, Annex 4 and Resolution 554 results all open in the PFD downlink form.
                 Case GetType(Coordination.Appendix30_Annex1.ResultData)
-                    frmInit = New frmPFD_Downlink.InitObject(result)
+                    frmInit = New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix30_Annex1.ResultData))
 
                     Return New frmPFD_Downlink()
 
                 Case GetType(Coordination.Appendix30_Annex4.ResultData)
-                    frmInit = New frmPFD_Downlink.InitObject(result)
+                    frmInit = New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix30_Annex4.ResultData))
 
                     Return New frmPFD_Downlink()
 
                 Case GetType(Coordination.Appendix5.Res554Data)
-                    frmInit = New frmPFD_Downlink.InitObject(result)
+                    frmInit = New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix5.Res554Data))
 
                     Return New frmPFD_Downlink()
 
                 Case GetType(Coordination.Appendix30B_Annex4.ResultDownlink)
-                    frmInit = New frmAppendix30B_A4_Downlink.InitObject(result)
+                    frmInit = New frmAppendix30B_A4_Downlink.InitObject(DirectCast(result, Coordination.Appendix30B_Annex4.ResultDownlink))
 
                     Return New frmAppendix30B_A4_Downlink()
 
                 Case GetType(Coordination.Appendix30B_Annex4.ResultUplink)
-                    frmInit = New frmAppendix30B_A4_Uplink.InitObject(result)
+                    frmInit = New frmAppendix30B_A4_Uplink.InitObject(DirectCast(result, Coordination.Appendix30B_Annex4.ResultUplink))
 
                     Return New frmAppendix30B_A4_Uplink()
 
@@ -1048,7 +1048,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_AP8DOWN
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix8_Downlink.ConstructLocalVariables(New frmAppendix8_Downlink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix8_Downlink.ConstructLocalVariables(New frmAppendix8_Downlink.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseI_Downlink)).currentData), , Nothing)
 
                         ' An empty name means no report was produced; Nothing counts too, since VB
                         ' compares Nothing equal to "". The report is opened only when the parent
@@ -1073,7 +1073,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_AP8UP
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix8_Uplink.ConstructLocalVariables(New frmAppendix8_Uplink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix8_Uplink.ConstructLocalVariables(New frmAppendix8_Uplink.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseI_Uplink)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1093,7 +1093,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_AP8BI
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix8_Bi.ConstructLocalVariables(New frmAppendix8_Bi.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix8_Bi.ConstructLocalVariables(New frmAppendix8_Bi.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseII)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1115,7 +1115,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_PFD
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix30_Annex1.ResultData)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1135,7 +1135,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_PFD
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix30_Annex4.ResultData)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1155,7 +1155,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_PFD
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix5.Res554Data)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1176,7 +1176,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_AP30BDOWN
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix30B_A4_Downlink.ConstructLocalVariables(New frmAppendix30B_A4_Downlink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix30B_A4_Downlink.ConstructLocalVariables(New frmAppendix30B_A4_Downlink.InitObject(DirectCast(result, Coordination.Appendix30B_Annex4.ResultDownlink)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1196,7 +1196,7 @@ Public Class ctrlCoordinationRequirements
                     Dim fileTemplate As IO.FileInfo = REPORT_AP30BUP
 
                     If fileTemplate.Exists Then
-                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix30B_A4_Uplink.ConstructLocalVariables(New frmAppendix30B_A4_Uplink.InitObject(result).currentData), , Nothing)
+                        Dim locFNm As String = ConstructReport(parentForm, fileTemplate.FullName, frmAppendix30B_A4_Uplink.ConstructLocalVariables(New frmAppendix30B_A4_Uplink.InitObject(DirectCast(result, Coordination.Appendix30B_Annex4.ResultUplink)).currentData), , Nothing)
 
                         If locFNm <> "" Then
                             If TypeOf (parentForm) Is frmDock Then
@@ -1250,7 +1250,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix8_Downlink.ConstructLocalVariables(New frmAppendix8_Downlink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix8_Downlink.ConstructLocalVariables(New frmAppendix8_Downlink.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseI_Downlink)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1266,7 +1266,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix8_Uplink.ConstructLocalVariables(New frmAppendix8_Uplink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix8_Uplink.ConstructLocalVariables(New frmAppendix8_Uplink.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseI_Uplink)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1282,7 +1282,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix8_Bi.ConstructLocalVariables(New frmAppendix8_Bi.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix8_Bi.ConstructLocalVariables(New frmAppendix8_Bi.InitObject(DirectCast(result, Coordination.Appendix8.ResultCaseII)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1298,7 +1298,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix30_Annex1.ResultData)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1314,7 +1314,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix30_Annex4.ResultData)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1330,7 +1330,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmPFD_Downlink.ConstructLocalVariables(New frmPFD_Downlink.InitObject(DirectCast(result, Coordination.Appendix5.Res554Data)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1346,7 +1346,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix30B_A4_Downlink.ConstructLocalVariables(New frmAppendix30B_A4_Downlink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix30B_A4_Downlink.ConstructLocalVariables(New frmAppendix30B_A4_Downlink.InitObject(DirectCast(result, Coordination.Appendix30B_Annex4.ResultDownlink)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then
@@ -1362,7 +1362,7 @@ Public Class ctrlCoordinationRequirements
                         Dim fileTemplate As New IO.FileInfo(strFileDialog)
 
                         If fileTemplate.Exists = True Then
-                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix30B_A4_Uplink.ConstructLocalVariables(New frmAppendix30B_A4_Uplink.InitObject(result).currentData), , Nothing)
+                            Dim locFNm As String = ConstructReport(parentForm, strFileDialog, frmAppendix30B_A4_Uplink.ConstructLocalVariables(New frmAppendix30B_A4_Uplink.InitObject(DirectCast(result, Coordination.Appendix30B_Annex4.ResultUplink)).currentData), , Nothing)
 
                             If locFNm <> "" Then
                                 If TypeOf (parentForm) Is frmDock Then

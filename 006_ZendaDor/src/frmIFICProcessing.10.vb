@@ -199,7 +199,7 @@ Partial Public Class frmIFICProcessing
 
             ' Annex 4 always records under provision 16 rather than the provision carried in the
             ' event data.
-            Dim coordType As New Space_Coordination_Provision(16)
+            Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
             AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
@@ -230,7 +230,7 @@ Partial Public Class frmIFICProcessing
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
             ' Fixed provision 16, as in the Annex 4 downlink handler.
-            Dim coordType As New Space_Coordination_Provision(16)
+            Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
             AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
@@ -259,7 +259,7 @@ Partial Public Class frmIFICProcessing
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
             ' Fixed provision 16, as in the Annex 4 downlink handler.
-            Dim coordType As New Space_Coordination_Provision(16)
+            Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
             AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
@@ -419,7 +419,7 @@ Partial Public Class frmIFICProcessing
     Private Sub ap30b_66_PerformedCalculation(ByVal sender As Object, ByVal e As Coordination.Appendix30B_6_6.ResultEventArgs) Handles ap30b_66.PerformedCalculation
         If curItemTag Is Nothing Then Exit Sub
 
-        Dim coordType As New Space_Coordination_Provision(56)
+        Dim coordType As New Space_Coordination_Provision(CType(56, Space_Coordination_Provision.enumSpace_Coordination_Provision))
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
         AddToSummaryData(coordType, e.Result.vCountry, e.Result.iGroup.Freq, e.Result.iGroup.Parent.Direction, False, flags)
@@ -452,7 +452,7 @@ Partial Public Class frmIFICProcessing
 
         ' Same steps as the 6.6 handler but with provision 79. The summary uses the third flag
         ' instead of the second and passes True in the fifth argument.
-        Dim coordType As New Space_Coordination_Provision(79)
+        Dim coordType As New Space_Coordination_Provision(CType(79, Space_Coordination_Provision.enumSpace_Coordination_Provision))
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, False, True)
 
         ' The country and group here are read from e.Data, whereas the 6.6 handler reads them from
@@ -484,7 +484,7 @@ Partial Public Class frmIFICProcessing
 
         ' Provision 80 is fixed. This handler is identical to the 9.52.1 handler apart from the
         ' provision number, so change both together.
-        Dim coordType As New Space_Coordination_Provision(80)
+        Dim coordType As New Space_Coordination_Provision(CType(80, Space_Coordination_Provision.enumSpace_Coordination_Provision))
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, False, True)
 
         ' The frequencies come straight from the event and the direction from the victim beam. No
@@ -526,7 +526,7 @@ Partial Public Class frmIFICProcessing
         If curItemTag Is Nothing Then Exit Sub
 
         ' Provision 82 is fixed. Apart from this number, the steps match the 11.28.1 handler.
-        Dim coordType As New Space_Coordination_Provision(82)
+        Dim coordType As New Space_Coordination_Provision(CType(82, Space_Coordination_Provision.enumSpace_Coordination_Provision))
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, False, True)
 
         AddToSummaryData(coordType, "", e.freq, e.vBeam.EmissionDirection, True, flags)

@@ -200,7 +200,7 @@ Partial Public Class frmIFICProcessing
 
         Try
             Dim objTask = Task.Run(Function()
-                                       Return RetrieveGroupList(objInit.objData)
+                                       Return ConstructListViewItems(objProgress, csPerformPopulateListView.Token)
                                    End Function)
 
             Await objTask
@@ -273,7 +273,7 @@ Partial Public Class frmIFICProcessing
                 ' Items run one at a time. Each record is built off the UI thread, and the list
                 ' item is updated back on the UI thread after the await.
                 Dim objTask = Task.Run(Function()
-                                           Return RetrieveIFICRecord(objInit.objData, lvi)
+                                           Return ProcessItem(lvi, objItemTag, enumIFICOptions.AsOptions, objProgress, csPerformIFICProcessing.Token)
                                        End Function)
 
                 Await objTask

@@ -310,7 +310,7 @@ Partial Public Class frmIFICProcessing
                                     ' plan filing and both it and the home plan filing are of
                                     ' RES49 type. Otherwise the home plan filing is skipped but
                                     ' still counted for progress.
-                                    If cND.PlanID = FilingData.NoticeData.typPlanID.None AndAlso itmNotice.NoticeType() = FilingData.NoticeData.typSSNC.RES49 AndAlso cND.NoticeType = FilingData.NoticeData.typSSNC.RES49 AndAlso bolAP30A_A4_1 Then
+                                    If cND.PlanID = FilingData.NoticeData.typPlanID.None AndAlso itmNotice.NoticeType() = FilingData.NoticeData.typNoticeType.RES49 AndAlso cND.NoticeType = FilingData.NoticeData.typNoticeType.RES49 AndAlso bolAP30A_A4_1 Then
                                         itmNotice.PopulateAppendix5Data(Nothing, ct)
                                         objProgress?.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(intCountRunning, vNoticeCount), "Performing Appendix 30 Annex 4 Analysis (" & .iNotice.ToString & " vs. " & itmNotice.ToString & ")"))
                                         ap30_a4.Run(New cNoticeData(itmNotice), cND, Nothing, ct)
@@ -320,7 +320,7 @@ Partial Public Class frmIFICProcessing
                                         itmNotice.UnPopulateAllData()
                                     End If
                                 Case FilingData.NoticeData.typPlanID.AP30A
-                                    If cND.PlanID = FilingData.NoticeData.typPlanID.None AndAlso itmNotice.NoticeType() = FilingData.NoticeData.typSSNC.RES49 AndAlso cND.NoticeType = FilingData.NoticeData.typSSNC.RES49 AndAlso bolAP30A_A4_1 Then
+                                    If cND.PlanID = FilingData.NoticeData.typPlanID.None AndAlso itmNotice.NoticeType() = FilingData.NoticeData.typNoticeType.RES49 AndAlso cND.NoticeType = FilingData.NoticeData.typNoticeType.RES49 AndAlso bolAP30A_A4_1 Then
                                         itmNotice.PopulateAppendix5Data(Nothing, ct)
                                         objProgress?.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(intCountRunning, vNoticeCount), "Performing Appendix 30A Annex 4 Analysis (" & .iNotice.ToString & " vs. " & itmNotice.ToString & ")"))
                                         ap30a_a4.Run(New cNoticeData(itmNotice), cND, Nothing, ct)
@@ -330,7 +330,7 @@ Partial Public Class frmIFICProcessing
                                 ' A home filing in both plans is checked under both annexes in
                                 ' turn, against the same cND.
                                 Case FilingData.NoticeData.typPlanID.AP30_A_R2
-                                    If cND.PlanID = FilingData.NoticeData.typPlanID.None AndAlso itmNotice.NoticeType() = FilingData.NoticeData.typSSNC.RES49 AndAlso cND.NoticeType = FilingData.NoticeData.typSSNC.RES49 AndAlso bolAP30A_A4_1 Then
+                                    If cND.PlanID = FilingData.NoticeData.typPlanID.None AndAlso itmNotice.NoticeType() = FilingData.NoticeData.typNoticeType.RES49 AndAlso cND.NoticeType = FilingData.NoticeData.typNoticeType.RES49 AndAlso bolAP30A_A4_1 Then
                                         itmNotice.PopulateAppendix5Data(Nothing, ct)
 
                                         objProgress?.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(intCountRunning, vNoticeCount), "Performing Appendix 30 Annex 4 Analysis (" & .iNotice.ToString & " vs. " & itmNotice.ToString & ")"))
@@ -371,7 +371,7 @@ Partial Public Class frmIFICProcessing
                     ' Article 23.13B is run once per incoming filing, after the loop, against
                     ' lstCountries rather than against each home notice. It is run only for RES49
                     ' filings.
-                    If cND.NoticeType = FilingData.NoticeData.typSSNC.RES49 AndAlso bolArt23_13B Then
+                    If cND.NoticeType = FilingData.NoticeData.typNoticeType.RES49 AndAlso bolArt23_13B Then
                         objProgress?.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(intCountRunning, vNoticeCount), "Performing Article 23.13B Analysis (" & .iNotice.ToString & ")"))
                         art23_13B.Run(lstCountries, New cNoticeData(.iNotice), Nothing, ct)
                         art23_13B.ClearCache()

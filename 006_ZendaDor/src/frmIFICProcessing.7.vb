@@ -271,9 +271,9 @@ Partial Public Class frmIFICProcessing
 									' hold: the item is not a plan notice, the home notice is of
 									' type AP30, and the item is a space station list. Otherwise
 									' it is skipped even with the Annex 4 option on.
-									If Ntc.PlanID = Coordination.Data.cNoticeData.typPlanID.None AndAlso
+									If Ntc.PlanID = FilingData.NoticeData.typPlanID.None AndAlso
 										objNotice.NoticeType = FilingData.NoticeData.typNoticeType.AP30 AndAlso
-										Ntc.NoticeType = Coordination.Data.cNoticeData.typNoticeType.SpaceStationList Then
+										Ntc.NoticeType = FilingData.NoticeData.typNoticeType.SpaceStationList Then
 										If bool304A4 Then
 											objNotice.PopulateAppendix5Data(Nothing, ct)
 
@@ -428,7 +428,7 @@ Partial Public Class frmIFICProcessing
 						' Article 23.13B runs only when the item is a space station list, and the
 						' SC state still ends as Completed when it is not. Progress is reported as
 						' 0 of 1 because this is a single step.
-						If Ntc.NoticeType = Coordination.Data.cNoticeData.typNoticeType.SpaceStationList Then
+						If Ntc.NoticeType = FilingData.NoticeData.typNoticeType.SpaceStationList Then
 							If objProgress IsNot Nothing Then objProgress.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(0, 1), "Performing Article 23.13B Analysis (" & .iNotice.ToString & ")"))
 
 							art23_13B.Run(lstCountries, New Coordination.Data.cNoticeData(.iNotice), Nothing, ct)

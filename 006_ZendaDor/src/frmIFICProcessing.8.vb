@@ -14,13 +14,6 @@ Partial Public Class frmIFICProcessing
 
 #Region " Constants "
 
-    Private Const OPTION_AP30BA6A_ITU = OPTION_AP30BA6A & ".itu"
-    Private Const OPTION_AP30BA6A_AP30BA4 = OPTION_AP30BA6A & ".ap30ba4"
-    Private Const OPTION_AP30BA6A_AP30B66 = OPTION_AP30BA6A & ".ap30b66"
-    Private Const OPTION_PARTIS_ITU = OPTION_PARTIS & ".itu"
-    Private Const OPTION_PARTIS_NTSC = OPTION_PARTIS & ".nstc"
-    Private Const OPTION_PARTIIS_ITU = OPTION_PARTIIS & ".itu"
-    Private Const OPTION_PARTIIIS_ITU = OPTION_PARTIIIS & ".itu"
 
 #End Region
 

@@ -44,7 +44,7 @@ Public Class Appendix30A_Annex1
 
         ' Only pairs where both notices are coordination notices are examined. True is returned in
         ' every case, including when no procedure ran.
-        If vNotice.NoticeType = NoticeTypeEntry.Coordination AndAlso iNotice.NoticeType = NoticeTypeEntry.Coordination Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
             ' Both checks always run, but at most one can match a pair. Annex1_5 needs a victim
             ' plan of AP30A or AP30_A_R2, and Annex1_6 needs None.
             Appendix30A_Annex1_5(vNotice, iNotice)
@@ -76,7 +76,7 @@ Public Class Appendix30A_Annex1
     End Sub
 
     Private Sub Appendix30A_Annex1_5(ByVal vNotice As Data.cNoticeData, ByVal iNotice As Data.cNoticeData)
-        If vNotice.NoticeType = NoticeTypeEntry.Coordination AndAlso iNotice.NoticeType = NoticeTypeEntry.Coordination Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
             If iNotice.PlanID = FilingData.NoticeData.typPlanID.AP30A AndAlso vNotice.PlanID = FilingData.NoticeData.typPlanID.AP30_A_R2 Then
                 'Station AP30A (I) with the earth station of AP30_A_R2 (V)
                 If Include411C Then
@@ -116,7 +116,7 @@ Public Class Appendix30A_Annex1
         End If
     End Sub
     Private Sub Appendix30A_Annex1_6(ByVal vNotice As Data.cNoticeData, ByVal iNotice As Data.cNoticeData)
-        If vNotice.NoticeType = NoticeTypeEntry.Coordination AndAlso iNotice.NoticeType = NoticeTypeEntry.Coordination Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
             ' The include flag is part of the condition here. When it is off, nothing runs for
             ' this pair.
             If iNotice.PlanID = FilingData.NoticeData.typPlanID.AP30A AndAlso vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso Include411D Then

@@ -100,9 +100,9 @@ Public Class Appendix30A_Annex4
         ' Only an FX01 victim and an FX01 interferer qualify, the victim under plan AP30A or
         ' AP30_A_R2 and the interferer in no plan. Any other pair runs nothing and raises no
         ' event.
-        If vNotice.NoticeType = FilingData.NoticeData.typeofNotice.FX01 AndAlso iNotice.NoticeType = FilingData.NoticeData.typeofNotice.FX01 Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.FX01 AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.FX01 Then
             If vNotice.PlanID = FilingData.NoticeData.typPlanID.AP30A OrElse vNotice.PlanID = FilingData.NoticeData.typPlanID.AP30_A_R2 Then
-                If iNotice.PlanID = FilingData.NoticeData.typPlanID.NonePlan Then
+                If iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
                     ' Each notice goes in as a one-item list, so one run checks exactly one victim
                     ' against one interferer.
                     clsAP8.Run(New List(Of Data.cNoticeData)() From {vNotice}, New List(Of Data.cNoticeData)() From {iNotice}, objProgress, ct)

@@ -95,7 +95,7 @@ Namespace Coordination
 			Dim intCounter As Integer = 0
 			' Only space station notices are checked; any other type returns True without
 			' reporting progress or results.
-			If iNotice.NoticeType <> ZendaDor.Data.Enums.noticeCategory.SpaceStation Then Return True
+			If iNotice.NoticeType <> FilingData.NoticeData.typNoticeType.Geo Then Return True
 			If objProgress IsNot Nothing Then objProgress.Report(New ProgressEventArgs(0, "Calculating: " & iNotice.ToString))
 			For Each iBeam In iNotice.Beams
 				' Percent of beams finished before this one, e.g. 1 of 4 done gives 25. A notice

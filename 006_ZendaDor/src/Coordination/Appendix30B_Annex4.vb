@@ -1,5 +1,5 @@
 Imports System.Threading
-Imports ZendaDor.Data
+Imports ZendaDor.Coordination.Data
 Imports ZendaDor.FilingData
 Imports ZendaDor.IDWM
 Imports ZendaDor.Antenna
@@ -732,7 +732,7 @@ Public Class Appendix30B_Annex4
                 If saGroup.AssociatedEarthStations IsNot Nothing Then
                     For Each objGroup In saGroup.AssociatedEarthStations
                         Select Case objGroup.Type
-                            Case cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint
+                            Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint
                                 If objGroup.Location.HasValue Then
                                     tmpGrid.Add(objGroup.Location.Value)
                                 End If
@@ -1129,7 +1129,7 @@ Public Class Appendix30B_Annex4
         Dim intReported As Integer = 0
         ' Only F notices with reason P on both sides are compared. Non-F notices are skipped
         ' without a message.
-        If vNotice.NoticeType = cNoticeData.typNoticeType.F AndAlso iNotice.NoticeType = cNoticeData.typNoticeType.F Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.F AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.F Then
             If vNotice.NotificationReason = NoticeData.typNotificationReason.P AndAlso iNotice.NotificationReason = NoticeData.typNotificationReason.P Then
                 Dim geoAngle As Nullable(Of Single) = vNotice.CalculateOrbitalSeparation(iNotice)
                 If geoAngle.HasValue Then
@@ -1193,9 +1193,9 @@ Public Class Appendix30B_Annex4
                                                             If assoverlap.Data.Count > 0 Then
                                                                 ' The aggregate routine is chosen by the victim
                                                                 ' beam's direction only.
-                                                                If vBeam.Direction = cBeamData.typEmissionDirection.Downlink Then
+                                                                If vBeam.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
                                                                     PerformAggregateDown(vGroup, iGroup, geoAngle.Value, assoverlap)
-                                                                ElseIf vBeam.Direction = cBeamData.typEmissionDirection.Uplink Then
+                                                                ElseIf vBeam.Direction = FilingData.BeamData.typEmissionDirection.Uplink Then
                                                                     PerformAggregateUplink(vGroup, iGroup, geoAngle.Value, assoverlap)
                                                                 End If
                                                                 ct.ThrowIfCancellationRequested()
@@ -1267,10 +1267,10 @@ Public Class Appendix30B_Annex4
                 If CAT.HasValue AndAlso orbSep.Value <= CAT.Value Then
                     'We may not generate AP30B#6.1 but we may generate AP30B#6.17
                     Select Case vGroup.Parent.Direction
-                        Case cBeamData.typEmissionDirection.Uplink
+                        Case FilingData.BeamData.typEmissionDirection.Uplink
 
                             Select Case iGroup.Parent.Direction
-                                Case cBeamData.typEmissionDirection.Uplink
+                                Case FilingData.BeamData.typEmissionDirection.Uplink
                                     'Perform uplink only
                                     If IncludeUplink OrElse IncludeAggregate Then
                                         Dim blnCannotProceed As Boolean = False
@@ -1306,16 +1306,16 @@ Public Class Appendix30B_Annex4
                                         End If
                                     End If
                             End Select
-                        Case cBeamData.typEmissionDirection.Downlink
+                        Case FilingData.BeamData.typEmissionDirection.Downlink
 
                             Select Case iGroup.Parent.Direction
-                                Case cBeamData.typEmissionDirection.Uplink
+                                Case FilingData.BeamData.typEmissionDirection.Uplink
                                     ' Only like-direction pairs are compared. A downlink victim
                                     ' against an uplink interferer stops here. An uplink victim
                                     ' against a downlink interferer matches no Case and produces
                                     ' nothing.
                                     Exit Sub
-                                Case cBeamData.typEmissionDirection.Downlink
+                                Case FilingData.BeamData.typEmissionDirection.Downlink
                                     If IncludeDownlink OrElse IncludeDownlinkGrid OrElse IncludeAggregate Then
                                         Dim blnCannotProceed As Boolean = False
                                         Dim errmsg As String = ""
@@ -1400,7 +1400,7 @@ Public Class Appendix30B_Annex4
                     ' way, so the numbering can only be changed everywhere at once.
                     For iESct = 1 To vGroup.AssociatedEarthStations.Count 'Loop through possible earth station locations in group
                         Dim objGroupES = vGroup.AssociatedEarthStations(iESct - 1)
-                        If objGroupES.Type = cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint Then
+                        If objGroupES.Type = FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint Then
                             If objGroupES.Location.HasValue Then
                                 If objGroupES.CoAntenna IsNot Nothing AndAlso objGroupES.CoAntenna.GainMax.HasValue Then
                                     Dim ESGainMax As Single = objGroupES.CoAntenna.GainMax.Value
@@ -1661,7 +1661,7 @@ Public Class Appendix30B_Annex4
                 If vGroup.Noise.HasValue Then
                     For iESct = 1 To vGroup.AssociatedEarthStations.Count 'Loop through possible earth station locations in group
                         Dim objGroupES = vGroup.AssociatedEarthStations(iESct - 1)
-                        If objGroupES.Type = cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint Then
+                        If objGroupES.Type = FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint Then
                             If objGroupES.Location.HasValue Then
                                 If objGroupES.CoAntenna IsNot Nothing AndAlso objGroupES.CoAntenna.GainMax.HasValue Then
                                     Dim ESGainMax As Single = objGroupES.CoAntenna.GainMax.Value
@@ -1675,7 +1675,7 @@ Public Class Appendix30B_Annex4
                                         Dim dist1 = CommonRoutines.DistanceEStoSat(vGroup.Parent.Parent.OrbitalPosition.Value, objGroupES.Location.Value)
                                         Dim FSL1 = CommonRoutines.FreeSpaceLoss(vFreq, dist1)
                                         For Each objGroupES2 In iGroup.AssociatedEarthStations 'Loop through possible interfering earth station locations in group
-                                            If objGroupES2.Type = cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint Then
+                                            If objGroupES2.Type = FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint Then
                                                 If objGroupES2.Location.HasValue Then
                                                     If objGroupES2.CoAntenna IsNot Nothing AndAlso objGroupES2.CoAntenna.GainMax.HasValue Then
                                                         ' The interfering earth station is seen by the
@@ -2247,7 +2247,7 @@ Public Class Appendix30B_Annex4
         ElseIf objResultDown Is Nothing Then
             FreqBand = "13/10"
         Else
-            If objResultDown.freq.overlap(Frequency.enumType.MHz) < 11000 Then
+            If objResultDown.freq.overlap.Assigned(Frequency.enumType.MHz) < 11000 Then
                 FreqBand = "13/10"
             Else
                 FreqBand = "13/11"

@@ -1,4 +1,5 @@
 Option Strict On
+Imports ZendaDor.Coordination.CommonRoutines
 Namespace Coordination
 <Serializable()> Public Class Appendix30_Annex1
     Public Sub New()

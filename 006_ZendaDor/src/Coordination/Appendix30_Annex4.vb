@@ -1,4 +1,5 @@
 Imports ZendaDor.PFD_Downlink_Limits
+Imports ZendaDor.Coordination.CommonRoutines
 Imports ZendaDor.Permitted_Stations_Import
 Imports System.Threading
 Imports ZendaDor.Antenna_SpaceStation
@@ -128,7 +129,7 @@ Namespace Coordination
 
             ' Only pairs of space-station notices are evaluated; any other pair returns True
             ' without a message.
-            If vNotice.NoticeType <> FilingData.NoticeData.typNoticeType.SpaceStation OrElse iNotice.NoticeType <> FilingData.NoticeData.typNoticeType.SpaceStation Then
+            If vNotice.NoticeType <> FilingData.NoticeData.typNoticeType.Geo OrElse iNotice.NoticeType <> FilingData.NoticeData.typNoticeType.Geo Then
                 Return True
             End If
 

@@ -95,7 +95,7 @@ Partial Public Class Appendix5
     ''' </summary>
     Public Sub Run9_7(ByVal vNotice As Data.cNoticeData, ByVal iNotice As Data.cNoticeData)
 
-        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.GSO AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.GSO AndAlso vNotice.PlanID = FilingData.NoticeData.typPlanID.NonPlanned AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.NonPlanned Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
 
             Dim orbSep As Single? = FilingData.GeoData.OrbitalSeparation(vNotice.OrbitalPosition, iNotice.OrbitalPosition)
             Dim geoAngle As Single? = vNotice.CalculateGeoCentricAngle(iNotice)

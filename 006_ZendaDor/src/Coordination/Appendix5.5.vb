@@ -101,8 +101,8 @@ Partial Public Class Appendix5
                 If Include9_7 Then
                     'Run 9.7.9
                     Dim f18_0_18_3_18_1_18_4 As New Frequencies(New List(Of Frequency)({New Frequency(18000000000L, 18300000000L), New Frequency(18100000000L, 18400000000L)}), True)
-                    Dim vscMet As New List(Of FilingData.ServiceClassData.typClass)({FilingData.ServiceClassData.typClass.Broadcasting, FilingData.ServiceClassData.typClass.Meteorological_Satellite, FilingData.ServiceClassData.typClass.Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcasting_Satellite_Feeder_Links_for_Sound_Broadcasting, FilingData.ServiceClassData.typClass.Ancillary_Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcast_Auxiliary})
-                    Dim iscMet As New List(Of FilingData.ServiceClassData.typClass)({FilingData.ServiceClassData.typClass.Broadcasting, FilingData.ServiceClassData.typClass.Meteorological_Satellite, FilingData.ServiceClassData.typClass.Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcasting_Satellite_Feeder_Links_for_Sound_Broadcasting, FilingData.ServiceClassData.typClass.Ancillary_Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcast_Auxiliary})
+                    Dim vscMet As New List(Of FilingData.ServiceClassData.typClass)({FilingData.ServiceClassData.typClass.Broadcasting, FilingData.ServiceClassData.typClass.Metereological, FilingData.ServiceClassData.typClass.Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcasting_Satellite_Feeder_Links_for_Sound_Broadcasting, FilingData.ServiceClassData.typClass.Ancillary_Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcast_Auxiliary})
+                    Dim iscMet As New List(Of FilingData.ServiceClassData.typClass)({FilingData.ServiceClassData.typClass.Broadcasting, FilingData.ServiceClassData.typClass.Metereological, FilingData.ServiceClassData.typClass.Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcasting_Satellite_Feeder_Links_for_Sound_Broadcasting, FilingData.ServiceClassData.typClass.Ancillary_Broadcast_Feeder_Links, FilingData.ServiceClassData.typClass.Broadcast_Auxiliary})
 
                     ' A pair is skipped only when its whole overlap lies in the 18.0-18.4 GHz set
                     ' and both sides hold nothing but these classes. Any other band or class lets
@@ -257,12 +257,12 @@ Partial Public Class Appendix5
                                         ' to this PFD. The first such hit across emissions, grid
                                         ' points and rules is returned. Later failures are not
                                         ' reported.
-                                        If rule.CanApply(vGroup, iGroup) Then
+                                        If rule.CanApply(vGroup, iGroup, "") Then
                                             If rule.Pass(vGroup, iGroup, curPFD) = False Then
 
-                                                If rule.CanApply(vGroup, iGroup, point) Then
+                                                If rule.CanApply(vGroup, iGroup, point, "") Then
 
-                                                    If rule.CanApply(vGroup, iGroup, curPFD) Then
+                                                    If rule.CanApply(vGroup, iGroup, curPFD, "") Then
                                                         Dim res554 As New Res554Data(vGroup, point, Interferer_Emission, curPFD, rule)
                                                         Return res554
                                                     End If

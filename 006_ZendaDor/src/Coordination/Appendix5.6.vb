@@ -532,8 +532,8 @@ Partial Public Class Appendix5
         Dim fExcluded As Frequencies = Nothing
         'Art5.328B(b)
         fExcluded = New Frequencies(New List(Of Frequency) From {
-            New Frequency("1164", "1300", Frequency.enumType.Freq_Mhz),
-            New Frequency("1559", "1610", Frequency.enumType.Freq_Mhz)
+            New Frequency("1164", "1300", Frequency.enumType.MHz),
+            New Frequency("1559", "1610", Frequency.enumType.MHz)
         }, False, 0L)
         ' Any overlap with either range is enough. The overlap does not need to lie wholly inside
         ' it.

@@ -1,4 +1,4 @@
-Imports PFD_DownlinkGSO
+Imports ZendaDor.Coordination.PFD_DownlinkGSO
 
 Namespace Coordination
 Partial Public Class Appendix5

@@ -1,4 +1,4 @@
-Imports Data
+Imports ZendaDor.Coordination.Data
 Imports ZendaDor.Antenna_SpaceStation
 Imports ZendaDor.Coordination.Appendix8.ResultOverall_CaseI
 Imports System.Threading
@@ -372,12 +372,12 @@ Namespace Coordination
             Public objUp As ResultCaseI_Uplink
             Public objDown As ResultCaseI_Downlink
             Public objNGMA As cNGMAData
-            Public dirGenerated As cBeamData.typEmissionDirection
+            Public dirGenerated As FilingData.BeamData.typEmissionDirection
 
             Public Sub New(ByVal _objDown As ResultCaseI_Downlink,
                             ByVal _objUp As ResultCaseI_Uplink,
                             ByVal _objNGMA As cNGMAData,
-                            ByVal _dirGenerated As cBeamData.typEmissionDirection)
+                            ByVal _dirGenerated As FilingData.BeamData.typEmissionDirection)
 
                 objUp = _objUp
                 objDown = _objDown
@@ -833,6 +833,12 @@ Namespace Coordination
         '''     Represents the result obtained from the calculation according to Appendix 8.
         ''' </summary>
         ''' <remarks></remarks>
+        Public Class ResultData
+            Public Enum DegBit
+                NoCoordNoAction = 3
+            End Enum
+        End Class
+
         <Serializable()> Public Class Result
             ''' <summary>
             ''' Boltzmann's constant in J/K. DeltaT uses it as 10·log10(k).
@@ -854,6 +860,16 @@ Namespace Coordination
             ''' </summary>
             Public polIsolation As Single = 1
             Public blnUpperbound As Boolean = False
+            ''' <summary>
+            ''' Flags read through Item by ResultData.DegBit; index 3 is NoCoordNoAction. The calculation
+            ''' sets none of them, so they stay False.
+            ''' </summary>
+            Public strData(3) As Boolean
+            Public ReadOnly Property Item(ByVal bit As ResultData.DegBit) As Boolean
+                Get
+                    Return strData(bit)
+                End Get
+            End Property
 
             Public Sub New()
             End Sub
@@ -1658,8 +1674,8 @@ Namespace Coordination
 
             ' Only GSO_N against GSO_N is calculated. Other notice types are skipped without any
             ' event.
-            If vNotice.NoticeType = cNoticeData.enumNoticeType.GSO_N AndAlso
-                iNotice.NoticeType = cNoticeData.enumNoticeType.GSO_N Then
+            If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso
+                iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
 
                 Dim geoAngSep As Nullable(Of Single) = vNotice.CalculateGeoCentricAngle(iNotice)
                 If geoAngSep.HasValue Then
@@ -1754,10 +1770,10 @@ Namespace Coordination
 
                 'Categorize case according to direction:
                 Select Case vGroup.Parent.Direction
-                    Case cBeamData.typEmissionDirection.Uplink
+                    Case FilingData.BeamData.typEmissionDirection.Uplink
 
                         Select Case iGroup.Parent.Direction
-                            Case cBeamData.typEmissionDirection.Uplink
+                            Case FilingData.BeamData.typEmissionDirection.Uplink
 
                                 If (Me.IncludeUplink = True AndAlso
                                     geoAngle < ORB_SEP_LIMIT AndAlso
@@ -1767,7 +1783,7 @@ Namespace Coordination
                                     RunUplink(vGroup, iGroup, geoAngle, lstFreq, polIsolation)
                                 End If
 
-                            Case cBeamData.typEmissionDirection.Downlink
+                            Case FilingData.BeamData.typEmissionDirection.Downlink
 
                                 If Me.IncludeBiDirectional = True Then
                                     'According to the flow diagram in Figure 8-5 of ITU-R S.1323-1 perform 
@@ -1776,11 +1792,11 @@ Namespace Coordination
                         End Select
 
 
-                    Case cBeamData.typEmissionDirection.Downlink
+                    Case FilingData.BeamData.typEmissionDirection.Downlink
 
                         Select Case iGroup.Parent.Direction
-                            Case cBeamData.typEmissionDirection.Uplink
-                            Case cBeamData.typEmissionDirection.Downlink
+                            Case FilingData.BeamData.typEmissionDirection.Uplink
+                            Case FilingData.BeamData.typEmissionDirection.Downlink
 
                                 If (Me.IncludeDownlink = True AndAlso
                                     geoAngle < ORB_SEP_LIMIT AndAlso
@@ -1844,7 +1860,7 @@ Namespace Coordination
             If ((objNGMA IsNot Nothing OrElse PerformUpperBoundCheck = False OrElse AP8_CASEI_Downlink_WorstCase(vES, iEmiss, geoAngle, freq, polIsolation) = False)) Then
 
                 Select Case vES.Type
-                    Case cAssociatedEarthStationData.typAssociatedEarthStation.Specific, cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint
+                    Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Specific, FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint
                         If vES.Location IsNot Nothing Then
                             ' Gain of the interfering beam at the victim earth station's location.
                             ' Stations without a gain there are skipped without a message.
@@ -1863,15 +1879,15 @@ Namespace Coordination
                             End If
                         Else
                             Select Case vES.Type
-                                Case cAssociatedEarthStationData.typAssociatedEarthStation.Specific
+                                Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Specific
                                     OnErrorOccurred(New InterfaceDataEventArgs(vES, "A specific earth station has no location, therefore this case has been ignored."))
-                                Case cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint
+                                Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint
                                     OnErrorOccurred(New InterfaceDataEventArgs(vES, "A test point has no location, therefore this case has been ignored."))
                                 Case Else
                             End Select
                         End If
 
-                    Case cAssociatedEarthStationData.typAssociatedEarthStation.Typical
+                    Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Typical
                         Dim esGrid As ESGrid = Retrieve_ESGrid(vES.Parent.Parent, vES.Parent, iEmiss.Parent.Parent, False)
                         ' The cache key is the earth station plus the interfering beam. Emission,
                         ' frequency assignment and geoAngle are not part of it. The worst index
@@ -2034,7 +2050,7 @@ Namespace Coordination
                                     ' strapped uplink result. If that result is Nothing, only the
                                     ' downlink ΔT counts. dirGenerated records which leg produced
                                     ' this event.
-                                    OnPerformedCalculation_CaseI_Overall(New ResultEventArgs(New ResultOverall_CaseI(objRes, objStrappedUplinkData, objNGMA, cBeamData.typEmissionDirection.Downlink)))
+                                    OnPerformedCalculation_CaseI_Overall(New ResultEventArgs(New ResultOverall_CaseI(objRes, objStrappedUplinkData, objNGMA, FilingData.BeamData.typEmissionDirection.Downlink)))
                                 End If
 
                                 Return coRes
@@ -2148,7 +2164,7 @@ Namespace Coordination
 
                 Select Case iES.Type
 
-                    Case cAssociatedEarthStationData.typAssociatedEarthStation.Specific, cAssociatedEarthStationData.typAssociatedEarthStation.TestPoint
+                    Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Specific, FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint
                         If iES.Location IsNot Nothing Then
 
                             ' Gain of the victim beam at the interfering earth station's location.
@@ -2172,7 +2188,7 @@ Namespace Coordination
                             OnErrorOccurred(New InterfaceDataEventArgs(iES, "A specific earth station has no location, therefore this case has been ignored."))
                         End If
 
-                    Case cAssociatedEarthStationData.typAssociatedEarthStation.Typical
+                    Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Typical
                         ' A typical interfering earth station needs the victim group's service
                         ' area in its beam diagrams. The grid itself is built over the interfering
                         ' station's service area, using the victim beam's wanted gains (blnWanted
@@ -2324,7 +2340,7 @@ Namespace Coordination
                                 Else
                                     ' The uplink leg is paired with the cached strapped downlink
                                     ' result, which may be Nothing. dirGenerated is Uplink here.
-                                    OnPerformedCalculation_CaseI_Overall(New ResultEventArgs(New ResultOverall_CaseI(objStrappedDownlinkData, objRes, objNGMA, cBeamData.typEmissionDirection.Uplink)))
+                                    OnPerformedCalculation_CaseI_Overall(New ResultEventArgs(New ResultOverall_CaseI(objStrappedDownlinkData, objRes, objNGMA, FilingData.BeamData.typEmissionDirection.Uplink)))
                                 End If
                                 Return coRes
                             Else
@@ -2772,7 +2788,7 @@ DEFAULT_PATTERN:
                 If (strapRes Is Nothing) Then
                     'Calculate the strapping results if not found:
                     Retrieve_StrappedData(beamName,
-                                          cBeamData.typEmissionDirection.Downlink,
+                                          FilingData.BeamData.typEmissionDirection.Downlink,
                                           freq.Value, vNotice, iNotice, geoAngle, polIsolation)
 
                     strapRes = Data.lstStrapDownlink.Find(beamName, freq.Value)
@@ -2816,7 +2832,7 @@ DEFAULT_PATTERN:
                 If (strapRes Is Nothing) Then
                     'Calculate the strapping results if not found:
                     Retrieve_StrappedData(beamName,
-                                          cBeamData.typEmissionDirection.Uplink,
+                                          FilingData.BeamData.typEmissionDirection.Uplink,
                                           freq.Value, vNotice, iNotice, geoAngle, polIsolation)
 
                     strapRes = Data.lstStrapUplink.Find(beamName, freq.Value)
@@ -2842,7 +2858,7 @@ DEFAULT_PATTERN:
         End Sub
 
         Private Sub Retrieve_StrappedData(ByVal beamName As String,
-                                          ByVal direction As cBeamData.typEmissionDirection,
+                                          ByVal direction As FilingData.BeamData.typEmissionDirection,
                                           ByVal freq As Single,
                                           ByVal vNotice As cNoticeData,
                                           ByVal iNotice As cNoticeData,
@@ -2879,10 +2895,10 @@ DEFAULT_PATTERN:
 
                                                             'Categorize case according to direction:
                                                             Select Case vBeam.Direction
-                                                                Case cBeamData.typEmissionDirection.Uplink
+                                                                Case FilingData.BeamData.typEmissionDirection.Uplink
 
                                                                     Select Case iBeam.Direction
-                                                                        Case cBeamData.typEmissionDirection.Uplink
+                                                                        Case FilingData.BeamData.typEmissionDirection.Uplink
                                                                             Dim txt As String = CommonRoutines.Diagrams_SpaceStation_TestAntennaCO(vGroup.Parent.Diagrams)
                                                                             If txt = "" Then
                                                                                 If vGroup.SANumber IsNot Nothing AndAlso vGroup.Parent.Diagrams IsNot Nothing AndAlso vGroup.Parent.Diagrams.FindSA(vGroup.SANumber.Value, True) IsNot Nothing Then
@@ -2906,15 +2922,15 @@ DEFAULT_PATTERN:
                                                                                 OnErrorOccurred(New InterfaceDataEventArgs(vGroup.Parent, txt))
                                                                             End If
 
-                                                                        Case cBeamData.typEmissionDirection.Downlink
+                                                                        Case FilingData.BeamData.typEmissionDirection.Downlink
                                                                             'No Calculation here.
                                                                     End Select
 
-                                                                Case cBeamData.typEmissionDirection.Downlink
+                                                                Case FilingData.BeamData.typEmissionDirection.Downlink
                                                                     Select Case iBeam.Direction
-                                                                        Case cBeamData.typEmissionDirection.Uplink
+                                                                        Case FilingData.BeamData.typEmissionDirection.Uplink
                                                                             'No Calculation here.
-                                                                        Case cBeamData.typEmissionDirection.Downlink
+                                                                        Case FilingData.BeamData.typEmissionDirection.Downlink
                                                                             Dim txt As String = CommonRoutines.Diagrams_SpaceStation_TestAntennaCO(iGroup.Parent.Diagrams)
                                                                             If txt = "" Then
                                                                                 If vGroup.SANumber IsNot Nothing AndAlso vGroup.Parent.Diagrams IsNot Nothing AndAlso vGroup.Parent.Diagrams.FindSA(vGroup.SANumber.Value, True) IsNot Nothing Then
@@ -2992,7 +3008,7 @@ DEFAULT_PATTERN:
 
                         'Find NGMA for the frequency of the beam of the victim group:
                         Select Case vGroup.Parent.Direction
-                            Case cBeamData.typEmissionDirection.Uplink
+                            Case FilingData.BeamData.typEmissionDirection.Uplink
                                 If objStrap.StrapID IsNot Nothing AndAlso
                                 objStrap.BeamUp = vGroup.Parent.Name AndAlso
                                 objStrap.FreqUp = Convert.ToSingle(vFreq.Assigned(Frequency.enumType.MHz)) Then
@@ -3010,7 +3026,7 @@ DEFAULT_PATTERN:
                                     Next
                                 End If
 
-                            Case cBeamData.typEmissionDirection.Downlink
+                            Case FilingData.BeamData.typEmissionDirection.Downlink
                                 If objStrap.StrapID IsNot Nothing AndAlso
                                 objStrap.BeamDown = vGroup.Parent.Name AndAlso
                                 objStrap.FreqDown = Convert.ToSingle(vFreq.Assigned(Frequency.enumType.MHz)) Then
@@ -3173,26 +3189,26 @@ DEFAULT_PATTERN:
             'The polarisation isolation taking into account the polarisation of the receiving station. Delta Xp is
             'equal to 6dB (i.e. 4) for opposite circularly polarized emissions. In cases where one station is
             'circularly polarized and the other is linearly polarized, Delta Xp is set to 1.4.
-            If vGroup.Polarization = cGroupData.typPolarisation.LeftHandCircular AndAlso
-                iGroup.Polarization = cGroupData.typPolarisation.RightHandCircular Then
+            If vGroup.Polarization = FilingData.GroupData.typPolarisation.LeftHandCircular AndAlso
+                iGroup.Polarization = FilingData.GroupData.typPolarisation.RightHandCircular Then
 
                 Return 4
-            ElseIf iGroup.Polarization = cGroupData.typPolarisation.LeftHandCircular AndAlso
-                    vGroup.Polarization = cGroupData.typPolarisation.RightHandCircular Then
+            ElseIf iGroup.Polarization = FilingData.GroupData.typPolarisation.LeftHandCircular AndAlso
+                    vGroup.Polarization = FilingData.GroupData.typPolarisation.RightHandCircular Then
 
                 Return 4
-            ElseIf ((vGroup.Polarization = cGroupData.typPolarisation.LeftHandCircular OrElse
-                    vGroup.Polarization = cGroupData.typPolarisation.RightHandCircular) AndAlso
-                    (iGroup.Polarization = cGroupData.typPolarisation.Linear OrElse
-                    iGroup.Polarization = cGroupData.typPolarisation.VerticalLinear OrElse
-                    iGroup.Polarization = cGroupData.typPolarisation.HorizonalLinear)) Then
+            ElseIf ((vGroup.Polarization = FilingData.GroupData.typPolarisation.LeftHandCircular OrElse
+                    vGroup.Polarization = FilingData.GroupData.typPolarisation.RightHandCircular) AndAlso
+                    (iGroup.Polarization = FilingData.GroupData.typPolarisation.Linear OrElse
+                    iGroup.Polarization = FilingData.GroupData.typPolarisation.VerticalLinear OrElse
+                    iGroup.Polarization = FilingData.GroupData.typPolarisation.HorizonalLinear)) Then
 
                 Return 1.4
-            ElseIf ((iGroup.Polarization = cGroupData.typPolarisation.LeftHandCircular OrElse
-                    iGroup.Polarization = cGroupData.typPolarisation.RightHandCircular) AndAlso
-                    (vGroup.Polarization = cGroupData.typPolarisation.Linear OrElse
-                    vGroup.Polarization = cGroupData.typPolarisation.VerticalLinear OrElse
-                    vGroup.Polarization = cGroupData.typPolarisation.HorizonalLinear)) Then
+            ElseIf ((iGroup.Polarization = FilingData.GroupData.typPolarisation.LeftHandCircular OrElse
+                    iGroup.Polarization = FilingData.GroupData.typPolarisation.RightHandCircular) AndAlso
+                    (vGroup.Polarization = FilingData.GroupData.typPolarisation.Linear OrElse
+                    vGroup.Polarization = FilingData.GroupData.typPolarisation.VerticalLinear OrElse
+                    vGroup.Polarization = FilingData.GroupData.typPolarisation.HorizonalLinear)) Then
 
                 Return 1.4
             Else

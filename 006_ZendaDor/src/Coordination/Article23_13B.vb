@@ -53,7 +53,7 @@ Namespace Coordination
             Dim total As Integer = iNotice.Beams.Count
             Dim current As Integer = 0
             ' Non-API notices return True straight away, with no progress report and no events.
-            If iNotice.NoticeType <> FilingData.enumNoticeType.API Then Return True
+            If iNotice.NoticeType <> FilingData.NoticeData.typNoticeType.API Then Return True
 
             If objProgress IsNot Nothing Then objProgress.Report(New ProgressEventArgs(0, "Calculating: " + iNotice.ToString))
 

@@ -1,7 +1,7 @@
 Imports ZendaDor.ServiceArea_SpaceStation
 Imports ZendaDor.Antenna_EarthStation
 Imports ZendaDor.Antenna_SpaceStation
-Imports ZendaDor.Data
+Imports ZendaDor.Coordination.Data
 
 Namespace Coordination
 ''' <summary>
@@ -83,8 +83,8 @@ Public Class CI
     ''' Only space-to-space pairs are compared; any other notice type gives no result and no event.
     ''' </summary>
     Private Sub Run(vNotice As cNoticeData, iNotice As cNoticeData, objConstraints As Constraints, dblProgressStart As Double, dblProgressStop As Double)
-        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Space Then
-            If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Space Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
+            If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
                 ' With no angle, no beam of the pair is compared; a single error is raised against
                 ' the victim notice.
                 Dim geoAngle As Single? = vNotice.CalculateGeoCentricAngle(iNotice)
@@ -246,7 +246,7 @@ Public Class CI
                                 ' A grid failure has already raised its own error or warning, so
                                 ' nothing more is reported here.
                                 If vESGrid IsNot Nothing AndAlso vESGrid.grid IsNot Nothing AndAlso vESGrid.grid.Count > 0 Then
-                                    Dim wlES As DataCache.WorstLocationDownlink = Retrieve_DownlinkESLocation(geoAngle, objAss.objData.overlap(Frequency.enumType.MHz), vES, iGroup, resType, vESGrid)
+                                    Dim wlES As DataCache.WorstLocationDownlink = Retrieve_DownlinkESLocation(geoAngle, objAss.objData.overlap.Assigned(Frequency.enumType.MHz), vES, iGroup, resType, vESGrid)
                                     ' The index is checked against this grid because the worst
                                     ' point comes from a separately keyed cache.
                                     If wlES IsNot Nothing AndAlso wlES.pointIndex IsNot Nothing AndAlso vESGrid.grid.Count > wlES.pointIndex.Value Then
@@ -272,7 +272,7 @@ Public Class CI
     ''' paired all against all.
     ''' </summary>
     Private Sub CI_Downlink(vES As cAssociatedEarthStationData, iGroup As cGroupData, objAss As AssignmentOverlapDataByConstraint, geoAngle As Single, vESLocation As PointF, vTransmitGain As Single, iTransmitGain As Single)
-        Dim freqFound As Single = objAss.objData.overlap(Frequency.enumType.MHz)
+        Dim freqFound As Single = objAss.objData.overlap.Assigned(Frequency.enumType.MHz)
         Dim objConstraint As Constraints = objAss.objConstraint.Applies(vES, Nothing)
         ' This one Result is filled in stages and reused for every emission pair below, and each
         ' ResultDownlink receives the same instance. A handler that keeps the result past the
@@ -407,7 +407,7 @@ Public Class CI
                         Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Typical 'RA 12e
                             If vESGrid Is Nothing Then vESGrid = Retrieve_ESGrid(vGroup.Parent, vGroup, vGroup.Parent, True)
                             If vESGrid IsNot Nothing AndAlso vESGrid.grid IsNot Nothing AndAlso vESGrid.grid.Count > 0 Then
-                                Dim wlES As DataCache.WorstLocationUplinkVictim = Retrieve_UplinkWantedESLocation(geoAngle, objAss.objData.overlap(Frequency.enumType.MHz), vGroup, vESGrid)
+                                Dim wlES As DataCache.WorstLocationUplinkVictim = Retrieve_UplinkWantedESLocation(geoAngle, objAss.objData.overlap.Assigned(Frequency.enumType.MHz), vGroup, vESGrid)
                                 If wlES IsNot Nothing AndAlso wlES.pointIndex IsNot Nothing AndAlso vESGrid.grid.Count > wlES.pointIndex.Value Then
                                     CI_Uplink(vES, iGroup, objAss, geoAngle, vESGrid.grid(wlES.pointIndex.Value), vBeamGain, vBeamGain + vESGrid.gain(wlES.pointIndex.Value), vNoise, iESGrid)
                                 Else
@@ -452,7 +452,7 @@ Public Class CI
                             ' but holds the victim beam's gains.
                             If iGrid Is Nothing Then iGrid = Retrieve_ESGrid(iGroup.Parent, iGroup, vES.Parent.Parent, False)
                             If iGrid IsNot Nothing AndAlso iGrid.grid IsNot Nothing AndAlso iGrid.grid.Count > 0 Then
-                                Dim wlES As DataCache.WorstLocationUplinkInterferer = Retrieve_UplinkInterfererESLocation(geoAngle, objAss.objData.overlap(Frequency.enumType.MHz), iES, vES.Parent, iGrid)
+                                Dim wlES As DataCache.WorstLocationUplinkInterferer = Retrieve_UplinkInterfererESLocation(geoAngle, objAss.objData.overlap.Assigned(Frequency.enumType.MHz), iES, vES.Parent, iGrid)
                                 If wlES.pointIndex IsNot Nothing AndAlso iGrid.grid.Count > wlES.pointIndex.Value Then
                                     CI_Uplink(vES, iES, objAss, geoAngle, vESLocation, vReceiveGain, iGrid.grid(wlES.pointIndex.Value), vBeamGain + iGrid.gain(wlES.pointIndex.Value))
                                 Else
@@ -472,7 +472,7 @@ Public Class CI
     ''' Final uplink budget for one victim station location and one interferer station location.
     ''' </summary>
     Private Sub CI_Uplink(vES As cAssociatedEarthStationData, iES As cAssociatedEarthStationData, objAss As AssignmentOverlapDataByConstraint, geoAngle As Single, vESLocation As PointF, vReceiveGain As Single, iESLocation As PointF, iReceiveGain As Single)
-        Dim FreqFound As Single = objAss.objData.overlap(Frequency.enumType.MHz)
+        Dim FreqFound As Single = objAss.objData.overlap.Assigned(Frequency.enumType.MHz)
         Dim objConstraint As Constraints = objAss.objConstraint.Applies(vES, iES)
         Dim objResult As New Result 'RA 12e
         With objResult
@@ -599,7 +599,7 @@ Public Class CI
     ''' victim's own uplink terms change per station.
     ''' </summary>
     Private Sub CI_Bidirectional(vGroup As cGroupData, iGroup As cGroupData, objAss As AssignmentOverlapDataByConstraint, geoAngle As Single, vBeamGain As Single, vNoise As Single, iReceiveGain As Single, iTransmitGain As Single)
-        Dim freqFound As Single = objAss.objData.overlap(Frequency.enumType.MHz)
+        Dim freqFound As Single = objAss.objData.overlap.Assigned(Frequency.enumType.MHz)
         Dim objResult As New Result 'RA 12e
         With objResult
             .OverlapBW = objAss.objData.overlap.Bandwidth(Frequency.enumType.kHz)

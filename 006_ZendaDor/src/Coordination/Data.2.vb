@@ -190,7 +190,7 @@ Namespace Coordination
             Public FindingsRemark As FilingData.GroupData.typFindingsRemark = FilingData.GroupData.typFindingsRemark.None
             Public Polarization As FilingData.GroupData.typPolarisation = FilingData.GroupData.typPolarisation.Mixed : Public PolarizationAngle As Single? = Nothing
             Public Noise As Integer? = 800 : Public MaxPeakPower As Single? = Nothing : Public ContiguousBandwidth As Integer? = Nothing
-            Public SANumber As Integer? = Nothing : Public ServiceClasses As List(Of FilingData.ServiceClassData.typClass) = {FilingData.ServiceClassData.typClass.MobileSatelliteService}.ToList
+            Public SANumber As Integer? = Nothing : Public ServiceClasses As List(Of FilingData.ServiceClassData.typClass) = {FilingData.ServiceClassData.typClass.MSS}.ToList
             Public Parent As cBeamData : Public Tag As Object : Public Freq As New Frequencies
             Public Emissions As New List(Of cEmissionData) : Public AssociatedEarthStations As New List(Of cAssociatedEarthStationData)
             Public AssociatedSpaceStations As New List(Of cAssociatedSpaceStationData) : Public Findings As New List(Of cFindingData)

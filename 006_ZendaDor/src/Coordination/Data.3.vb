@@ -519,7 +519,7 @@ Namespace Coordination
                     ' An empty entry is refused for a space network. Any other notice type clears
                     ' the numeric value and accepts it.
                     Select Case NoticeType
-                        Case FilingData.NoticeData.typNoticeType.Space_Network
+                        Case FilingData.NoticeData.typNoticeType.Geo
                             Main.MessageBox(Nothing, "Coordination.Data.gNoticeData.ValidateUpdateOrbitalPosition.InvalidValue", "Invalid Value", frmMessage.enumMessage.typExclamation, "Must specify an orbital position for a geostationary network.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
                             Return False
                         Case Else

@@ -145,25 +145,25 @@ Namespace Coordination
                         Next
                     End If
                     If .Straps IsNot Nothing Then
-                        For Each obj In .Straps
-                            Me.AddStrap(obj.Clone())
+                        For Each item In .Straps
+                            Me.AddStrap(item.Clone())
                         Next
                     End If
                     If .NGMAs IsNot Nothing Then
-                        For Each obj In .NGMAs
-                            Me.AddNGMA(obj.Clone())
+                        For Each item In .NGMAs
+                            Me.AddNGMA(item.Clone())
                         Next
                     End If
                     If .PlanStraps IsNot Nothing Then
-                        For Each obj In .PlanStraps
-                            Me.AddPlanStrap(obj.Clone())
+                        For Each item In .PlanStraps
+                            Me.AddPlanStrap(item.Clone())
                         Next
                     End If
                     If .AP30BRefSitAggs IsNot Nothing Then
-                        For Each obj In .AP30BRefSitAggs
+                        For Each item In .AP30BRefSitAggs
                             ' Uses the copy constructor directly, which gives the same result as
                             ' Clone.
-                            Me.AddAP30BRefSitAgg(New cAP30BRefSitAggData(obj))
+                            Me.AddAP30BRefSitAgg(New cAP30BRefSitAggData(item))
                         Next
                     End If
 
@@ -429,7 +429,7 @@ Namespace Coordination
             ''' </summary>
             Private Function IsEarthStation() As Boolean
                 Select Case Me.NoticeType
-                    Case FilingData.NoticeData.typNoticeType.Geo, FilingData.NoticeData.typNoticeType.Non_Geo
+                    Case FilingData.NoticeData.typNoticeType.Geo, FilingData.NoticeData.typNoticeType.NonGeo
                         Return False
                     ' These types are shown with the earth station name and the ES icon.
                     Case FilingData.NoticeData.typNoticeType.Gso_Planned, FilingData.NoticeData.typNoticeType.Non_Gso_Area_served, FilingData.NoticeData.typNoticeType.Non_Gso_Circle
@@ -734,14 +734,6 @@ Namespace Coordination
 
         <Serializable()> Partial Public Class cBeamData
             Implements interfaceData, ICloneable
-
-            Public Direction As ZendaDor.FilingData.BeamData.typEmissionDirection = ZendaDor.FilingData.BeamData.typEmissionDirection.Downlink
-
-            Public Name As String = "BEAM"
-
-            Public Gain As Single? = 30.0
-
-            Public IsSteerable As Boolean = False
 
             Public Groups As New List(Of cGroupData)
 

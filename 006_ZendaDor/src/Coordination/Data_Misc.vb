@@ -397,12 +397,12 @@ Namespace Coordination
             ''' </summary>
             Public Shared Function NoticeFields(ByVal typData As cDataType) As List(Of cDataFieldItem)
                 Return New List(Of cDataFieldItem) From {
-                    New cDataFieldItem("Notice ID", "NOTICE", "NTC_ID", typSearchItem.dtIntBox),
-                    New cDataFieldItem("Administration", "NOTICE", "ADM", typSearchItem.dtAdministration),
-                    New cDataFieldItem("Network Organisation", "NOTICE", "NTWK_ORG", typSearchItem.dtStringBox),
-                    New cDataFieldItem("Satellite Network Name", "NOTICE", "SAT_NAME", typSearchItem.dtStringBox),
-                    New cDataFieldItem("Notification Reason", "NOTICE", "NTF_RSN", typSearchItem.dtNtcReason),
-                    New cDataFieldItem("Orbital Position", "NOTICE", "ORB_LONG", typSearchItem.dtDblBox)
+                    New cDataFieldItem("Notice ID", "NOTICE", "NTC_ID", typSearchItem.typInteger),
+                    New cDataFieldItem("Administration", "NOTICE", "ADM", typSearchItem.typAdmin),
+                    New cDataFieldItem("Network Organisation", "NOTICE", "NTWK_ORG", typSearchItem.typString),
+                    New cDataFieldItem("Satellite Network Name", "NOTICE", "SAT_NAME", typSearchItem.typString),
+                    New cDataFieldItem("Notification Reason", "NOTICE", "NTF_RSN", typSearchItem.typNtfRsn),
+                    New cDataFieldItem("Orbital Position", "NOTICE", "ORB_LONG", typSearchItem.typNumeric)
                 }
             End Function
             Public Shared Function BeamFields(ByVal typData As cDataType) As List(Of cDataFieldItem)
@@ -413,11 +413,11 @@ Namespace Coordination
                 ' starts with Beam Name.
                 Select Case typData
                     Case cDataType.All, cDataType.Appendix8, cDataType.CoverI, cDataType.PFDDownlink
-                        lst.Add(New cDataFieldItem("Direction", "BEAM", "DIRECTION", typSearchItem.dtDirection))
+                        lst.Add(New cDataFieldItem("Direction", "BEAM", "DIRECTION", typSearchItem.typDirection))
                 End Select
 
-                lst.Add(New cDataFieldItem("Beam Name", "BEAM", "NAME", typSearchItem.dtStringBox))
-                lst.Add(New cDataFieldItem("Beam Co-Polar Gain", "BEAM", "GAIN", typSearchItem.dtDblBox))
+                lst.Add(New cDataFieldItem("Beam Name", "BEAM", "NAME", typSearchItem.typString))
+                lst.Add(New cDataFieldItem("Beam Co-Polar Gain", "BEAM", "GAIN", typSearchItem.typNumeric))
 
                 Return lst
 
@@ -426,17 +426,17 @@ Namespace Coordination
 
                 Dim lst As New List(Of cDataFieldItem)
 
-                lst.Add(New cDataFieldItem("Group ID", "GROUP", "GRP_ID", typSearchItem.dtIntBox))
-                lst.Add(New cDataFieldItem("Regulatory Date of Receipt", "GROUP", "REGULATORY_DATE_RECEIPT", typSearchItem.dtFilingDateRcvd))
-                lst.Add(New cDataFieldItem("Conformity with RR", "GROUP", "CONFORMITY_WITH_RR", typSearchItem.dtConformAPS301))
+                lst.Add(New cDataFieldItem("Group ID", "GROUP", "GRP_ID", typSearchItem.typInteger))
+                lst.Add(New cDataFieldItem("Regulatory Date of Receipt", "GROUP", "REGULATORY_DATE_RECEIPT", typSearchItem.typDate))
+                lst.Add(New cDataFieldItem("Conformity with RR", "GROUP", "CONFORMITY_WITH_RR", typSearchItem.typConformityWithRR))
                 Select Case typData
                     Case cDataType.All, cDataType.Appendix8, cDataType.CoverI, cDataType.PFDDownlink
-                        lst.Add(New cDataFieldItem("Satellite Noise Temperature", "GROUP", "NOISE", typSearchItem.dtDblBox))
+                        lst.Add(New cDataFieldItem("Satellite Noise Temperature", "GROUP", "NOISE", typSearchItem.typNumeric))
                 End Select
-                lst.Add(New cDataFieldItem("Service Area Number", "GROUP", "SRV_AREA_NO", typSearchItem.dtIntBox))
+                lst.Add(New cDataFieldItem("Service Area Number", "GROUP", "SRV_AREA_NO", typSearchItem.typInteger))
                 ' isList True routes this field through ValueList, so one group can yield several
                 ' values.
-                lst.Add(New cDataFieldItem("Service Class", "GROUP", "SRV_CLS", typSearchItem.dtESClass, True))
+                lst.Add(New cDataFieldItem("Service Class", "GROUP", "SRV_CLS", typSearchItem.typServiceClass, True))
 
                 Return lst
 
@@ -452,10 +452,10 @@ Namespace Coordination
                     ' can be chosen.
                     Case cDataType.All, cDataType.Appendix8, cDataType.PFDDownlink
 
-                        lst.Add(New cDataFieldItem("Associated Earth Station Name", "ES", "NAME", typSearchItem.dtStringBox))
-                        lst.Add(New cDataFieldItem("Associated Earth Station Type", "ES", "TYPE", typSearchItem.dtESDirection))
-                        lst.Add(New cDataFieldItem("Associated Earth Station Noise Temperature", "ES", "NOISE", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Associated Earth Station Antenna", "ES", "ANTENNA", typSearchItem.dtStringBox))
+                        lst.Add(New cDataFieldItem("Associated Earth Station Name", "ES", "NAME", typSearchItem.typString))
+                        lst.Add(New cDataFieldItem("Associated Earth Station Type", "ES", "TYPE", typSearchItem.typAssociatedEarthStation))
+                        lst.Add(New cDataFieldItem("Associated Earth Station Noise Temperature", "ES", "NOISE", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Associated Earth Station Antenna", "ES", "ANTENNA", typSearchItem.typString))
 
                 End Select
 
@@ -472,43 +472,43 @@ Namespace Coordination
                 ' list. The Table/Field pairs must match what LookupEmissValue accepts.
                 Select Case typData
                     Case cDataType.All
-                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.dtStringBox))
-                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.dtEmissType))
-                        lst.Add(New cDataFieldItem("Necessary BW", "EMISS", "NEC_BW", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Max Power", "EMISS", "MAX_POWER", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min Power", "EMISS", "MIN_POWER", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("PSD over BW", "EMISS", "PSD_BW", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("PSD over Narrow BW", "EMISS", "PSD_NBW", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("C/N", "EMISS", "CN", typSearchItem.dtDblBox))
+                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.typString))
+                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.typEmission))
+                        lst.Add(New cDataFieldItem("Necessary BW", "EMISS", "NEC_BW", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Max Power", "EMISS", "MAX_POWER", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min Power", "EMISS", "MIN_POWER", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("PSD over BW", "EMISS", "PSD_BW", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("PSD over Narrow BW", "EMISS", "PSD_NBW", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("C/N", "EMISS", "CN", typSearchItem.typNumeric))
                     Case cDataType.Appendix30B_Annex4
-                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.dtStringBox))
-                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.dtEmissType))
-                        lst.Add(New cDataFieldItem("PSD over BW", "EMISS", "PSD_BW", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("PSD over Narrow BW", "EMISS", "PSD_NBW", typSearchItem.dtDblBox))
+                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.typString))
+                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.typEmission))
+                        lst.Add(New cDataFieldItem("PSD over BW", "EMISS", "PSD_BW", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("PSD over Narrow BW", "EMISS", "PSD_NBW", typSearchItem.typNumeric))
                     Case cDataType.Appendix8
-                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.dtStringBox))
-                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.dtEmissType))
-                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.dtDblBox))
+                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.typString))
+                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.typEmission))
+                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.typNumeric))
                     Case cDataType.CoverI
-                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.dtStringBox))
-                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.dtEmissType))
-                        lst.Add(New cDataFieldItem("Necessary BW", "EMISS", "NEC_BW", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Max Power", "EMISS", "MAX_POWER", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min Power", "EMISS", "MIN_POWER", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("C/N", "EMISS", "CN", typSearchItem.dtDblBox))
+                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.typString))
+                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.typEmission))
+                        lst.Add(New cDataFieldItem("Necessary BW", "EMISS", "NEC_BW", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Max Power", "EMISS", "MAX_POWER", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min Power", "EMISS", "MIN_POWER", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("C/N", "EMISS", "CN", typSearchItem.typNumeric))
                     Case cDataType.PFDDownlink
-                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.dtStringBox))
-                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.dtEmissType))
-                        lst.Add(New cDataFieldItem("Necessary BW", "EMISS", "NEC_BW", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Max Power", "EMISS", "MAX_POWER", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min Power", "EMISS", "MIN_POWER", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.dtDblBox))
-                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.dtDblBox))
+                        lst.Add(New cDataFieldItem("Emission Name", "EMISS", "NAME", typSearchItem.typString))
+                        lst.Add(New cDataFieldItem("Emission Type", "EMISS", "TYPE", typSearchItem.typEmission))
+                        lst.Add(New cDataFieldItem("Necessary BW", "EMISS", "NEC_BW", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Max Power", "EMISS", "MAX_POWER", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min Power", "EMISS", "MIN_POWER", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Max PSD", "EMISS", "MAX_PSD", typSearchItem.typNumeric))
+                        lst.Add(New cDataFieldItem("Min PSD", "EMISS", "MIN_PSD", typSearchItem.typNumeric))
                 End Select
 
                 Return lst
@@ -520,7 +520,7 @@ Namespace Coordination
                 Dim lst As New List(Of cDataFieldItem)
 
                 ' FREQ has only a list field, so it is read through ValueList, never Value.
-                lst.Add(New cDataFieldItem("Frequency Band", "FREQ", "BAND", typSearchItem.dtBand, True))
+                lst.Add(New cDataFieldItem("Frequency Band", "FREQ", "BAND", typSearchItem.typFrequencyBand, True))
 
                 Return lst
 
@@ -530,7 +530,7 @@ Namespace Coordination
 
                 Select Case typData
                     Case cDataType.PFDDownlink
-                        lst.Add(New cDataFieldItem("Limit Name", "CUSTOM", "PFDLIMITNAME", typSearchItem.dtStringBox))
+                        lst.Add(New cDataFieldItem("Limit Name", "CUSTOM", "PFDLIMITNAME", typSearchItem.typString))
                 End Select
 
                 Return lst

@@ -1,5 +1,5 @@
 Imports System.Threading
-Imports Data
+Imports ZendaDor.Coordination.Data
 
 Namespace Coordination
 <Serializable> _
@@ -156,7 +156,7 @@ Public Class PFD_DownlinkGSO
     Private Sub Run(ByVal iNotice As cNoticeData, ByVal curLimits As List(Of PFD_Downlink_Limits.interfaceLimit), ByVal dblProgressStart As Double, ByVal dblProgressStop As Double)
 
         ' Non-GSO interferers are skipped without a message.
-        If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.GSO Then
+        If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
 
             'Loop through each beam in interferer network
             Dim n As Integer = iNotice.Beams.Count
@@ -220,7 +220,7 @@ Public Class PFD_DownlinkGSO
     Private Sub Run(ByVal vNotice As cNoticeData, ByVal iNotice As cNoticeData, ByVal curLimits As List(Of PFD_Downlink_Limits.interfaceLimit), ByVal dblProgressStart As Double, ByVal dblProgressStop As Double)
 
         ' Pairs where either notice is not GSO are skipped without a message.
-        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.GSO AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.GSO Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
 
             'Check geocentric angular separation between GSO networks
             Dim sngVal1 = vNotice.CalculateGeoCentricAngle(iNotice)

@@ -104,6 +104,37 @@ Namespace Coordination
             ''' earlier numeric values unchanged.
             ''' </summary>
             No9_52_1
+            ' Provisions the IFIC tabs and analyses name, after No9_52_1 so the values above stay; then names of the ones above.
+            AFF_SN
+            AP30A_Annex4
+            AP30_4_1_1AB14G
+            AP30_4_1_1AB17G
+            AP30_4_2_3Cmspace
+            AP30_A4
+            AP30_A_14GHz_only
+            AP30_A_17GHz_only
+            AP30_A_4_1_1AB14
+            AP30_A_4_1_1AB17
+            AP30_A_4_2_2Cmspace
+            Administration
+            Item33_411C
+            Item34_411D
+            Item35_422A
+            Item36_422B
+            No4_5_4
+            No9_11A
+            No9_7Causing
+            NotApplicable
+            RRBFM84
+            Resolution_554
+            SCP_30B12c_Appendix30_Annex1_4_a
+            SCP_A_30A3anx1_2_e
+            SCP_A_30B11g_Appendix30_Annex1_4_a
+            SCP_A_30B11i_e_Appendix30_Annex1_4_a
+            SCP_Draft_30B13c_Appendix30_Annex1_4_a
+            SCP_RR_12_Appendix30_Annex1_4_a
+            SCP_RR_13_Appendix30_Annex1_4_a
+            Subsequent_finding
         End Enum
 
         ''' <summary>

@@ -304,6 +304,8 @@ Partial Public Class Data
         CoverI_Interferer = 6
         PFDDownlink_Victim = 7
         PFDDownlink_Interferer = 8
+        GIMS = 9
+        GIMSBR = 10
     End Enum
 
     Public Interface gUpdateView

@@ -229,8 +229,8 @@ Namespace IFIC_Processing
 
         ' Notice types other than the space and earth-station types listed return an empty list.
         Select Case obj.NoticeType()
-            Case FilingData.NoticeData.typNoticeType.GSO, _
-                FilingData.NoticeData.typNoticeType.NGSO
+            Case FilingData.NoticeData.typNoticeType.Geo, _
+                FilingData.NoticeData.typNoticeType.NonGeo
 
                 For Each B In obj.Beams
 
@@ -316,9 +316,9 @@ Namespace IFIC_Processing
                     Next
 
                 Next
-            Case FilingData.NoticeData.typNoticeType.ESTAB, _
-                FilingData.NoticeData.typNoticeType.ESTAL, _
-                FilingData.NoticeData.typNoticeType.Earth_Station
+            Case FilingData.NoticeData.typNoticeType.SpecificES, _
+                FilingData.NoticeData.typNoticeType.TypicalES, _
+                FilingData.NoticeData.typNoticeType.SpecificES
                 For Each B In obj.EarthStationAntennas
 
                     For Each G In B.Groups

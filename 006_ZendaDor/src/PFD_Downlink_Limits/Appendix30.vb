@@ -180,7 +180,7 @@ Namespace PFD_Downlink_Limits
 
                     ' Bounds are in Hz: 4.5e9 to 4.8e9 is the 4500 - 4800 MHz band. Any overlap
                     ' qualifies; the filing need not lie wholly inside the band.
-                    Dim fApplicable As New Frequency(4500000000#, 4800000000#)
+                    Dim fApplicable As New Frequency(4500000000, 4800000000)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
                         strMessage = ""

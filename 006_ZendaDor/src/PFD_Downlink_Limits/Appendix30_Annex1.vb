@@ -204,7 +204,7 @@ End Class
 					If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.AP30 Then
 						strMessage = ""
 						Return True
-					ElseIf vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned AndAlso
+					ElseIf vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso
 						vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
 						strMessage = ""
 						Return True
@@ -373,16 +373,16 @@ End Class
 				' interferer needs the unplanned victim to have notification reason B or the FSS
 				' service class.
 				If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.AP30 Then
-					If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned Then
+					If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 						strMessage = ""
 						Return True
 					End If
 				ElseIf iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.AP30_A_R2 Then
-					If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned AndAlso
+					If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso
 						vGroup.Parent.Parent.NotificationReason = FilingData.NoticeData.typNotificationReason.B Then
 						strMessage = ""
 						Return True
-					ElseIf vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned AndAlso
+					ElseIf vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso
 						vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
 						strMessage = ""
 						Return True
@@ -483,7 +483,7 @@ End Class
 					iGroup.Parent.Parent.OrbitalPosition IsNot Nothing AndAlso
 					iGroup.Parent.Parent.OrbitalPosition.Value >= 105 AndAlso
 					iGroup.Parent.Parent.OrbitalPosition.Value <= 129 AndAlso
-					vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned Then
+					vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 					' The victim position must be from 110 to 124 inclusive. A failure here falls
 					' through to the generic message, not the date message.
 					If vGroup.Parent.Parent.OrbitalPosition IsNot Nothing AndAlso

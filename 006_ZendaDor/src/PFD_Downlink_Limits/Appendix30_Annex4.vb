@@ -64,7 +64,7 @@ End Class
             If vGroup IsNot Nothing AndAlso
                vGroup.Parent IsNot Nothing AndAlso
                vGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned Then
+                If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
                     If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.AP30 Then
                         ' An M finding dated before the cut-off hands the pair to Case2. An absent
                         ' M finding, or one without a date, stays with this case.
@@ -177,7 +177,7 @@ End Class
             If vGroup IsNot Nothing AndAlso
                    vGroup.Parent IsNot Nothing AndAlso
                    vGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned Then
+                If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
                     If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.AP30 Then
                         Dim M_finding = vGroup.FindFinding("M")
                         ' Exactly the test that makes Case1 return False, so the two cases never
@@ -279,7 +279,7 @@ End Class
             If vGroup IsNot Nothing AndAlso
                 vGroup.Parent IsNot Nothing AndAlso
                 vGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.Unplanned Then
+                If iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
                     If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.AP30_A_R2 Then
                         strMessage = ""
                         Return True

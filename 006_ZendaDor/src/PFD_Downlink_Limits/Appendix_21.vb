@@ -23,7 +23,7 @@ Namespace PFD_Downlink_Limits
             ' the result.
             Dim InterfererFreqRange As New Frequency(31800000000, 32300000000)
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Space_Research) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SpaceResearch) Then
                     strMessage = ""
                     Return True
                 Else
@@ -99,7 +99,7 @@ Namespace PFD_Downlink_Limits
             ' vGroup is not read.
             Dim InterfererFreqRange As New Frequency(32300000000, 33000000000)
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Inter_Satellite) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatellite) Then
                     strMessage = ""
                     Return True
                 Else
@@ -171,7 +171,7 @@ Namespace PFD_Downlink_Limits
                         If iGroup.Parent.Parent.NoticeType = NoticeTypeEnum.Satellite Then
                             Dim InterfererFreqRange As New Frequency(37000000000, 38000000000)
                             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Space_Research) Then
+                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SpaceResearch) Then
                                     strMessage = ""
                                     Return True
                                 Else
@@ -250,11 +250,11 @@ Namespace PFD_Downlink_Limits
                             Dim InterfererFreqRange As New Frequency(37500000000, 40000000000)
                             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                                 Dim ApplicableInterfererServices As New List(Of FilingData.ServiceClassData.typClass)
-                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Fixed_Satellite)
-                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Mobile_Satellite)
-                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Meteorological_Satellite)
-                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Earth_Exploration_Satellite)
-                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Inter_Satellite)
+                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.FSS)
+                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.MSS)
+                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Metereological)
+                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.EarthExploration)
+                                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.InterSatellite)
                                 ' Any one of the five services is enough. The list is wider than
                                 ' the services named in Description, and all five count.
                                 If iGroup.ServiceClasses.Intersect(ApplicableInterfererServices).Count() > 0 Then
@@ -334,7 +334,7 @@ Namespace PFD_Downlink_Limits
             ' The bounds are in Hz, 40 to 40.5 GHz. iGroup must not be Nothing here.
             Dim InterfererFreqRange As New Frequency(40000000000, 40500000000)
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Fixed_Satellite) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
                     strMessage = ""
                     Return True
                 Else
@@ -397,9 +397,9 @@ Namespace PFD_Downlink_Limits
             Dim InterfererFreqRange As New Frequency(40500000000, 42000000000)
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                 Dim ApplicableInterfererServices As New List(Of FilingData.ServiceClassData.typClass)
-                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Fixed_Satellite)
+                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.FSS)
                 ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Broadcasting_Satellite)
-                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Sound_Broadcasting_Satellite)
+                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.BSS_Sound)
                 ' Any one of the three listed services is enough.
                 If iGroup.ServiceClasses.Intersect(ApplicableInterfererServices).Count() > 0 Then
                     strMessage = ""
@@ -466,9 +466,9 @@ Namespace PFD_Downlink_Limits
             Dim InterfererFreqRange As New Frequency(42000000000, 42500000000)
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                 Dim ApplicableInterfererServices As New List(Of FilingData.ServiceClassData.typClass)
-                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Fixed_Satellite)
+                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.FSS)
                 ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Broadcasting_Satellite)
-                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Sound_Broadcasting_Satellite)
+                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.BSS_Sound)
                 If iGroup.ServiceClasses.Intersect(ApplicableInterfererServices).Count() > 0 Then
                     strMessage = ""
                     Return True
@@ -540,7 +540,7 @@ Namespace PFD_Downlink_Limits
             ' of them.
             Dim InterfererFreqRange As New Frequencies(BandList, True, 0)
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Fixed_Satellite) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
                     strMessage = ""
                     Return True
                 Else
@@ -680,8 +680,8 @@ Namespace PFD_Downlink_Limits
                                         ' service.
                                         Dim InterfererFreqRange As New Frequency(21400000000, 22000000000)
                                         If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Sound_Broadcasting_Satellite) Then
-                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Sound_Broadcasting_Satellite) Then
+                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
+                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
                                                     ' Continue if the special provision applies to the interferer and not the victim
                                                     Select Case True
                                                         ' Select Case True takes the first case whose test
@@ -844,8 +844,8 @@ Namespace PFD_Downlink_Limits
                                         ' of findings "E" and "N" differs.
                                         Dim InterfererFreqRange As New Frequency(21400000000, 22000000000)
                                         If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Sound_Broadcasting_Satellite) Then
-                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Sound_Broadcasting_Satellite) Then
+                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
+                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
                                                     ' Continue if the special provision applies to the interferer and not the victim
                                                     Select Case True
                                                         Case iGroup.FindFinding("E") Is Nothing

@@ -33,7 +33,7 @@ Namespace PFD_Downlink_Limits
             Dim nFreq As New Frequency(1518000000, 1525000000)
             If iGroup.Freq.IsOverlap(nFreq) Then
                 If iGroup.ServiceClasses.Contains(typClass.MS) OrElse iGroup.ServiceClasses.Contains(typClass.MOBILE) _
-                    OrElse iGroup.ServiceClasses.Contains(typClass.SATELLITE_RADIONAVIGATION) OrElse iGroup.ServiceClasses.Contains(typClass.RADIONAVIGATION) Then
+                    OrElse iGroup.ServiceClasses.Contains(typClass.RadioNavigation) OrElse iGroup.ServiceClasses.Contains(typClass.RADIONAVIGATION) Then
                     strMessage = ""
                     Return True 'code.02
                 Else
@@ -288,7 +288,7 @@ Namespace PFD_Downlink_Limits
             Dim nFreq As New Frequencies(New List(Of Frequency) From {New Frequency(1670000000, 1690000000), New Frequency(1700000000, 1710000000), New Frequency(2025000000, 2110000000), New Frequency(2200000000, 2300000000)})
             If iGroup.Freq.IsOverlap(nFreq) Then
                 If iGroup.ServiceClasses.Contains(typClass.ESS) OrElse iGroup.ServiceClasses.Contains(typClass.SR) _
-                    OrElse iGroup.ServiceClasses.Contains(typClass.ROS) OrElse iGroup.ServiceClasses.Contains(typClass.MetSat) Then
+                    OrElse iGroup.ServiceClasses.Contains(typClass.ROS) OrElse iGroup.ServiceClasses.Contains(typClass.Metereological) Then
                     strMessage = ""
                     Return True 'code.02
                 Else

@@ -95,15 +95,15 @@ Namespace PFD_Downlink_Limits
         ''' Bounds are in Hz for 2500 - 2520 MHz.
         ''' </summary>
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
-            Dim fApplicable As New Frequency(2500000000#, 2520000000#)
+            Dim fApplicable As New Frequency(2500000000, 2520000000)
 
             If iGroup.Freq.IsOverlap(fApplicable) Then
 
                 ' Any of the four mobile-satellite classes qualifies.
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MobileSatellite_5) OrElse _
-                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MaritimeMobileSatellite_7) OrElse _
-                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.AeronauticalMobileSatellite_8) OrElse _
-                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.LandMobileSatellite_6) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MSS) OrElse _
+                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MSS_Maritime) OrElse _
+                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MSS_Aeronautical) OrElse _
+                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MSS_Land) Then
 
                     strMessage = ""
                     Return True
@@ -192,7 +192,7 @@ Namespace PFD_Downlink_Limits
 
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.GSO Then
+                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
                     Dim fApplicable As New Frequency(8025000000, 8400000000)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
@@ -496,7 +496,7 @@ Namespace PFD_Downlink_Limits
 
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.GSO Then
+                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
                     ' Three separate ranges in Hz. The 56.9 - 57 GHz gap between the first two is
                     ' covered by Article5_558ALimit, with the same -147 threshold.
                     Dim fApplicable As New Frequencies({New Frequency(54250000000, 56900000000), _
@@ -505,7 +505,7 @@ Namespace PFD_Downlink_Limits
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
 
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatelliteService_3) Then
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatellite) Then
 
                             strMessage = ""
                             Return True
@@ -555,14 +555,14 @@ Namespace PFD_Downlink_Limits
 
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.GSO Then
+                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
                     ' Bounds in Hz for 56.9 - 57 GHz, lying between two of the ranges of
                     ' Article5_556ALimit.
                     Dim fApplicable As Frequency = New Frequency(56900000000, 57000000000)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
 
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatelliteService_3) Then
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatellite) Then
 
                             strMessage = ""
                             Return True
@@ -611,13 +611,13 @@ Namespace PFD_Downlink_Limits
 
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
-                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.GSO Then
+                If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
                     ' Bounds in Hz for 116 - 122.25 GHz. Any overlap qualifies.
                     Dim fApplicable As Frequency = New Frequency(116000000000, 122250000000)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
 
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatelliteService_3) Then
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.InterSatellite) Then
 
                             strMessage = ""
                             Return True

@@ -1,0 +1,111 @@
+Imports System.Reflection
+Imports ZendaDor
+Imports ZendaDor.IFIC_Processing
+
+''' <summary>
+''' The filing data model and the IFIC processing types (issue 4): an IFIC template saved and read
+''' back the way the IFIC processing setup keeps its template list, and the rules of the filing
+''' data the analyses rest on.
+''' </summary>
+Public Class DataModelTests
+
+    Private Shared Function Template(ByVal strDatabase As String) As IFICTemplate
+        Dim dt As New System.Data.DataTable
+        dt.Columns.Add("adm") : dt.Columns.Add("adm_name_e")
+        Dim t As New IFICTemplate With {.Name = "Home networks"}
+        t.Admin = New AdminInformation(dt.Rows.Add("F", "France"))
+        t.SatelliteOrganisation = New SatelliteOrganisationInformation(New Dictionary(Of String, Object) From {{"adm", "F"}, {"ntwk_org", "EUT"}})
+        t.OperatingAgency = New OperatingAgencyInformation(New Dictionary(Of String, Object) From {{"adm", "F"}, {"op_agcy", 12}})
+        t.lstCountry.Add(New CountryInformation(New Dictionary(Of String, Object) From {{"ctry", "F"}, {"ctry_name_e", "France"}}))
+        t.lstCountry.Add(New CountryInformation(New Dictionary(Of String, Object) From {{"ctry", "GUF"}, {"ctry_name_e", "French Guiana"}}))
+        t.lstData.Add(New DatabaseData("SNS7_0", strDatabase, Nothing))
+        t.Options("ap30ba6a.itu") = False
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub IFICTemplate_SavedAndReloadedByTheSetupKeepsWhatTheProcessingReads()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "ific_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim oldTemplates As FileInfo = Main.IFIC_TEMPLATES
+        Try
+            Dim strDatabase As String = Path.Combine(dir, "home.mdb")
+            File.WriteAllBytes(strDatabase, New Byte() {0})
+            Dim original As IFICTemplate = Template(strDatabase)
+            Main.IFIC_TEMPLATES = New FileInfo(Path.Combine(dir, "templates.bin"))
+
+            ' Written as frmIFICProcessingSetup.SaveIFICTemplates writes the tree, read back by its
+            ' RetrieveIFICTemplates.
+            Main.SaveToSerialization(Main.IFIC_TEMPLATES.FullName, New List(Of IFICTemplate) From {original})
+            Dim lst As List(Of IFICTemplate)
+            Using frm As New frmIFICProcessingSetup
+                lst = CType(GetType(frmIFICProcessingSetup).GetMethod("RetrieveIFICTemplates", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing), List(Of IFICTemplate))
+            End Using
+
+            Assert.Equal(1, lst.Count)
+            Dim reloaded As IFICTemplate = lst(0)
+            Assert.Equal(original.Key, reloaded.Key)                ' the setup reselects the last template by Key
+            Assert.Equal("Home networks", reloaded.ToString)
+            Assert.True(reloaded.Valid)
+            Assert.Equal("F", reloaded.Admin.Name)
+            Assert.Equal("EUT", reloaded.SatelliteOrganisation.Name)
+            Assert.Equal(12, reloaded.OperatingAgency.ToInteger.Value)
+            Assert.Equal(New List(Of String) From {"F", "GUF"}, reloaded.CountryList)
+            Assert.Contains(original.lstCountry(1), reloaded.lstCountry) ' the template form rechecks territories by equality
+            Assert.False(reloaded.Options("ap30ba6a.itu"))
+            Assert.Equal("SNS7_0", reloaded.lstData(0).SchemaKey)
+            Dim strSQL As String = reloaded.ToCriteria.ToSQL
+            Assert.Equal(original.ToCriteria.ToSQL, strSQL)
+            Assert.Contains("[com_el].[adm]", strSQL)
+            Assert.Contains("[com_el].[ntwk_org]", strSQL)
+            Assert.Contains("[grp].[op_agcy]", strSQL)
+
+            ' A template whose database has gone is no longer valid, and one with no administration
+            ' never is.
+            File.Delete(strDatabase)
+            Assert.False(reloaded.Valid)
+            Dim noAdmin As IFICTemplate = Template(Path.Combine(dir, "templates.bin"))
+            noAdmin.Admin = Nothing
+            Assert.False(noAdmin.Valid)
+        Finally
+            Main.IFIC_TEMPLATES = oldTemplates
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Frequencies_MergeAndConvertBetweenUnits()
+        ' Filing frequencies are read in MHz; the set merges overlaps and reports in any unit.
+        Dim freqs As New Frequencies(New List(Of Frequency) From {
+                                         New Frequency("12500", "12750", Frequency.enumType.Band),
+                                         New Frequency("10700", "11700", Frequency.enumType.MHz),
+                                         New Frequency("11450", "12000", Frequency.enumType.MHz)}, True, 0)
+        Assert.Equal(2, freqs.Data.Count)                          ' 10.7-12.0 and 12.5-12.75 GHz
+        Assert.Equal(10700D, freqs.Minimum(Frequency.enumType.MHz))
+        Assert.Equal(10.7D, freqs.Minimum(Frequency.enumType.GHz))
+        Assert.Equal(12750000000D, freqs.Maximum(Frequency.enumType.Hz))
+        Assert.Equal(1550000D, freqs.Bandwidth(Frequency.enumType.kHz))
+        Dim overlap As Frequencies = freqs.Intersect(New Frequency(11700000000L, 12600000000L))
+        Assert.Equal(400D, overlap.Bandwidth(Frequency.enumType.MHz))
+    End Sub
+
+    <Fact>
+    Public Sub NoticeCopy_ReparentsItsBeamsGroupsAndStraps()
+        Dim notice As New Coordination.Data.cNoticeData
+        Dim beam As New Coordination.Data.cBeamData With {.Name = "DOWN1"}
+        notice.AddBeam(beam)
+        beam.AddGroup(New Coordination.Data.cGroupData)
+        notice.AddStrap(New Coordination.Data.cStrapData With {.FreqUp = 14250, .FreqDown = 11450})
+
+        Dim copy As Coordination.Data.cNoticeData = notice.Clone()
+
+        Assert.Equal("DOWN1", copy.Beams(0).Name)
+        Assert.NotSame(beam, copy.Beams(0))
+        Assert.Same(copy, copy.Beams(0).Parent)
+        Assert.Same(copy.Beams(0), copy.Beams(0).Groups(0).Parent)  ' a group finds its beam, and so its notice
+        Assert.Equal(11450.0F, copy.Straps(0).FreqDown.Value)
+        Assert.Same(copy, copy.Straps(0).Parent)
+        Assert.Same(notice, notice.Straps(0).Parent)
+    End Sub
+
+End Class
