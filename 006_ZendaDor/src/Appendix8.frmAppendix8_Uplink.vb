@@ -517,7 +517,7 @@ Partial Public Class frmAppendix8_Uplink
 
             ' New holders start with one Total range from 3400 to 4200, and that same range
             ' becomes the reset default.
-            Me.FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.Total)}, True, 0)
+            Me.FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.MHz)}, True, 0)
             Me.FreqData_Default = Me.FreqData.Clone
 
         End Sub

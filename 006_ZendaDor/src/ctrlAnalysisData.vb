@@ -327,7 +327,7 @@ End Class
             If typ Is GetType(gNoticeData) Then
                 With CType(node.Tag, gNoticeData)
                     .HideFieldsByType(Me.typData)
-                    ctrlEditor.Initialize("Edit Notice Data", CType(node.Tag, gAbstractData))
+                    ctrlEditor.Initialize("Edit Notice Data", CType(node.Tag, gNoticeData))
                     ctrlFrequency.Visible = False
                     ctrlStrap.Visible = False
                     ctrlNGMA.Visible = False
@@ -338,7 +338,7 @@ End Class
             ElseIf typ Is GetType(gBeamData) Then
                 With CType(node.Tag, gBeamData)
                     .HideFieldsByType(Me.typData)
-                    ctrlEditor.Initialize("Edit Beam Data", CType(node.Tag, gAbstractData))
+                    ctrlEditor.Initialize("Edit Beam Data", CType(node.Tag, gBeamData))
                     ctrlFrequency.Visible = False
                     ctrlStrap.Visible = False
                     ctrlNGMA.Visible = False
@@ -349,7 +349,7 @@ End Class
             ElseIf typ Is GetType(gGroupData) Then
                 With CType(node.Tag, gGroupData)
                     .HideFieldsByType(Me.typData)
-                    ctrlEditor.Initialize("Edit Group Data", CType(node.Tag, gAbstractData))
+                    ctrlEditor.Initialize("Edit Group Data", CType(node.Tag, gGroupData))
                     ctrlFrequency.Visible = False
                     ctrlStrap.Visible = False
                     ctrlNGMA.Visible = False
@@ -361,7 +361,7 @@ End Class
                 With CType(node.Tag, gEmissionData)
                     .HideFieldsByType(Me.typData)
                     ' An emission editor also takes the current lock state of the Power/PSD ratio.
-                    ctrlEditor.Initialize("Edit Emission Data", CType(node.Tag, gAbstractData), toolEmissionLockPowerPSD.Checked)
+                    ctrlEditor.Initialize("Edit Emission Data", CType(node.Tag, gEmissionData), toolEmissionLockPowerPSD.Checked)
                     ctrlFrequency.Visible = False
                     ctrlStrap.Visible = False
                     ctrlNGMA.Visible = False
@@ -372,7 +372,7 @@ End Class
             ElseIf typ Is GetType(gAssociatedEarthStationData) Then
                 With CType(node.Tag, gAssociatedEarthStationData)
                     .HideFieldsByType(Me.typData)
-                    ctrlEditor.Initialize("Edit Associated Earth Station Data", CType(node.Tag, gAbstractData))
+                    ctrlEditor.Initialize("Edit Associated Earth Station Data", CType(node.Tag, gAssociatedEarthStationData))
                     ctrlFrequency.Visible = False
                     ctrlStrap.Visible = False
                     ctrlNGMA.Visible = False

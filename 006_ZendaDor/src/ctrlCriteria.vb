@@ -94,7 +94,7 @@ Public Class ctrlCriteria
                 ' tree is not changed.
                 Dim objNewCriteria As New SQLCriteria(objCriteria.ExpressionA,
                           objCriteria.typOperator,
-                          node.Nodes(2).Tag,
+                          CType(node.Nodes(2).Tag, SQLExpression),
                           strError)
             Else
                 Dim objNewCriteria As New SQLCriteria(objCriteria.ExpressionA,
@@ -443,7 +443,7 @@ Public Class ctrlCriteria
                     ' group holding it and obj. Nodes(1) of the group is the node built for obj,
                     ' so callers still get the new comparison.
                     Return EditCriteria(treeCriteria.Nodes(0),
-                                        New SQLLogical({treeCriteria.Nodes(0).Tag, obj})
+                                        New SQLLogical({CType(treeCriteria.Nodes(0).Tag, interfaceCriteria), obj})
                                        ).Nodes(1)
                 End If
             Else
@@ -459,7 +459,7 @@ Public Class ctrlCriteria
                 If treeCriteria.Nodes.Count = 1 AndAlso TypeOf (treeCriteria.Nodes(0).Tag) Is SQLCriteria Then
                     ' This is the same wrap as above, for a tree that is a single comparison.
                     Return EditCriteria(treeCriteria.SelectedNode,
-                                        New SQLLogical({treeCriteria.SelectedNode.Tag, obj})
+                                        New SQLLogical({CType(treeCriteria.SelectedNode.Tag, interfaceCriteria), obj})
                                        ).Nodes(1)
                 Else
                     ' The new node goes after the last sibling, not next to the selected
@@ -475,7 +475,7 @@ Public Class ctrlCriteria
                 If treeCriteria.Nodes.Count = 1 AndAlso TypeOf (treeCriteria.Nodes(0).Tag) Is SQLCriteria Then
                     ' Here the comparison is the parent of the selected node.
                     Return EditCriteria(treeCriteria.SelectedNode.Parent,
-                                        New SQLLogical({treeCriteria.SelectedNode.Parent.Tag, obj})
+                                        New SQLLogical({CType(treeCriteria.SelectedNode.Parent.Tag, interfaceCriteria), obj})
                                        ).Nodes(1)
                 Else
                     ' The parent of the comparison is its group, so the new node becomes the last
@@ -549,7 +549,7 @@ Public Class ctrlCriteria
         If TypeOf (node.Nodes(2).Tag) Is SQLExpression Then
             objNewCriteria = New SQLCriteria(objCriteria.ExpressionA,
                                                       SQLCriteria.OperatorFromString(node.Nodes(1).Text),
-                                                      node.Nodes(2).Tag,
+                                                      CType(node.Nodes(2).Tag, SQLExpression),
                                                       strError)
         Else
             objNewCriteria = New SQLCriteria(objCriteria.ExpressionA,

@@ -128,7 +128,7 @@ Public Class frmAnalysisView
                     Using frm As New ZendaDor.frmAnalysisViewEdit
                         frm.Initialize(Me.typData, Me.tree.SelectedNode.Tag)
                         If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                            Dim v As ZendaDor.Coordination.Data.cView = frm.Data()
+                            Dim v As ZendaDor.Coordination.Data.cView = frm.Data
 
                             ' The edit dialog's result replaces the tag, so the node now holds
                             ' whatever object frm.Data returned.

@@ -40,7 +40,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                 Main.APP_SETTINGS.LoadFormSettings(Me, Me.Name)
                 ' Runs after the application settings, so where both set the same value, the
                 ' settings form's value is the one kept.
-                If settingsForm IsNot Nothing Then settingsForm.LoadFormSettings(Me)
+                If settingsForm IsNot Nothing Then settingsForm.LoadFormSettings(Me, "")
 
                 'setup tooltoggle selections
                 toolUseCR355ROP.Checked = objInit.currentData.AssumptionUseCR355ROP

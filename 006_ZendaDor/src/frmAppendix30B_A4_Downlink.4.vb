@@ -366,7 +366,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
             iCO = New BeamDataObjects.bContourData(New Antenna_SpaceStation.Simple(0, 0, True), 0, True)
 
             ' The placeholder overlap data uses the same range for all three frequencies.
-            assData = New Coordination.Appendix30B_Annex4.AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.Positive), New Frequency("3400", "4200", Frequency.enumType.Positive), New Frequency("3400", "4200", Frequency.enumType.Positive))
+            assData = New Coordination.Appendix30B_Annex4.AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.MHz), New Frequency("3400", "4200", Frequency.enumType.MHz), New Frequency("3400", "4200", Frequency.enumType.MHz))
 
             ' The options setting replaces the field's initial True value for new, empty holders.
             AssumptionUseCR355ROP = Options.Options.AnalysisAP30B_A4UseCR355ROP
@@ -378,7 +378,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
             ' The victim longitude is the orbital position of the space station three parent
             ' levels above the earth station. The cast throws if that ancestor is not a
             ' gAssociatedSpaceStationData.
-            Dim dVictimLongitude As Single = CType(obj.vES.Parent.Parent.Parent, Coordination.Data.gAssociatedSpaceStationData).OrbitalPosition.Value
+            Dim dVictimLongitude As Single = CType(obj.vES.Parent.Parent.Parent, Coordination.Data.cNoticeData).OrbitalPosition.Value
 
             vData = New gInputDataVictim(obj)
 
@@ -398,7 +398,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
 
             iData = New gInputDataInterferer(obj)
 
-            Dim dIntLongitude As Single = CType(obj.iEmiss.Parent.Parent.Parent, Coordination.Data.gAssociatedSpaceStationData).OrbitalPosition.Value
+            Dim dIntLongitude As Single = CType(obj.iEmiss.Parent.Parent.Parent, Coordination.Data.cNoticeData).OrbitalPosition.Value
             Dim refIntANT As Antenna_SpaceStation.interfaceSpaceStationAntenna = obj.iEmiss.Parent.Parent.Diagrams.antennaCO
             iCO = New BeamDataObjects.bContourData(refIntANT, dIntLongitude, True)
 

@@ -1,5 +1,6 @@
 Imports ZendaDor.Coordination.Data
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.Data.CommonRoutines
 Imports ZendaDor.Main
 
 Partial Public Class frmAppendix30B_A4_Downlink

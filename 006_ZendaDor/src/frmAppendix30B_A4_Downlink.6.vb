@@ -181,7 +181,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Group = New gGroupData(New cGroupData)
             Emiss = New gEmissionData(New cEmissionData)
 
-            FreqData = New Frequencies(New List(Of Frequency)({New Frequency("3400", "4200", Frequency.enumType.Range)}), True, 0L)
+            FreqData = New Frequencies(New List(Of Frequency)({New Frequency("3400", "4200", Frequency.enumType.MHz)}), True, 0L)
             FreqData_Default = FreqData.Clone
         End Sub
         ''' <summary>

@@ -464,7 +464,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
             iTP.blnShowRefSitSE = False
 
             'set frequency
-            assData = New Coordination.Appendix30B_Annex4.AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.ReceiveAssignment), New Frequency("3400", "4200", Frequency.enumType.ReceiveAssignment), New Frequency("3400", "4200", Frequency.enumType.ReceiveAssignment))
+            assData = New Coordination.Appendix30B_Annex4.AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.MHz), New Frequency("3400", "4200", Frequency.enumType.MHz), New Frequency("3400", "4200", Frequency.enumType.MHz))
         End Sub
 
         ''' <summary>

@@ -222,8 +222,8 @@ Partial Public Class frmAppendix30B_A4_Uplink
 
                 ' A null FreqData or a null Data list gives Nothing in the copy instead of an
                 ' error.
-                If Me.FreqData IsNot Nothing AndAlso Me.FreqData.Data IsNot Nothing Then .FreqData = New Frequencies(Me.FreqData.Data) Else .FreqData = Nothing
-                If Me.FreqData_Default IsNot Nothing AndAlso Me.FreqData_Default.Data IsNot Nothing Then .FreqData_Default = New Frequencies(Me.FreqData_Default.Data) Else .FreqData_Default = Nothing
+                If Me.FreqData IsNot Nothing AndAlso Me.FreqData.Data IsNot Nothing Then .FreqData = New Frequencies(Me.FreqData.Data, False) Else .FreqData = Nothing
+                If Me.FreqData_Default IsNot Nothing AndAlso Me.FreqData_Default.Data IsNot Nothing Then .FreqData_Default = New Frequencies(Me.FreqData_Default.Data, False) Else .FreqData_Default = Nothing
                 ' Freq is copied as text, so the copy shows whatever the source showed, expression
                 ' or number.
                 .Freq = Me.Freq

@@ -181,7 +181,7 @@ System.ComponentModel.TypeConverter(GetType(modExpandableObjectConverter))> _
             Me.ES = New gAssociatedEarthStationData(New cAssociatedEarthStationData)
             ' A new instance starts with a single fixed-service range, and the default is cloned
             ' from it so Reset can return to that range.
-            Me.FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.FixedService)}, True, 0L)
+            Me.FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.MHz)}, True, 0L)
             Me.FreqData_Default = Me.FreqData.Clone
         End Sub
 

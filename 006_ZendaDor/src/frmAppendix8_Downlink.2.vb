@@ -15,10 +15,7 @@ Partial Public Class frmAppendix8_Downlink
             ' This plan list must match the one in InitializeBeamData. Otherwise the test points
             ' would appear or disappear inconsistently between the initial build and later plan
             ' changes.
-            Case FilingData.NoticeData.typPlanID.WP30,
-                FilingData.NoticeData.typPlanID.AP30A,
-                FilingData.NoticeData.typPlanID.AP30B,
-                FilingData.NoticeData.typPlanID.Any30
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False
@@ -130,10 +127,7 @@ Partial Public Class frmAppendix8_Downlink
 
         ' conditions for keeping victim test points data in template
         Select Case obj.vData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.WP30,
-                FilingData.NoticeData.typPlanID.AP30A,
-                FilingData.NoticeData.typPlanID.AP30B,
-                FilingData.NoticeData.typPlanID.Any30
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 tn.Nodes.Add(obj.vTP.ToNode(cViewer))
         End Select
 

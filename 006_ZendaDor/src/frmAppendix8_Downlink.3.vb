@@ -4,6 +4,7 @@ Imports ZendaDor.BeamDataObjects
 Imports ZendaDor.Antenna_SpaceStation
 Imports ZendaDor.ServiceArea_SpaceStation
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.Data.CommonRoutines
 Imports System.ComponentModel
 Imports System.Drawing
 

@@ -474,7 +474,7 @@ Partial Public Class frmAppendix8_Downlink
             ' Default interferer range is a single allotment from "3400" to "4200".
             ' FreqData_Default is set from it and is the value that reset and
             ' ShouldSerializeFreqData compare against.
-            FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.Allotment)}, True, 0)
+            FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.MHz)}, True, 0)
             FreqData_Default = FreqData.Clone
 
         End Sub

@@ -762,8 +762,7 @@ Partial Public Class frmAppendix8_Uplink
     Private Function NeedInterfererTestPoints(ByVal obj As InputDataHolder) As Boolean
         'Interferer test points are needed if the scenario is bse or fss transmit and fss or bss receive
         Select Case obj.iData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.Trans_FSS_Receive_BSS_ArcInside, FilingData.NoticeData.typPlanID.Trans_FSS_Receive_BSS_ArcOutside,
-                 FilingData.NoticeData.typPlanID.Trans_FSS_Receive_FSS_ArcInside, FilingData.NoticeData.typPlanID.Trans_FSS_Receive_FSS_ArcOutside
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False

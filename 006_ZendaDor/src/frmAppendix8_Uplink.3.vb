@@ -201,7 +201,7 @@ Partial Public Class frmAppendix8_Uplink
         ' Test points are attached only for these plans. For any other plan, the interferer
         ' service area has no test point child.
         Select Case obj.iData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.AP30_30A, FilingData.NoticeData.typPlanID.AP30A_Feeder, FilingData.NoticeData.typPlanID.Article_6
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 nodeISA.Nodes.Add(obj.iTP.ToNode(cViewer))
         End Select
 

@@ -1,6 +1,7 @@
 Imports System.Math
 Imports System.ComponentModel
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.Data.CommonRoutines
 Imports ZendaDor.Coordination.Data
 Imports ZendaDor.Coordination.Appendix8
 Imports ZendaDor.Coordination.Appendix8.Uplink
@@ -389,7 +390,7 @@ Partial Public Class frmAppendix8_Uplink
         Private Sub ResetFreqData()
             ' A new Frequencies is built from the default's data instead of assigning
             ' FreqData_Default itself.
-            FreqData = New Frequencies(FreqData_Default.Data)
+            FreqData = New Frequencies(FreqData_Default.Data, False)
         End Sub
         Private Function ValidateUpdateFreqData(ByVal objValue As Object) As Boolean
             If TypeOf objValue Is Frequencies = True Then
@@ -567,13 +568,13 @@ Partial Public Class frmAppendix8_Uplink
                 .Group = Group.Clone
 
                 If FreqData Is Nothing = False AndAlso FreqData.Data Is Nothing = False Then
-                    .FreqData = New Frequencies(FreqData.Data)
+                    .FreqData = New Frequencies(FreqData.Data, False)
                 Else
                     .FreqData = Nothing
                 End If
 
                 If FreqData_Default Is Nothing = False AndAlso FreqData_Default.Data Is Nothing = False Then
-                    .FreqData_Default = New Frequencies(FreqData_Default.Data)
+                    .FreqData_Default = New Frequencies(FreqData_Default.Data, False)
                 Else
                     .FreqData_Default = Nothing
                 End If

@@ -1,5 +1,6 @@
 Imports ZendaDor.Antenna_SpaceStation
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.CommonRoutines
 Imports ZendaDor.Coordination.CI
 Imports ZendaDor.Coordination.Data
 Imports ZendaDor.BeamDataObjects
@@ -653,7 +654,7 @@ Partial Public Class frmCI_Bi
             ' The map node is optional as well. When present, it is pointed at the same input
             ' object.
             Dim bMapGridData As TreeNode = Nothing
-            GlobalRoutines.FindChildByType(bGroup, GetType(bCIDownlinkMap), bMapGridData)
+            GlobalRoutines.FindChildByType(bGroup, GetType(bCIBIMap), bMapGridData)
             If Not bMapGridData Is Nothing AndAlso TypeOf bMapGridData.Tag Is bCIBIMap Then
                 With DirectCast(bMapGridData.Tag, bCIBIMap)
                     .Data = obj

@@ -242,7 +242,7 @@ Partial Public Class frmCI_Bi
     ''' </summary>
     Private Function NeedVictimTestPoints(ByVal obj As InputDataHolder) As Boolean
         Select Case obj.vData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.N1
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False
@@ -407,7 +407,7 @@ Partial Public Class frmCI_Bi
         obj.vTP.DiagramName = "Victim Test Points"
         Select Case obj.vData.Notice.PlanID
             ' Same plan list as NeedVictimTestPoints. Change both together.
-            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.N1
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 tnVSA.Nodes.Add(obj.vTP.ToNode(cViewer))
         End Select
 

@@ -112,7 +112,7 @@ Partial Public Class frmCI_Bi
             iData = New gInputDataInterferer
 
             iGSO = New bGSOData(New AGGSO_SpaceStation.Simple(GSO_I, 0, True), GSO_I, True)
-            assData = New CI.AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.C_Band), New Frequency("3400", "4200", Frequency.enumType.C_Band), New Frequency("3400", "4200", Frequency.enumType.C_Band))
+            assData = New CI.AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.MHz), New Frequency("3400", "4200", Frequency.enumType.MHz), New Frequency("3400", "4200", Frequency.enumType.MHz))
             objConstraints = Nothing
         End Sub
         ''' <summary>

@@ -1,5 +1,6 @@
 #Region "Imports"
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.Data.CommonRoutines
 Imports System.Runtime.Serialization
 Imports ZendaDor.Coordination.Data
 Imports ZendaDor.Coordination.CI
@@ -574,11 +575,11 @@ Partial Public Class frmCI_Bi
         ''' by walking up from the emission: emission to group, group to beam, beam to notice.
         ''' </summary>
         Public Sub New(ByVal obj As ResultBI)
-            Dim objNoticeData As Data.cNoticeData
-            Dim objBeamData As Data.cBeamData
-            Dim objGroupData As Data.cGroupData
-            Dim objEmissionData As Data.cEmissionData
-            Dim objESData As Data.cAssociatedEarthStationData
+            Dim objNoticeData As Coordination.Data.cNoticeData
+            Dim objBeamData As Coordination.Data.cBeamData
+            Dim objGroupData As Coordination.Data.cGroupData
+            Dim objEmissionData As Coordination.Data.cEmissionData
+            Dim objESData As Coordination.Data.cAssociatedEarthStationData
 
             objNoticeData = obj.vEmiss.Parent.Parent.Parent.Clone
             objBeamData = obj.vEmiss.Parent.Parent.Clone
@@ -589,11 +590,11 @@ Partial Public Class frmCI_Bi
             objEmissionData = obj.vEmiss.Clone
             objESData = obj.vES.Clone
 
-            Me.Notice = New Data.gNoticeData(objNoticeData)
-            Me.Beam = New Data.gBeamData(objBeamData)
-            Me.Group = New Data.gGroupData(objGroupData)
-            Me.Emiss = New Data.gEmissionData(objEmissionData)
-            Me.ES = New Data.gAssociatedEarthStationData(objESData)
+            Me.Notice = New Coordination.Data.gNoticeData(objNoticeData)
+            Me.Beam = New Coordination.Data.gBeamData(objBeamData)
+            Me.Group = New Coordination.Data.gGroupData(objGroupData)
+            Me.Emiss = New Coordination.Data.gEmissionData(objEmissionData)
+            Me.ES = New Coordination.Data.gAssociatedEarthStationData(objESData)
 
             ' Starts from the group's own frequency ranges. Two separate clones are taken, so the
             ' editable set and the reset default are different objects.
@@ -682,12 +683,12 @@ Partial Public Class frmCI_Bi
                 ' A missing FreqData, or one with no Data list, is copied as Nothing. Otherwise a
                 ' new Frequencies object is built from the Data list.
                 If (Not Me.FreqData Is Nothing) AndAlso (Not Me.FreqData.Data Is Nothing) Then
-                    .FreqData = New Coordination.Frequencies(Me.FreqData.Data, False, 0L)
+                    .FreqData = New Frequencies(Me.FreqData.Data, False, 0L)
                 Else
                     .FreqData = Nothing
                 End If
                 If (Not Me.FreqData_Default Is Nothing) AndAlso (Not Me.FreqData_Default.Data Is Nothing) Then
-                    .FreqData_Default = New Coordination.Frequencies(Me.FreqData_Default.Data, False, 0L)
+                    .FreqData_Default = New Frequencies(Me.FreqData_Default.Data, False, 0L)
                 Else
                     .FreqData_Default = Nothing
                 End If

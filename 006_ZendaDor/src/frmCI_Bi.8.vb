@@ -266,7 +266,7 @@ Partial Public Class frmCI_Bi
             Group = New gGroupData(New ZendaDor.Coordination.Data.cGroupData)
             Emiss = New gEmissionData(New ZendaDor.Coordination.Data.cEmissionData)
             ' A new interferer starts with one assigned range from "3400" to "4200".
-            FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.Assigned)}, True, 0)
+            FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.MHz)}, True, 0)
             ' The default is captured after the start range is set, so Reset returns to that
             ' range.
             FreqData_Default = FreqData.Clone

@@ -361,7 +361,7 @@ Partial Public Class frmCI_Downlink
     Public Shared Function ConstructLocalVariables(obj As InputDataHolder, Optional cBeamDataViewer As ctrlBeamDataViewer = Nothing, Optional cFreqPlotViewer As ctrlFreqPlotViewer = Nothing) As Dictionary(Of String, String)
         Dim retVal As New Dictionary(Of String, String)
 
-        retVal.Add("ESLOCATION", Coordination.BeamDataObjects.GlobalRoutines.PointToLatLong(obj.vES.Location))
+        retVal.Add("ESLOCATION", BeamDataObjects.GlobalRoutines.PointToLatLong(obj.vES.Location))
         retVal.Add("ESLOCATIONLONG", Math.Round(obj.vES.Location.X, 2).ToString)
         retVal.Add("ESLOCATIONLAT", Math.Round(obj.vES.Location.Y, 2).ToString)
 

@@ -6,6 +6,7 @@ Imports ZendaDor.Coordination.CI
 Imports ITUAPI.GIMS
 Imports System.Web
 Imports ZendaDor.Map
+Imports ZendaDor.BeamDataObjects
 
 Partial Public Class frmCI_Downlink
     Inherits frmDock
@@ -247,7 +248,7 @@ Partial Public Class frmCI_Downlink
     ''' </summary>
     Private Function NeedVictimTestPoints(ByVal obj As InputDataHolder) As Boolean
         Select Case obj.vData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.ExtendedAP30B, FilingData.NoticeData.typPlanID.Remark, FilingData.NoticeData.typPlanID.FSS2GHzMobile
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False
@@ -369,7 +370,7 @@ Partial Public Class frmCI_Downlink
         obj.vTP.DiagramName = "Victim Test Points"
         Select Case obj.vData.Notice.PlanID
             ' Same plan list as NeedVictimTestPoints; keep both in step.
-            Case FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.ExtendedAP30B, FilingData.NoticeData.typPlanID.Remark, FilingData.NoticeData.typPlanID.FSS2GHzMobile
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 tnSA.Nodes.Add(obj.vTP.ToNode(cViewer))
         End Select
         'victim es location

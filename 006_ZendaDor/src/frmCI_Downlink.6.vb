@@ -1,4 +1,5 @@
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.Data.CommonRoutines
 Imports ZendaDor.Coordination.Data
 Imports ZendaDor.Coordination.CI
 Imports ZendaDor.BeamDataObjects
@@ -169,7 +170,7 @@ Partial Public Class frmCI_Downlink
 		Private FreqData_Default As Frequencies
 
 		<CategoryAttribute("Victim Data"), DisplayName("Frequency Range"), DescriptionAttribute("Frequency data.")> _
-		<TypeConverterAttribute(GetType(Data.FrequencyConverter)), EditorAttribute(GetType(Data.FrequencyEditor), GetType(Drawing.Design.UITypeEditor))> _
+		<TypeConverterAttribute(GetType(Coordination.Data.FrequencyConverter)), EditorAttribute(GetType(Coordination.Data.FrequencyEditor), GetType(Drawing.Design.UITypeEditor))> _
 		Public Property FreqData() As Frequencies
 			Get
 				Return _FreqData
@@ -472,7 +473,7 @@ Partial Public Class frmCI_Downlink
 		Private _Note As String
 		Private Note_Default As String
 		<CategoryAttribute("Victim Data"), DisplayName("Note"), DescriptionAttribute("Note - provides a place to create notes associated with this data."), _
-			TypeConverter(GetType(NoteConverter)), EditorAttribute(GetType(ComponentModel.Design.MultilineStringEditor), GetType(Drawing.Design.UITypeEditor))> _
+			TypeConverter(GetType(NoteConverter)), EditorAttribute(GetType(System.ComponentModel.Design.MultilineStringEditor), GetType(Drawing.Design.UITypeEditor))> _
 		Public Property Note() As String
 			Get
 				Return _Note

@@ -201,7 +201,7 @@ Partial Public Class frmCI_Downlink
 
             ' A new interferer starts with a single 3400–4200 MHz range, which also becomes the
             ' value ResetFreqData restores.
-            FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.typMHz)}, True, 0L)
+            FreqData = New Frequencies(New List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.MHz)}, True, 0L)
             FreqData_Default = FreqData.Clone
         End Sub
         ''' <summary>

@@ -7,8 +7,6 @@ Partial Public Class frmCI_Downlink
 
     Partial Public Class gResult
         Partial Public Class gC
-            Public Property TransmitEIRP As gResult.gC.gEIRP
-            Public Property TransmitEIRPd As gResult.gC.gEIRPd
             ''' <summary>
             ''' Every property is ReadOnly, so the grid shows but does not allow editing. Text
             ''' values are already rounded to two decimals when set.

@@ -578,8 +578,7 @@ Partial Public Class frmCI_Uplink
     ''' </summary>
     Private Function NeedVictimTestPoints(obj As InputDataHolder) As Boolean
         Select Case obj.vData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.RR6,
-                    FilingData.NoticeData.typPlanID.Non_Plan, FilingData.NoticeData.typPlanID.WRC15_Table22B6
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False
@@ -587,8 +586,7 @@ Partial Public Class frmCI_Uplink
     End Function
     Private Function NeedInterfererTestPoints(obj As InputDataHolder) As Boolean
         Select Case obj.iData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.AP30B, FilingData.NoticeData.typPlanID.RR6,
-                    FilingData.NoticeData.typPlanID.Non_Plan, FilingData.NoticeData.typPlanID.WRC15_Table22B6
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False

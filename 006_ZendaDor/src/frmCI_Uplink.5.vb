@@ -80,8 +80,7 @@ Partial Public Class frmCI_Uplink
         ' A test points node is only added for these four plan IDs. It goes before the ES node, so
         ' the ES node is the last child.
         Select Case CType(obj.vData.Notice.PlanID, FilingData.NoticeData.typPlanID)
-            Case FilingData.NoticeData.typPlanID.AP30_30A_Ku_FSS_Downlink, FilingData.NoticeData.typPlanID.AP30_30A_Ka_FSS_Downlink, _
-                FilingData.NoticeData.typPlanID.AP30B_Ku_FSS_Uplink, FilingData.NoticeData.typPlanID.AP30B_Ka_FSS_Uplink
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 cVictimServiceArea.Nodes.Add(obj.vTP.ToNode(cViewer))
         End Select
         obj.vES.AllowRemove = False
@@ -100,8 +99,7 @@ Partial Public Class frmCI_Uplink
         obj.iTP.DiagramName = "Interferer Test Points"
         obj.iTP.DiagramColor = Color.Red
         Select Case CType(obj.iData.Notice.PlanID, FilingData.NoticeData.typPlanID)
-            Case FilingData.NoticeData.typPlanID.AP30_30A_Ku_FSS_Downlink, FilingData.NoticeData.typPlanID.AP30_30A_Ka_FSS_Downlink, _
-                FilingData.NoticeData.typPlanID.AP30B_Ku_FSS_Uplink, FilingData.NoticeData.typPlanID.AP30B_Ka_FSS_Uplink
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 cInterfererServiceArea.Nodes.Add(obj.iTP.ToNode(cViewer))
         End Select
         obj.iES.AllowRemove = False

@@ -1,4 +1,5 @@
 Imports ZendaDor.Coordination
+Imports CommonRoutines = ZendaDor.Coordination.Data.CommonRoutines
 Imports ZendaDor.Coordination.Data
 Imports ZendaDor.Coordination.CI
 Imports ZendaDor.BeamDataObjects
@@ -52,9 +53,9 @@ Partial Public Class frmCI_Uplink
             iES.Image = My.Resources.es_antenna_i
             iES.SelectedImage = My.Resources.es_antenna_large_i
 
-            assData = New AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.Frequency),
-                                                New Frequency("3400", "4200", Frequency.enumType.Frequency),
-                                                New Frequency("3400", "4200", Frequency.enumType.Frequency))
+            assData = New AssignmentOverlapData(New Frequency("3400", "4200", Frequency.enumType.MHz),
+                                                New Frequency("3400", "4200", Frequency.enumType.MHz),
+                                                New Frequency("3400", "4200", Frequency.enumType.MHz))
 
             ' Nothing means no constraints. The constructor from a result and Clone only fill this
             ' when the source has some.

@@ -247,8 +247,8 @@ Partial Public Class frmCI_Uplink
             Me.Emiss = DirectCast(info.GetValue("4", GetType(Coordination.Data.gEmissionData)), Coordination.Data.gEmissionData)
             Me.ES = DirectCast(info.GetValue("5", GetType(Coordination.Data.gAssociatedEarthStationData)), Coordination.Data.gAssociatedEarthStationData)
 
-            Me.FreqData = DirectCast(info.GetValue("6", GetType(Coordination.Data.Frequencies)), Coordination.Data.Frequencies)
-            Me.FreqData_Default = DirectCast(info.GetValue("6d", GetType(Coordination.Data.Frequencies)), Coordination.Data.Frequencies)
+            Me.FreqData = DirectCast(info.GetValue("6", GetType(Frequencies)), Frequencies)
+            Me.FreqData_Default = DirectCast(info.GetValue("6d", GetType(Frequencies)), Frequencies)
 
             Me.Freq_Value = DirectCast(info.GetValue("7", GetType(System.Nullable(Of Single))), System.Nullable(Of Single))
             Me.Freq_Default = DirectCast(info.GetValue("7d", GetType(System.Nullable(Of Single))), System.Nullable(Of Single))
@@ -373,20 +373,20 @@ Partial Public Class frmCI_Uplink
          Description("Frequency data."), _
          Editor(GetType(FrequencyEditor), GetType(Drawing.Design.UITypeEditor)), _
          TypeConverter(GetType(FrequencyConverter))> _
-        Public Property FreqData As Coordination.Data.Frequencies
-        Public FreqData_Default As Coordination.Data.Frequencies
+        Public Property FreqData As Frequencies
+        Public FreqData_Default As Frequencies
         Private Function ShouldSerializeFreqData() As Boolean
             Return Me.FreqData.Equals(FreqData_Default)
         End Function
         Private Sub ResetFreqData()
             ' Reset assigns a new Frequencies instance rather than the FreqData_Default object
             ' itself.
-            Me.FreqData = New Coordination.Data.Frequencies(FreqData_Default.Data, False, 0)
+            Me.FreqData = New Frequencies(FreqData_Default.Data, False, 0)
         End Sub
         Private Function ValidateUpdateFreqData(ByVal objValue As Object) As Boolean
             ' Anything that is not a Frequencies, including Nothing, is rejected. The user gets a
             ' message and the update is refused.
-            If TypeOf objValue Is Coordination.Data.Frequencies Then
+            If TypeOf objValue Is Frequencies Then
                 Return True
             Else
                 MessageBox(Nothing, "frmCIUplink.gInputDataInterferer.ValidateUpdateFreqData.UnableToParse", "Invalid Format", frmMessage.enumMessage.typExclamation, "Frequency Data is of an incorrect format.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
@@ -425,7 +425,7 @@ Partial Public Class frmCI_Uplink
             Me.Emiss = New Coordination.Data.gEmissionData(New Coordination.Data.cEmissionData)
             Me.ES = New Coordination.Data.gAssociatedEarthStationData(New Coordination.Data.cAssociatedEarthStationData)
             ' The default range is 3400 to 4200, typed as C_II_Uplink, passed as strings.
-            Me.FreqData = New Coordination.Data.Frequencies(New List(Of Coordination.Data.Frequency)(New Coordination.Data.Frequency() {New Coordination.Data.Frequency("3400", "4200", Coordination.Data.Frequency.enumType.C_II_Uplink)}), True, 0)
+            Me.FreqData = New Frequencies(New List(Of Frequency)(New Frequency() {New Frequency("3400", "4200", Frequency.enumType.MHz)}), True, 0)
             ' The default is taken as a clone, not as the same reference as FreqData.
             Me.FreqData_Default = Me.FreqData.Clone
         End Sub

@@ -21,7 +21,7 @@ Partial Public Class frmPFD_Downlink
         Dim ctsSource As New Threading.CancellationTokenSource()
         Dim blnCancelled As Boolean = False
         Dim objResult As Tuple(Of PointF, PointF) = Nothing
-        AddHandler objProgress.ProgressChanged, Sub(sender As Object, e As ProgressEventArgs) frmWait.UpdateProgress(e)
+        AddHandler objProgress.ProgressChanged, Sub(sender As Object, e As ProgressEventArgs) frmWait.Progress(e.intPercent, e.strMessage)
         ' The search starts only once the modal dialog is shown. ShowDialog below blocks until
         ' this handler closes it. objResult and blnCancelled are written here and read after
         ' ShowDialog returns.
@@ -274,7 +274,7 @@ Partial Public Class frmPFD_Downlink
         Select Case obj.vData.Notice.PlanID
             ' This plan list must stay the same as the one in InitializeBeamData, or the test
             ' point node and the points used in the search disagree.
-            Case FilingData.NoticeData.typPlanID.SpaceStationList, FilingData.NoticeData.typPlanID.Agreement071, FilingData.NoticeData.typPlanID.Art21Mod071, FilingData.NoticeData.typPlanID.VictimEarthStation
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 Return True
             Case Else
                 Return False
@@ -465,7 +465,7 @@ Partial Public Class frmPFD_Downlink
         Dim intUpdateEvery As Integer = Math.Max(CInt(intTotal / 100), 1)
         For i As Integer = 0 To objGridPointing.Count - 1
             If i Mod intUpdateEvery = 0 Then
-                objProgress.Report(New ProgressEventArgs(intProgress:=CInt(i * 100 / intTotal), strMessage:=""))
+                objProgress.Report(New ProgressEventArgs(CInt(i * 100 / intTotal), ""))
             End If
             Dim dblCurrentValue As Nullable(Of Double) = Nothing
 
@@ -584,7 +584,7 @@ Partial Public Class frmPFD_Downlink
         obj.vTP.AllowRemove = False
         obj.vTP.DiagramName = "Victim Test Points"
         Select Case obj.vData.Notice.PlanID
-            Case FilingData.NoticeData.typPlanID.SpaceStationList, FilingData.NoticeData.typPlanID.VictimEarthStation, FilingData.NoticeData.typPlanID.Agreement071, FilingData.NoticeData.typPlanID.Art21Mod071
+            Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 nodSA.Nodes.Add(obj.vTP.ToNode(cViewer))
         End Select
 

@@ -64,7 +64,7 @@ Partial Public Class frmPFD_Downlink
             ' The holder keeps the same limit object as obj. Only Clone makes its own copy.
             limit = obj.Limit
         End Sub
-        Public Sub ToVDataForLimit(ByRef vNotice As Data.cNoticeData, ByRef vBeam As Data.cBeamData, ByRef vGroup As Data.cGroupData)
+        Public Sub ToVDataForLimit(ByRef vNotice As Coordination.Data.cNoticeData, ByRef vBeam As Coordination.Data.cBeamData, ByRef vGroup As Coordination.Data.cGroupData)
             vNotice = vData.Notice.ToNoticeData()
             vBeam = vData.Beam.ToBeamData()
             vGroup = vData.Group.ToGroupData()
@@ -82,7 +82,7 @@ Partial Public Class frmPFD_Downlink
             vBeam.Diagrams.saCO.Add(vSA.SA)
 
         End Sub
-        Public Sub ToVData(ByRef vNotice As Data.cNoticeData, ByRef vBeam As Data.cBeamData, ByRef vGroup As Data.cGroupData)
+        Public Sub ToVData(ByRef vNotice As Coordination.Data.cNoticeData, ByRef vBeam As Coordination.Data.cBeamData, ByRef vGroup As Coordination.Data.cGroupData)
             vNotice = vData.Notice.ToNoticeData()
             vBeam = vData.Beam.ToBeamData()
             vGroup = vData.Group.ToGroupData()
@@ -90,7 +90,7 @@ Partial Public Class frmPFD_Downlink
             vBeam.AddGroup(vGroup)
         End Sub
 
-        Public Sub ToIData(ByRef iNotice As Data.cNoticeData, ByRef iBeam As Data.cBeamData, ByRef iGroup As Data.cGroupData, ByRef iEmiss As Data.cEmissionData)
+        Public Sub ToIData(ByRef iNotice As Coordination.Data.cNoticeData, ByRef iBeam As Coordination.Data.cBeamData, ByRef iGroup As Coordination.Data.cGroupData, ByRef iEmiss As Coordination.Data.cEmissionData)
             iNotice = iData.Notice.ToNoticeData
             iBeam = iData.Beam.ToBeamData
             iGroup = iData.Group.ToGroupData
@@ -99,7 +99,7 @@ Partial Public Class frmPFD_Downlink
             iBeam.AddGroup(iGroup)
             iGroup.AddEmission(iEmiss)
         End Sub
-        Public Sub ToIDataForLimit(ByRef iNotice As Data.cNoticeData, ByRef iBeam As Data.cBeamData, ByRef iGroup As Data.cGroupData, ByRef iEmiss As Data.cEmissionData)
+        Public Sub ToIDataForLimit(ByRef iNotice As Coordination.Data.cNoticeData, ByRef iBeam As Coordination.Data.cBeamData, ByRef iGroup As Coordination.Data.cGroupData, ByRef iEmiss As Coordination.Data.cEmissionData)
             iNotice = iData.Notice.ToNoticeData
             iBeam = iData.Beam.ToBeamData
             iGroup = iData.Group.ToGroupData
@@ -182,29 +182,29 @@ Partial Public Class frmPFD_Downlink
         ''' Kept out of serialization so the subscribers are not written along with the data. Clone
         ''' does not copy subscribers either.
         ''' </summary>
-        <NonSerialized()> Public Event MoveOrbitalPositionRoutine As EventHandler(Of Data.gNoticeData.MoveEventArgs)
+        <NonSerialized()> Public Event MoveOrbitalPositionRoutine As EventHandler(Of Coordination.Data.gNoticeData.MoveEventArgs)
 
         <System.ComponentModel.Category("Victim Data"), _
            System.ComponentModel.TypeConverter(GetType(modExpandableObjectConverter)), _
            System.ComponentModel.DisplayName("Network Parameters"), _
            System.ComponentModel.Description("Victim Network Parameters.")> _
-        Public Property Notice() As Data.gNoticeData
+        Public Property Notice() As Coordination.Data.gNoticeData
 
         <System.ComponentModel.Category("Victim Data"), _
            System.ComponentModel.TypeConverter(GetType(modExpandableObjectConverter)), _
            System.ComponentModel.DisplayName("Beam Parameters"), _
            System.ComponentModel.Description("Victim Beam Parameters.")> _
-        Public Property Beam() As Data.gBeamData
+        Public Property Beam() As Coordination.Data.gBeamData
 
         <System.ComponentModel.Category("Victim Data"), _
            System.ComponentModel.TypeConverter(GetType(modExpandableObjectConverter)), _
            System.ComponentModel.DisplayName("Group Parameters"), _
            System.ComponentModel.Description("Group Parameters.")> _
-        Public Property Group() As Data.gGroupData
+        Public Property Group() As Coordination.Data.gGroupData
 
         <System.ComponentModel.Category("Victim Data"), _
-       System.ComponentModel.TypeConverter(GetType(Data.FrequencyConverter)), _
-       System.ComponentModel.Editor(GetType(Data.FrequencyEditor), GetType(System.Drawing.Design.UITypeEditor)), _
+       System.ComponentModel.TypeConverter(GetType(Coordination.Data.FrequencyConverter)), _
+       System.ComponentModel.Editor(GetType(Coordination.Data.FrequencyEditor), GetType(System.Drawing.Design.UITypeEditor)), _
        System.ComponentModel.DisplayName("Frequency Range"), _
        System.ComponentModel.Description("Frequency data.")> _
         Public Property FreqData() As Frequencies
@@ -250,45 +250,45 @@ Partial Public Class frmPFD_Downlink
         Private Note_Default As String
 
         Public Sub New()
-            Notice = New Data.gNoticeData(New Data.cNoticeData)
-            Beam = New Data.gBeamData(New Data.cBeamData)
-            Group = New Data.gGroupData(New Data.cGroupData)
+            Notice = New Coordination.Data.gNoticeData(New Coordination.Data.cNoticeData)
+            Beam = New Coordination.Data.gBeamData(New Coordination.Data.cBeamData)
+            Group = New Coordination.Data.gGroupData(New Coordination.Data.cGroupData)
             ' The default is a single band from "3400" to "4200". A copy of it becomes the reset
             ' value.
-            FreqData = New Frequencies(New System.Collections.Generic.List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.ExactFrequency)}, True, 0)
+            FreqData = New Frequencies(New System.Collections.Generic.List(Of Frequency) From {New Frequency("3400", "4200", Frequency.enumType.MHz)}, True, 0)
             FreqData_Default = FreqData.Clone
         End Sub
         Public Sub New(ByVal obj As PFD_DownlinkGSO.ResultDownlink)
             ' With no victim group, the victim is a placeholder named "Earth". It sits at the
             ' interferer's orbital position and takes the interferer group's frequencies.
             If obj.vGroup Is Nothing Then
-                Dim vNotice As New Data.cNoticeData
+                Dim vNotice As New Coordination.Data.cNoticeData
                 vNotice.SatelliteNetworkName = "Earth"
                 vNotice.OrbitalPosition = obj.iEmiss.Parent.Parent.Parent.OrbitalPosition
 
-                Dim vBeam As New Data.cBeamData
+                Dim vBeam As New Coordination.Data.cBeamData
                 vBeam.Name = "Earth"
 
-                Dim vGroup As New Data.cGroupData
-                Notice = New Data.gNoticeData(vNotice)
-                Beam = New Data.gBeamData(vBeam)
-                Group = New Data.gGroupData(vGroup)
+                Dim vGroup As New Coordination.Data.cGroupData
+                Notice = New Coordination.Data.gNoticeData(vNotice)
+                Beam = New Coordination.Data.gBeamData(vBeam)
+                Group = New Coordination.Data.gGroupData(vGroup)
 
                 ' FreqData and FreqData_Default each get their own clone, so editing one leaves
                 ' the other unchanged.
                 FreqData = obj.iEmiss.Parent.Freq.Clone()
                 FreqData_Default = obj.iEmiss.Parent.Freq.Clone()
             Else
-                Dim vNotice As Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
-                Dim vBeam As Data.cBeamData = obj.vGroup.Parent.Clone()
+                Dim vNotice As Coordination.Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
+                Dim vBeam As Coordination.Data.cBeamData = obj.vGroup.Parent.Clone()
                 ' The victim beam is wrapped without diagrams. The holder keeps the service area
                 ' separately in vSA.
                 vBeam.Diagrams = Nothing
-                Dim vGroup As Data.cGroupData = obj.vGroup.Clone()
+                Dim vGroup As Coordination.Data.cGroupData = obj.vGroup.Clone()
 
-                Notice = New Data.gNoticeData(vNotice)
-                Beam = New Data.gBeamData(vBeam)
-                Group = New Data.gGroupData(vGroup)
+                Notice = New Coordination.Data.gNoticeData(vNotice)
+                Beam = New Coordination.Data.gBeamData(vBeam)
+                Group = New Coordination.Data.gGroupData(vGroup)
 
                 FreqData = vGroup.Freq.Clone()
                 FreqData_Default = vGroup.Freq.Clone()
@@ -296,40 +296,40 @@ Partial Public Class frmPFD_Downlink
 
         End Sub
         Public Sub New(ByVal obj As Appendix30_Annex4.ResultData)
-            Dim vNotice As Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
-            Dim vBeam As Data.cBeamData = obj.vGroup.Parent.Clone()
+            Dim vNotice As Coordination.Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
+            Dim vBeam As Coordination.Data.cBeamData = obj.vGroup.Parent.Clone()
             vBeam.Diagrams = Nothing
-            Dim vGroup As Data.cGroupData = obj.vGroup.Clone()
+            Dim vGroup As Coordination.Data.cGroupData = obj.vGroup.Clone()
 
-            Notice = New Data.gNoticeData(vNotice)
-            Beam = New Data.gBeamData(vBeam)
-            Group = New Data.gGroupData(vGroup)
+            Notice = New Coordination.Data.gNoticeData(vNotice)
+            Beam = New Coordination.Data.gBeamData(vBeam)
+            Group = New Coordination.Data.gGroupData(vGroup)
 
             FreqData = vGroup.Freq.Clone()
             FreqData_Default = vGroup.Freq.Clone()
         End Sub
         Public Sub New(ByVal obj As Appendix30_Annex1.ResultData)
-            Dim vNotice As Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
-            Dim vBeam As Data.cBeamData = obj.vGroup.Parent.Clone()
+            Dim vNotice As Coordination.Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
+            Dim vBeam As Coordination.Data.cBeamData = obj.vGroup.Parent.Clone()
             vBeam.Diagrams = Nothing
-            Dim vGroup As Data.cGroupData = obj.vGroup.Clone()
+            Dim vGroup As Coordination.Data.cGroupData = obj.vGroup.Clone()
 
-            Notice = New Data.gNoticeData(vNotice)
-            Beam = New Data.gBeamData(vBeam)
-            Group = New Data.gGroupData(vGroup)
+            Notice = New Coordination.Data.gNoticeData(vNotice)
+            Beam = New Coordination.Data.gBeamData(vBeam)
+            Group = New Coordination.Data.gGroupData(vGroup)
 
             FreqData = vGroup.Freq.Clone()
             FreqData_Default = vGroup.Freq.Clone()
         End Sub
         Public Sub New(ByVal obj As Appendix5.Res554Data)
-            Dim vNotice As Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
-            Dim vBeam As Data.cBeamData = obj.vGroup.Parent.Clone()
+            Dim vNotice As Coordination.Data.cNoticeData = obj.vGroup.Parent.Parent.Clone()
+            Dim vBeam As Coordination.Data.cBeamData = obj.vGroup.Parent.Clone()
             vBeam.Diagrams = Nothing
-            Dim vGroup As Data.cGroupData = obj.vGroup.Clone()
+            Dim vGroup As Coordination.Data.cGroupData = obj.vGroup.Clone()
 
-            Notice = New Data.gNoticeData(vNotice)
-            Beam = New Data.gBeamData(vBeam)
-            Group = New Data.gGroupData(vGroup)
+            Notice = New Coordination.Data.gNoticeData(vNotice)
+            Beam = New Coordination.Data.gBeamData(vBeam)
+            Group = New Coordination.Data.gGroupData(vGroup)
 
             FreqData = vGroup.Freq.Clone()
             FreqData_Default = vGroup.Freq.Clone()
@@ -412,16 +412,16 @@ Partial Public Class frmPFD_Downlink
             Dim UpdateState As Boolean = False
             Select Case ParentPropertyName
                 Case "Notice"
-                    If TypeOf obj.ChangedItem.Parent.Value Is Data.gNoticeData Then
-                        UpdateState = CType(obj.ChangedItem.Parent.Value, Data.gNoticeData).ValidateUpdate(obj)
+                    If TypeOf obj.ChangedItem.Parent.Value Is Coordination.Data.gNoticeData Then
+                        UpdateState = CType(obj.ChangedItem.Parent.Value, Coordination.Data.gNoticeData).ValidateUpdate(obj)
                     End If
                 Case "Beam"
-                    If TypeOf obj.ChangedItem.Parent.Value Is Data.gBeamData Then
-                        UpdateState = CType(obj.ChangedItem.Parent.Value, Data.gBeamData).ValidateUpdate(obj)
+                    If TypeOf obj.ChangedItem.Parent.Value Is Coordination.Data.gBeamData Then
+                        UpdateState = CType(obj.ChangedItem.Parent.Value, Coordination.Data.gBeamData).ValidateUpdate(obj)
                     End If
                 Case "Group"
-                    If TypeOf obj.ChangedItem.Parent.Value Is Data.gGroupData Then
-                        UpdateState = CType(obj.ChangedItem.Parent.Value, Data.gGroupData).ValidateUpdate(obj)
+                    If TypeOf obj.ChangedItem.Parent.Value Is Coordination.Data.gGroupData Then
+                        UpdateState = CType(obj.ChangedItem.Parent.Value, Coordination.Data.gGroupData).ValidateUpdate(obj)
                     End If
                 Case ""
                     Select Case PropertyName
@@ -466,12 +466,12 @@ Partial Public Class frmPFD_Downlink
         ''' selected item is passed Nothing.
         ''' </summary>
         Public Sub UpdateSelected(ByVal obj As GridItem)
-            If obj IsNot Nothing AndAlso TypeOf obj.Parent.Value Is Data.gBeamData Then
+            If obj IsNot Nothing AndAlso TypeOf obj.Parent.Value Is Coordination.Data.gBeamData Then
                 Beam.UpdateSelected(obj)
             Else
                 Beam.UpdateSelected(Nothing)
             End If
-            If obj IsNot Nothing AndAlso TypeOf obj.Parent.Value Is Data.gGroupData Then
+            If obj IsNot Nothing AndAlso TypeOf obj.Parent.Value Is Coordination.Data.gGroupData Then
                 Group.UpdateSelected(obj)
             Else
                 Group.UpdateSelected(Nothing)
@@ -515,14 +515,14 @@ Partial Public Class frmPFD_Downlink
                         ' The orbital position gets no undo label. Exit Select falls through to
                         ' the empty return.
                         If PropertyName = "OrbitalPosition" Then Exit Select
-                        If Not TypeOf obj.Parent.Value Is Data.gNoticeData Then Exit Select
-                        Return preFix & " " & "Victim" & " " & CType(obj.Parent.Value, Data.gNoticeData).PropertyName(PropertyName)
+                        If Not TypeOf obj.Parent.Value Is Coordination.Data.gNoticeData Then Exit Select
+                        Return preFix & " " & "Victim" & " " & CType(obj.Parent.Value, Coordination.Data.gNoticeData).PropertyName(PropertyName)
                     Case "Beam"
-                        If Not TypeOf obj.Parent.Value Is Data.gBeamData Then Exit Select
-                        Return preFix & " " & "Victim" & " " & CType(obj.Parent.Value, Data.gBeamData).PropertyName(PropertyName)
+                        If Not TypeOf obj.Parent.Value Is Coordination.Data.gBeamData Then Exit Select
+                        Return preFix & " " & "Victim" & " " & CType(obj.Parent.Value, Coordination.Data.gBeamData).PropertyName(PropertyName)
                     Case "Group"
-                        If Not TypeOf obj.Parent.Value Is Data.gGroupData Then Exit Select
-                        Return preFix & " " & "Victim" & " " & CType(obj.Parent.Value, Data.gGroupData).PropertyName(PropertyName)
+                        If Not TypeOf obj.Parent.Value Is Coordination.Data.gGroupData Then Exit Select
+                        Return preFix & " " & "Victim" & " " & CType(obj.Parent.Value, Coordination.Data.gGroupData).PropertyName(PropertyName)
                     Case ""
                         Select Case PropertyName
                             Case "FreqData"

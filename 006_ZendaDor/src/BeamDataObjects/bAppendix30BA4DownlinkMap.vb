@@ -1,0 +1,31 @@
+Namespace BeamDataObjects
+''' <summary>
+''' Appendix 30B Annex 4 downlink C/I over the victim service area grid (frmAppendix30B_A4_Downlink).
+''' </summary>
+<Serializable()> Public Class bAppendix30BA4DownlinkMap
+    Inherits bMapData
+
+    Public Data As frmAppendix30B_A4_Downlink.InputDataHolder
+
+    Public Sub New(ByVal _data As frmAppendix30B_A4_Downlink.InputDataHolder)
+        MyBase.New("C/I Map")
+        Data = _data
+    End Sub
+
+    Protected Overrides Function ServiceArea() As bServiceAreaData
+        Return Data.vSA
+    End Function
+
+    Protected Overrides Function Calculate(ByVal pts As List(Of PointF), ByRef strError As String) As List(Of Single?)
+        Dim res = frmAppendix30B_A4_Downlink.ConstructResults(Data, pts, strError, Nothing, Threading.CancellationToken.None)
+        If res Is Nothing Then Return Nothing
+        Return res.Select(Function(r) If(r Is Nothing, CType(Nothing, Single?), CSng(r.CoverI))).ToList
+    End Function
+
+    Protected Overrides ReadOnly Property Unit As String
+        Get
+            Return "dB"
+        End Get
+    End Property
+End Class
+End Namespace

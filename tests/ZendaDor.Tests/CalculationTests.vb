@@ -1,0 +1,62 @@
+Imports ZendaDor
+Imports ZendaDor.Coordination.Data
+
+''' <summary>
+''' The Calculation forms' own calculation (Appendix 8 downlink) and the footnote rules of RR 9.11A
+''' that name service classes by their position in typClass.
+''' </summary>
+Public Class CalculationTests
+
+    Private Shared Function Appendix8Downlink(ByVal sngInterfererPosition As Single) As Coordination.Appendix8.Result
+        ' Defaults: victim at 0°, its earth station at (0°, 0°), 200 K, 3800 MHz; interferer beam 30 dBi, -50 dBW/Hz.
+        Dim init As New frmAppendix8_Downlink.InitObject
+        init.currentData.blnUsePolarisation = False
+        init.currentData.iData.Notice = New gNoticeData(New cNoticeData With {.OrbitalPosition = sngInterfererPosition})
+        Dim strError As String = ""
+        Dim res As Coordination.Appendix8.Result = frmAppendix8_Downlink.ConstructResult(init.currentData, strError)
+        Assert.Equal("", strError)
+        Return res
+    End Function
+
+    <Fact>
+    Public Sub Appendix8Downlink_TakesThePathToTheInterfererAndRisesAsItComesCloser()
+        Dim res4 As Coordination.Appendix8.Result = Appendix8Downlink(4)
+        Dim iDist As Single = Coordination.Appendix8.AP8_DistanceEStoSat(4, New PointF(0, 0))
+        Assert.Equal(iDist, res4.PathLength, 1)
+        Assert.Equal(20 * Math.Log10(3800) + 20 * Math.Log10(iDist) + 32.45, res4.FSL, 0.01)
+        Assert.Equal(30.0F, res4.iTransmitGain, 3)     ' beam peak + relative gain 0 at the earth station
+        Assert.Equal(-50.0F, res4.iPSD, 3)
+        Assert.Equal(200.0, res4.T, 3)
+        Assert.Equal(res4.DeltaT / 200 * 100, res4.DeltaToverT, 6)
+
+        Dim res2 As Coordination.Appendix8.Result = Appendix8Downlink(2)
+        Assert.True(res2.vReceiveGain > res4.vReceiveGain)
+        Assert.True(res2.DeltaToverT > res4.DeltaToverT)
+    End Sub
+
+    <Fact>
+    Public Sub RR9_11A_MatchesClassesByPositionAndSpaceOperationOnItsOwn()
+        Dim overlap As New Frequencies(New List(Of Frequency) From {New Frequency("136.9", "137.1")}, False)
+        Dim applies = Function(lstClasses As List(Of FilingData.ServiceClassData.typClass))
+                          Dim vNotice As New cNoticeData, iNotice As New cNoticeData
+                          Dim vBeam As New cBeamData, iBeam As New cBeamData          ' both downlink
+                          Dim vGroup As New cGroupData, iGroup As New cGroupData
+                          vNotice.AddBeam(vBeam) : iNotice.AddBeam(iBeam)
+                          vBeam.AddGroup(vGroup) : iBeam.AddGroup(iGroup)
+                          iGroup.ServiceClasses = lstClasses
+                          Return New RR9_11A().Applies(overlap, vGroup, iGroup)
+                      End Function
+
+        ' Land mobile-satellite (TYPE8) is on both 137 MHz lists: 137-137.025 and 137.025-137.175.
+        Dim res = applies({FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.FSS}.ToList)
+        Assert.Equal(2, res.Count)
+        Assert.Equal(137000000L, res(0).Freq.Data(0).Min)
+        Assert.Equal(137025000L, res(0).Freq.Data(0).Max)
+        Assert.Equal({FilingData.ServiceClassData.typClass.MSS_Land}, res(0).Services)
+        Assert.Equal(137100000L, res(1).Freq.Data(0).Max)
+
+        ' Fixed-satellite is on neither; space telemetry (TYPE12) counts for every rule by itself.
+        Assert.Empty(applies({FilingData.ServiceClassData.typClass.FSS}.ToList))
+        Assert.Equal(2, applies({FilingData.ServiceClassData.typClass.Space_Telemetry}.ToList).Count)
+    End Sub
+End Class
