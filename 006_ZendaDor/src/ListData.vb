@@ -265,12 +265,12 @@ Public Class ctrlListViewExtended
 
         End Sub
 
-        Public Sub New(strText As String, obj As Object)
+        Public Sub New(strText As String, Optional obj As Object = Nothing)
             Me.Text = strText
             Me.Data = obj
         End Sub
 
-        Public Sub New(strText As String, objData As Object, strLink As String, isHyperLink As Boolean)
+        Public Sub New(strText As String, objData As Object, strLink As String, Optional isHyperLink As Boolean = False)
             Me.Text = strText
             Me.Data = objData
             ' This constructor always marks the cell as a link. isHyperLink only adds the

@@ -130,7 +130,7 @@ Public Class ctrlMessageList
     ''' <summary>
     ''' Add an item to the list
     ''' </summary>
-    Public Sub AddItem(ByVal typ As ItemType, ByVal strDescription As String, ByVal item As Object, ByVal itemString As String)
+    Public Sub AddItem(ByVal typ As ItemType, ByVal strDescription As String, Optional ByVal item As Object = Nothing, Optional ByVal itemString As String = "")
 
         ' Any action that updates the UI (thread UI) should use the InvokeRequired of the Control and check if it returns True.
         ' When true Invoke the reference to the current function that exists in another thread and return after the Invoke.

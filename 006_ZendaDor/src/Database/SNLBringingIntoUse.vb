@@ -268,7 +268,7 @@ Namespace Database
             objProgress.Report(New UpdateDatabaseProgress(-1, "Adding SNL Bringing Into Use Data..."))
             ' Cancellation exceptions are not caught here, so they reach the caller unchanged.
             Try
-                Dim objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(URL_UNPLANNED, ct)
+                Dim objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(ITUUrl(URL_UNPLANNED), ct)
                 If objReponse.IsSuccessStatusCode Then
                     Dim strHTML As String = Await objReponse.Content.ReadAsStringAsync
                     ' "Main" and "Plan Pending" in the type column record which list a row came
@@ -287,7 +287,7 @@ Namespace Database
             ct.ThrowIfCancellationRequested()
             objProgress.Report(New UpdateDatabaseProgress(-1, "Adding SNL Bringing Into Use Data..."))
             Try
-                Dim objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(URL_PLANNED, ct)
+                Dim objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(ITUUrl(URL_PLANNED), ct)
                 If objReponse.IsSuccessStatusCode Then
                     Dim strHTML As String = Await objReponse.Content.ReadAsStringAsync
                     AddDataFromHTML_Planned(DT, strHTML, "Plan Pending", ct)

@@ -649,7 +649,7 @@ Namespace Database
             'Get the Latest IFIC from the ITU site
             Dim intLatestIFICOnline As Integer = 0
             Try
-                Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(URL_ROOT, ct)
+                Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL_ROOT), ct)
 
                 If response.IsSuccessStatusCode Then
                     ' Read the string.
@@ -693,7 +693,7 @@ Namespace Database
                     ' does not show.
                     Dim lstHTMLtxt As New List(Of String)
                     Try
-                        Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(strURL, ct)
+                        Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(strURL), ct)
 
                         If response.IsSuccessStatusCode Then
                             ' Read the string.
@@ -712,7 +712,7 @@ Namespace Database
 MoreData:
                     Dim strURLNxt As String = URL_IFIC_DATA & ific.ToString & "&npage=" & intCurPage.ToString
                     Try
-                        Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(strURLNxt, ct)
+                        Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(strURLNxt), ct)
 
                         If response.IsSuccessStatusCode Then
                             ' Read the string.

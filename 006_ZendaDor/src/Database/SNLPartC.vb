@@ -676,7 +676,7 @@ Namespace Database
 				Do Until False
 					' Publication pages are addressed by number, for example DisplayPublication/17
 					' for submission 17.
-					curURL = URL_ASRECEIVED & nSubmission
+					curURL = ITUUrl(URL_ASRECEIVED & nSubmission)
 					ct.ThrowIfCancellationRequested()
 					Dim objResponse As Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(curURL, ct)
 					objProgress.Report(New UpdateDatabaseProgress(-1, "Examining SNL Part-C Data..."))

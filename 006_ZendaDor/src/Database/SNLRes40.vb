@@ -162,7 +162,7 @@ Namespace Database
             ct.ThrowIfCancellationRequested()
             objProgress.Report(New UpdateDatabaseProgress(-1, "Adding SNL Resolution 40 Data..."))
             Try
-                Dim HTTPResponse As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(URL_DATA, ct)
+                Dim HTTPResponse As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL_DATA), ct)
                 If HTTPResponse.IsSuccessStatusCode Then
                     Dim strHTML As String = Await HTTPResponse.Content.ReadAsStringAsync
                     AddDataFromHTML(SNLRes40DT, strHTML, ct)

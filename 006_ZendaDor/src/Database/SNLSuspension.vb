@@ -211,7 +211,7 @@ Namespace Database
 
 		Try
 
-			Using objResponse As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(URL, ct)
+			Using objResponse As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL), ct)
 				If objResponse.IsSuccessStatusCode Then
 
 					Dim strContent As String = Await objResponse.Content.ReadAsStringAsync

@@ -1,0 +1,1 @@
+<html><body><p>The search service is under maintenance.</p></body></html>

@@ -1,0 +1,1 @@
+ntc_id,tgt_ntc_id
