@@ -186,6 +186,8 @@ Public Class ctrlSearchTree
                     objF.IsReadOnly = False
                     objTreeData = LoadTree(objF, True)
                 End If
+                ' The master search tree is shipped as text (Data\<key>.searchtree.csv, the Load from file format).
+                If objTreeData Is Nothing AndAlso IO.File.Exists(objFM.FullName & ".csv") Then objTreeData = New SearchTreeData(SearchTreeDataFromFile(objFM.FullName & ".csv"), "", New List(Of String), False, 0)
                 If objTreeData Is Nothing Then
                     If Main.MessageBox(Me.ParentForm, "ctrlSearchTree.noSearchTree", "No Search Tree File", frmMessage.enumMessage.typExclamation, "No search data exists for this database type. Please contact ZendaDor Support to help you fix this problem.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
                         Dim strSubject As String = "ZendaDor Support Request"

@@ -320,7 +320,7 @@ Namespace Database
             Dim dtSource As DataTable = objDB.PerformQuery("SELECT * from source")
 
             ct.ThrowIfCancellationRequested()
-            Dim strURL As String = URL_HARDCODED
+            Dim strURL As String = UCSUrl(URL_HARDCODED)
 
             ' retrieve UCS database
             ct.ThrowIfCancellationRequested()

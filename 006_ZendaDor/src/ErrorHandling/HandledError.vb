@@ -1,6 +1,11 @@
 Namespace ErrorHandling
 <Serializable()> Public Class HandledError
     Inherits Exception
+    ''' <summary>Codes of the errors the ITU web updates raise (the same values the other updates pass as numbers).</summary>
+    Public Enum ErrorType
+        ITUConnectionError = 0
+        URLNotAvailable = 1
+    End Enum
     ''' <summary>
     ''' The base Message stays the framework default here; the text is held only in strMessage.
     ''' </summary>

@@ -696,7 +696,7 @@ Namespace SQL
                         criteriaSearch.ExpressionA.Type = typExpression.typCUSTOMFREQRANGE
                         criteriaSearch.typOperator = typOp
                         Dim Freq As Frequency = Options.Options.FreqBands.RetrieveBand(Value.ToString)
-                        criteriaSearch.ExpressionB = New SQLRange(Convert.ToDouble(Freq(Frequency.enumType.MHz)), Convert.ToDouble(Freq.Maximum(Frequency.enumType.MHz)), typExpression.typNumeric)
+                        criteriaSearch.ExpressionB = New SQLRange(Convert.ToDouble(Freq.Minimum(Frequency.enumType.MHz)), Convert.ToDouble(Freq.Maximum(Frequency.enumType.MHz)), typExpression.typNumeric)
                         Return criteriaSearch.ToSQL
                     Case Else
                         Select Case typOp
@@ -982,13 +982,13 @@ Namespace SQL
             End Sub
             Public Function Clone() As interfaceCriteriaValue Implements interfaceCriteriaValue.Clone
                 Clone = New SQLList
-                For Each val In Value
+                For Each val As interfaceCriteriaValue In Value
                     CType(Clone, SQLList).Value.Add(val.Clone)
                 Next
             End Function
             Public Function RetrieveTableFields() As HashSet(Of String) Implements interfaceCriteriaValue.RetrieveTableFields
                 RetrieveTableFields = New HashSet(Of String)
-                For Each val In Value
+                For Each val As interfaceCriteriaValue In Value
                     If val.RetrieveTableFields IsNot Nothing Then
                         RetrieveTableFields.UnionWith(val.RetrieveTableFields)
                     End If

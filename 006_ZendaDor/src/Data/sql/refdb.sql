@@ -1,0 +1,27 @@
+-- ITU space reference database: the look-up tables the program reads (Initialisation.ReferenceTables), sample rows.
+CREATE TABLE ant_type (pattern_id Integer, pattern TEXT(50), apl_name TEXT(30), emi_rcp TEXT(1), f_ant_type TEXT(2), f_sub_type TEXT(2), coefa Double, coefb Double, coefc Double, coefd Double, phi1 Double);
+CREATE TABLE adm (adm TEXT(3), adm_name_e TEXT(60));
+CREATE TABLE ctry (ctry TEXT(3), ctry_name_e TEXT(60), adm TEXT(3));
+CREATE TABLE sat_org (ntwk_org TEXT(10), adm TEXT(3), name TEXT(60));
+CREATE TABLE op_agency (op_agcy Integer, adm TEXT(3), name TEXT(60));
+CREATE TABLE nat_srv (nat_srv TEXT(2), desc_e TEXT(80));
+CREATE TABLE stn_cls (stn_cls TEXT(2), desc_e TEXT(80));
+INSERT INTO ant_type VALUES (1,'REC-465','APERR_001V01','E','ES','',32,25,NULL,NULL,NULL);
+INSERT INTO ant_type VALUES (2,'REC-672','APSREC408V01','E','SS','',NULL,NULL,NULL,NULL,NULL);
+INSERT INTO ant_type VALUES (3,'REC-580','APERR_002V01','R','ES','',29,25,NULL,NULL,NULL);
+INSERT INTO adm VALUES ('F','France');
+INSERT INTO adm VALUES ('G','United Kingdom');
+INSERT INTO adm VALUES ('J','Japan');
+INSERT INTO adm VALUES ('USA','United States');
+INSERT INTO ctry VALUES ('F','France','F');
+INSERT INTO ctry VALUES ('G','United Kingdom','G');
+INSERT INTO ctry VALUES ('J','Japan','J');
+INSERT INTO ctry VALUES ('USA','United States','USA');
+INSERT INTO sat_org VALUES ('EUT','F','Eutelsat');
+INSERT INTO sat_org VALUES ('INT','USA','Intelsat');
+INSERT INTO sat_org VALUES ('JCS','J','Sample Japan operator');
+INSERT INTO op_agency VALUES (1,'F','Sample operator');
+INSERT INTO nat_srv VALUES ('CV','Public correspondence');
+INSERT INTO stn_cls VALUES ('EC','Space station in the fixed-satellite service');
+INSERT INTO stn_cls VALUES ('EB','Space station in the broadcasting-satellite service');
+INSERT INTO stn_cls VALUES ('TC','Earth station in the fixed-satellite service');

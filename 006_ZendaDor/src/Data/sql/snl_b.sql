@@ -1,0 +1,3 @@
+-- Empty SNL Part-B database (Database/SNLPartB.vb, Create): the tables its Create makes, the field source of SNL_B.schema.txt.
+CREATE TABLE [publication] ([ntc_id] Integer,[tgt_ntc_id] Integer,[other_pub_id] Integer,[sns_link] TEXT(255),[wic_no] Integer,[d_wic] DATETIME,[wic_part] TEXT(50),[ssn_ref] TEXT(50),[ssn_no] Integer,[ssn_rev] TEXT(50),[ssn_rev_no] Integer,[resolution] TEXT(50),[f_plan] SMALLINT,[plan_part] TEXT(50),[adm] TEXT(50),[ntwk_org] TEXT(50),[sat_name] TEXT(50),[long_nom] Double,[ntf_rsn] TEXT(50),[stn_name] TEXT(50),[d_rcv] DATETIME,[removal] TEXT(255),[pdf_path] TEXT(150));
+CREATE TABLE [version] ([id] Integer);

@@ -1,0 +1,2 @@
+-- Empty SNL bringing-into-use database (Database/SNLBringingIntoUse.vb, Create): the tables its Create makes, the field source of SNL_BIU.schema.txt.
+CREATE TABLE [biu] ([ntc_id] Integer,[sat_name] TEXT(50),[adm] TEXT(3),[ntwk_org] TEXT(3),[long_nom] Double,[d_rcv] DATETIME,[d_biu] DATETIME,[status] TEXT(1),[d_biu_ex] DATETIME,[publication] TEXT(50),[provision] TEXT(50),[type] TEXT(50),[sns_link] TEXT(255));

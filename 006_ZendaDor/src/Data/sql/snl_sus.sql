@@ -1,0 +1,2 @@
+-- Empty SNL suspension database (Database/SNLSuspension.vb, Create): the tables its Create makes, the field source of SNL_SUS.schema.txt.
+CREATE TABLE [suspension] ([ntc_id] Integer,[sat_name] TEXT(50),[adm] TEXT(3),[ntwk_org] TEXT(3),[long_nom] Double,[d_rcv] DATETIME,[status] TEXT(1),[type] TEXT(1),[d_suspension] DATETIME,[d_resumption] DATETIME,[d_limit] DATETIME,[provision] TEXT(50),[sns_link] TEXT(255));

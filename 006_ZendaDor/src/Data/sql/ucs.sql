@@ -1,0 +1,3 @@
+-- Empty UCS database (Database/DatabaseObjects.vb, UCS.Create): the tables its Create makes, the field source of UCS.schema.txt.
+CREATE TABLE [data] ([id] Integer,[sat_name] TEXT(255),[sat_name_off] TEXT(255),[un_ctry] TEXT(255),[op_ctry] TEXT(255),[oper] TEXT(255),[users] TEXT(255),[purpose] TEXT(255),[d_purpose] TEXT(255),[orbit_cls] TEXT(255),[orbit_typ] TEXT(255),[long_nom] Double,[perigee] Double,[apogee] Double,[ecc] Double,[inc] Double,[period] Double,[l_mass] TEXT(255),[d_mass] TEXT(255),[pwr] TEXT(255),[d_launch] DATETIME,[e_life] TEXT(255),[ctr] TEXT(255),[ctr_ctry] TEXT(255),[l_site] TEXT(255),[l_vehicle] TEXT(255),[cospar] TEXT(255),[norad] TEXT(255),[comments] MEMO,[s_orbdata] TEXT(255));
+CREATE TABLE [source] ([id] Integer,[id_s] Integer,[data] MEMO);
