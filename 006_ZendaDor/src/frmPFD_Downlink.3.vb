@@ -454,8 +454,8 @@ Partial Public Class frmPFD_Downlink
         Dim intLocation As Nullable(Of Integer) = Nothing
 
         'Now, use Antenna_SpaceStation.lstIsGeoArc to identify which points can be operated with.
-        Dim lstIsGeoArcGIMS As List(Of Nullable(Of Single)) = objInit.currentData.iCO.Antenna.lstGain(Nothing, objGrid, Antenna_SpaceStation.typGain.AllOperational, Nothing, ct)
-        Dim lstIsGeoArcBoresight As List(Of Nullable(Of Single)) = objInit.currentData.iCO.Antenna.lstGain(Nothing, objGridPointing, Antenna_SpaceStation.typGain.AllOperational, Nothing, ct)
+        Dim lstIsGeoArcGIMS As List(Of Nullable(Of Single)) = objInit.currentData.iCO.Antenna.lstGain(Nothing, objGrid, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct)
+        Dim lstIsGeoArcBoresight As List(Of Nullable(Of Single)) = objInit.currentData.iCO.Antenna.lstGain(Nothing, objGridPointing, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct)
 
         Dim intTotal As Integer = objGridPointing.Count
         ' Reports about every 1% of the pointing points. CInt rounds halves to even, so 250 points
@@ -481,7 +481,7 @@ Partial Public Class frmPFD_Downlink
                     obj.Boresight = pntLocation
                     'And get the emission gain.
 
-                    Dim lstGainArc As List(Of Nullable(Of Single)) = obj.lstGain(iMaxGain, objGrid, Antenna_SpaceStation.typGain.AllOperational, Nothing, ct)
+                    Dim lstGainArc As List(Of Nullable(Of Single)) = obj.lstGain(iMaxGain, objGrid, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct)
 
                     Dim value_intValue As Nullable(Of Integer) = Nothing
                     Dim value_dblValue As Nullable(Of Double) = Nothing

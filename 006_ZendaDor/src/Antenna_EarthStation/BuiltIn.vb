@@ -36,7 +36,7 @@ Namespace Antenna_EarthStation
 
         End Sub
 
-        Public Sub New(ByVal typ As typAntenna, ByVal _gainMax As Single?, ByVal _beamwidth As Single?, ByVal _efficiency As Single?, ByVal _diameter As Single?)
+        Public Sub New(ByVal typ As typAntenna, ByVal _gainMax As Single?, Optional ByVal _beamwidth As Single? = Nothing, Optional ByVal _efficiency As Single? = Nothing, Optional ByVal _diameter As Single? = Nothing)
 
             type = typ
             sngGainMax = _gainMax

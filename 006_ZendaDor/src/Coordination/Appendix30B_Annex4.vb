@@ -673,18 +673,18 @@ Public Class Appendix30B_Annex4
                 cBeam2 = _cBeam2
                 SA = _SA
                 'Change 2019 to reduce resolution of grid
-                Dim tmpGrid = SA.Grid(Options.Options.GridResolution, , True, ct)
+                Dim tmpGrid = SA.Grid(Options.Options.GridResolution, Nothing, True, ct)
                 Dim ESgain As List(Of Single?)
                 If blnWanted Then
-                    ESgain = _cBeam.Diagrams.antennaCO.lstGain( , tmpGrid, Antenna_SpaceStation.typGain.Wanted, , ct)
+                    ESgain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, tmpGrid, Antenna_SpaceStation.typGain.Wanted, Nothing, ct)
                 Else
-                    ESgain = _cBeam.Diagrams.antennaCO.lstGain( , tmpGrid, Antenna_SpaceStation.typGain.Interferer, , ct)
+                    ESgain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, tmpGrid, Antenna_SpaceStation.typGain.Interferer, Nothing, ct)
                 End If
                 Dim ESgain2 As List(Of Single?)
                 If blnWanted2 Then
-                    ESgain2 = _cBeam2.Diagrams.antennaCO.lstGain( , tmpGrid, Antenna_SpaceStation.typGain.Wanted, , ct)
+                    ESgain2 = _cBeam2.Diagrams.antennaCO.lstGain(Nothing, tmpGrid, Antenna_SpaceStation.typGain.Wanted, Nothing, ct)
                 Else
-                    ESgain2 = _cBeam2.Diagrams.antennaCO.lstGain( , tmpGrid, Antenna_SpaceStation.typGain.Interferer, , ct)
+                    ESgain2 = _cBeam2.Diagrams.antennaCO.lstGain(Nothing, tmpGrid, Antenna_SpaceStation.typGain.Interferer, Nothing, ct)
                 End If
                 ' A point is kept only when both beams return a gain. This keeps grid, gain and
                 ' gain2 index-aligned, which PerformDownlinkGrid and WorstESLocation rely on.
@@ -741,9 +741,9 @@ Public Class Appendix30B_Annex4
                 End If
                 Dim ESgain As List(Of Single?)
                 If blnWanted Then
-                    ESgain = _cBeam.Diagrams.antennaCO.lstGain( , tmpGrid, Antenna_SpaceStation.typGain.Wanted)
+                    ESgain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, tmpGrid, Antenna_SpaceStation.typGain.Wanted)
                 Else
-                    ESgain = _cBeam.Diagrams.antennaCO.lstGain( , tmpGrid, Antenna_SpaceStation.typGain.Interferer)
+                    ESgain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, tmpGrid, Antenna_SpaceStation.typGain.Interferer)
                 End If
                 If tmpGrid IsNot Nothing Then
                     For i = 0 To tmpGrid.Count - 1
@@ -797,7 +797,7 @@ Public Class Appendix30B_Annex4
                 ' The gain is computed once and cached, even when it is Nothing, so a missing gain
                 ' is not retried. _es.Location must have a value, or .Value throws; the callers
                 ' check this first.
-                gain = cBeam.Diagrams.antennaCO.Gain( , _es.Location.Value, typGain)
+                gain = cBeam.Diagrams.antennaCO.Gain(Nothing, _es.Location.Value, typGain)
             End Sub
         End Class
         <Serializable()> _

@@ -531,7 +531,7 @@ Namespace Coordination
                 If blnWanted = True Then
                     lstSP_Ant = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lstTestPoints, Antenna_SpaceStation.typGain.Wanted, Nothing, ct)
                 Else
-                    lstSP_Ant = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lstTestPoints, Antenna_SpaceStation.typGain.Unwanted, Nothing, ct)
+                    lstSP_Ant = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lstTestPoints, Antenna_SpaceStation.typGain.Interferer, Nothing, ct)
                 End If
 
                 If lstTestPoints IsNot Nothing Then
@@ -594,7 +594,7 @@ Namespace Coordination
                 If blnWanted = True Then
                     lstSP_Ant = _cBeam.Diagrams.antennaCO.lstGain(Nothing, gridwithin, Antenna_SpaceStation.typGain.Wanted, Nothing, ct)
                 Else
-                    lstSP_Ant = _cBeam.Diagrams.antennaCO.lstGain(Nothing, gridwithin, Antenna_SpaceStation.typGain.Unwanted, Nothing, ct)
+                    lstSP_Ant = _cBeam.Diagrams.antennaCO.lstGain(Nothing, gridwithin, Antenna_SpaceStation.typGain.Interferer, Nothing, ct)
                 End If
                 If gridwithin IsNot Nothing Then
                     For z As Integer = 0 To gridwithin.Count - 1

@@ -456,9 +456,9 @@ Namespace Coordination
                     End If
                     Dim g As List(Of Single?)
                     If blnWanted Then
-                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Transmit, Nothing, ct)
+                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Wanted, Nothing, ct)
                     Else
-                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Receive, Nothing, ct)
+                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Interferer, Nothing, ct)
                     End If
                     If Not ts Is Nothing Then
                         For j = 0 To ts.Count - 1
@@ -515,9 +515,9 @@ Namespace Coordination
                     Dim ts As List(Of PointF) = SA.Grid(Options.GridResolution, Nothing, True, ct)
                     Dim g As List(Of Single?)
                     If blnWanted Then
-                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Transmit, Nothing, ct)
+                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Wanted, Nothing, ct)
                     Else
-                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Receive, Nothing, ct)
+                        g = _cBeam.Diagrams.antennaCO.lstGain(Nothing, ts, typGain.Interferer, Nothing, ct)
                     End If
 
                     If Not ts Is Nothing Then

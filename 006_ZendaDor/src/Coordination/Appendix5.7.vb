@@ -430,9 +430,9 @@ Partial Public Class Appendix5
                 Dim esgridPoint = SA.Grid(Options.Options.GridResolution, Nothing, True, ct)
                 Dim gain_dB As List(Of Single?)
                 If blnWanted Then
-                    gain_dB = _cBeam.Diagrams.antennaCO.lstGain(Nothing, esgridPoint, Antenna_SpaceStation.typGain.GainCo, Nothing, ct)
+                    gain_dB = _cBeam.Diagrams.antennaCO.lstGain(Nothing, esgridPoint, Antenna_SpaceStation.typGain.Wanted, Nothing, ct)
                 Else
-                    gain_dB = _cBeam.Diagrams.antennaCO.lstGain(Nothing, esgridPoint, Antenna_SpaceStation.typGain.GainCross, Nothing, ct)
+                    gain_dB = _cBeam.Diagrams.antennaCO.lstGain(Nothing, esgridPoint, Antenna_SpaceStation.typGain.Interferer, Nothing, ct)
                 End If
                 ' If no points were produced, grid and gain stay empty.
                 If esgridPoint IsNot Nothing Then

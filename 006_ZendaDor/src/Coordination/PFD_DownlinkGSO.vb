@@ -660,7 +660,7 @@ Public Class PFD_DownlinkGSO
             Dim pointCoord As PointF = objGridP.grid(x)
             If dblMarginVal Is Nothing OrElse dblMarginVal.Value > 0 Then
                 objAntenna.boresight = pointCoord
-                Dim lstGainAbs = objAntenna.lstGain(sngGainMax, objGrid.grid, Antenna_SpaceStation.typGain.SingleBeamSteerable, Nothing, ct) 'Create a list of ABSOLUTE gains for the earth station location grid prior to applying Art21
+                Dim lstGainAbs = objAntenna.lstGain(sngGainMax, objGrid.grid, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct) 'Create a list of ABSOLUTE gains for the earth station location grid prior to applying Art21
 
                 Dim curPointIndex As Integer? = Nothing
                 Dim curPointingMargin As Double? = Nothing
@@ -983,7 +983,7 @@ Public Class PFD_DownlinkGSO
                 'Create antenna gain vectors sorted by greatest gain first
                 If baseGrid IsNot Nothing AndAlso baseGrid.Count > 0 Then
                     Dim objAntenna = iBeam.Diagrams.antennaCO
-                    Dim lstGain = objAntenna.lstGain(Nothing, baseGrid, Antenna_SpaceStation.typGain.SingleBeamSteerable, Nothing, ct)
+                    Dim lstGain = objAntenna.lstGain(Nothing, baseGrid, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct)
                     For i = 0 To baseGrid.Count - 1
                         ' Points with no gain value are dropped from both lists together, so
                         ' grid(i) and gain(i) keep matching.
@@ -1069,7 +1069,7 @@ Public Class PFD_DownlinkGSO
                     'Create antenna gain vectors sorted by greatest gain first
                     If baseGrid IsNot Nothing AndAlso baseGrid.Count > 0 Then
                         Dim objAntenna = iBeam.Diagrams.antennaCO
-                        Dim lstGain = objAntenna.lstGain(Nothing, baseGrid, Antenna_SpaceStation.typGain.SingleBeamSteerable, Nothing, ct)
+                        Dim lstGain = objAntenna.lstGain(Nothing, baseGrid, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct)
                         For i = 0 To baseGrid.Count - 1
                             ' Only points where the antenna returns a gain of exactly 0 become
                             ' pointing directions, so every stored pointing gain is 0.
