@@ -286,7 +286,7 @@ Public Class Hodocentric
         Return result
     End Function
 
-    Public Function EllipseOffAxisHalfPowerBeamwidth(objEllipse As TORBEZA.GIMS.Elements.Ellipse, lngGSORad As Single,
+    Public Function EllipseOffAxisHalfPowerBeamwidth(objEllipse As ITUAPI.GIMS.Elements.Ellipse, lngGSORad As Single,
                                ByRef _offAxisAngle As Double?, ByRef halfPowerBeamwidth As Double?, typGain As Antenna_SpaceStation.typGain) As Boolean
         'calculate offaxisangle
         Dim toRad As Double = Math.PI / 180
@@ -307,7 +307,7 @@ Public Class Hodocentric
         Return False
     End Function
 
-    Public Function EllipseOffAxisHalfPowerBeamwidth(objEllipse As TORBEZA.GIMS.Elements.Ellipse, ptRad As PointF,
+    Public Function EllipseOffAxisHalfPowerBeamwidth(objEllipse As ITUAPI.GIMS.Elements.Ellipse, ptRad As PointF,
                                ByRef _offAxisAngle As Double?, ByRef halfPowerBeamwidth As Double?, typGain As Antenna_SpaceStation.typGain) As Boolean
         'calculate offaxisangle
         Dim toRad As Double = Math.PI / 180
@@ -336,7 +336,7 @@ Public Class Hodocentric
         Return False
     End Function
 
-    Private Function EllipseAxisLength(objEllipse As TORBEZA.GIMS.Elements.Ellipse, projPt1 As PointF, projPt2 As PointF,
+    Private Function EllipseAxisLength(objEllipse As ITUAPI.GIMS.Elements.Ellipse, projPt1 As PointF, projPt2 As PointF,
                                        typGain As Antenna_SpaceStation.typGain) As Double?
         Dim toRad As Double = Math.PI / 180
         Dim alpha As Double = Math.Atan2(projPt2.Y - projPt1.Y, projPt2.X - projPt1.X)

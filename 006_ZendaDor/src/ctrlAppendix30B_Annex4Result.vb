@@ -118,13 +118,13 @@ Public Class ctrlAppendix30B_Annex4Result
 
         If rsltData.freqDn IsNot Nothing Then
             For Each f As Frequency In rsltData.freqDn.Data
-                lstTrx.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Down))
+                lstTrx.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Downlink))
             Next
         End If
 
         If rsltData.freqUp IsNot Nothing Then
             For Each f As Frequency In rsltData.freqUp.Data
-                lstTrx.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Up))
+                lstTrx.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Uplink))
             Next
         End If
 

@@ -126,11 +126,11 @@ Public Class ctrlAppendix30_Annex1Result
             'Update Applicable Frequency Range
             Dim lst = New List(Of ctrlFreqPlot.Transponder)
             For Each f As Frequency In Data.freqDn.Data
-                lst.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Down))
+                lst.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Downlink))
             Next
 
             For Each f As Frequency In Data.freqUp.Data
-                lst.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Up))
+                lst.Add(New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Uplink))
             Next
 
             ' Sort uses the Transponder comparison, so downlink and uplink ranges end up merged

@@ -171,10 +171,10 @@ Public Class ctrlAppendix8ResultByCategory
       Dim freq As New List(Of ctrlFreqPlot.Transponder)
 
       For Each FrequencyItem As Frequency In Data.freqDn.Data
-        freq.Add(New ctrlFreqPlot.Transponder("", FrequencyItem, Direction.Down))
+        freq.Add(New ctrlFreqPlot.Transponder("", FrequencyItem, Direction.Downlink))
       Next
       For Each FrequencyItem As Frequency In Data.freqUp.Data
-        freq.Add(New ctrlFreqPlot.Transponder("", FrequencyItem, Direction.Up))
+        freq.Add(New ctrlFreqPlot.Transponder("", FrequencyItem, Direction.Uplink))
       Next
       freq.Sort()
 

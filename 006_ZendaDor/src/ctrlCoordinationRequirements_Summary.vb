@@ -405,10 +405,10 @@ Public Class ctrlCoordinationRequirements_Summary : Implements IFIC_Processing.C
                 ' Build Collection of Transponders
                 Dim lstTransponders As New List(Of ctrlFreqPlot.Transponder)
                 For Each freq As Frequency In objCache.itemITU.FreqDn.Data
-                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Down))
+                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Downlink))
                 Next
                 For Each freq As Frequency In objCache.itemITU.FreqUp.Data
-                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Up))
+                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Uplink))
                 Next
                 ' Down and up transponders are merged before sorting, so the plot order follows
                 ' the transponder type's own comparison, not direction.
@@ -428,22 +428,22 @@ Public Class ctrlCoordinationRequirements_Summary : Implements IFIC_Processing.C
 
                 ' Add Mandatory Frequency
                 For Each freq As Frequency In objCache.itemSC.FreqDn.Data
-                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Down))
+                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Downlink))
                 Next
                 For Each freq As Frequency In objCache.itemSC.FreqUp.Data
-                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Up))
+                    lstTransponders.Add(New ctrlFreqPlot.Transponder("", freq, Direction.Uplink))
                 Next
 
                 ' Calculate Optional Freq (those that are NOT already in the Mandatory)
                 Dim newFrequenciesDn As Frequencies = objCache.itemSC.OptionalFreqDn.Except(objCache.itemSC.FreqDn)
                 For Each freq As Frequency In newFrequenciesDn.Data
-                    Dim item As New ctrlFreqPlot.Transponder("", freq, Direction.Down)
+                    Dim item As New ctrlFreqPlot.Transponder("", freq, Direction.Downlink)
                     item.brushFillColor = Color.White
                     lstTransponders.Add(item)
                 Next
                 Dim newFrequenciesUp As Frequencies = objCache.itemSC.OptionalFreqUp.Except(objCache.itemSC.FreqUp)
                 For Each freq As Frequency In newFrequenciesUp.Data
-                    Dim item As New ctrlFreqPlot.Transponder("", freq, Direction.Up)
+                    Dim item As New ctrlFreqPlot.Transponder("", freq, Direction.Uplink)
                     item.brushFillColor = Color.White
                     lstTransponders.Add(item)
                 Next

@@ -130,11 +130,11 @@ Public Class ctrlFreqResult
         For Each f As Frequency In Data.freqDn.Data
             ' Insertion order does not decide the plot order, because the Sort below reorders the
             ' list.
-            lstTransponder.Add(New ctrlFreqPlot.Transponder("", f, Direction.Down))
+            lstTransponder.Add(New ctrlFreqPlot.Transponder("", f, Direction.Downlink))
         Next
         ' add up
         For Each f As Frequency In Data.freqUp.Data
-            lstTransponder.Add(New ctrlFreqPlot.Transponder("", f, Direction.Up))
+            lstTransponder.Add(New ctrlFreqPlot.Transponder("", f, Direction.Uplink))
         Next
 
         ' sort

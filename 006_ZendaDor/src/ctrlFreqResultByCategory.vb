@@ -167,11 +167,11 @@ Public Class ctrlFreqResultByCategory
             Dim T As New List(Of ctrlFreqPlot.Transponder)
 
             For Each F In mainFreq.freqDn.Data
-                T.Add(New ctrlFreqPlot.Transponder("", F, ITUAPI.GIMS.Direction.Down))
+                T.Add(New ctrlFreqPlot.Transponder("", F, ITUAPI.GIMS.Direction.Downlink))
             Next
 
             For Each F In mainFreq.freqUp.Data
-                T.Add(New ctrlFreqPlot.Transponder("", F, ITUAPI.GIMS.Direction.Up))
+                T.Add(New ctrlFreqPlot.Transponder("", F, ITUAPI.GIMS.Direction.Uplink))
             Next
 
             T.Sort()

@@ -185,10 +185,10 @@ Public Class ctrlRes554ResultByCategory
 
             Dim transponders As New List(Of ctrlFreqPlot.Transponder)
             For Each oFreq As Frequency In kvp.freqDn.Data
-                transponders.Add(New ctrlFreqPlot.Transponder("", oFreq, Direction.DOWN))
+                transponders.Add(New ctrlFreqPlot.Transponder("", oFreq, Direction.Downlink))
             Next
             For Each oFreq As Frequency In kvp.freqUp.Data
-                transponders.Add(New ctrlFreqPlot.Transponder("", oFreq, Direction.UP))
+                transponders.Add(New ctrlFreqPlot.Transponder("", oFreq, Direction.Uplink))
             Next
             transponders.Sort()
             Dim oDiag As New ctrlFreqPlot.Diagram("Frequencies Applicable", transponders)

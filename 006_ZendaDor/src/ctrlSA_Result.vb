@@ -149,12 +149,12 @@ Public Class ctrlSA_Result
                     Case FilingData.BeamData.typEmissionDirection.Uplink
                         'add the items to list
                         For Each freq In item.ToFrequencies.Data
-                            lstFreq.Add(New ctrlFreqPlot.Transponder("", freq, ITUAPI.GIMS.Direction.UL))
+                            lstFreq.Add(New ctrlFreqPlot.Transponder("", freq, ITUAPI.GIMS.Direction.Uplink))
                         Next
                     Case FilingData.BeamData.typEmissionDirection.Downlink
                         'add the items to list
                         For Each freq In item.ToFrequencies.Data
-                            lstFreq.Add(New ctrlFreqPlot.Transponder("", freq, ITUAPI.GIMS.Direction.DL))
+                            lstFreq.Add(New ctrlFreqPlot.Transponder("", freq, ITUAPI.GIMS.Direction.Downlink))
                         Next
                 End Select
             Next

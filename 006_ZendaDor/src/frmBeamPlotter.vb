@@ -66,7 +66,7 @@ Public Class frmBeamPlotter
                     Dim sngOrbit As Single = If(objNotice.OrbitalPosition, 0)
                     Dim nodeNotice As TreeNode = New bNoticeData(If(objNotice.NoticeID, 0), objNotice.Admin, objNotice.SatelliteNetworkName, objNotice.NotificationReason.ToString, sngOrbit).ToNode(cBeamDataViewer)
                     For Each objBeam As cBeamData In objNotice.Beams
-                        Dim eDir As ITUAPI.GIMS.Direction = If(objBeam.Direction = FilingData.BeamData.typEmissionDirection.Uplink, ITUAPI.GIMS.Direction.Recv, ITUAPI.GIMS.Direction.Emit)
+                        Dim eDir As ITUAPI.GIMS.Direction = If(objBeam.Direction = FilingData.BeamData.typEmissionDirection.Uplink, ITUAPI.GIMS.Direction.Uplink, ITUAPI.GIMS.Direction.Downlink)
                         nodeNotice.Nodes.Add(New bBeamData(objBeam.Name, eDir, sngOrbit, False).ToNode(cBeamDataViewer))
                     Next
                     nodeSet.Nodes.Add(nodeNotice)

@@ -77,7 +77,7 @@ Public Class DataModelTests
     Public Sub Frequencies_MergeAndConvertBetweenUnits()
         ' Filing frequencies are read in MHz; the set merges overlaps and reports in any unit.
         Dim freqs As New Frequencies(New List(Of Frequency) From {
-                                         New Frequency("12500", "12750", Frequency.enumType.Band),
+                                         New Frequency("12500", "12750", Frequency.enumType.MHz),
                                          New Frequency("10700", "11700", Frequency.enumType.MHz),
                                          New Frequency("11450", "12000", Frequency.enumType.MHz)}, True, 0)
         Assert.Equal(2, freqs.Data.Count)                          ' 10.7-12.0 and 12.5-12.75 GHz

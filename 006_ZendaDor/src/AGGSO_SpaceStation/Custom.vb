@@ -109,7 +109,7 @@ Namespace AGGSO_SpaceStation
             Return _new
         End Function
 
-        Public Overrides Function ToString() As String
+        Public Overrides Function ToString() As String Implements interfaceSpaceStationAGGSO.ToString
             Return Name
         End Function
 

@@ -649,7 +649,7 @@ Namespace Antenna_SpaceStation
         Return strTest
     End Function
 
-    Public Overrides Function ToString() As String
+    Public Overrides Function ToString() As String Implements interfaceSpaceStationAntenna.ToString
         Return patternName
     End Function
 

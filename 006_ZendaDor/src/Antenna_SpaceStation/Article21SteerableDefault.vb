@@ -238,7 +238,7 @@ Namespace Antenna_SpaceStation
         Return Nothing
     End Function
 
-    Public Overrides Function ToString() As String
+    Public Overrides Function ToString() As String Implements interfaceSpaceStationAntenna.ToString
         Return "Article 21 Steerable Beam Default"
     End Function
 

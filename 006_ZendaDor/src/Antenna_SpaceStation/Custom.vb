@@ -7,7 +7,7 @@ Namespace Antenna_SpaceStation
 
 
         Private _blnCoPolar As Boolean = True
-        Public Data As GIMS.Contour_Data
+        Public Data As ITUAPI.GIMS.Contour_Data
         ''' <summary>
         ''' When True, gains come from the ITU SHAPEDBEAM GXT lookup instead of local interpolation.
         ''' </summary>
@@ -29,7 +29,7 @@ Namespace Antenna_SpaceStation
             'Used for cloning
         End Sub
 
-        Public Sub New(_Data As GIMS.Contour_Data,
+        Public Sub New(_Data As ITUAPI.GIMS.Contour_Data,
                        Optional _blnUseGXTLookup As Boolean = False,
                        Optional _blnCoPolar As Boolean = True)
 
@@ -43,24 +43,24 @@ Namespace Antenna_SpaceStation
         ''' Replaces Data with the contour data for the notice and beam, in the polarisation chosen
         ''' by blnCoPolar, so set blnCoPolar first.
         ''' </summary>
-        Public Sub PopulateFromGIMS(clsGIMS As GIMS, noticeID As Integer, beamName As String, direction As GIMS.Direction, db As GIMS.GIMSDB)
+        Public Sub PopulateFromGIMS(clsGIMS As ITUAPI.GIMS, noticeID As Integer, beamName As String, direction As ITUAPI.GIMS.Direction, db As ITUAPI.GIMS.GIMSDB)
             Try
                 db.Open(clsGIMS)
 
-                Dim objDiagrams As GIMS.Diagrams
+                Dim objDiagrams As ITUAPI.GIMS.Diagrams
 
                 If blnCoPolar = True Then
-                    objDiagrams = clsGIMS.RetrieveDiagrams(noticeID, beamName, direction, GIMS.Polarisation.co)
+                    objDiagrams = clsGIMS.RetrieveDiagrams(noticeID, beamName, direction, ITUAPI.GIMS.Polarisation.co)
                 Else
                     'Retrieve the X-pol data
-                    objDiagrams = clsGIMS.RetrieveDiagrams(noticeID, beamName, direction, GIMS.Polarisation.cross)
+                    objDiagrams = clsGIMS.RetrieveDiagrams(noticeID, beamName, direction, ITUAPI.GIMS.Polarisation.cross)
                 End If
 
                 If objDiagrams.GainContour = True Then
                     If blnCoPolar Then
-                        Data = clsGIMS.RetrieveCOData(noticeID, beamName, direction, GIMS.Polarisation.co)
+                        Data = clsGIMS.RetrieveCOData(noticeID, beamName, direction, ITUAPI.GIMS.Polarisation.co)
                     Else
-                        Data = clsGIMS.RetrieveCOData(noticeID, beamName, direction, GIMS.Polarisation.cross)
+                        Data = clsGIMS.RetrieveCOData(noticeID, beamName, direction, ITUAPI.GIMS.Polarisation.cross)
                     End If
                 Else
                     ' Beams without gain contours leave Data empty. After that, Gain and lstGain
@@ -170,9 +170,9 @@ Namespace Antenna_SpaceStation
 
             If blnCoPolar Then
                 ' Only the polarisation and Data vary between calls. Direction is always Transmit.
-                strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", GIMS.Direction.Transmit, GIMS.Polarisation.Co, Data, Nothing)
+                strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", ITUAPI.GIMS.Direction.Downlink, ITUAPI.GIMS.Polarisation.Co, Data, Nothing)
             Else
-                strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", GIMS.Direction.Transmit, GIMS.Polarisation.Cross, Data, Nothing)
+                strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", ITUAPI.GIMS.Direction.Downlink, ITUAPI.GIMS.Polarisation.Cross, Data, Nothing)
             End If
 
             Using stm As New IO.StreamWriter(objFI.FullName)
@@ -198,28 +198,28 @@ Namespace Antenna_SpaceStation
             If blnVisible = False Then Return Nothing
 
             Select Case Data.typ
-                Case GIMS.contourType.CF
+                Case ITUAPI.GIMS.contourType.CF
                     'Formula defined
                     If Data.ellipse IsNot Nothing Then
                         Return FormulaInterpolation(proj, Data.ellipse, ptRad, blnCoPolar, typGain)
                     Else
                         Return Nothing
                     End If
-                Case GIMS.contourType.CO
+                Case ITUAPI.GIMS.contourType.CO
                     'Contours
                     If Data.bore IsNot Nothing AndAlso Data.cont IsNot Nothing Then
                         If Data.bore.Count > 0 AndAlso Data.cont.Count > 0 Then
-                            Dim objProjection As GIMS.Contour_Data = ToProjection(proj)
+                            Dim objProjection As ITUAPI.GIMS.Contour_Data = ToProjection(proj)
                             Dim minCon As Single? = MinimumContourGain()
                             If minCon Is Nothing Then Return Nothing
                             Return GeneralInterpolation(New Geometry, proj, objProjection, ptProjection, minCon)
                         End If
                     End If
 
-                Case GIMS.contourType.CA
+                Case ITUAPI.GIMS.contourType.CA
                     Throw New Antenna_SpaceStationException("Cannot interpolate this type of beam.")
 
-                Case GIMS.contourType.CB
+                Case ITUAPI.GIMS.contourType.CB
                     Throw New Antenna_SpaceStationException("Cannot interpolate this type of beam.")
             End Select
             ' Reached for CO beams without boresights or contours, and for any other type.
@@ -240,7 +240,7 @@ Namespace Antenna_SpaceStation
             Dim lstResult As New List(Of Single?)
 
             Select Case Data.typ
-                Case GIMS.contourType.CF
+                Case ITUAPI.GIMS.contourType.CF
                     'Formula defined
                     If Data.ellipse IsNot Nothing Then
                         Dim numPts = lst.Count
@@ -267,12 +267,12 @@ Namespace Antenna_SpaceStation
                         Return Nothing
                     End If
 
-                Case GIMS.contourType.CO
+                Case ITUAPI.GIMS.contourType.CO
                     'Contours
                     If Data.bore IsNot Nothing AndAlso Data.cont IsNot Nothing AndAlso
                        Data.bore.Count > 0 AndAlso Data.cont.Count > 0 Then
                         ' Projects the contours once and reuses them for every point.
-                        Dim objProjection As GIMS.Contour_Data = ToProjection(proj)
+                        Dim objProjection As ITUAPI.GIMS.Contour_Data = ToProjection(proj)
                         Dim minCon As Single? = MinimumContourGain()
                         ' With no contour gain there is nothing to interpolate against, so an
                         ' empty list is returned.
@@ -301,10 +301,10 @@ Namespace Antenna_SpaceStation
                         Return Nothing
                     End If
 
-                Case GIMS.contourType.CA
+                Case ITUAPI.GIMS.contourType.CA
                     Throw New Antenna_SpaceStationException("Cannot interpolate this type of beam.")
 
-                Case GIMS.contourType.CB
+                Case ITUAPI.GIMS.contourType.CB
                     Throw New Antenna_SpaceStationException("Cannot interpolate this type of beam.")
             End Select
 
@@ -318,7 +318,7 @@ Namespace Antenna_SpaceStation
         Private Function MinimumContourGain() As Single?
             Dim minCon As Single? = Nothing
             If Data Is Nothing Then Return Nothing
-            For Each objCont As GIMS.Elements.Contour In Data.cont
+            For Each objCont As ITUAPI.GIMS.Elements.Contour In Data.cont
                 If minCon IsNot Nothing Then
                     If Not (objCont.gain < minCon) Then Continue For
                 End If
@@ -346,9 +346,9 @@ Namespace Antenna_SpaceStation
                     Dim strGXT As String = ""
 
                     If blnCoPolar Then
-                        strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", GIMS.Direction.Transmit, GIMS.Polarisation.Co, Data, Nothing)
+                        strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", ITUAPI.GIMS.Direction.Downlink, ITUAPI.GIMS.Polarisation.Co, Data, Nothing)
                     Else
-                        strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", GIMS.Direction.Transmit, GIMS.Polarisation.Cross, Data, Nothing)
+                        strGXT = ITU_GIMS.ConstructGXT(1, "G", "TEST", "C", "TST", ITUAPI.GIMS.Direction.Downlink, ITUAPI.GIMS.Polarisation.Cross, Data, Nothing)
                     End If
 
                     Using stm As New IO.StreamWriter(objFI.FullName)
@@ -642,11 +642,11 @@ Namespace Antenna_SpaceStation
         ''' and the gain is blended between the nearest contour crossed before the point and the
         ''' nearest contour crossed beyond it.
         ''' </summary>
-        Private Function GeneralInterpolation(geo As Geometry, proj As Hodocentric, objProj As GIMS.Contour_Data, projPt As PointF, minContour As Single) As Single?
+        Private Function GeneralInterpolation(geo As Geometry, proj As Hodocentric, objProj As ITUAPI.GIMS.Contour_Data, projPt As PointF, minContour As Single) As Single?
             Const Tolerance As Single = 0.003                                                   'Current, very basic way to handle when we have landed right on the border of the contour, but there has been some rounding error. but we are actually off the border.
             'Identify closest Boresight
             Dim dblDistBore As Double?
-            Dim bore As GIMS.Elements.BoreSite = NearestBoreSight(objProj, projPt, dblDistBore)
+            Dim bore As ITUAPI.GIMS.Elements.BoreSite = NearestBoreSight(objProj, projPt, dblDistBore)
             Dim objBefore As DistanceObject
             Dim sngProjectSGain As Single?
 
@@ -699,13 +699,13 @@ Namespace Antenna_SpaceStation
         End Function
 
 #Region "Method 2"
-        Private Function GeneralInterpolationMethod2(geo As Geometry, proj As Hodocentric, objProj As GIMS.Contour_Data, projPt As PointF, objBefore As DistanceObject) As Single?
+        Private Function GeneralInterpolationMethod2(geo As Geometry, proj As Hodocentric, objProj As ITUAPI.GIMS.Contour_Data, projPt As PointF, objBefore As DistanceObject) As Single?
             Dim lst As New List(Of DistanceObject)
             Dim ptMinDistBefore As PointF?
             Dim ptMinContour As PointF?
 
-            If TypeOf objBefore.Data Is GIMS.Elements.BoreSite Then
-                Dim bore As GIMS.Elements.BoreSite = CType(objBefore.Data, GIMS.Elements.BoreSite)
+            If TypeOf objBefore.Data Is ITUAPI.GIMS.Elements.BoreSite Then
+                Dim bore As ITUAPI.GIMS.Elements.BoreSite = CType(objBefore.Data, ITUAPI.GIMS.Elements.BoreSite)
                 Dim ptOffEarth As PointF = EndOfLineOffEarth(proj, projPt, bore.pos)
                 Dim objCurrentBefore As DistanceObject = Nothing
                 LineToClosestContour(geo, objProj, ptOffEarth, bore.pos, objCurrentBefore)
@@ -718,7 +718,7 @@ Namespace Antenna_SpaceStation
                     lst.Add(objBefore)
 
                     'Cycle through each contour, and find its closest contour out of your objBefore beam site.
-                    For Each objCont As GIMS.Elements.Contour In objProj.cont
+                    For Each objCont As ITUAPI.GIMS.Elements.Contour In objProj.cont
                         If objCont.pos IsNot Nothing AndAlso objCont.pos.Count > 0 Then
                             ' The distance is to the nearest vertex of the contour. The contour
                             ' counts only if the straight line from that vertex to the point
@@ -738,12 +738,12 @@ Namespace Antenna_SpaceStation
 
             Else
                 'objBefore is a contour
-                objBefore.Distance = geo.MinDistanceFromPointToPoints(projPt, CType(objBefore.Data, GIMS.Elements.Contour).pos.ToList, Nothing)
+                objBefore.Distance = geo.MinDistanceFromPointToPoints(projPt, CType(objBefore.Data, ITUAPI.GIMS.Elements.Contour).pos.ToList, Nothing)
                 'Likelihood is objBefore may not be closest contour.
                 lst.Add(objBefore)
 
-                For Each objCont As GIMS.Elements.Contour In objProj.cont
-                    If CType(objBefore.Data, GIMS.Elements.Contour) IsNot objCont AndAlso objCont.pos IsNot Nothing AndAlso objCont.pos.Count > 0 Then
+                For Each objCont As ITUAPI.GIMS.Elements.Contour In objProj.cont
+                    If CType(objBefore.Data, ITUAPI.GIMS.Elements.Contour) IsNot objCont AndAlso objCont.pos IsNot Nothing AndAlso objCont.pos.Count > 0 Then
                         Dim dblDist As Double = geo.MinDistanceFromPointToPoints(projPt, objCont.pos.ToList, ptMinDistBefore)
                         If LineCrossesContour(geo, objProj, ptMinDistBefore.Value, projPt, objCont) = False Then
                             lst.Add(New DistanceObject(dblDist, objCont))
@@ -772,13 +772,13 @@ Namespace Antenna_SpaceStation
         ''' Nearest boresight in projected coordinates, keeping the first on ties. distance and the
         ''' result stay Nothing when there are no boresights.
         ''' </summary>
-        Private Function NearestBoreSight(objProj As GIMS.Contour_Data, projPt As PointF, ByRef distance As Double?) As GIMS.Elements.BoreSite
+        Private Function NearestBoreSight(objProj As ITUAPI.GIMS.Contour_Data, projPt As PointF, ByRef distance As Double?) As ITUAPI.GIMS.Elements.BoreSite
             Dim geo As New Geometry
 
             distance = Nothing
-            Dim bore As GIMS.Elements.BoreSite = Nothing
+            Dim bore As ITUAPI.GIMS.Elements.BoreSite = Nothing
 
-            For Each objBore As GIMS.Elements.BoreSite In objProj.bore
+            For Each objBore As ITUAPI.GIMS.Elements.BoreSite In objProj.bore
                 'use distance to calculate gain with linear weighting.
                 Dim dblValue As Double = geo.DistanceBetweenPoints(objBore.pos, projPt)
 
@@ -818,10 +818,10 @@ Namespace Antenna_SpaceStation
             End If
         End Function
 
-        Private Sub LineToClosestContour(geo As Geometry, objProj As GIMS.Contour_Data, lineStart As PointF, lineEnd As PointF, ByRef obj As DistanceObject)
+        Private Sub LineToClosestContour(geo As Geometry, objProj As ITUAPI.GIMS.Contour_Data, lineStart As PointF, lineEnd As PointF, ByRef obj As DistanceObject)
             If objProj IsNot Nothing AndAlso objProj.cont IsNot Nothing Then
                 Dim ptIntersect As PointF
-                For Each objContour As GIMS.Elements.Contour In objProj.cont
+                For Each objContour As ITUAPI.GIMS.Elements.Contour In objProj.cont
                     If objContour.pos IsNot Nothing AndAlso objContour.pos.Count > 1 Then
                         ' Segments join consecutive vertices only. A contour is closed only if its
                         ' data repeats the first vertex at the end.
@@ -847,9 +847,9 @@ Namespace Antenna_SpaceStation
         End Sub
 
 
-        Private Function LineCrossesContour(geo As Geometry, objProj As GIMS.Contour_Data, lineStart As PointF, lineEnd As PointF, ignoreContour As GIMS.Elements.Contour) As Boolean
+        Private Function LineCrossesContour(geo As Geometry, objProj As ITUAPI.GIMS.Contour_Data, lineStart As PointF, lineEnd As PointF, ignoreContour As ITUAPI.GIMS.Elements.Contour) As Boolean
             Dim ptIntersect As PointF
-            For Each objContour As GIMS.Elements.Contour In objProj.cont
+            For Each objContour As ITUAPI.GIMS.Elements.Contour In objProj.cont
                 ' Excludes the contour the line is aimed at, because reaching it is not a
                 ' crossing.
                 If objContour IsNot ignoreContour AndAlso objContour.pos IsNot Nothing AndAlso objContour.pos.Count > 1 Then
@@ -877,21 +877,21 @@ Namespace Antenna_SpaceStation
         ''' partly out of view are not cut. Contours with no points are skipped; all boresights are
         ''' kept.
         ''' </summary>
-        Private Function ToProjection(proj As Hodocentric) As GIMS.Contour_Data
-            Dim datProj As New GIMS.Contour_Data
+        Private Function ToProjection(proj As Hodocentric) As ITUAPI.GIMS.Contour_Data
+            Dim datProj As New ITUAPI.GIMS.Contour_Data
 
-            For Each boresite As GIMS.Elements.BoreSite In Data.bore
-                datProj.AddBore(New GIMS.Elements.BoreSite(boresite.gain, proj.ProjectIgnoreVisibility(Antenna.GlobalRoutines.PtDegToRad(boresite.pos))))
+            For Each boresite As ITUAPI.GIMS.Elements.BoreSite In Data.bore
+                datProj.AddBore(New ITUAPI.GIMS.Elements.BoreSite(boresite.gain, proj.ProjectIgnoreVisibility(Antenna.GlobalRoutines.PtDegToRad(boresite.pos))))
             Next
 
-            For Each cont As GIMS.Elements.Contour In Data.cont
+            For Each cont As ITUAPI.GIMS.Elements.Contour In Data.cont
                 If cont Is Nothing OrElse cont.pos Is Nothing Then Continue For
 
                 Dim lstPts As New List(Of PointF)
                 For Each pt As PointF In cont.pos
                     lstPts.Add(proj.ProjectIgnoreVisibility(Antenna.GlobalRoutines.PtDegToRad(pt)))
                 Next
-                Dim objNew As New GIMS.Elements.Contour
+                Dim objNew As New ITUAPI.GIMS.Elements.Contour
                 objNew.gain = cont.gain
                 objNew.pos = lstPts.ToArray
                 datProj.AddContour(objNew)
@@ -907,33 +907,33 @@ Namespace Antenna_SpaceStation
         ''' </summary>
         Private Sub PerformMoveOrbitalLocation(degSatPos As Single)
             Select Case Data.typ
-                Case GIMS.contourType.CF
+                Case ITUAPI.GIMS.contourType.CF
                     ' Assumes the ellipse is present for CF beams.
                     Data.ellipse.centre = MovePoint(Data.sat_pos, degSatPos, Data.ellipse.centre)
 
-                Case GIMS.contourType.CO
+                Case ITUAPI.GIMS.contourType.CO
                     If Data.bore IsNot Nothing AndAlso Data.bore.Count > 0 Then
                         For Each objBore As ITUAPI.GIMS.Elements.BoreSite In Data.bore
                             objBore.pos = MovePoint(Data.sat_pos, degSatPos, objBore.pos)
                         Next
                     End If
                     If Data.cont IsNot Nothing AndAlso Data.cont.Count > 0 Then
-                        For Each objCont As GIMS.Elements.Contour In Data.cont
+                        For Each objCont As ITUAPI.GIMS.Elements.Contour In Data.cont
                             For i As Integer = 0 To objCont.pos.Count - 1
                                 objCont.pos(i) = MovePoint(Data.sat_pos, degSatPos, objCont.pos(i))
                             Next
                         Next
                     End If
 
-                Case GIMS.contourType.CA
+                Case ITUAPI.GIMS.contourType.CA
                     If Data.ellipses IsNot Nothing AndAlso Data.ellipses.Count > 0 Then
-                        For Each objEll As GIMS.Elements.Ellipse In Data.ellipses
+                        For Each objEll As ITUAPI.GIMS.Elements.Ellipse In Data.ellipses
                             objEll.centre = MovePoint(Data.sat_pos, degSatPos, objEll.centre)
                         Next
                     End If
 
                 ' CB beams cannot be moved. The exception leaves sat_pos unchanged.
-                Case GIMS.contourType.CB
+                Case ITUAPI.GIMS.contourType.CB
                     Throw New Antenna_SpaceStationException("Cannot interpolate this type of beam.")
             End Select
 
@@ -965,20 +965,20 @@ Namespace Antenna_SpaceStation
             Public Distance As Double
             Public Data As Object
 
-            Public Sub New(dblDist As Double, objContour As GIMS.Elements.Contour)
+            Public Sub New(dblDist As Double, objContour As ITUAPI.GIMS.Elements.Contour)
                 Distance = dblDist
                 Data = objContour
             End Sub
-            Public Sub New(dblDist As Double, objBore As GIMS.Elements.BoreSite)
+            Public Sub New(dblDist As Double, objBore As ITUAPI.GIMS.Elements.BoreSite)
                 Distance = dblDist
                 Data = objBore
             End Sub
             Public Function Gain() As Single
-                If TypeOf Data Is GIMS.Elements.BoreSite Then
-                    Return CType(Data, GIMS.Elements.BoreSite).gain
+                If TypeOf Data Is ITUAPI.GIMS.Elements.BoreSite Then
+                    Return CType(Data, ITUAPI.GIMS.Elements.BoreSite).gain
 
-                ElseIf TypeOf Data Is GIMS.Elements.Contour Then
-                    Return CType(Data, GIMS.Elements.Contour).gain
+                ElseIf TypeOf Data Is ITUAPI.GIMS.Elements.Contour Then
+                    Return CType(Data, ITUAPI.GIMS.Elements.Contour).gain
                 Else
                     Throw New Antenna_SpaceStationException("Invalid format for data")
                 End If

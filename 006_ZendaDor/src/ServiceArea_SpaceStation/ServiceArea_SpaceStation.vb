@@ -312,7 +312,7 @@ Namespace ServiceArea_SpaceStation
             Return strTest
         End Function
 
-        Public Overrides Function ToString() As String
+        Public Overrides Function ToString() As String Implements interfaceSpaceStationSA.ToString
             Return "GIMS Service Area Data"
         End Function
 
@@ -505,7 +505,7 @@ Namespace ServiceArea_SpaceStation
             Try
                 'Lock the databases
                 ITU_IDWM.Lock()
-                Return ITU_IDWM.SpaceCountriesVisible(OrbitalLocation, 0)
+                Return ITU_IDWM.SpaceCountriesVisible(DegToRad(OrbitalLocation), 0)
             Finally
                 ITU_IDWM.UnLock()
             End Try
@@ -631,7 +631,7 @@ Namespace ServiceArea_SpaceStation
             Return ""
         End Function
 
-        Public Overrides Function ToString() As String
+        Public Overrides Function ToString() As String Implements interfaceSpaceStationSA.ToString
             Return "Simple Service Area Data"
         End Function
 
