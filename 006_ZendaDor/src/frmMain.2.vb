@@ -99,10 +99,10 @@ Partial Public Class frmMain
 
     Private Sub UpdateButtons()
 
-        toolFileSave.Enabled = (dockPanel.ActiveContent IsNot Nothing)
-        toolFileRename.Enabled = (dockPanel.ActiveContent IsNot Nothing)
+        toolFileSave.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
+        toolFileRename.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
         ' Layout can only be saved for frmDock content, not for other docked content.
-        toolFileSaveLayout.Enabled = (dockPanel.ActiveContent IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveContent Is frmDock)
+        toolFileSaveLayout.Enabled = (dockPanel.ActiveDocument IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocument Is frmDock)
 
         'Enable only if required modules are available
         SetEnableToolItem(toolBeamPlotter, MODULE_BEAMV)
@@ -318,10 +318,10 @@ Partial Public Class frmMain
                 ' Modifiers must be exactly Control, so Ctrl+Shift+W does nothing. With no active
                 ' MDI child, the main window closes.
                 If e.Modifiers = Keys.Control Then
-                    If ActiveMdiChild Is Nothing Then
+                    If dockPanel.ActiveDocument Is Nothing Then
                         Me.Close()
                     Else
-                        ActiveMdiChild.Close()
+                        CType(dockPanel.ActiveDocument, Form).Close()
                     End If
                 End If
             ' Escape is matched here so that it takes no action.
@@ -465,7 +465,7 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.WaitCursor
 
         'Load Form Size and Position from previous run.
-        Dim OK As Boolean = APP_SETTINGS.LoadFormSettings(Me, Me.Name, False)
+        APP_SETTINGS.LoadFormSettings(Me, Me.Name, False)
         Application.DoEvents()
 
         ' Refresh so Exists is not a value cached before Load could have restored or deleted the
@@ -500,7 +500,7 @@ Partial Public Class frmMain
         'Licence
         InitializeLicenceData(Me)
         ' The licence data must be initialised before the licence update on the active form.
-        UpdateSelectedForm(dockPanel.ActiveContent)
+        UpdateSelectedForm(dockPanel.ActiveDocument)
 
         Me.Cursor = Cursors.Default
         ' Cleared only after start-up, so dockPanel_ActiveDocumentChanged ignores earlier changes
@@ -520,7 +520,7 @@ Partial Public Class frmMain
         If Not e.Cancel Then
 
             'Save Form Size and Position
-            Dim OK As Boolean = APP_SETTINGS.SaveFormSettings(Me, Me.Name, False, False)
+            APP_SETTINGS.SaveFormSettings(Me, Me.Name, False, False)
             ' The window is hidden while the data is written. It is shown again if the close is
             ' cancelled.
             Me.Hide()
@@ -596,9 +596,9 @@ Partial Public Class frmMain
 
     Private Sub mnuFile_DropDownOpening(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFile.DropDownOpening
 
-        mnuFileSave.Enabled = (dockPanel.ActiveContent IsNot Nothing)
-        mnuFileRename.Enabled = (dockPanel.ActiveContent IsNot Nothing)
-        mnuFileSaveLayout.Enabled = (dockPanel.ActiveContent IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveContent Is frmDock)
+        mnuFileSave.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
+        mnuFileRename.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
+        mnuFileSaveLayout.Enabled = (dockPanel.ActiveDocument IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocument Is frmDock)
         ' Reopen is enabled only when the most recently closed tab is still held.
         mnuFileReOpen.Enabled = (frmDock.lastClosedTab.Peek IsNot Nothing)
 

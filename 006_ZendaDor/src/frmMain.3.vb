@@ -9,7 +9,7 @@ Partial Public Class frmMain
 
 #Region " FILES "
     Private Sub mnuFile_Click(sender As System.Object, e As System.EventArgs) Handles mnuFileSave.Click, _
-        mnuFileReOpen.Click, _
+        mnuFileReOpen.Click, mnuFileRename.Click, _
         mnuFileExit.Click, _
         mnuFileLoad.Click, _
         mnuFileSaveLayout.Click
@@ -20,7 +20,7 @@ Partial Public Class frmMain
             Select Case CType(sender, ToolStripMenuItem).Name
 
                 Case mnuFileSave.Name
-                    frmDock.SaveTab(dockPanel.ActiveContent)
+                    frmDock.SaveTab(dockPanel.ActiveDocument)
 
                 Case mnuFileReOpen.Name
                     ' Peek is checked before Pop so nothing is popped when there is no entry to
@@ -39,10 +39,10 @@ Partial Public Class frmMain
                     End If
 
                 Case mnuFileRename.Name
-                    frmDock.RenameTab(DirectCast(dockPanel.ActiveContent, frmDock))
+                    frmDock.RenameTab(DirectCast(dockPanel.ActiveDocument, frmDock))
 
                 Case mnuFileSaveLayout.Name
-                    frmDock.SaveLayout(DirectCast(dockPanel.ActiveContent, frmDock))
+                    frmDock.SaveLayout(DirectCast(dockPanel.ActiveDocument, frmDock))
 
                 Case mnuFileLoad.Name
                     Call frmDock.LoadTab(dockPanel, Me)
@@ -347,7 +347,7 @@ Partial Public Class frmMain
                     End If
 
                 Case mnuBrowseSNLB.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.SNLPartB
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "SNL Part-B"
                     ' The SNL, UCS and Space-Track windows all browse the shared Main.DB_* objects
@@ -356,42 +356,42 @@ Partial Public Class frmMain
                     Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(db.ToDataSourceItem, Nothing))
 
                 Case mnuBrowseSNLC.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.SNLPartC
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "SNL Part-C"
                     db = Main.DB_SNLC
                     Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(db.ToDataSourceItem, Nothing))
 
                 Case mnuBrowseSNLBIU.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.SNLBringingIntoUse
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "SNL Bringing Into Use"
                     db = Main.DB_SNL_BIU
                     Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(db.ToDataSourceItem, Nothing))
 
                 Case mnuBrowseSNLSUS.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.SNLSuspension
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "SNL Suspension"
                     db = Main.DB_SNL_SUS
                     Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(db.ToDataSourceItem, Nothing))
 
                 Case mnuBrowseSNLRes40.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.SNLRes40
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "SNL Resolution 40"
                     db = Main.DB_SNL_Res40
                     Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(db.ToDataSourceItem, Nothing))
 
                 Case mnuBrowseUCS.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.UCS
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "UCS Satellite Database"
                     db = Main.DB_UCS
                     Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(db.ToDataSourceItem, Nothing))
 
                 Case mnuBrowseSpaceTrack.Name
-                    Dim db As Database.AccessDatabase
+                    Dim db As Database.SpaceTrack
                     Dim frmNew As New frmDatabaseBrowser()
                     frmNew.Text = "Space-Track Database"
                     db = Main.DB_SPACETRACK

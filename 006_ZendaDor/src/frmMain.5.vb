@@ -988,7 +988,7 @@ Partial Class frmMain
         DockPaneStripToolWindowGradient1.InactiveTabGradient = TabGradient7
         DockPaneStripSkin1.ToolWindowGradient = DockPaneStripToolWindowGradient1
         DockPanelSkin1.DockPaneStripSkin = DockPaneStripSkin1
-        Me.dockPanel.Skin = DockPanelSkin1
+        Me.dockPanel.Theme = New DockTheme.PlainTheme()
         Me.dockPanel.TabIndex = 5
         '
         'mnuBrowseArt5WRC23

@@ -186,7 +186,9 @@ Public Class frmMessage
         Me.Width = CInt(Math.Min(Math.Max(buttonsTotalWidth, size.Width), max))
         ' This is set after the width so the label wraps to the final panel width before its
         ' height is read.
-        lbl.MaximumSize = New Drawing.Size(splitMain.Panel2.Width - 2 * lbl.Location.X, 0)
+        lbl.MaximumSize = New Drawing.Size(Me.ClientSize.Width - If(splitMain.Panel1Collapsed, 0, splitMain.SplitterDistance + splitMain.SplitterWidth) - 2 * lbl.Location.X, 0)
+        ' Mono's Label does not wrap to MaximumSize when it sizes itself, so it is sized to the wrapped text here.
+        lbl.AutoSize = False : lbl.Size = TextRenderer.MeasureText(lbl.Text, lbl.Font, New Drawing.Size(lbl.MaximumSize.Width, 0), TextFormatFlags.WordBreak)
 
         'resize form height
         Dim newHeight As Integer

@@ -542,7 +542,7 @@ Partial Public Class frmOptions
         Dim lstT As New List(Of ctrlFreqPlot.Transponder)
         For Each band In Options.Options.FreqBands.Bands
             ' Every band is drawn as Uplink_Transmit, with the direction hidden below.
-            Dim objTrans As New ctrlFreqPlot.Transponder(band.Name, band.ToFrequency, ITUAPI.GIMS.Direction.Uplink_Transmit)
+            Dim objTrans As New ctrlFreqPlot.Transponder(band.Name, band.ToFrequency, ITUAPI.GIMS.Direction.Uplink)
             objTrans.blnShowName = True
             objTrans.blnShowDirection = False
             lstT.Add(objTrans)
