@@ -52,7 +52,7 @@ Public Class CalculationTests
         Assert.Equal(2, res.Count)
         Assert.Equal(137000000L, res(0).Freq.Data(0).Min)
         Assert.Equal(137025000L, res(0).Freq.Data(0).Max)
-        Assert.Equal({FilingData.ServiceClassData.typClass.MSS_Land}, res(0).Services)
+        Assert.Equal(FilingData.ServiceClassData.typClass.MSS_Land, Assert.Single(res(0).Services))
         Assert.Equal(137100000L, res(1).Freq.Data(0).Max)
 
         ' Fixed-satellite is on neither; space telemetry (TYPE12) counts for every rule by itself.
