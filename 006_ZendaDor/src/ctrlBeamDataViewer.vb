@@ -727,9 +727,9 @@ Public Class ctrlBeamDataViewer
                                 Dim lstDef As List(Of String) = ent.Split("<"c).ToList
                                 Select Case lstDef(1)
                                     Case "E"
-                                        lstBeam.Add(New bBeamData(lstDef(0), Direction.Emit, 0, False))
+                                        lstBeam.Add(New bBeamData(lstDef(0), Direction.Downlink, 0, False))
                                     Case "R"
-                                        lstBeam.Add(New bBeamData(lstDef(0), Direction.Recv, 0, False))
+                                        lstBeam.Add(New bBeamData(lstDef(0), Direction.Uplink, 0, False))
                                 End Select
                             Next
 

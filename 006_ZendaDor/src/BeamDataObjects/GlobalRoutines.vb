@@ -138,7 +138,7 @@ Public Module GlobalRoutines
 
         Do While objNode IsNot Nothing
             If objNode IsNot Nothing AndAlso objNode.Tag IsNot Nothing AndAlso TypeOf objNode.Tag Is ctrlBeamDataViewer.IBeamDataViewer Then
-                Dim fpos = DirectCast(objNode.Tag, IBeamDataViewer).OrbitalPosition
+                Dim fpos = DirectCast(objNode.Tag, ctrlBeamDataViewer.IBeamDataViewer).OrbitalPosition
                 If fpos.HasValue Then
                     objOrbLoc = fpos.Value
                     Exit Do

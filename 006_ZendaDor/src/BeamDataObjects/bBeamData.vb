@@ -355,7 +355,7 @@ Namespace BeamDataObjects
         Dim objNoticeNode As TreeNode = FindParentByType(objNode, GetType(bNoticeData))
         If objNoticeNode IsNot Nothing Then
             Dim objNotice As bNoticeData = objNoticeNode.Tag
-            Dim objData As DataSourceItem = Nothing
+            Dim objData As OutputTreeObjects.DataSourceItem = Nothing
             If objDataSetNode IsNot Nothing Then
                 objData = CType(objDataSetNode.Tag, bDataSetData).objDataSource
             End If

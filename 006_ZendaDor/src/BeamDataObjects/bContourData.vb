@@ -75,37 +75,24 @@ Partial Public Class bContourData
     <NonSerialized()> Private toolUndo As ToolStripButton
     <NonSerialized()> Private toolRedo As ToolStripButton
     <NonSerialized()> Private toolType As ToolStripDropDownButton
-    <NonSerialized()> Private toolTypeCustom As ToolStripMenuItem
-    <NonSerialized()> Private toolTypeGIMS As ToolStripMenuItem
-    <NonSerialized()> Private toolTypeSimple As ToolStripMenuItem
     <NonSerialized()> Private toolImportToCustom As ToolStripButton
     <NonSerialized()> Private toolExportGXT As ToolStripButton
 
     <NonSerialized()> Private toolCompare As ToolStripDropDownButton
-    <NonSerialized()> Private toolCompareGIMS As ToolStripMenuItem
-    <NonSerialized()> Private toolCompareSimple As ToolStripMenuItem
-    <NonSerialized()> Private toolCompareOther As ToolStripMenuItem
 
     <NonSerialized()> Private toolRemove As ToolStripButton
 
     <NonSerialized()> Private toolCustomLookupGXT As ToolStripButton
 
     <NonSerialized()> Private toolCustomAddBore As ToolStripDropDownButton
-    <NonSerialized()> Private toolCustomAddBoreCapture As ToolStripMenuItem
 
     <NonSerialized()> Private toolCustomAddContour As ToolStripDropDownButton
-    <NonSerialized()> Private toolCustomAddContourITURegion As ToolStripMenuItem
-    <NonSerialized()> Private toolCustomAddContourITURegion1 As ToolStripMenuItem
-    <NonSerialized()> Private toolCustomAddContourITURegion2 As ToolStripMenuItem
-    <NonSerialized()> Private toolCustomAddContourITURegion3 As ToolStripMenuItem
-    <NonSerialized()> Private toolCustomAddContourCapture As ToolStripMenuItem
     <NonSerialized()> Private toolCustomAddContourEllipse As ToolStripButton
     <NonSerialized()> Private toolCustomAddContourFromFile As ToolStripMenuItem
     <NonSerialized()> Private toolCustomImportGXT As ToolStripButton
     <NonSerialized()> Private toolCustomClear As ToolStripButton
     <NonSerialized()> Private toolCustomPaste As ToolStripButton
 
-    <NonSerialized()> Private toolGIMSOpenGIMS As ToolStripButton
 
     <NonSerialized()> Private toolSimpleSettings As ToolStripButton
 
@@ -403,7 +390,7 @@ Partial Public Class bContourData
             If Not Me.Antenna Is Nothing Then
                 Dim p As Drawing.PointF = PointRadToDeg(pt.Value)
                 Try
-                    Dim Gain As Single? = Me.Antenna.Gain(, p, Me.typGain)
+                    Dim Gain As Single? = Me.Antenna.Gain(Nothing, p, Me.typGain)
                     If Gain.HasValue Then
                         Select Case Me.blnCoPolar
                             Case blnCO

@@ -453,7 +453,7 @@ Namespace BeamDataObjects
         Else
             ' The legend gets its own image copy, so disposing the legend does not affect this
             ' image.
-            Return New ctrlBeamPlot.pLegend(color, name, image.Clone)
+            Return New ctrlBeamPlot.pLegend(color, name, CType(image.Clone, Image))
         End If
     End Function
 

@@ -305,7 +305,7 @@ Namespace BeamDataObjects
             Select Case type
                 Case typGSO.GIMS
                     Dim intDirection As ITUAPI.GIMS.Direction = ITUAPI.GIMS.Direction.Downlink
-                    If dGIMS.Direction = ctrlAGGSOViewer.Direction.UP Then intDirection = ITUAPI.GIMS.Direction.Uplink
+                    If dGIMS.Direction = ITUAPI.SHAPEDBEAM.Direction.Uplink Then intDirection = ITUAPI.GIMS.Direction.Uplink
 
                     Dim intPolarisation As ITUAPI.GIMS.Polarisation = ITUAPI.GIMS.Polarisation.Co
                     If blnCoPolar = False Then intPolarisation = ITUAPI.GIMS.Polarisation.Cross
@@ -403,7 +403,7 @@ Namespace BeamDataObjects
                     If Main.SaveFileDialog(strFileName, , "Export to GXT", "GXT File (*.gxt)|*.gxt") Then
 
                         Dim intDirection As ITUAPI.GIMS.Direction = ITUAPI.GIMS.Direction.Downlink
-                        If dGIMS.Direction = ctrlAGGSOViewer.Direction.UP Then intDirection = ITUAPI.GIMS.Direction.Uplink
+                        If dGIMS.Direction = ITUAPI.SHAPEDBEAM.Direction.Uplink Then intDirection = ITUAPI.GIMS.Direction.Uplink
 
                         Dim intPolarisation As ITUAPI.GIMS.Polarisation = ITUAPI.GIMS.Polarisation.Co
                         If blnCoPolar = False Then intPolarisation = ITUAPI.GIMS.Polarisation.Cross
@@ -701,7 +701,7 @@ Namespace BeamDataObjects
         ''' is valid.
         ''' </summary>
         Public Function IsError(ByRef strErrorText As String, ByRef strButtonText As String, ByRef imgButton As System.Drawing.Image) As Boolean Implements ctrlBeamDataViewer.IBeamDataViewer.IsError
-            Dim aggso As interfaceSpaceStationAGGSO = AGGSO()
+            Dim aggso As interfaceSpaceStationAGGSO = Me.AGGSO()
             'Check if GIMS, but GIMS is now corrupted / uninstalled
             If type = typGSO.GIMS AndAlso Main.ITU_GIMS Is Nothing Then
                 strErrorText = "Link to the ITU GIMS software is missing, or not functioning correctly. In order to specify GIMS AG/GSO data you need to ensure this is working correctly."

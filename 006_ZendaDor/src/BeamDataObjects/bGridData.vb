@@ -168,7 +168,7 @@ Namespace BeamDataObjects
         Public Sub Move(ByVal fromSatPos As Single, ByVal toSatPos As Single)
             Longitude -= fromSatPos
             Longitude += toSatPos
-            Longitude = GlobalRoutines.CorrectLongitude(Longitude)
+            Longitude = ZendaDor.Antenna.GlobalRoutines.CorrectLongitude(Longitude)
         End Sub
 
         Public Function ToPointF() As PointF
