@@ -688,7 +688,7 @@ Partial Public Class frmAnalysis_TLE
                 For Each strNORAD As String In hsNORADs
                     ' Result blocks the UI thread until each request finishes, so the requests run
                     ' one after another while the wait cursor shows.
-                    Dim objTLE As TLE = Main.DB_SPACETRACK.RetrieveTLE(strNORAD, New Threading.CancellationTokenSource().Token).Result
+                    Dim objTLE As TLE = Main.DB_SPACETRACK.RetrieveTLE(strNORAD, New Threading.CancellationTokenSource().Token).GetAwaiter().GetResult()
                     ' A missing element set is reported, and the remaining numbers are still
                     ' fetched.
                     If objTLE Is Nothing Then

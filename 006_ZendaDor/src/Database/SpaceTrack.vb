@@ -281,7 +281,7 @@ Namespace Database
                                     Case "RCSVALUE"
                                         Dim intValue As Integer
                                         If Integer.TryParse(strValue, intValue) Then _
-                                            InsertValueIntoRow(intValue, objRow, strName) 'Integer
+                                            InsertValueIntoRow(intValue, objRow, "RCSVAL") 'Integer
                                     Case "RCS_SIZE"
                                         InsertValueIntoRow(strValue, objRow, strName) 'Text
                                     Case "FILE"
@@ -317,7 +317,7 @@ Namespace Database
                 Next
             Else
                 Throw New ErrorHandling.HandledError(HttpError.INCORRECT_DATA_FORMAT_RETURNED_FROM_SITE,
-                                                     "Unable to retrieve Satellite Catalog Information from Space-Track online.")
+                                                     "Unable to retrieve Satellite Catalog Information from Space-Track online.", Nothing)
             End If
 
             ' The loop throws on cancellation, so this check only catches a request that arrives
@@ -507,7 +507,7 @@ Namespace Database
                 Next
             Else
                 Throw New ErrorHandling.HandledError(HttpError.NO_DATA_RETURNED_FROM_SITE,
-                                                     "Unable to retrieve TLE Information from Space-Track online.")
+                                                     "Unable to retrieve TLE Information from Space-Track online.", Nothing)
             End If
 
             If ct.IsCancellationRequested = False Then
@@ -572,7 +572,7 @@ Namespace Database
             Try
                 ' Cancellation and timeouts from GetAsync are not HttpRequestException, so they
                 ' pass through this Catch unchanged.
-                Dim response As HttpResponseMessage = Await client.GetAsync(URL_SATCAT, ct)
+                Dim response As HttpResponseMessage = Await client.GetAsync(SiteUrl(URL_SATCAT), ct)
                 If response.IsSuccessStatusCode Then
                     Dim resultString As String = Await response.Content.ReadAsStringAsync
 
@@ -605,7 +605,7 @@ Namespace Database
 
             objProgress.Report(New UpdateDatabaseProgress(-1, "Retrieving TLE Information from Space-Track online..."))
             Try
-                Dim response As HttpResponseMessage = Await client.GetAsync(URL_TLE, ct)
+                Dim response As HttpResponseMessage = Await client.GetAsync(SiteUrl(URL_TLE), ct)
                 If response.IsSuccessStatusCode Then
 
                     Dim resultString As String = Await response.Content.ReadAsStringAsync
@@ -652,7 +652,7 @@ Namespace Database
             Dim client As HttpClient = Nothing
 
             ' strNorad goes into the URL path as given.
-            Dim strUrl As String = URL_TLE_MOSTRECENT.Replace("<NORAD>", strNorad)
+            Dim strUrl As String = SiteUrl(URL_TLE_MOSTRECENT).Replace("<NORAD>", strNorad)
 
             Try
                 client = Await Login(ct).ConfigureAwait(False)
@@ -701,7 +701,7 @@ Namespace Database
 
             Dim client As HttpClient = Nothing
 
-            Dim strUrl As String = URL_TLE_DATERANGE.Replace("<NORAD>", strNorad)
+            Dim strUrl As String = SiteUrl(URL_TLE_DATERANGE).Replace("<NORAD>", strNorad)
             ' Only the date part is sent, so the time of day in startDate and stopDate has no
             ' effect.
             strUrl = strUrl.Replace("<STARTDATE>", startDate.ToString("yyyy-MM-dd"))
@@ -773,7 +773,7 @@ Namespace Database
             Dim content As New FormUrlEncodedContent(values)
 
             ' The login task is disposed once its response has been awaited and checked.
-            Using response As Task(Of HttpResponseMessage) = client.PostAsync(URL_LOGIN, content, ct)
+            Using response As Task(Of HttpResponseMessage) = client.PostAsync(SiteUrl(URL_LOGIN), content, ct)
 
                 If (Await response.ConfigureAwait(False)).IsSuccessStatusCode Then
                     'Website login okay, continue to retrieve information...
@@ -784,6 +784,15 @@ Namespace Database
 
             End Using
 
+        End Function
+
+        Private Shared Sub InsertValueIntoRow(value As Object, ByRef row As DataRow, colName As String)
+            AccessDatabase.InsertValueIntoRow(value, row, colName)
+        End Sub
+
+        ''' <summary>Points an address of the site at the one set in the options (Browse:SpaceTrackAddress).</summary>
+        Private Shared Function SiteUrl(strUrl As String) As String
+            Return strUrl.Replace("https://www.space-track.org/", Options.Options.SpaceTrackAddress)
         End Function
 
 #End Region

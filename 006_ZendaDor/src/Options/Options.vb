@@ -381,6 +381,30 @@ Public Module Options
             APP_SETTINGS.SaveSetting("Browse:SpaceTrackPassword", value)
         End Set
     End Property
+    Public Property SpaceTrackAddress As String
+        Get
+            Return APP_SETTINGS.LoadSetting(Of String)("Browse:SpaceTrackAddress", "https://www.space-track.org/")
+        End Get
+        Set(ByVal value As String)
+            APP_SETTINGS.SaveSetting("Browse:SpaceTrackAddress", value)
+        End Set
+    End Property
+    Public Property ITUAddress As String
+        Get
+            Return APP_SETTINGS.LoadSetting(Of String)("Browse:ITUAddress", "https://www.itu.int/")
+        End Get
+        Set(ByVal value As String)
+            APP_SETTINGS.SaveSetting("Browse:ITUAddress", value)
+        End Set
+    End Property
+    Public Property UCSAddress As String
+        Get
+            Return APP_SETTINGS.LoadSetting(Of String)("Browse:UCSAddress", "https://www.ucsusa.org/")
+        End Get
+        Set(ByVal value As String)
+            APP_SETTINGS.SaveSetting("Browse:UCSAddress", value)
+        End Set
+    End Property
     Public Property FreqIgnoreGap As Int64
         Get
             Return APP_SETTINGS.LoadSetting(Of Int64)("Report:FreqIgnoreGap", 0)
