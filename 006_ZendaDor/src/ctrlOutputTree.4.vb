@@ -14,6 +14,7 @@ Partial Public Class ctrlOutputTree
     ''' <summary>Sets the OutputDataSource and loads existing search criteria if available. Resets the search criteria/data, if set.</summary>
     Public Sub Initialize(_objDataSource As DataSourceItem)
         objDataSource = _objDataSource
+        UNDO_COLLECTION = New LimitedStack(Of UNDO_ITEM) : REDO_COLLECTION = New LimitedStack(Of UNDO_ITEM)
 
         ' set everything here
         il.Images.Add(GetType(OutputItem).FullName, My.Resources.output) 'itemType.output

@@ -158,7 +158,7 @@ Public Class frmMessage
                 _result = enumButton.Button3
         End Select
 
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
     Private Sub SetFocus(ByVal btn As enumButton)
         Select Case btn
@@ -187,8 +187,8 @@ Public Class frmMessage
         ' This is set after the width so the label wraps to the final panel width before its
         ' height is read.
         lbl.MaximumSize = New Drawing.Size(Me.ClientSize.Width - If(splitMain.Panel1Collapsed, 0, splitMain.SplitterDistance + splitMain.SplitterWidth) - 2 * lbl.Location.X, 0)
-        ' Mono's Label does not wrap to MaximumSize when it sizes itself, so it is sized to the wrapped text here.
-        lbl.AutoSize = False : lbl.Size = TextRenderer.MeasureText(lbl.Text, lbl.Font, New Drawing.Size(lbl.MaximumSize.Width, 0), TextFormatFlags.WordBreak)
+        ' Mono's Label does not wrap to MaximumSize when it sizes itself, so it is sized to the wrapped text here (unanchored, so the height change below keeps it).
+        lbl.AutoSize = False : lbl.Anchor = AnchorStyles.Top Or AnchorStyles.Left : lbl.Size = TextRenderer.MeasureText(lbl.Text, lbl.Font, New Drawing.Size(lbl.MaximumSize.Width, 0), TextFormatFlags.WordBreak)
 
         'resize form height
         Dim newHeight As Integer

@@ -158,6 +158,14 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub OutputTree_OpensOnTheSampleSRS()
+        ' The browser's output tree selects its database node on Initialize, which reads the undo and redo stacks.
+        Using tree As New ctrlOutputTree
+            tree.Initialize(New OutputTreeObjects.DataSourceItem("SRS_sample", SampleSRS(), "SNS7_0"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ValidateSRSDatabase_KnowsGoodFilesAndRefusesOthers()
         Dim strKey As String = ""
         Assert.True(Main.ValidateSRSDatabase(Nothing, Path.Combine(data.Folder, "Samples", "IFIC2900.mdb"), strKey, True))
