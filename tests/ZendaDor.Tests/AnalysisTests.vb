@@ -12,6 +12,12 @@ Public Class AnalysisTests
     Private Shared ReadOnly DataDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")
     Private Shared ReadOnly SampleSRS As String = Path.Combine(DataDir, "Samples", "SRS_sample.mdb")
 
+    Public Sub New()
+        ' The program's default GIMS database, as Startup links it from the program's Data folder.
+        Main.ITU_GIMS = New ITUAPI.GIMS(Path.Combine(DataDir, "grefdb_sample.mdb"))
+        Main.ITU_SHAPEDBEAM = New ITUAPI.SHAPEDBEAM(Path.Combine(DataDir, "grefdb_sample.mdb"))
+    End Sub
+
     Private Shared Function SampleSource() As OutputTreeObjects.DataSourceItem
         If Not Main.SCHEMAS.ContainsKey("SNS7_0") Then Main.SCHEMAS("SNS7_0") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNS7_0.schema.txt")))
         Return New OutputTreeObjects.DataSourceItem("SRS sample", New Database.AccessDatabase(SampleSRS), "SNS7_0")
