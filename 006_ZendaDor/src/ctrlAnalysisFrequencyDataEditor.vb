@@ -106,7 +106,7 @@ Public Class ctrlAnalysisFrequencyDataEditor
         ' 1) Create a Channel List
         Dim lst As New List(Of ctrlFreqPlot.Transponder)
         For Each f As Frequency In Me.Data.Data
-            Dim trans As ctrlFreqPlot.Transponder = New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Beacon)
+            Dim trans As ctrlFreqPlot.Transponder = New ctrlFreqPlot.Transponder("", f, ITUAPI.GIMS.Direction.Downlink)
             trans.blnShowName = False
             trans.blnShowDirection = False
             lst.Add(trans)

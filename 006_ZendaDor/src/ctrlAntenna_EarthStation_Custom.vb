@@ -70,7 +70,7 @@ Public Class ctrlAntenna_EarthStation_Custom
         Dim strList As List(Of String) = Split(New String(obj.ToArray()), vbLf).ToList
         ' Every keystroke rebuilds the whole list from the full text.
         Data.Data.Clear()
-        For Each str In strList
+        For Each str As String In strList
             Dim p As New Antenna_EarthStation.OffAxisGain(0, 0)
             If FromRTFLine(str, p) Then Data.Data.Add(p)
         Next

@@ -4,6 +4,7 @@ Imports System.ComponentModel
 Imports System.IO
 Imports System.Threading
 Imports ITUAPI.API
+Imports ITUAPI
 Imports ITUAPI.GIMS
 Imports WeifenLuo.WinFormsUI.Docking
 

@@ -1,5 +1,5 @@
 Option Explicit On
-Imports ZendaDor.frmFreqPlotter.ctrlFreqPlot
+Imports ZendaDor.ctrlFreqPlot
 Partial Public Class frmFreqPlotter
     Inherits frmDock
 #Region "Menu Commands:Transponder(s)"

@@ -285,7 +285,7 @@ Namespace PFD_Downlink_Limits
 
                     ' Ranges are in Hz. The 11.2 - 11.45 GHz range lies inside 10.7 - 11.95 GHz,
                     ' so a match on either is a match on the wider one.
-                    Dim fApplicable As New Frequencies({New Frequency(10700000000, 11950000000), New Frequency(11200000000, 11450000000)}.ToList)
+                    Dim fApplicable As New Frequencies({New Frequency(10700000000, 11950000000), New Frequency(11200000000, 11450000000)}.ToList, False)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
                         strMessage = ""
@@ -337,7 +337,7 @@ Namespace PFD_Downlink_Limits
 
                 If iGroup.Parent.Parent.NotificationReason = FilingData.NoticeData.typNotificationReason.P Then
 
-                    Dim fApplicable As New Frequencies({New Frequency(10700000000, 11950000000), New Frequency(11200000000, 11450000000)}.ToList)
+                    Dim fApplicable As New Frequencies({New Frequency(10700000000, 11950000000), New Frequency(11200000000, 11450000000)}.ToList, False)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
                         strMessage = ""

@@ -168,7 +168,7 @@ Namespace PFD_Downlink_Limits
                     If iGroup.Parent.Parent IsNot Nothing Then
                         ' Any notice type other than Satellite ends the check here, before the
                         ' band and the service are tested.
-                        If iGroup.Parent.Parent.NoticeType = NoticeTypeEnum.Satellite Then
+                        If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.Geo OrElse iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo Then
                             Dim InterfererFreqRange As New Frequency(37000000000, 38000000000)
                             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                                 If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SpaceResearch) Then
@@ -246,7 +246,7 @@ Namespace PFD_Downlink_Limits
                     If iGroup.Parent.Parent IsNot Nothing Then
                         ' As in Case 27, only a Satellite notice type goes on to the band and
                         ' service tests.
-                        If iGroup.Parent.Parent.NoticeType = NoticeTypeEnum.Satellite Then
+                        If iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.Geo OrElse iGroup.Parent.Parent.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo Then
                             Dim InterfererFreqRange As New Frequency(37500000000, 40000000000)
                             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                                 Dim ApplicableInterfererServices As New List(Of FilingData.ServiceClassData.typClass)

@@ -285,7 +285,7 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             ' One Frequencies set holds all four bands in hertz, so a single IsOverlap call tests
             ' them together.
-            Dim nFreq As New Frequencies(New List(Of Frequency) From {New Frequency(1670000000, 1690000000), New Frequency(1700000000, 1710000000), New Frequency(2025000000, 2110000000), New Frequency(2200000000, 2300000000)})
+            Dim nFreq As New Frequencies(New List(Of Frequency) From {New Frequency(1670000000, 1690000000), New Frequency(1700000000, 1710000000), New Frequency(2025000000, 2110000000), New Frequency(2200000000, 2300000000)}, False)
             If iGroup.Freq.IsOverlap(nFreq) Then
                 If iGroup.ServiceClasses.Contains(typClass.ESS) OrElse iGroup.ServiceClasses.Contains(typClass.SR) _
                     OrElse iGroup.ServiceClasses.Contains(typClass.ROS) OrElse iGroup.ServiceClasses.Contains(typClass.Metereological) Then

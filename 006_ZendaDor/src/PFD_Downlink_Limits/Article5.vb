@@ -501,7 +501,7 @@ Namespace PFD_Downlink_Limits
                     ' covered by Article5_558ALimit, with the same -147 threshold.
                     Dim fApplicable As New Frequencies({New Frequency(54250000000, 56900000000), _
                                                         New Frequency(57000000000, 58200000000), _
-                                                        New Frequency(59000000000, 59300000000)}.ToList)
+                                                        New Frequency(59000000000, 59300000000)}.ToList, False)
 
                     If iGroup.Freq.IsOverlap(fApplicable) Then
 

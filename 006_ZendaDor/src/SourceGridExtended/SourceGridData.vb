@@ -1,3 +1,4 @@
+Imports SourceGrid.Cells.Views
 Namespace SourceGridExtended
     ''' <summary>
     ''' Permette di serializzare e di copiare griglie sourcegrid
