@@ -4,23 +4,14 @@
 ''' ValidateSRSDatabase.
 ''' </summary>
 Public Class frmDatabaseTemplates
+    Inherits frmTemplatesBase(Of Reports.DatabaseTemplate)
 
-    Public ReadOnly Property Data As List(Of Reports.DatabaseTemplate)
-        Get
-            Dim objData As New List(Of Reports.DatabaseTemplate)
-            For Each lvItem As ListViewItem In lv.Items
-                If TypeOf lvItem.Tag Is Reports.DatabaseTemplate Then objData.Add(CType(lvItem.Tag, Reports.DatabaseTemplate))
-            Next
-            Return objData
-        End Get
-    End Property
-
-    Public ReadOnly Property SelectedItem As Reports.DatabaseTemplate
-        Get
-            If lv.SelectedItems.Count = 1 AndAlso TypeOf lv.SelectedItems(0).Tag Is Reports.DatabaseTemplate Then Return CType(lv.SelectedItems(0).Tag, Reports.DatabaseTemplate)
-            Return Nothing
-        End Get
-    End Property
+    Public Sub New()
+        Name = "frmDatabaseTemplates"
+        Text = "Database Templates"
+        groupTemplate.Text = "Database Templates"
+        colPath.Text = "Path"
+    End Sub
 
     Public Sub Initialize(objTemplates As List(Of Reports.DatabaseTemplate), selectedTemplateKey As String)
         Me.Icon = My.Resources.report_icon
@@ -38,12 +29,6 @@ Public Class frmDatabaseTemplates
         lvItem.Tag = obj
     End Sub
 
-    Private Sub UpdateButtons()
-        toolRemove.Enabled = (lv.SelectedItems.Count = 1)
-        toolEdit.Enabled = (lv.SelectedItems.Count = 1)
-        toolRename.Enabled = (lv.SelectedItems.Count = 1)
-    End Sub
-
     ''' <summary>Asks for the database file; Nothing when cancelled or not an SRS database.</summary>
     Private Function ChooseDatabase(ByVal strPath As String) As Reports.DatabaseTemplate
         If Not OpenFileDialog(strPath, Nothing, "Database Template", "Access Database File (*.mdb)|*.mdb") Then Return Nothing
@@ -52,19 +37,7 @@ Public Class frmDatabaseTemplates
         Return New Reports.DatabaseTemplate(IO.Path.GetFileNameWithoutExtension(strPath), strSchemaKey, strPath, Nothing)
     End Function
 
-    Private Sub frm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        APP_SETTINGS.LoadFormSettings(Me, Me.Name, False)
-    End Sub
-
-    Private Sub frm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        APP_SETTINGS.SaveFormSettings(Me, Me.Name, False, False)
-    End Sub
-
-    Private Sub lv_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lv.SelectedIndexChanged
-        UpdateButtons()
-    End Sub
-
-    Private Sub toolData_Click(sender As Object, e As EventArgs) Handles toolRemove.Click, toolRename.Click, toolEdit.Click, toolAdd.Click
+    Private Sub toolData_Click(sender As Object, e As EventArgs) Handles toolEdit.Click, toolAdd.Click
         Dim lvItem As ListViewItem = If(lv.SelectedItems.Count = 1, lv.SelectedItems(0), Nothing)
         If sender Is toolAdd Then
             Dim obj As Reports.DatabaseTemplate = ChooseDatabase("")
@@ -82,10 +55,6 @@ Public Class frmDatabaseTemplates
                 obj.objCriteria = oldObj.objCriteria
                 UpdateItem(lvItem, obj)
             End If
-        ElseIf sender Is toolRename AndAlso lvItem IsNot Nothing Then
-            lvItem.BeginEdit()
-        ElseIf sender Is toolRemove AndAlso lvItem IsNot Nothing Then
-            lvItem.Remove()
         End If
     End Sub
 

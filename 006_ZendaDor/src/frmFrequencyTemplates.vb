@@ -5,23 +5,14 @@
 ''' (uplink), separated by the culture's list separator.
 ''' </summary>
 Public Class frmFrequencyTemplates
+    Inherits frmTemplatesBase(Of Reports.FrequencyTemplate)
 
-    Public ReadOnly Property Data As List(Of Reports.FrequencyTemplate)
-        Get
-            Dim objData As New List(Of Reports.FrequencyTemplate)
-            For Each lvItem As ListViewItem In lv.Items
-                If TypeOf lvItem.Tag Is Reports.FrequencyTemplate Then objData.Add(CType(lvItem.Tag, Reports.FrequencyTemplate))
-            Next
-            Return objData
-        End Get
-    End Property
-
-    Public ReadOnly Property SelectedItem As Reports.FrequencyTemplate
-        Get
-            If lv.SelectedItems.Count = 1 AndAlso TypeOf lv.SelectedItems(0).Tag Is Reports.FrequencyTemplate Then Return CType(lv.SelectedItems(0).Tag, Reports.FrequencyTemplate)
-            Return Nothing
-        End Get
-    End Property
+    Public Sub New()
+        Name = "frmFrequencyTemplates"
+        Text = "Frequency Templates"
+        groupTemplate.Text = "Frequency Templates"
+        colPath.Text = "Frequencies"
+    End Sub
 
     Public Sub Initialize(objTemplates As List(Of Reports.FrequencyTemplate), selectedTemplateKey As String)
         Me.Icon = My.Resources.report_icon
@@ -37,12 +28,6 @@ Public Class frmFrequencyTemplates
         lvItem.Text = obj.Name
         lvItem.SubItems(1).Text = String.Join(", ", obj.Data.Select(Function(t) t.Item2.ToString & " " & t.Item1.ToString).ToArray)
         lvItem.Tag = obj
-    End Sub
-
-    Private Sub UpdateButtons()
-        toolRemove.Enabled = (lv.SelectedItems.Count = 1)
-        toolEdit.Enabled = (lv.SelectedItems.Count = 1)
-        toolRename.Enabled = (lv.SelectedItems.Count = 1)
     End Sub
 
     ''' <summary>
@@ -88,19 +73,7 @@ Public Class frmFrequencyTemplates
         Return strLines
     End Function
 
-    Private Sub frm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        APP_SETTINGS.LoadFormSettings(Me, Me.Name, False)
-    End Sub
-
-    Private Sub frm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        APP_SETTINGS.SaveFormSettings(Me, Me.Name, False, False)
-    End Sub
-
-    Private Sub lv_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lv.SelectedIndexChanged
-        UpdateButtons()
-    End Sub
-
-    Private Sub toolData_Click(sender As Object, e As EventArgs) Handles toolRemove.Click, toolRename.Click, toolEdit.Click, toolAdd.Click
+    Private Sub toolData_Click(sender As Object, e As EventArgs) Handles toolEdit.Click, toolAdd.Click
         Dim lvItem As ListViewItem = If(lv.SelectedItems.Count = 1, lv.SelectedItems(0), Nothing)
         If sender Is toolAdd OrElse (sender Is toolEdit AndAlso lvItem IsNot Nothing) Then
             Using frm As New frmFrequencyTemplate
@@ -117,10 +90,6 @@ Public Class frmFrequencyTemplates
                     End If
                 End If
             End Using
-        ElseIf sender Is toolRename AndAlso lvItem IsNot Nothing Then
-            lvItem.BeginEdit()
-        ElseIf sender Is toolRemove AndAlso lvItem IsNot Nothing Then
-            lvItem.Remove()
         End If
     End Sub
 

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class frmDatabaseTemplates
+Partial Class frmTemplatesBase(Of T As Class)
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -83,7 +83,7 @@ Partial Class frmDatabaseTemplates
         groupTemplate.Size = New Size(741, 286)
         groupTemplate.TabIndex = 40
         groupTemplate.TabStop = False
-        groupTemplate.Text = "Database Templates"
+        groupTemplate.Text = "Templates"
         ' 
         ' lv
         ' 
@@ -162,7 +162,7 @@ Partial Class frmDatabaseTemplates
         toolRemove.Size = New Size(23, 22)
         toolRemove.Text = "Remove"
         ' 
-        ' frmDatabaseTemplates
+        ' frmTemplatesBase
         ' 
         AutoScaleDimensions = New SizeF(96F, 96F)
         AutoScaleMode = AutoScaleMode.Dpi
@@ -173,9 +173,9 @@ Partial Class frmDatabaseTemplates
         KeyPreview = True
         MaximizeBox = False
         MinimizeBox = False
-        Name = "frmDatabaseTemplates"
+        Name = "frmTemplatesBase"
         StartPosition = FormStartPosition.CenterParent
-        Text = "Database Templates"
+        Text = "Templates"
         pnlBottom.ResumeLayout(False)
         groupTemplate.ResumeLayout(False)
         groupTemplate.PerformLayout()
