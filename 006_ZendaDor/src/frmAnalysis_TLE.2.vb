@@ -177,6 +177,7 @@ Partial Public Class frmAnalysis_TLE
     Private Sub Initialize_Chart()
         splitHistoric.Panel2.Controls.Add(ctrlChart)
         ctrlChart.Dock = DockStyle.Fill
+        ctrlChart.BringToFront()
         ctrlChart.Palette = DataVisualization.Charting.ChartColorPalette.EarthTones
 
         'Chart Area setup
