@@ -30,6 +30,7 @@ Public MustInherit Class frmAnalysisBase
 
     Public Sub New()
         InitializeComponent()
+        Text = DataName & " Analysis"
         ctrlResults = CreateResults()
         ctrlResults.Dock = DockStyle.Fill
         splitMain.Panel2.Controls.Add(ctrlResults)

@@ -8,6 +8,10 @@ Imports ZendaDor.Coordination
 Public Class frmAppendix30B_A4_Aggregate
     Inherits frmCalculationBase
 
+    Public Sub New()
+        Text = "AP30B A4 Calculation (Aggregate)"
+    End Sub
+
     <Serializable()> Public Class gInputData
         <Category("Downlink"), DisplayName("C/N (dB)")> Public Property DownlinkCN As Single?
         <Category("Downlink"), DisplayName("C/I (dB)")> Public Property DownlinkCI As Single?

@@ -8,6 +8,10 @@ Imports ZendaDor.Coordination.Appendix8
 Public Class frmAppendix8_Overall_CaseI
     Inherits frmCalculationBase
 
+    Public Sub New()
+        Text = "AP8 Calculation (Overall Case I)"
+    End Sub
+
     <Serializable()> Public Class gInputData
         <Category("Input"), DisplayName("Downlink ΔT (K)")> Public Property DownlinkDeltaT As Double?
         <Category("Input"), DisplayName("Uplink ΔT (K)")> Public Property UplinkDeltaT As Double?

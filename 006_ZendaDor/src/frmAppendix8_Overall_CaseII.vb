@@ -8,6 +8,10 @@ Imports ZendaDor.Coordination.Appendix8
 Public Class frmAppendix8_Overall_CaseII
     Inherits frmCalculationBase
 
+    Public Sub New()
+        Text = "AP8 Calculation (Overall Case II)"
+    End Sub
+
     <Serializable()> Public Class gInputData
         <Category("Input"), DisplayName("ΔT (K)")> Public Property DeltaT As Double?
         <Category("NGMA"), DisplayName("Noise Temperature Low (K)")> Public Property NoiseTemperatureLow As Integer? = 100

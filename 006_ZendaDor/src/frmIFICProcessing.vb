@@ -116,17 +116,17 @@ Partial Public Class frmIFICProcessing
     ''' Assigning a new object detaches the handlers from the old one, and assigning Nothing leaves
     ''' none attached.
     ''' </summary>
-    Dim WithEvents api_res As Coordination.API_ResolutionOfDifficulties
-    Dim WithEvents art23_13B As Coordination.Article23_13B
-    Dim WithEvents ap5 As Coordination.Appendix5
-    Dim WithEvents ap30_a1 As Coordination.Appendix30_Annex1
-    Dim WithEvents ap30_a4 As Coordination.Appendix30_Annex4
-    Dim WithEvents ap30a_a1 As Coordination.Appendix30A_Annex1
-    Dim WithEvents ap30a_a4 As Coordination.Appendix30A_Annex4
-    Dim WithEvents ap30b_a4 As Coordination.Appendix30B_Annex4
-    Dim WithEvents ap30b_66 As Coordination.Appendix30B_6_6
-    Dim WithEvents art11_28_1 As Coordination.Article11_28_1
-    Dim WithEvents art9_52_1 As Coordination.Article9_52_1
+    Dim WithEvents api_res As New Coordination.API_ResolutionOfDifficulties
+    Dim WithEvents art23_13B As New Coordination.Article23_13B
+    Dim WithEvents ap5 As New Coordination.Appendix5
+    Dim WithEvents ap30_a1 As New Coordination.Appendix30_Annex1
+    Dim WithEvents ap30_a4 As New Coordination.Appendix30_Annex4
+    Dim WithEvents ap30a_a1 As New Coordination.Appendix30A_Annex1
+    Dim WithEvents ap30a_a4 As New Coordination.Appendix30A_Annex4
+    Dim WithEvents ap30b_a4 As New Coordination.Appendix30B_Annex4
+    Dim WithEvents ap30b_66 As New Coordination.Appendix30B_6_6
+    Dim WithEvents art11_28_1 As New Coordination.Article11_28_1
+    Dim WithEvents art9_52_1 As New Coordination.Article9_52_1
 
     ''' <summary>
     ''' Option keys form a dotted hierarchy. A sub-option starts with its group key and a dot, for

@@ -21,6 +21,7 @@ Public Class frmIFICProcessingSetup
     ''' </summary>
     Public ReadOnly Property Data As IFICSetupData
         Get
+            If Not IsHandleCreated Then Return _Data ' Mono drops a closed dialog's handles and its tree selection with them
             _Data = New IFICSetupData
             With _Data
                 .IFICData = cmbIFIC.SelectedItem
@@ -595,6 +596,7 @@ Public Class frmIFICProcessingSetup
     ''' removing a template only reaches disk here.
     ''' </summary>
     Private Sub frm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If DialogResult = DialogResult.OK Then _Data = Data
         If cmbIFIC.SelectedItem IsNot Nothing AndAlso TypeOf cmbIFIC.SelectedItem Is IFICInformation Then
             APP_SETTINGS.SaveSetting(Me.Name & ":IFICNumber", DirectCast(cmbIFIC.SelectedItem, IFICInformation).Number, False)
         Else

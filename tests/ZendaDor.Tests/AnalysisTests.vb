@@ -131,4 +131,19 @@ Public Class AnalysisTests
         Assert.Contains("2 network(s).", strText)
         File.Delete(strFile)
     End Sub
+
+    Private Class Shown
+        <ComponentModel.Browsable(True), ComponentModel.ReadOnly(False)> Public Property Field As String
+    End Class
+
+    ''' <summary>The analysis editors hide and lock fields by type through these two routines (Mono names the attributes' fields differently).</summary>
+    <Fact>
+    Public Sub NoticeEditorFields_HideAndLockThroughTheirAttributes()
+        Dim obj As New Shown
+        Coordination.Data.CommonRoutines.PropertyBrowsable(obj, "Field", False)
+        Coordination.Data.CommonRoutines.PropertyReadOnly(obj, "Field", True)
+        Dim pd As ComponentModel.PropertyDescriptor = ComponentModel.TypeDescriptor.GetProperties(obj)("Field")
+        Assert.False(pd.IsBrowsable)
+        Assert.True(pd.IsReadOnly)
+    End Sub
 End Class

@@ -248,12 +248,12 @@ Partial Public Class Data
             Dim attrib As System.ComponentModel.ReadOnlyAttribute = CType(System.ComponentModel.TypeDescriptor.GetProperties(owner.GetType())(strProperty).Attributes(GetType(System.ComponentModel.ReadOnlyAttribute)), System.ComponentModel.ReadOnlyAttribute)
             ' Writes the framework's private field by name. GetField returns Nothing if that field
             ' is absent, and SetValue then throws.
-            attrib.GetType.GetField("isReadOnly", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).SetValue(attrib, blnReadOnly)
+            Dim fld As System.Reflection.FieldInfo = If(attrib.GetType.GetField("isReadOnly", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic), attrib.GetType.GetField("<IsReadOnly>k__BackingField", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)) : fld.SetValue(attrib, blnReadOnly)
         End Sub
 
         Public Shared Sub PropertyBrowsable(ByVal owner As Object, ByVal strProperty As String, ByVal blnBrowsable As Boolean)
             Dim attrib As System.ComponentModel.BrowsableAttribute = CType(System.ComponentModel.TypeDescriptor.GetProperties(owner.GetType())(strProperty).Attributes(GetType(System.ComponentModel.BrowsableAttribute)), System.ComponentModel.BrowsableAttribute)
-            attrib.GetType.GetField("browsable", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).SetValue(attrib, blnBrowsable)
+            Dim fld As System.Reflection.FieldInfo = If(attrib.GetType.GetField("browsable", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic), attrib.GetType.GetField("<Browsable>k__BackingField", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)) : fld.SetValue(attrib, blnBrowsable)
         End Sub
 
         ''' <summary>
