@@ -81,6 +81,10 @@ Public Class AnalysisTests
 
     <Fact>
     Public Sub AnalysisForm_TakesFilingsOnlyBehindItsLicence_AndKeepsThemWithTheTab()
+        ' The APL, world map and antenna types as Initialisation links them: the sample pair's beams are ellipses.
+        Main.ITU_APL = New ITUAPI.APL()
+        Main.ITU_IDWM = New ITUAPI.IDWM()
+        Main.ITU_REFDB_ANT_TYPE = New Database.AccessDatabase.LookupTable("ant_type", New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")))
         Dim frm As New frmAnalysis_CI
         frm.Initialize(New frmAnalysis_CI.InitObject)
         frm.AddVictimData("All", SampleSource(), Nothing)
@@ -93,11 +97,13 @@ Public Class AnalysisTests
                                                                           Dim rows As List(Of ctrlAnalysisResults.Row) = frm.Calculate()
                                                                           Dim obj = CType(frm.SaveData, frmAnalysis_CI.InitObject)
                                                                           Assert.Equal(rows.Count, obj.objResults.Rows.Count)
+                                                                          ' SAMPLESAT-16E's downlink into SAMPLESAT-13E's earth stations, 3 degrees apart.
+                                                                          Assert.Contains(rows, Function(r) r.Victim.Contains("SAMPLESAT-13E") AndAlso r.Interferer.Contains("SAMPLESAT-16E") AndAlso r.Value.HasValue)
                                                                           Return obj
                                                                       End Function)
-        ' The five sample filings on each side, through a save to file and back as the tab does.
-        Assert.Equal(5, saved.vData.Nodes.Count)
-        Assert.Equal(5, saved.iData.Nodes.Count)
+        ' The six sample filings on each side, through a save to file and back as the tab does.
+        Assert.Equal(6, saved.vData.Nodes.Count)
+        Assert.Equal(6, saved.iData.Nodes.Count)
         Dim reloaded As frmAnalysis_CI.InitObject
         Using ms As New MemoryStream
             Dim bf As New BinaryFormatter
@@ -105,7 +111,7 @@ Public Class AnalysisTests
             ms.Position = 0
             reloaded = CType(bf.Deserialize(ms), frmAnalysis_CI.InitObject)
         End Using
-        Assert.Equal(5, reloaded.vData.Nodes.Count)
+        Assert.Equal(6, reloaded.vData.Nodes.Count)
         Assert.Equal(saved.objResults.Rows.Count, reloaded.objResults.Rows.Count)
     End Sub
 

@@ -73,7 +73,7 @@ Public Class DatabaseTests
 
         ' An empty value searches for Is Null; OR widens the result.
         objAnd.Type = SQLLogical.typLogical.typOR
-        Assert.Equal(5, AccessDatabase.PerformQuery(objSearch.ToSQL(Main.SCHEMAS("SNS7_0")), SampleSRS()).Rows.Count)
+        Assert.Equal(6, AccessDatabase.PerformQuery(objSearch.ToSQL(Main.SCHEMAS("SNS7_0")), SampleSRS()).Rows.Count)
         objSearch.Criteria = New SQLCriteria(New SQLExpression("Long", "[geo].[long_nom]", typExpression.typNumeric), SQLCriteria.typCompOperator.equals, New SQLValue(Nothing, typExpression.typNumeric))
         Assert.Equal(0, AccessDatabase.PerformQuery(objSearch.ToSQL(Main.SCHEMAS("SNS7_0")), SampleSRS()).Rows.Count)
 
@@ -203,7 +203,7 @@ Public Class DatabaseTests
 
         Dim strKey As String = ""
         Assert.True(Main.ValidateSRSDatabase(Nothing, strPart1, strKey, True))
-        Assert.Equal(6, db1.PerformQuery("SELECT * FROM freq").Rows.Count)
+        Assert.Equal(8, db1.PerformQuery("SELECT * FROM freq").Rows.Count)
     End Sub
 
 End Class
