@@ -90,7 +90,7 @@ Partial Public Class frmMain
 
         While objContent IsNot Nothing
             If UpdateLicence(objContent) Then Exit While
-            objContent = dockPanel.ActiveDocument
+            objContent = dockPanel.ActiveDocumentPane?.ActiveContent
         End While
 
         UpdateButtons()
@@ -99,10 +99,10 @@ Partial Public Class frmMain
 
     Private Sub UpdateButtons()
 
-        toolFileSave.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
-        toolFileRename.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
+        toolFileSave.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
+        toolFileRename.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
         ' Layout can only be saved for frmDock content, not for other docked content.
-        toolFileSaveLayout.Enabled = (dockPanel.ActiveDocument IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocument Is frmDock)
+        toolFileSaveLayout.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocumentPane?.ActiveContent Is frmDock)
 
         'Enable only if required modules are available
         SetEnableToolItem(toolBeamPlotter, MODULE_BEAMV)
@@ -318,24 +318,24 @@ Partial Public Class frmMain
                 ' Modifiers must be exactly Control, so Ctrl+Shift+W does nothing. With no active
                 ' MDI child, the main window closes.
                 If e.Modifiers = Keys.Control Then
-                    If dockPanel.ActiveDocument Is Nothing Then
+                    If dockPanel.ActiveDocumentPane?.ActiveContent Is Nothing Then
                         Me.Close()
                     Else
-                        CType(dockPanel.ActiveDocument, Form).Close()
+                        CType(dockPanel.ActiveDocumentPane?.ActiveContent, Form).Close()
                     End If
                 End If
             ' Escape is matched here so that it takes no action.
             Case Keys.Escape
             Case Keys.F1
-                If dockPanel.ActiveDocument IsNot Nothing AndAlso TypeOf dockPanel.ActiveDocument Is frmDock Then
+                If dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing AndAlso TypeOf dockPanel.ActiveDocumentPane?.ActiveContent Is frmDock Then
                     ' Matching is on the exact runtime type, so a subclass of any listed form
                     ' falls to Case Else.
-                    Select Case CType(dockPanel.ActiveDocument, Object).GetType
+                    Select Case CType(dockPanel.ActiveDocumentPane?.ActiveContent, Object).GetType
                         Case GetType(frmBeamPlotter)
                             OpenHelp(Me, "BeamViewer")
                         Case GetType(frmDatabaseBrowser)
                             ' Schema keys not listed here open no help topic.
-                            Select Case CType(dockPanel.ActiveDocument, frmDatabaseBrowser).CurrentSchemaKey
+                            Select Case CType(dockPanel.ActiveDocumentPane?.ActiveContent, frmDatabaseBrowser).CurrentSchemaKey
                                 Case "SNS5_2", "SNS6_0", "SNS6_1", "SNS7_0", "SNS8_0", "SNS9_0", "SNS9_1", "SNS10_0"
                                     OpenHelp(Me, "SNSDatabaseBrowsing")
                                 Case "SNL_B", "SNL_C", "SNL_BIU", "SNL_SUS", "SNL_RES40"
@@ -500,7 +500,7 @@ Partial Public Class frmMain
         'Licence
         InitializeLicenceData(Me)
         ' The licence data must be initialised before the licence update on the active form.
-        UpdateSelectedForm(dockPanel.ActiveDocument)
+        UpdateSelectedForm(dockPanel.ActiveDocumentPane?.ActiveContent)
 
         Me.Cursor = Cursors.Default
         ' Cleared only after start-up, so dockPanel_ActiveDocumentChanged ignores earlier changes
@@ -582,7 +582,7 @@ Partial Public Class frmMain
         If blnInitializing Then Exit Sub
 
         Dim objPanel As DockPanel = CType(sender, DockPanel)
-        UpdateSelectedForm(objPanel.ActiveDocument)
+        UpdateSelectedForm(objPanel.ActiveDocumentPane?.ActiveContent)
 
     End Sub
 
@@ -596,9 +596,9 @@ Partial Public Class frmMain
 
     Private Sub mnuFile_DropDownOpening(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFile.DropDownOpening
 
-        mnuFileSave.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
-        mnuFileRename.Enabled = (dockPanel.ActiveDocument IsNot Nothing)
-        mnuFileSaveLayout.Enabled = (dockPanel.ActiveDocument IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocument Is frmDock)
+        mnuFileSave.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
+        mnuFileRename.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
+        mnuFileSaveLayout.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocumentPane?.ActiveContent Is frmDock)
         ' Reopen is enabled only when the most recently closed tab is still held.
         mnuFileReOpen.Enabled = (frmDock.lastClosedTab.Peek IsNot Nothing)
 
