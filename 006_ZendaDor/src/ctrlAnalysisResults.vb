@@ -13,6 +13,8 @@ Public Class ctrlAnalysisResults
         Public Frequency As String = ""
         Public Value As Double? = Nothing
         Public Pass As Boolean? = Nothing
+        ''' <summary>What the value was worked out from, e.g. the PFD limit with the PFD and the limit.</summary>
+        Public Detail As String = ""
 
         Public Sub New()
         End Sub
@@ -79,11 +81,11 @@ Public Class ctrlAnalysisResults
         lvGroup.BeginUpdate()
         lvGroup.Items.Clear()
         lvGroup.Columns.Clear()
-        For Each strCol As String In {"Victim", "Victim Beam / Group", "Interferer", "Interferer Beam / Group", "Frequency", ValueName, "Status"}
-            lvGroup.Columns.Add(strCol, 120)
+        For Each strCol As String In {"Victim", "Victim Beam / Group", "Interferer", "Interferer Beam / Group", "Frequency", ValueName, "Status", "Detail"}
+            lvGroup.Columns.Add(strCol, If(strCol = "Detail", 420, 120))
         Next
         For Each r As Row In Rows
-            lvGroup.Items.Add(New ListViewItem({r.Victim, r.VictimGroup, r.Interferer, r.InterfererGroup, r.Frequency, ValueToString(r.Value), PassToString(r.Pass)}))
+            lvGroup.Items.Add(New ListViewItem({r.Victim, r.VictimGroup, r.Interferer, r.InterfererGroup, r.Frequency, ValueToString(r.Value), PassToString(r.Pass), r.Detail}))
         Next
         lvGroup.EndUpdate()
 

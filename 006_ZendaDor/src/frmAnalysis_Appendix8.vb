@@ -53,28 +53,28 @@ Public Class frmAnalysis_Appendix8
         Dim ap8 As New Appendix8
         AddHandler ap8.PerformedCalculation_CaseI_Downlink, Sub(s, e)
                                                                   Dim r As Appendix8.ResultCaseI_Downlink = e.Result
-                                                                  rows.Add(New ctrlAnalysisResults.Row(r.vES.Parent, r.iEmiss.Parent, r.freq.overlap, e.Result.DeltaToverT, Nothing))
+                                                                  rows.Add(New ctrlAnalysisResults.Row(r.vES.Parent, r.iEmiss.Parent, r.freq.overlap, e.Result.DeltaToverT, r.Pass))
                                                               End Sub
         AddHandler ap8.PerformedCalculation_CaseI_Uplink, Sub(s, e)
                                                                 Dim r As Appendix8.ResultCaseI_Uplink = e.Result
-                                                                rows.Add(New ctrlAnalysisResults.Row(r.vGroup, r.iEmiss.Parent, r.freq.overlap, e.Result.DeltaToverT, Nothing))
+                                                                rows.Add(New ctrlAnalysisResults.Row(r.vGroup, r.iEmiss.Parent, r.freq.overlap, e.Result.DeltaToverT, r.Pass))
                                                             End Sub
         AddHandler ap8.PerformedCalculation_CaseII, Sub(s, e)
                                                           Dim r As Appendix8.ResultCaseII = e.Result
-                                                          rows.Add(New ctrlAnalysisResults.Row(r.vGroup, r.iEmiss.Parent, r.freq.overlap, e.Result.DeltaToverT, Nothing))
+                                                          rows.Add(New ctrlAnalysisResults.Row(r.vGroup, r.iEmiss.Parent, r.freq.overlap, e.Result.DeltaToverT, r.Pass))
                                                       End Sub
         ' With NGMA data only the overall results are raised.
         AddHandler ap8.PerformedCalculation_CaseI_Overall, Sub(s, e)
                                                                  Dim r As Appendix8.ResultOverall_CaseI = e.Result
                                                                  If r.objDown IsNot Nothing Then
-                                                                     rows.Add(New ctrlAnalysisResults.Row(r.objDown.vES.Parent, r.objDown.iEmiss.Parent, r.objDown.freq.overlap, e.Result.DeltaToverT, Nothing))
+                                                                     rows.Add(New ctrlAnalysisResults.Row(r.objDown.vES.Parent, r.objDown.iEmiss.Parent, r.objDown.freq.overlap, e.Result.DeltaToverT, r.Pass))
                                                                  ElseIf r.objUp IsNot Nothing Then
-                                                                     rows.Add(New ctrlAnalysisResults.Row(r.objUp.vGroup, r.objUp.iEmiss.Parent, r.objUp.freq.overlap, e.Result.DeltaToverT, Nothing))
+                                                                     rows.Add(New ctrlAnalysisResults.Row(r.objUp.vGroup, r.objUp.iEmiss.Parent, r.objUp.freq.overlap, e.Result.DeltaToverT, r.Pass))
                                                                  End If
                                                              End Sub
         AddHandler ap8.PerformedCalculation_CaseII_Overall, Sub(s, e)
                                                                   Dim r As Appendix8.ResultOverall_CaseII = e.Result
-                                                                  rows.Add(New ctrlAnalysisResults.Row(r.obj.vGroup, r.obj.iEmiss.Parent, r.obj.freq.overlap, e.Result.DeltaToverT, Nothing))
+                                                                  rows.Add(New ctrlAnalysisResults.Row(r.obj.vGroup, r.obj.iEmiss.Parent, r.obj.freq.overlap, e.Result.DeltaToverT, r.Pass))
                                                               End Sub
         ap8.Run(vNotices, iNotices, objProgress, ct)
         Return rows

@@ -74,7 +74,11 @@ Public Class frmAnalysis_PFDDownlink
         AddHandler pfd.PerformedCalculation, Sub(s, e)
                                                  Dim d As PFD_DownlinkGSO.ResultDownlink = e.Data
                                                  Dim iGroup As cGroupData = d.iEmiss.Parent
-                                                 rows.Add(New ctrlAnalysisResults.Row(d.vGroup, iGroup, d.overlap, d.limit.Delta(d.vGroup, iGroup, d.Result), d.limit.Pass(d.vGroup, iGroup, d.Result)))
+                                                 ' The limit first: some limits set their reference bandwidth (kHz) while working it out.
+                                                 Dim dblLimit As Double = d.limit.PFDLimitInsideReferenceBandwidth(d.vGroup, iGroup, d.Result)
+                                                 Dim dblPFD As Double = d.limit.PFDInsideReferenceBandwidth(d.vGroup, iGroup, d.Result)
+                                                 Dim strDetail As String = d.limit.ToString & ": PFD " & dblPFD.ToString("0.00") & ", limit " & dblLimit.ToString("0.00") & " dBW/m2 in " & d.limit.ReferenceBandwidth(d.vGroup, iGroup, d.Result) & " kHz"
+                                                 rows.Add(New ctrlAnalysisResults.Row(d.vGroup, iGroup, String.Join(", ", d.overlap.Data), dblPFD - dblLimit, d.limit.Pass(d.vGroup, iGroup, d.Result)) With {.Detail = strDetail})
                                              End Sub
         pfd.Run(vNotices, iNotices, obj.objLimits.ToListofLimits, objProgress, ct)
         Return rows

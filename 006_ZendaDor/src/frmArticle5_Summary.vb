@@ -1,6 +1,6 @@
 ''' <summary>
-''' The Article 5 table of the given Article 5 database: the rows that meet the criteria when the
-''' output is from that database, else the whole table (as sent from a filing database's output).
+''' The whole Article 5 table of the given Article 5 database; frmArticle5_SummaryFiltered keeps the
+''' rows that meet the criteria of the selected output.
 ''' </summary>
 Public Class frmArticle5_Summary
     Inherits frmDataSummaryBase
@@ -32,7 +32,6 @@ Public Class frmArticle5_Summary
 
     Public Overrides Function RetrieveData(ByVal obj As InitObjectBase) As DataTable
         Dim objArt5 As OutputTreeObjects.DataSourceItem = CType(obj, InitObject).objDB.ToDataSourceItem
-        Dim objCriteria As SQL.Search.interfaceCriteria = If(obj.objDataSource.SCHEMAKEY = objArt5.SCHEMAKEY, obj.objCriteria, Nothing)
-        Return QueryTable(objArt5, objCriteria, SCHEMAS(objArt5.SCHEMAKEY).TableList.First)
+        Return QueryTable(objArt5, Nothing, SCHEMAS(objArt5.SCHEMAKEY).TableList.First)
     End Function
 End Class

@@ -26,6 +26,7 @@ Public MustInherit Class frmDataSummaryBase
 
     Public Sub New()
         InitializeComponent()
+        Text = New MetaData(Me).DockTypeToString()
     End Sub
 
     Protected MustOverride ReadOnly Property LicenceModule As ModuleStatus

@@ -16,6 +16,10 @@ Public Class AnalysisTests
         ' The program's default GIMS database, as Startup links it from the program's Data folder.
         Main.ITU_GIMS = New ITUAPI.GIMS(Path.Combine(DataDir, "grefdb_sample.mdb"))
         Main.ITU_SHAPEDBEAM = New ITUAPI.SHAPEDBEAM(Path.Combine(DataDir, "grefdb_sample.mdb"))
+        ' The APL, world map and antenna types as Initialisation links them: the sample pair's beams are ellipses.
+        Main.ITU_APL = New ITUAPI.APL()
+        Main.ITU_IDWM = New ITUAPI.IDWM()
+        Main.ITU_REFDB_ANT_TYPE = New Database.AccessDatabase.LookupTable("ant_type", New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")))
     End Sub
 
     Private Shared Function SampleSource() As OutputTreeObjects.DataSourceItem
@@ -81,10 +85,6 @@ Public Class AnalysisTests
 
     <Fact>
     Public Sub AnalysisForm_TakesFilingsOnlyBehindItsLicence_AndKeepsThemWithTheTab()
-        ' The APL, world map and antenna types as Initialisation links them: the sample pair's beams are ellipses.
-        Main.ITU_APL = New ITUAPI.APL()
-        Main.ITU_IDWM = New ITUAPI.IDWM()
-        Main.ITU_REFDB_ANT_TYPE = New Database.AccessDatabase.LookupTable("ant_type", New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")))
         Dim frm As New frmAnalysis_CI
         frm.Initialize(New frmAnalysis_CI.InitObject)
         frm.AddVictimData("All", SampleSource(), Nothing)
@@ -113,6 +113,44 @@ Public Class AnalysisTests
         End Using
         Assert.Equal(6, reloaded.vData.Nodes.Count)
         Assert.Equal(saved.objResults.Rows.Count, reloaded.objResults.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PFDDownlinkAnalysis_GivesTheKuBandArticle21RowOfEachSampleSatellite_AndKeepsItWithTheTab()
+        Dim frm As New frmAnalysis_PFDDownlink
+        frm.Initialize(New frmAnalysis_PFDDownlink.InitObject)
+        Dim saved As frmAnalysis_PFDDownlink.InitObject = WithModule(Main.MODULE_PFD, Function()
+                                                                                        frm.AddVictimData("All", SampleSource(), Nothing)
+                                                                                        frm.AddInterfererData("All", SampleSource(), Nothing)
+                                                                                        frm.Calculate()
+                                                                                        Return CType(frm.SaveData, frmAnalysis_PFDDownlink.InitObject)
+                                                                                    End Function)
+        Using ms As New MemoryStream
+            Dim bf As New BinaryFormatter
+            bf.Serialize(ms, saved)
+            ms.Position = 0
+            saved = CType(bf.Deserialize(ms), frmAnalysis_PFDDownlink.InitObject)
+        End Using
+        ' Table 21-4's 10.7 - 11.7 GHz limit on the FSS (station class EC) downlinks, -140 dBW/m2 in 4 kHz
+        ' at the worst point: 16E's -62 dBW/Hz carrier passes, 13E's -20.5 dBW/Hz one exceeds it.
+        Dim ku = saved.objResults.Rows.Where(Function(r) r.Detail.StartsWith("Article 21.16 Limit (Case 13): PFD ")).ToList
+        Assert.Equal(2, ku.Count)
+        Assert.Contains(ku, Function(r) r.Interferer.Contains("SAMPLESAT-16E") AndAlso r.Frequency = "10950 - 11450 MHz" AndAlso r.Value < 0 AndAlso r.Pass = True)
+        Assert.Contains(ku, Function(r) r.Interferer.Contains("SAMPLESAT-13E") AndAlso r.Value > 0 AndAlso r.Pass = False)
+    End Sub
+
+    <Fact>
+    Public Sub Appendix8Analysis_FailsAboveTheSixPercentOfAppendix8()
+        Dim frm As New frmAnalysis_Appendix8
+        frm.Initialize(New frmAnalysis_Appendix8.InitObject)
+        Dim rows As List(Of ctrlAnalysisResults.Row) = WithModule(Main.MODULE_AP8, Function()
+                                                                                  frm.AddVictimData("All", SampleSource(), Nothing)
+                                                                                  frm.AddInterfererData("All", SampleSource(), Nothing)
+                                                                                  Return frm.Calculate()
+                                                                              End Function)
+        ' Each ΔT/T passes up to 6 %; SAMPLESAT-16E's downlink raises 13E's earth station noise well above it.
+        Assert.All(rows, Sub(r) Assert.Equal(r.Value.Value <= 6, r.Pass.Value))
+        Assert.Contains(rows, Function(r) r.Victim.Contains("SAMPLESAT-13E") AndAlso r.Interferer.Contains("SAMPLESAT-16E") AndAlso r.Value > 6 AndAlso Not r.Pass.Value)
     End Sub
 
     <Fact>

@@ -158,6 +158,24 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub Article5Summaries_WholeTableAndTheOutputsRows()
+        ' The output tree's Art. 5 "Summary" shows the whole table, "Summary (Filtered)" the rows of the selected output.
+        Dim objPathData As DirectoryInfo = Main.PATH_DATA
+        Main.PATH_DATA = New DirectoryInfo(data.Folder)
+        Try
+            Dim objDB As New Article5(Article5.enumVersion.WRC19)
+            Dim objCriteria As New SQLCriteria(New SQLExpression("Region", "[art5].[region]", typExpression.typString), SQLCriteria.typCompOperator.equals, New SQLValue("R1", typExpression.typString))
+            Dim objInit As New frmArticle5_Summary.InitObject(objDB, objDB.ToDataSourceItem, objCriteria, Nothing)
+            Using frm As New frmArticle5_Summary, frmFiltered As New frmArticle5_SummaryFiltered
+                Assert.Equal({"1", "2", "3", "4", "5", "6"}, Names(frm.RetrieveData(objInit)))
+                Assert.Equal({"1", "3", "4"}, Names(frmFiltered.RetrieveData(objInit)))
+            End Using
+        Finally
+            Main.PATH_DATA = objPathData
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OutputTree_OpensOnTheSampleSRS()
         ' The browser's output tree selects its database node on Initialize, which reads the undo and redo stacks.
         Using tree As New ctrlOutputTree

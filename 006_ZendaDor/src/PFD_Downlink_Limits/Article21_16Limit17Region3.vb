@@ -26,7 +26,7 @@ Namespace PFD_Downlink_Limits
                 If iGroup.Parent.Parent.NoticeType = ITU_Circular_Letters.Reference_Network.eNoticeTypes.GSO_Space_Station Then
                     Dim testFreqs As Frequency = New Frequency(12200000000, 12750000000)
                     If iGroup.Freq.IsOverlap(testFreqs) Then
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.F) Then
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
                             strMessage = ""
                             Return True
                         Else

@@ -31,7 +31,7 @@ Namespace PFD_Downlink_Limits
                     ' Values are in Hz, giving 13.4 to 13.65 GHz as in Description.
                     Dim testFreqs As Frequency = New Frequency(13400000000, 13650000000)
                     If iGroup.Freq.IsOverlap(testFreqs) Then
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.F) Then
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
                             strMessage = ""
                             Return True
                         Else

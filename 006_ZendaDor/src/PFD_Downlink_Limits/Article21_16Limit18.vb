@@ -19,7 +19,7 @@ Namespace PFD_Downlink_Limits
             ' Values are in Hz: 15.43 to 15.63 GHz.
             Dim testFreqs As Frequency = New Frequency(15430000000, 15630000000)
             If iGroup.Freq.IsOverlap(testFreqs) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.F) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
                     strMessage = ""
                     Return True
                 Else

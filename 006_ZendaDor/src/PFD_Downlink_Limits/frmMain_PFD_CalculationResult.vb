@@ -156,7 +156,7 @@ Namespace PFD_Downlink_Limits
             ' The five sub-band tests run in order and the first match returns True. All of them
             ' share the same limit, so their order does not change the result. The message is set
             ' only when none match.
-            If (iGroup.Freq.IsOverlap(rangeC1) AndAlso iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth)) Then
+            If (iGroup.Freq.IsOverlap(rangeC1) AndAlso iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS)) Then
                 strMessage = ""
                 Return True
             Else
@@ -236,7 +236,7 @@ Namespace PFD_Downlink_Limits
                 If iGroup.Parent.Parent.NoticeType = ITUAPI.InternalAPI.typNoticeType.GeoSatellite Then
                     Dim rangeC1 As New Frequency(3400000000, 4200000000)
                     If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth) Then ' FS (B1.2.4) C1
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then ' FS (B1.2.4) C1
                             strMessage = ""
                             Return True
                         Else
@@ -293,7 +293,7 @@ Namespace PFD_Downlink_Limits
             ' one of the classes below.
             Dim rangeC1 As New Frequencies(New List(Of Frequency)(New Frequency() {New Frequency(4500000000, 4800000000), New Frequency(5670000000, 5725000000), New Frequency(7250000000, 7900000000)}), True, 0)
             If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                If iGroup.ServiceClasses.Intersect(New List(Of FilingData.ServiceClassData.typClass)(New FilingData.ServiceClassData.typClass() {FilingData.ServiceClassData.typClass.FS_Space_to_Earth, FilingData.ServiceClassData.typClass.EESS_Pas_Space_to_Earth, FilingData.ServiceClassData.typClass.Mob_Except_Aero, FilingData.ServiceClassData.typClass.Mob_Except_Aero_to_land,
+                If iGroup.ServiceClasses.Intersect(New List(Of FilingData.ServiceClassData.typClass)(New FilingData.ServiceClassData.typClass() {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.EESS_Pas_Space_to_Earth, FilingData.ServiceClassData.typClass.Mob_Except_Aero, FilingData.ServiceClassData.typClass.Mob_Except_Aero_to_land,
                     FilingData.ServiceClassData.typClass.Naut_Mobile, FilingData.ServiceClassData.typClass.Land_Mobile, FilingData.ServiceClassData.typClass.SRS_Passive})).Count() > 0 Then
                     strMessage = ""
                     Return True
@@ -345,7 +345,7 @@ Namespace PFD_Downlink_Limits
 		Public Overrides Function CanApply(ByVal vGroup As cGroupData, ByVal iGroup As cGroupData, ByRef strMessage As String) As Boolean
             Dim rangeC1 As New Frequency(5150000000, 5216000000)
             If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth) Then ' FS (B1.2.4) C1
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then ' FS (B1.2.4) C1
                     strMessage = ""
                     Return True
                 Else
@@ -377,7 +377,7 @@ Namespace PFD_Downlink_Limits
 		Public Overrides Function CanApply(ByVal vGroup As cGroupData, ByVal iGroup As cGroupData, ByRef strMessage As String) As Boolean
             Dim rangeC1 As New Frequency(6700000000, 6825000000)
             If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth) Then ' FS (B1.2.4) C1
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then ' FS (B1.2.4) C1
                     strMessage = ""
                     Return True
                 Else
@@ -429,7 +429,7 @@ Namespace PFD_Downlink_Limits
 		Public Overrides Function CanApply(ByVal vGroup As cGroupData, ByVal iGroup As cGroupData, ByRef strMessage As String) As Boolean
             Dim rangeC1 As New Frequency(6825000000, 7025000000)
             If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth) Then ' FS (B1.2.4) C1
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then ' FS (B1.2.4) C1
                     strMessage = ""
                     Return True
                 Else
@@ -479,7 +479,7 @@ Namespace PFD_Downlink_Limits
 		Public Overrides Function CanApply(ByVal vGroup As cGroupData, ByVal iGroup As cGroupData, ByRef strMessage As String) As Boolean
             Dim rangeC1 As New Frequency(6825000000, 7025000000)
             If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth) Then ' FS (B1.2.4) C1
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then ' FS (B1.2.4) C1
                     strMessage = ""
                     Return True
                 Else
@@ -577,7 +577,7 @@ Namespace PFD_Downlink_Limits
                 If iGroup.Parent.Parent.NoticeType = ITUAPI.InternalAPI.typNoticeType.GeoSatellite Then
                     Dim rangeC1 As New Frequency(10700000000, 11700000000)
                     If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FS_Space_to_Earth) Then
+                        If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) Then
                             strMessage = ""
                             Return True
                         Else
