@@ -244,12 +244,12 @@ Partial Public Class frmAppendix30B_A4_Downlink
 
     Private Sub UpdateSelectedVictim(ByVal obj As GridItem)
         objInit.currentData.vData.UpdateSelected(obj)
-        Me.pgInputVictim.Refresh()
+        Me.pgInputVictim.RefreshKeepSelection(obj)
     End Sub
 
     Private Sub UpdateSelectedInterferer(ByVal obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
-        Me.pgInputInterferer.Refresh()
+        Me.pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
 
     ''' <summary>

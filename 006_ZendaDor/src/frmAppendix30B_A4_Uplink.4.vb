@@ -113,11 +113,11 @@ Partial Public Class frmAppendix30B_A4_Uplink
     Private Sub UpdateSelectedVictim(obj As GridItem)
         ' Passing Nothing clears the selection.
         objInit.currentData.vData.UpdateSelected(obj)
-        Me.pgInputVictim.Refresh()
+        Me.pgInputVictim.RefreshKeepSelection(obj)
     End Sub
     Private Sub UpdateSelectedInterferer(obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
-        Me.pgInputInterferer.Refresh()
+        Me.pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
 #End Region
 

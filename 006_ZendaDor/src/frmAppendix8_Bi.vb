@@ -2052,12 +2052,12 @@ Public Class frmAppendix8_Bi
     Private Sub UpdateSelectedVictim(obj As GridItem)
         objInit.currentData.vData.UpdateSelected(obj)
 
-        Me.pgInputVictim.Refresh()
+        Me.pgInputVictim.RefreshKeepSelection(obj)
     End Sub
     Private Sub UpdateSelectedInterferer(obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
 
-        Me.pgInputInterferer.Refresh()
+        Me.pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
     ''' <summary>
     ''' Shared, and clears the plot first. Diagram order is fixed: victim at 0 and interferer at 1.

@@ -348,12 +348,12 @@ Partial Public Class frmCI_Bi
     ''' </summary>
     Private Sub UpdateSelectedVictim(ByVal obj As GridItem)
         objInit.currentData.vData.UpdateSelected(obj)
-        pgInputVictim.Refresh()
+        pgInputVictim.RefreshKeepSelection(obj)
     End Sub
 
     Private Sub UpdateSelectedInterferer(ByVal obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
-        pgInputInterferer.Refresh()
+        pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
 
 #End Region

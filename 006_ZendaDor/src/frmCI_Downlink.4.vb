@@ -317,11 +317,11 @@ Partial Public Class frmCI_Downlink
     End Sub
     Private Sub UpdateSelectedVictim(ByVal obj As GridItem)
         objInit.currentData.vData.UpdateSelected(obj)
-        pgInputVictim.Refresh()
+        pgInputVictim.RefreshKeepSelection(obj)
     End Sub
     Private Sub UpdateSelectedInterferer(ByVal obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
-        pgInputInterferer.Refresh()
+        pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
     ''' <summary>
     ''' SplitContainer cannot collapse both panels at once; collapsing one expands the other. So

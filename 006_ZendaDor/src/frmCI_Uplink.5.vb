@@ -34,12 +34,12 @@ Partial Public Class frmCI_Uplink
 
     Private Sub UpdateSelectedVictim(ByVal obj As GridItem)
         objInit.currentData.vData.UpdateSelected(obj)
-        pgInputVictim.Refresh()
+        pgInputVictim.RefreshKeepSelection(obj)
     End Sub
 
     Private Sub UpdateSelectedInterferer(ByVal obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
-        pgInputInterferer.Refresh()
+        pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
 
     Private Sub UpdateDisplay()

@@ -21,8 +21,12 @@ Public Class frmPFDDownlinkLimit
     Private objGroupV As Coordination.Data.cGroupData
     Private objGroupI As Coordination.Data.cGroupData
 
+    ' Taken on OK: under Mono the tree no longer has its selected node once the dialog has closed.
+    Private objData As interfaceLimit
+
     Public ReadOnly Property Data As interfaceLimit
         Get
+            If objData IsNot Nothing Then Return objData
             If tree.SelectedNode Is nodeAngle Then Return ctrlAngle.Data
             If TypeOf tree.SelectedNode?.Tag Is interfaceLimit Then Return DirectCast(tree.SelectedNode.Tag, interfaceLimit).Clone
             Return ctrlFixed.Data
@@ -105,6 +109,7 @@ Public Class frmPFDDownlinkLimit
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         If tree.SelectedNode Is nodeAngle AndAlso ctrlAngle.IsError Then Return
         If tree.SelectedNode Is nodeFixed AndAlso ctrlFixed.IsError Then Return
+        objData = Data
         DialogResult = DialogResult.OK
     End Sub
 End Class

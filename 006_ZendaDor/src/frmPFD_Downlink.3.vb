@@ -357,12 +357,12 @@ Partial Public Class frmPFD_Downlink
 
     Private Sub UpdateSelectedVictim(ByVal obj As GridItem)
         objInit.currentData.vData.UpdateSelected(obj)
-        Me.pgInputVictim.Refresh()
+        Me.pgInputVictim.RefreshKeepSelection(obj)
     End Sub
 
     Private Sub UpdateSelectedInterferer(ByVal obj As GridItem)
         objInit.currentData.iData.UpdateSelected(obj)
-        Me.pgInputInterferer.Refresh()
+        Me.pgInputInterferer.RefreshKeepSelection(obj)
     End Sub
 
     Private Function AllowArticle21Steerability(objNotice As cNoticeData, objBeam As cBeamData, objLimit As PFD_Downlink_Limits.interfaceLimit) As Boolean
