@@ -104,13 +104,9 @@ Partial Public Class FilingData
             ' Services the analyses name that ClassType(stn_cls) does not return.
             Ancillary_Broadcast_Feeder_Links
             Art21Criteria
-            B
-            BC
             BC_ALLOT
             BC_FG
             BS
-            BSS_AR
-            BSS_MO
             BSS_Region1
             BSS_Region3
             BrillouinDownStream
@@ -119,20 +115,13 @@ Partial Public Class FilingData
             Broadcast_Feeder_Links
             Broadcast_Feeder_for_Digital_Broadcast_Service
             Broadcasting
-            Broadcasting_1
-            Broadcasting_Satellite
             Broadcasting_Satellite_Feeder_Links_for_Sound_Broadcasting
             Digital_Audio_Broadcast
             Digital_Broadcast_Service
-            E
-            EESS_EES_A
             EESS_Pas_Earth_to_space
             EESS_Pas_Space_to_Earth
-            ESS
-            F
             FR23
             FR25
-            FS_Space_to_Earth
             FeederlinkDown30AB_Art7_AP30B_Mexico_US
             FeederlinkDown30A_Art7_AP30B
             Fixed
@@ -145,25 +134,19 @@ Partial Public Class FilingData
             LR_TRK_UPA
             LR_TRK_UPAV
             Land_Mobile
-            M
             MOBILE
-            MS
             MetAids_Earth
             Meteorology_20
             Mob_Except_Aero
             Mob_Except_Aero_to_land
             Naut_Mobile
             Outside_Broadcast
-            R
-            RDSS_Gateway
             RLS_Earth
-            ROS
             RSM
             RSR
             RSS
             SOS_SRS_A
             SOS_SRS_P
-            SR
             SRS_Passive
             Satellite_News_Gathering
             U

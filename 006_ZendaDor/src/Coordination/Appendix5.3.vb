@@ -40,7 +40,7 @@ Namespace Coordination
                 Dim v9_7_1_Class As List(Of FilingData.ServiceClassData.typClass) =
                New List(Of FilingData.ServiceClassData.typClass) From
                {
-                   FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                   FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                    FilingData.ServiceClassData.typClass.BS,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPAV,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPA,
@@ -49,7 +49,7 @@ Namespace Coordination
                 Dim i9_7_1_Class As List(Of FilingData.ServiceClassData.typClass) =
                New List(Of FilingData.ServiceClassData.typClass) From
                {
-                   FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                   FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                    FilingData.ServiceClassData.typClass.BS,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPAV,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPA,
@@ -132,7 +132,7 @@ Namespace Coordination
                 Dim v9_7_1_Class As List(Of FilingData.ServiceClassData.typClass) =
                New List(Of FilingData.ServiceClassData.typClass) From
                {
-                   FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                   FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                    FilingData.ServiceClassData.typClass.BS,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPAV,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPA,
@@ -141,7 +141,7 @@ Namespace Coordination
                 Dim i9_7_1_Class As List(Of FilingData.ServiceClassData.typClass) =
                New List(Of FilingData.ServiceClassData.typClass) From
                {
-                   FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                   FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                    FilingData.ServiceClassData.typClass.BS,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPAV,
                    FilingData.ServiceClassData.typClass.LR_TRK_UPA,
@@ -234,7 +234,7 @@ Namespace Coordination
                     Dim v9_7_2_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                        FilingData.ServiceClassData.typClass.BC_FG,
                        FilingData.ServiceClassData.typClass.BC_ALLOT,
                        FilingData.ServiceClassData.typClass.BS,
@@ -245,7 +245,7 @@ Namespace Coordination
                     Dim i9_7_2_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                        FilingData.ServiceClassData.typClass.BC_FG,
                        FilingData.ServiceClassData.typClass.BC_ALLOT,
                        FilingData.ServiceClassData.typClass.BS,
@@ -314,7 +314,7 @@ Namespace Coordination
                     Dim v9_7_2A_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                        FilingData.ServiceClassData.typClass.BC_FG,
                        FilingData.ServiceClassData.typClass.BC_ALLOT,
                        FilingData.ServiceClassData.typClass.BS,
@@ -325,7 +325,7 @@ Namespace Coordination
                     Dim i9_7_2A_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
                        FilingData.ServiceClassData.typClass.BC_FG,
                        FilingData.ServiceClassData.typClass.BC_ALLOT,
                        FilingData.ServiceClassData.typClass.BS,
@@ -390,8 +390,8 @@ Namespace Coordination
                     Dim v9_7_2B_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
-                       FilingData.ServiceClassData.typClass.EESS_EES_A, 'Earth Exploration Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.EarthExploration, 'Earth Exploration Satellite
                        FilingData.ServiceClassData.typClass.SOS_SRS_A,
                        FilingData.ServiceClassData.typClass.SOS_SRS_P,
                        FilingData.ServiceClassData.typClass.BS,
@@ -402,8 +402,8 @@ Namespace Coordination
                     Dim i9_7_2B_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
-                       FilingData.ServiceClassData.typClass.EESS_EES_A, 'Earth Exploration Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.EarthExploration, 'Earth Exploration Satellite
                        FilingData.ServiceClassData.typClass.SOS_SRS_A,
                        FilingData.ServiceClassData.typClass.SOS_SRS_P,
                        FilingData.ServiceClassData.typClass.BS,
@@ -468,8 +468,8 @@ Namespace Coordination
                     Dim v9_7_2bis_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
-                       FilingData.ServiceClassData.typClass.EESS_EES_A, 'Earth Exploration Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.EarthExploration, 'Earth Exploration Satellite
                        FilingData.ServiceClassData.typClass.SOS_SRS_A,
                        FilingData.ServiceClassData.typClass.SOS_SRS_P,
                        FilingData.ServiceClassData.typClass.BS,
@@ -480,8 +480,8 @@ Namespace Coordination
                     Dim i9_7_2bis_Class As List(Of FilingData.ServiceClassData.typClass) =
                    New List(Of FilingData.ServiceClassData.typClass) From
                    {
-                       FilingData.ServiceClassData.typClass.BC, 'Broadcast-Satellite
-                       FilingData.ServiceClassData.typClass.EESS_EES_A, 'Earth Exploration Satellite
+                       FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, 'Broadcast-Satellite
+                       FilingData.ServiceClassData.typClass.EarthExploration, 'Earth Exploration Satellite
                        FilingData.ServiceClassData.typClass.SOS_SRS_A,
                        FilingData.ServiceClassData.typClass.SOS_SRS_P,
                        FilingData.ServiceClassData.typClass.BS,

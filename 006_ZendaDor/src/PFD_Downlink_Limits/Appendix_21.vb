@@ -398,7 +398,7 @@ Namespace PFD_Downlink_Limits
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                 Dim ApplicableInterfererServices As New List(Of FilingData.ServiceClassData.typClass)
                 ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.FSS)
-                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Broadcasting_Satellite)
+                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.BSS_TV)
                 ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.BSS_Sound)
                 ' Any one of the three listed services is enough.
                 If iGroup.ServiceClasses.Intersect(ApplicableInterfererServices).Count() > 0 Then
@@ -467,7 +467,7 @@ Namespace PFD_Downlink_Limits
             If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
                 Dim ApplicableInterfererServices As New List(Of FilingData.ServiceClassData.typClass)
                 ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.FSS)
-                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.Broadcasting_Satellite)
+                ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.BSS_TV)
                 ApplicableInterfererServices.Add(FilingData.ServiceClassData.typClass.BSS_Sound)
                 If iGroup.ServiceClasses.Intersect(ApplicableInterfererServices).Count() > 0 Then
                     strMessage = ""
@@ -680,8 +680,8 @@ Namespace PFD_Downlink_Limits
                                         ' service.
                                         Dim InterfererFreqRange As New Frequency(21400000000, 22000000000)
                                         If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
-                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
+                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_TV) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
+                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_TV) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
                                                     ' Continue if the special provision applies to the interferer and not the victim
                                                     Select Case True
                                                         ' Select Case True takes the first case whose test
@@ -844,8 +844,8 @@ Namespace PFD_Downlink_Limits
                                         ' of findings "E" and "N" differs.
                                         Dim InterfererFreqRange As New Frequency(21400000000, 22000000000)
                                         If iGroup.Freq.IsOverlap(InterfererFreqRange) Then
-                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
-                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_Satellite) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
+                                            If vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_TV) OrElse vGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
+                                                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_TV) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) Then
                                                     ' Continue if the special provision applies to the interferer and not the victim
                                                     Select Case True
                                                         Case iGroup.FindFinding("E") Is Nothing

@@ -25,7 +25,7 @@ Namespace PFD_Downlink_Limits
             ' Frequency bounds are in hertz, so 1670000000 is 1670 MHz.
             Dim nFreq As New Frequency(1670000000, 1700000000)
             If iGroup.Freq.IsOverlap(nFreq) Then
-                If iGroup.ServiceClasses.Contains(typClass.Metereological) OrElse iGroup.ServiceClasses.Contains(typClass.ESS) Then
+                If iGroup.ServiceClasses.Contains(typClass.Metereological) OrElse iGroup.ServiceClasses.Contains(typClass.EarthExploration) Then
                     strMessage = ""
                     Return True 'code.02
                 Else

@@ -33,7 +33,7 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             Dim nFreq As New Frequency(1518000000, 1525000000)
             If iGroup.Freq.IsOverlap(nFreq) Then
-                If iGroup.ServiceClasses.Contains(typClass.MS) OrElse iGroup.ServiceClasses.Contains(typClass.MS) Then
+                If iGroup.ServiceClasses.Contains(typClass.MSS) OrElse iGroup.ServiceClasses.Contains(typClass.MSS) Then
                     strMessage = ""
                     Return True 'code.02
                 Else

@@ -32,7 +32,7 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             Dim nFreq As New Frequency(1518000000, 1525000000)
             If iGroup.Freq.IsOverlap(nFreq) Then
-                If iGroup.ServiceClasses.Contains(typClass.MS) OrElse iGroup.ServiceClasses.Contains(typClass.MOBILE) _
+                If iGroup.ServiceClasses.Contains(typClass.MSS) OrElse iGroup.ServiceClasses.Contains(typClass.MOBILE) _
                     OrElse iGroup.ServiceClasses.Contains(typClass.RadioNavigation) OrElse iGroup.ServiceClasses.Contains(typClass.RADIONAVIGATION) Then
                     strMessage = ""
                     Return True 'code.02
@@ -168,7 +168,7 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function CanApply(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As Boolean
             Dim nFreq As New Frequency(1525000000, 1530000000)
             If iGroup.Freq.IsOverlap(nFreq) Then
-                If iGroup.ServiceClasses.Contains(typClass.ROS) Then
+                If iGroup.ServiceClasses.Contains(typClass.SpaceOperations) Then
                     strMessage = ""
                     Return True 'code.02
                 Else
@@ -287,8 +287,8 @@ Namespace PFD_Downlink_Limits
             ' them together.
             Dim nFreq As New Frequencies(New List(Of Frequency) From {New Frequency(1670000000, 1690000000), New Frequency(1700000000, 1710000000), New Frequency(2025000000, 2110000000), New Frequency(2200000000, 2300000000)}, False)
             If iGroup.Freq.IsOverlap(nFreq) Then
-                If iGroup.ServiceClasses.Contains(typClass.ESS) OrElse iGroup.ServiceClasses.Contains(typClass.SR) _
-                    OrElse iGroup.ServiceClasses.Contains(typClass.ROS) OrElse iGroup.ServiceClasses.Contains(typClass.Metereological) Then
+                If iGroup.ServiceClasses.Contains(typClass.EarthExploration) OrElse iGroup.ServiceClasses.Contains(typClass.SpaceResearch) _
+                    OrElse iGroup.ServiceClasses.Contains(typClass.SpaceOperations) OrElse iGroup.ServiceClasses.Contains(typClass.Metereological) Then
                     strMessage = ""
                     Return True 'code.02
                 Else

@@ -20,7 +20,7 @@ Namespace PFD_Downlink_Limits
             ' Values are in Hz: 17.7 to 19.3 GHz.
             Dim testFreqs As Frequency = New Frequency(17700000000, 19300000000)
             If iGroup.Freq.IsOverlap(testFreqs) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.M) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.FSS) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Metereological) Then
                     strMessage = ""
                     Return True
                 Else

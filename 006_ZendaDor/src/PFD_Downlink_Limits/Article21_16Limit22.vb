@@ -26,7 +26,7 @@ Namespace PFD_Downlink_Limits
                 ' One matching class is enough: Intersect counts the classes the group shares with
                 ' this filter.
                 Dim opsClassFilter As New List(Of FilingData.ServiceClassData.typClass) _
-                From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.B, FilingData.ServiceClassData.typClass.U, FilingData.ServiceClassData.typClass.vsmall_letter_u, FilingData.ServiceClassData.typClass.E, FilingData.ServiceClassData.typClass.R}
+                From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.U, FilingData.ServiceClassData.typClass.vsmall_letter_u, FilingData.ServiceClassData.typClass.EarthExploration, FilingData.ServiceClassData.typClass.SpaceResearch}
 
                 If iGroup.ServiceClasses.Intersect(opsClassFilter).Count > 0 Then
                     strMessage = ""

@@ -20,7 +20,7 @@ Namespace PFD_Downlink_Limits
             ' Values are in Hz: 31.0 to 31.3 GHz.
             Dim testFreqs As Frequency = New Frequency(31000000000, 31300000000)
             If iGroup.Freq.IsOverlap(testFreqs) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.R) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SpaceResearch) Then
                     strMessage = ""
                     Return True
                 Else

@@ -28,7 +28,7 @@ Namespace PFD_Downlink_Limits
             ' Values are in Hz: 34.7 to 35.2 GHz, with the R class only.
             Dim testFreqs As Frequency = New Frequency(34700000000, 35200000000)
             If iGroup.Freq.IsOverlap(testFreqs) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.R) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SpaceResearch) Then
                     strMessage = ""
                     Return True
                 Else

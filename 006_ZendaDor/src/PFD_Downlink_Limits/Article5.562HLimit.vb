@@ -28,7 +28,7 @@ Namespace PFD_Downlink_Limits
                 If iGroup.Parent.Parent.NoticeType = NoticeData.typNoticeType.Geo Then
                     Dim nFreq As New Frequencies(New List(Of Frequency) From {New Frequency(174800000000, 182000000000), New Frequency(185000000000, 190000000000), New Frequency(59000000000, 59300000000)}, False) 'code.01 - allow ISL Earth-to-Space at 59GHz
                     If iGroup.Freq.IsOverlap(nFreq) Then
-                        If iGroup.ServiceClasses.Contains(typClass.ISS) Then
+                        If iGroup.ServiceClasses.Contains(typClass.InterSatellite) Then
                             strMessage = ""
                             Return True 'code.02
                         Else

@@ -373,7 +373,7 @@ Namespace PFD_Downlink_Limits
             If iGroup.Freq.IsOverlap(fApplicable) Then
 
                 If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Fixed_0) OrElse _
-                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.Broadcasting_1) Then
+                    iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_TV) Then
 
                     strMessage = ""
                     Return True

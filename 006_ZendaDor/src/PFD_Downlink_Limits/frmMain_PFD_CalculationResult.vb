@@ -161,12 +161,12 @@ Namespace PFD_Downlink_Limits
                 Return True
             Else
                 Dim rangeC2 As New Frequency(2520000000, 2670000000)
-                If (iGroup.Freq.IsOverlap(rangeC2) AndAlso (iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_AR) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_MO))) Then
+                If (iGroup.Freq.IsOverlap(rangeC2) AndAlso (iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_Sound) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.BSS_TV))) Then
                     strMessage = ""
                     Return True
                 Else
                     Dim rangeC3 As New Frequency(2500000000, 2516500000)
-                    If (iGroup.Freq.IsOverlap(rangeC3) AndAlso (iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.RDSS_Gateway) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.RLS_Earth) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MetAids_Earth))) Then
+                    If (iGroup.Freq.IsOverlap(rangeC3) AndAlso (iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.RadioDetermination) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.RLS_Earth) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.MetAids_Earth))) Then
                         strMessage = ""
                         Return True
                     Else
