@@ -586,6 +586,17 @@ Partial Public Class frmMain
 
     End Sub
 
+    ' Under Mono DockPanelSuite tracks no focus, so ActiveDocumentChanged does not follow the tab the
+    ' user picks; the pane shows the picked content, whose VisibleChanged runs the same update.
+    Private Sub dockPanel_ContentAdded(ByVal sender As Object, ByVal e As WeifenLuo.WinFormsUI.Docking.DockContentEventArgs) Handles dockPanel.ContentAdded
+        AddHandler CType(e.Content, Form).VisibleChanged, AddressOf Content_VisibleChanged
+    End Sub
+
+    Private Sub Content_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If blnInitializing OrElse Not CType(sender, Form).Visible Then Exit Sub
+        UpdateSelectedForm(CType(sender, IDockContent))
+    End Sub
+
     Private Sub dockPanel_ContentRemoved(ByVal sender As Object, ByVal e As WeifenLuo.WinFormsUI.Docking.DockContentEventArgs) Handles dockPanel.ContentRemoved
         If blnClose Then
             ' During a close, removing content also closes the main window unless it is already
