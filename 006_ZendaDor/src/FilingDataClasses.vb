@@ -163,7 +163,6 @@ Partial Public Class FilingData
             ResS1
             ResS3
             ResS4
-            F
             FX01
             API
             SpaceService

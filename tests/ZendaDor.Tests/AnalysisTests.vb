@@ -154,6 +154,29 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub Appendix30BAnnex4Analysis_PassesUpToFiveHundredthsOfADecibelOfDegradation()
+        SampleSource()
+        Dim src As New OutputTreeObjects.DataSourceItem("AP30B sample", New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "30B_2900.mdb")), "SNS7_0")
+        Dim byName = Function(s As String) New SQL.Search.SQLCriteria(New SQL.Search.SQLExpression("Name", "[com_el].[sat_name]", SQL.Search.typExpression.typString), SQL.Search.SQLCriteria.typCompOperator.equals, New SQL.Search.SQLValue(s, SQL.Search.typExpression.typString))
+        Dim frm As New frmAnalysis_Appendix30B_A4
+        frm.Initialize(New frmAnalysis_Appendix30B_A4.InitObject)
+        Dim rows As List(Of ctrlAnalysisResults.Row) = WithModule(Main.MODULE_AP30B_A4, Function()
+                                                                                        frm.AddVictimData("Plan", src, byName("SAMPLE30B-10E"))
+                                                                                        frm.AddInterfererData("6.17", src, byName("SAMPLE30B-13E"))
+                                                                                        Return frm.Calculate()
+                                                                                    End Function)
+        ' The Plan allotment's three test points against the § 6.17 submission 3 degrees away, then their
+        ' aggregates: each degradation below its reference C/I passes up to 0.05 dB.
+        Assert.Equal(6, rows.Count)
+        Assert.All(rows, Sub(r) Assert.Equal(r.Value.Value <= 0.05, r.Pass.Value))
+        Dim down = rows.Where(Function(r) r.Frequency = "10700 - 10950 MHz").ToList
+        Assert.Equal(3, down.Count)
+        Assert.Equal(-1.25, down(0).Value.Value, 2)      ' Paris: C/I 25.25 dB against its accepted 24 dB
+        Assert.Equal(1.16, down(2).Value.Value, 2)       ' Nantes: 25.49 dB against 26.65 dB
+        Assert.False(down(2).Pass.Value)
+    End Sub
+
+    <Fact>
     Public Sub RegulatoryReport_ListsTheCoordinatedNetworksInTheTemplateBands()
         Dim rep As New Reports.RegulatoryAnalysis
         SampleSource()

@@ -1129,7 +1129,7 @@ Public Class Appendix30B_Annex4
         Dim intReported As Integer = 0
         ' Only F notices with reason P on both sides are compared. Non-F notices are skipped
         ' without a message.
-        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.F AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.F Then
+        If vNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo AndAlso iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
             If vNotice.NotificationReason = NoticeData.typNotificationReason.P AndAlso iNotice.NotificationReason = NoticeData.typNotificationReason.P Then
                 Dim geoAngle As Nullable(Of Single) = vNotice.CalculateOrbitalSeparation(iNotice)
                 If geoAngle.HasValue Then
