@@ -1,4 +1,3 @@
-Imports System.Runtime.Serialization.Formatters.Binary
 Imports ZendaDor
 
 ''' <summary>
@@ -25,6 +24,17 @@ Public Class AnalysisTests
     Private Shared Function SampleSource() As OutputTreeObjects.DataSourceItem
         If Not Main.SCHEMAS.ContainsKey("SNS7_0") Then Main.SCHEMAS("SNS7_0") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNS7_0.schema.txt")))
         Return New OutputTreeObjects.DataSourceItem("SRS sample", New Database.AccessDatabase(SampleSRS), "SNS7_0")
+    End Function
+
+    ' Written to a file and read back by the program's own serialization, as File > Exit and the next start do.
+    Private Shared Function ThroughTabFile(Of T)(ByVal obj As T) As T
+        Dim strFile As String = Path.GetTempFileName
+        Try
+            Main.SaveToSerialization(strFile, obj)
+            Return CType(Main.LoadFromSerialization(strFile, Nothing), T)
+        Finally
+            File.Delete(strFile)
+        End Try
     End Function
 
     Private Shared Function WithModule(Of T)(ByVal objModule As Main.ModuleStatus, ByVal job As Func(Of T)) As T
@@ -104,13 +114,7 @@ Public Class AnalysisTests
         ' The six sample filings on each side, through a save to file and back as the tab does.
         Assert.Equal(6, saved.vData.Nodes.Count)
         Assert.Equal(6, saved.iData.Nodes.Count)
-        Dim reloaded As frmAnalysis_CI.InitObject
-        Using ms As New MemoryStream
-            Dim bf As New BinaryFormatter
-            bf.Serialize(ms, saved)
-            ms.Position = 0
-            reloaded = CType(bf.Deserialize(ms), frmAnalysis_CI.InitObject)
-        End Using
+        Dim reloaded As frmAnalysis_CI.InitObject = ThroughTabFile(saved)
         Assert.Equal(6, reloaded.vData.Nodes.Count)
         Assert.Equal(saved.objResults.Rows.Count, reloaded.objResults.Rows.Count)
     End Sub
@@ -125,12 +129,7 @@ Public Class AnalysisTests
                                                                                         frm.Calculate()
                                                                                         Return CType(frm.SaveData, frmAnalysis_PFDDownlink.InitObject)
                                                                                     End Function)
-        Using ms As New MemoryStream
-            Dim bf As New BinaryFormatter
-            bf.Serialize(ms, saved)
-            ms.Position = 0
-            saved = CType(bf.Deserialize(ms), frmAnalysis_PFDDownlink.InitObject)
-        End Using
+        saved = ThroughTabFile(saved)
         ' Table 21-4's 10.7 - 11.7 GHz limit on the FSS (station class EC) downlinks, -140 dBW/m2 in 4 kHz
         ' at the worst point: 16E's -62 dBW/Hz carrier passes, 13E's -20.5 dBW/Hz one exceeds it.
         Dim ku = saved.objResults.Rows.Where(Function(r) r.Detail.StartsWith("Article 21.16 Limit (Case 13): PFD ")).ToList
