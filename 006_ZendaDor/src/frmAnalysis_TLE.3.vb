@@ -535,7 +535,7 @@ Partial Public Class frmAnalysis_TLE
 
         'Then the result columns.
         lstColumns.Add("Longitude (deg. E)")
-        lstColumns.Add("Latitude (deg. E)")
+        lstColumns.Add("Latitude (deg. N)")
         lstColumns.Add("Altitude (km)")
         lstColumns.Add("X")
         lstColumns.Add("Y")
@@ -548,7 +548,7 @@ Partial Public Class frmAnalysis_TLE
         lstColumns.Add("Perigee (calculated km)")
         lstColumns.Add("Custom Date (UTC)")
         lstColumns.Add("Longitude (deg. E)")
-        lstColumns.Add("Latitude (deg. E)")
+        lstColumns.Add("Latitude (deg. N)")
         lstColumns.Add("Altitude (km)")
         lstColumns.Add("X")
         lstColumns.Add("Y")

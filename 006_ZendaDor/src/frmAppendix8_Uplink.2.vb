@@ -171,7 +171,7 @@ Partial Public Class frmAppendix8_Uplink
                 Exit Function
             End If
             If vGroup.Noise Is Nothing Then
-                strError = "Interferer Group has no Noise Temperature."
+                strError = "Victim Group has no Noise Temperature."
                 Exit Function
             End If
 
@@ -271,7 +271,7 @@ Partial Public Class frmAppendix8_Uplink
                 Return res
             End If
             If vGroup.Noise Is Nothing Then
-                strError = "Interferer Group has no Noise Temperature."
+                strError = "Victim Group has no Noise Temperature."
                 Return res
             End If
 
