@@ -198,6 +198,55 @@ Public Class AnalysisTests
         File.Delete(strFile)
     End Sub
 
+    <Fact>
+    Public Sub IFICProcessing_OfTheSNLPartBSampleIFIC_GivesThe9_7RowsOfItsFiling()
+        ' The SNL Part-B reference made from the sample as the README says, the IFIC in which it publishes SAMPLESAT-13E.
+        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until File.Exists(Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql")) : dir = dir.Parent : Loop
+        Dim strSNL As String = Path.GetTempFileName
+        Using p = Process.Start(New ProcessStartInfo("sh", "-c ""sqlite3 '" & strSNL & "' < '" & Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql") & "'""") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+        Dim strOldSNL As String = Options.Options.SNLPartBLocation
+        Options.Options.SNLPartBLocation = strSNL
+        Main.PATH_USER = New DirectoryInfo(Path.GetTempPath)
+        Main.DB_SNLB = New Database.SNLPartB
+        Main.SCHEMAS("SNL_B") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNL_B.schema.txt")))
+        SampleSource()
+
+        ' As the setup hands it on: that IFIC, the sample IFIC database and a template of France's networks in the sample SRS database.
+        Dim setup As New IFIC_Processing.IFICSetupData
+        setup.IFICData = New IFIC_Processing.IFICInformation(New Database.AccessDatabase(strSNL).PerformQuery("SELECT wic_no, d_wic FROM publication WHERE ntc_id = 100001").Rows(0))
+        setup.IFICDatabase = New IFIC_Processing.DatabaseData("SNS7_0", Path.Combine(DataDir, "Samples", "IFIC2900.mdb"), Nothing)
+        setup.Template = New IFIC_Processing.IFICTemplate With {.Name = "France sample"}
+        setup.Template.Admin = New IFIC_Processing.AdminInformation(New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")).PerformQuery("SELECT * FROM adm WHERE adm = 'F'").Rows(0))
+        setup.Template.lstData.Add(New IFIC_Processing.DatabaseData("SNS7_0", SampleSRS, Nothing))
+
+        Dim frm As New frmIFICProcessing
+        Try
+            ' The tab lists the IFIC's SNL Part-B rows and processes them as it opens.
+            Dim tag As IFIC_Processing.ItemTag = WithModule(Main.MODULE_IFIC, Function()
+                                                                                  frm.Initialize(New frmIFICProcessing.InitObject(setup))
+                                                                                  Dim t As IFIC_Processing.ItemTag = Nothing
+                                                                                  Dim sw As Stopwatch = Stopwatch.StartNew
+                                                                                  Do
+                                                                                      Application.DoEvents()
+                                                                                      Dim saved = CType(frm.SaveData, frmIFICProcessing.InitObject)
+                                                                                      If saved.objListData IsNot Nothing Then t = CType(saved.objListData.Items.Single.Tag, IFIC_Processing.ItemTag)
+                                                                                  Loop Until (t IsNot Nothing AndAlso Not t.NotPerformed AndAlso Not t.InProcess) OrElse sw.Elapsed.TotalSeconds > 60
+                                                                                  Return t
+                                                                              End Function)
+            ' Its Summary, 9.7 Affected Networks and 9.7 Group Analysis tabs: France's 13E network, its downlink group 1001.
+            Assert.Equal(IFIC_Processing.ItemTag.enumprocessState.Completed, tag.processStateSC)
+            Assert.Contains(tag.noticeSC, Function(n) n.Provision.ToString = "9.7" AndAlso n.Data.Any(Function(i) i.NoticeID = 100001))
+            Assert.Contains(tag.groupSC, Function(g) g.Provision.ToString = "9.7" AndAlso g.Data.Any(Function(i) i.GroupID = 1001))
+        Finally
+            frm.Dispose()
+            Options.Options.SNLPartBLocation = strOldSNL
+            File.Delete(strSNL)
+        End Try
+    End Sub
+
     Private Class Shown
         <ComponentModel.Browsable(True), ComponentModel.ReadOnly(False)> Public Property Field As String
     End Class
