@@ -671,7 +671,9 @@ Public Class ctrlCriteria
                 TypeOf (treeCriteria.SelectedNode.Tag) Is SQLList OrElse
                 TypeOf (treeCriteria.SelectedNode.Tag) Is SQLRange) Then
                 ' The typed text is passed explicitly because the tree applies the new label to
-                ' the node only after this handler returns.
+                ' the node only after this handler returns. It is put on the node now as well, since
+                ' ValidateData, run by the DataChanged listener below, reads the value node's text.
+                treeCriteria.SelectedNode.Text = e.Label
                 UpdateSQLCriteriaValue(treeCriteria.SelectedNode.Parent, e.Label)
             Else
                 ' Other parts, such as the operator, rebuild the comparison from the texts of its

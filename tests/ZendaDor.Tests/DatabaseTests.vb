@@ -184,6 +184,25 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub Criteria_ValueJustTypedIsWhatTheSearchFormValidates()
+        ' The search form enables OK from ValidateData on DataChanged, which the criteria's label edit raises
+        ' before the tree applies the new label (the tree's own OnAfterLabelEdit raises the edit here).
+        Using ctrl As New ctrlCriteria
+            Dim objReceived As New SQLExpression("Received", "[com_el].[d_rcv]", typExpression.typDate)
+            ctrl.Initialize(New SQLCriteria(objReceived, SQLCriteria.typCompOperator.equals, objReceived.DefaultValue))
+            Dim tree As TreeView = ctrl.Controls.Find("treeCriteria", True)(0)
+            Dim strError As String = Nothing
+            AddHandler ctrl.DataChanged, Sub() strError = ctrl.ValidateData()
+            tree.SelectedNode = tree.Nodes(0).Nodes(2)
+            Dim edit = Sub(strLabel As String) GetType(TreeView).GetMethod("OnAfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tree, {New NodeLabelEditEventArgs(tree.SelectedNode, strLabel)})
+            edit("2015-13-45")
+            Assert.StartsWith("Incorrect data type", strError)
+            edit("2015-12-31")
+            Assert.Equal("", strError)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ValidateSRSDatabase_KnowsGoodFilesAndRefusesOthers()
         Dim strKey As String = ""
         Assert.True(Main.ValidateSRSDatabase(Nothing, Path.Combine(data.Folder, "Samples", "IFIC2900.mdb"), strKey, True))
