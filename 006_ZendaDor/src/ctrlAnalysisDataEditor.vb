@@ -92,7 +92,7 @@ Public Class ctrlAnalysisDataEditor
                 DirectCast(Me.Data, Coordination.Data.gAssociatedEarthStationData).UpdateSelected(obj)
             End If
             ' Redraws the grid so that any values changed by UpdateSelected are shown.
-            Me.pg.Refresh()
+            Me.pg.RefreshKeepSelection(obj)
         End If
     End Sub
 
