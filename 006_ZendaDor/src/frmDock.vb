@@ -718,7 +718,7 @@ Public Class frmDock
         mnuClone.Enabled = False
         mnuRename.Enabled = False
 
-        If DockPanel IsNot Nothing AndAlso DockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing Then mnuClose.Enabled = True
+        If DockPanel IsNot Nothing Then mnuClose.Enabled = True
         If DockPanel IsNot Nothing AndAlso DockPanel.Contents.Count > 1 Then
             mnuCloseOther.Enabled = True
             mnuNewHorizontal.Enabled = True
@@ -736,12 +736,12 @@ Public Class frmDock
 
         Dim strName As String = CType(sender, ToolStripMenuItem).Name
         If strName = mnuClose.Name Then
-            CType(DockPanel.ActiveDocumentPane?.ActiveContent, Form).Close()
+            Me.Close()
 
         ElseIf strName = mnuCloseOther.Name Then
             If Main.MessageBoxChkShow(Me, "frmDock.CloseAllButThis", "Close all tabs but this one", frmMessage.enumMessage.typInformation, "This will close every tab that you have open with the exception of the currently selected tab." & vbCrLf & vbCrLf & "Are you sure you want to do this?", frmMessage.enumButton.Button1, "No", "Yes", "") = frmMessage.enumButton.Button2 Then
                 For Each frm As Form In DockPanel.Documents.ToArray()
-                    If frm IsNot DockPanel.ActiveDocumentPane?.ActiveContent Then frm.Close()
+                    If frm IsNot Me Then frm.Close()
                 Next
             End If
 
@@ -758,28 +758,28 @@ Public Class frmDock
             End If
 
         ElseIf strName = mnuRename.Name Then
-            RenameTab(DockPanel.ActiveDocumentPane?.ActiveContent)
+            RenameTab(Me)
 
         ElseIf strName = mnuNewHorizontal.Name Then
-            Dim DockWindow As frmDock = DockPanel.ActiveDocumentPane?.ActiveContent
+            Dim DockWindow As frmDock = Me
             Dim dockPaneNew As WeifenLuo.WinFormsUI.Docking.DockPane
             dockPaneNew = DockWindow.Pane
             DockWindow.Show(dockPaneNew, WeifenLuo.WinFormsUI.Docking.DockAlignment.Top, 0.5) 'Looks better.
 
         ElseIf strName = mnuNewVertical.Name Then
-            Dim DockWindow As frmDock = DockPanel.ActiveDocumentPane?.ActiveContent
+            Dim DockWindow As frmDock = Me
             Dim dockPaneNew As WeifenLuo.WinFormsUI.Docking.DockPane
             dockPaneNew = DockWindow.Pane
             DockWindow.Show(dockPaneNew, WeifenLuo.WinFormsUI.Docking.DockAlignment.Left, 0.5)
 
         ElseIf strName = mnuSave.Name Then
-            SaveTab(DockPanel.ActiveDocumentPane?.ActiveContent)
+            SaveTab(Me)
 
         ElseIf strName = mnuLoad.Name Then
             LoadTab(DockPanel, Me)
 
         ElseIf strName = mnuClone.Name Then
-            Dim frm As frmDock = DockPanel.ActiveDocumentPane?.ActiveContent
+            Dim frm As frmDock = Me
             If TypeOf frm Is frmDockInterface Then
                 Dim result = CType(frm, frmDockInterface).SaveData()
                 Dim strPersist As String = GetPersistString() 'To copy backgrounds etc.
@@ -791,7 +791,7 @@ Public Class frmDock
             End If
 
         ElseIf strName = mnuSaveLayout.Name Then
-            SaveLayout(DockPanel.ActiveDocumentPane?.ActiveContent)
+            SaveLayout(Me)
 
         ElseIf strName = mnuProperties.Name Then
             Using frmT As frmProperties = New frmProperties()

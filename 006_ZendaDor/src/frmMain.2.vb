@@ -99,10 +99,10 @@ Partial Public Class frmMain
 
     Private Sub UpdateButtons()
 
-        toolFileSave.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
-        toolFileRename.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
+        toolFileSave.Enabled = (objSelectedContent IsNot Nothing)
+        toolFileRename.Enabled = (objSelectedContent IsNot Nothing)
         ' Layout can only be saved for frmDock content, not for other docked content.
-        toolFileSaveLayout.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocumentPane?.ActiveContent Is frmDock)
+        toolFileSaveLayout.Enabled = (objSelectedContent IsNot Nothing) AndAlso (TypeOf objSelectedContent Is frmDock)
 
         'Enable only if required modules are available
         SetEnableToolItem(toolBeamPlotter, MODULE_BEAMV)
@@ -318,24 +318,24 @@ Partial Public Class frmMain
                 ' Modifiers must be exactly Control, so Ctrl+Shift+W does nothing. With no active
                 ' MDI child, the main window closes.
                 If e.Modifiers = Keys.Control Then
-                    If dockPanel.ActiveDocumentPane?.ActiveContent Is Nothing Then
+                    If objSelectedContent Is Nothing Then
                         Me.Close()
                     Else
-                        CType(dockPanel.ActiveDocumentPane?.ActiveContent, Form).Close()
+                        CType(objSelectedContent, Form).Close()
                     End If
                 End If
             ' Escape is matched here so that it takes no action.
             Case Keys.Escape
             Case Keys.F1
-                If dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing AndAlso TypeOf dockPanel.ActiveDocumentPane?.ActiveContent Is frmDock Then
+                If objSelectedContent IsNot Nothing AndAlso TypeOf objSelectedContent Is frmDock Then
                     ' Matching is on the exact runtime type, so a subclass of any listed form
                     ' falls to Case Else.
-                    Select Case CType(dockPanel.ActiveDocumentPane?.ActiveContent, Object).GetType
+                    Select Case CType(objSelectedContent, Object).GetType
                         Case GetType(frmBeamPlotter)
                             OpenHelp(Me, "BeamViewer")
                         Case GetType(frmDatabaseBrowser)
                             ' Schema keys not listed here open no help topic.
-                            Select Case CType(dockPanel.ActiveDocumentPane?.ActiveContent, frmDatabaseBrowser).CurrentSchemaKey
+                            Select Case CType(objSelectedContent, frmDatabaseBrowser).CurrentSchemaKey
                                 Case "SNS5_2", "SNS6_0", "SNS6_1", "SNS7_0", "SNS8_0", "SNS9_0", "SNS9_1", "SNS10_0"
                                     OpenHelp(Me, "SNSDatabaseBrowsing")
                                 Case "SNL_B", "SNL_C", "SNL_BIU", "SNL_SUS", "SNL_RES40"
@@ -593,8 +593,18 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub Content_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        If blnInitializing OrElse Not CType(sender, Form).Visible Then Exit Sub
-        UpdateSelectedForm(CType(sender, IDockContent))
+        If Not CType(sender, Form).Visible Then Exit Sub
+        ' A tab of another group, already shown, raises only its tab strip's mouse events.
+        RemoveHandler CType(sender, IDockContent).DockHandler.Pane.TabStripControl.MouseUp, AddressOf TabStrip_MouseUp
+        AddHandler CType(sender, IDockContent).DockHandler.Pane.TabStripControl.MouseUp, AddressOf TabStrip_MouseUp
+        objSelectedContent = CType(sender, IDockContent)
+        If blnInitializing Then Exit Sub
+        UpdateSelectedForm(objSelectedContent)
+    End Sub
+
+    Private Sub TabStrip_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        objSelectedContent = CType(CType(sender, Control).Parent, DockPane).ActiveContent
+        UpdateSelectedForm(objSelectedContent)
     End Sub
 
     Private Sub dockPanel_ContentRemoved(ByVal sender As Object, ByVal e As WeifenLuo.WinFormsUI.Docking.DockContentEventArgs) Handles dockPanel.ContentRemoved
@@ -602,14 +612,18 @@ Partial Public Class frmMain
             ' During a close, removing content also closes the main window unless it is already
             ' being disposed.
             If Not Me.Disposing Then Me.Close()
+        ElseIf e.Content Is objSelectedContent Then
+            ' The picked tab was closed: the one DockPanelSuite holds active is picked instead.
+            objSelectedContent = dockPanel.ActiveDocumentPane?.ActiveContent
+            UpdateButtons()
         End If
     End Sub
 
     Private Sub mnuFile_DropDownOpening(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFile.DropDownOpening
 
-        mnuFileSave.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
-        mnuFileRename.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing)
-        mnuFileSaveLayout.Enabled = (dockPanel.ActiveDocumentPane?.ActiveContent IsNot Nothing) AndAlso (TypeOf dockPanel.ActiveDocumentPane?.ActiveContent Is frmDock)
+        mnuFileSave.Enabled = (objSelectedContent IsNot Nothing)
+        mnuFileRename.Enabled = (objSelectedContent IsNot Nothing)
+        mnuFileSaveLayout.Enabled = (objSelectedContent IsNot Nothing) AndAlso (TypeOf objSelectedContent Is frmDock)
         ' Reopen is enabled only when the most recently closed tab is still held.
         mnuFileReOpen.Enabled = (frmDock.lastClosedTab.Peek IsNot Nothing)
 

@@ -20,7 +20,7 @@ Partial Public Class frmMain
             Select Case CType(sender, ToolStripMenuItem).Name
 
                 Case mnuFileSave.Name
-                    frmDock.SaveTab(dockPanel.ActiveDocumentPane?.ActiveContent)
+                    frmDock.SaveTab(objSelectedContent)
 
                 Case mnuFileReOpen.Name
                     ' Peek is checked before Pop so nothing is popped when there is no entry to
@@ -39,10 +39,10 @@ Partial Public Class frmMain
                     End If
 
                 Case mnuFileRename.Name
-                    frmDock.RenameTab(DirectCast(dockPanel.ActiveDocumentPane?.ActiveContent, frmDock))
+                    frmDock.RenameTab(DirectCast(objSelectedContent, frmDock))
 
                 Case mnuFileSaveLayout.Name
-                    frmDock.SaveLayout(DirectCast(dockPanel.ActiveDocumentPane?.ActiveContent, frmDock))
+                    frmDock.SaveLayout(DirectCast(objSelectedContent, frmDock))
 
                 Case mnuFileLoad.Name
                     Call frmDock.LoadTab(dockPanel, Me)

@@ -9,6 +9,9 @@ Partial Public Class frmMain
     Private MAX_DATABASE_ITEMS As Integer = 10
 
     Private blnInitializing As Boolean = True
+    ' The tab the user last picked, in whichever group: under Mono DockPanelSuite's active document
+    ' stays on one group.
+    Private objSelectedContent As WeifenLuo.WinFormsUI.Docking.IDockContent
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
