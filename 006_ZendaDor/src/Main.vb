@@ -240,21 +240,15 @@ Partial Public Module Main
     End Sub
 
     Public Function OpenFileDialog(ByRef strPath As String, Optional ByVal strInitialDirectory As String = Nothing, Optional ByVal strTitle As String = "", Optional ByVal strFilter As String = "") As Boolean
-        Using dlg As New System.Windows.Forms.OpenFileDialog
-            dlg.Title = strTitle
-            dlg.Filter = strFilter
-            If strInitialDirectory <> "" Then dlg.InitialDirectory = strInitialDirectory
-            If strPath <> "" Then dlg.FileName = strPath
-            If dlg.ShowDialog() = DialogResult.OK Then
-                strPath = dlg.FileName
-                Return True
-            End If
-        End Using
-        Return False
+        Return ShowFileDialog(New System.Windows.Forms.OpenFileDialog, strPath, strInitialDirectory, strTitle, strFilter)
     End Function
 
     Public Function SaveFileDialog(ByRef strPath As String, Optional ByVal strInitialDirectory As String = Nothing, Optional ByVal strTitle As String = "", Optional ByVal strFilter As String = "") As Boolean
-        Using dlg As New System.Windows.Forms.SaveFileDialog
+        Return ShowFileDialog(New System.Windows.Forms.SaveFileDialog, strPath, strInitialDirectory, strTitle, strFilter)
+    End Function
+
+    Private Function ShowFileDialog(ByVal dlg As FileDialog, ByRef strPath As String, ByVal strInitialDirectory As String, ByVal strTitle As String, ByVal strFilter As String) As Boolean
+        Using dlg
             dlg.Title = strTitle
             dlg.Filter = strFilter
             If strInitialDirectory <> "" Then dlg.InitialDirectory = strInitialDirectory
