@@ -1313,7 +1313,9 @@ namespace brivodex.br.utils
                         }
                     }
 
-                    if (shift)
+                    // A vertex written as +180 already lies on the line in the wide frame, so it
+                    // never gets +360, e.g. 170 -> 180 -> -170 becomes 170, 180, 190.
+                    if (shift && fromP.LongitudeAsDegrees != 180)
                     {
                         plistOut.Add(new WideGeoPointWithBearing(fromP.LongitudeAsDegrees + 360, fromP.LatitudeAsDegrees, fromP.BearingInDegrees, PointOrigin.FromSource));
                     }
@@ -1381,7 +1383,7 @@ namespace brivodex.br.utils
 
         /// <summary>
         /// Pass-2 counterpart of HandleDepartingEastward. Completing an eastward crossing via a
-        /// vertex on the line stops shifting for the following points.
+        /// vertex on the line keeps shifting for the following points.
         /// </summary>
         private static void DetermineShiftDepartingEastward(ref DateLineCrossingType lastCrossing, ref int eastwardCrossings, int westwardCrossings, ref bool shiftNext)
         {
@@ -1393,7 +1395,7 @@ namespace brivodex.br.utils
                     lastCrossing = DateLineCrossingType.EastwardCrossing;
                     eastwardCrossings++;
                     CheckCrossingsDiff(eastwardCrossings, westwardCrossings);
-                    shiftNext = false;
+                    shiftNext = true;
 
                     break;
                 case DateLineCrossingType.ArrivingFromWestward:
