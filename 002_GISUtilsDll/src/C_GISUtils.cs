@@ -328,6 +328,7 @@ namespace GISUtilsDll
                 List<WideGeoContourSansBearing> listResultContourOnlyForDifference = new System.Collections.Generic.List<WideGeoContourSansBearing>();
                 List<GeoContourWithBearing> listResultContourOnlyForIntersectAndUnion = new System.Collections.Generic.List<GeoContourWithBearing>();
                 Double lowestArea = 0;
+                bool differenceEmpty = false;
 
                 foreach (System.Collections.Generic.List<WideGeoContourWithBearing> listWide in listOfListWide)
                 {
@@ -394,6 +395,10 @@ namespace GISUtilsDll
                                 {
                                     listResultContourOnlyForDifference.Add(new WideGeoContourSansBearing(difference));
                                 }
+                                else
+                                {
+                                    differenceEmpty = true;
+                                }
                             }
                             
                             break;
@@ -455,7 +460,7 @@ namespace GISUtilsDll
                         break;
 
                     case GISOperation.difference:
-                        if (listResultContourOnlyForDifference.Count == 0)
+                        if (differenceEmpty || listResultContourOnlyForDifference.Count == 0)
                         {
                             fileResult = new GeoContourWithBearing().ToString(); // return empty contour - no difference between contours
                         }
