@@ -1207,9 +1207,9 @@ namespace brivodex.br.sts
                 }
 
                 // Only the last crossing decides the result: its boundary distance below 1000
-                // means inside. If the native call reports zero crossings, ncros - 1 is -1 and the
-                // index throws.
-                if (dvek[ncros - 1] < 1000)
+                // means inside. If the native call reports zero crossings, the first slot, still
+                // holding its preset value, is read instead.
+                if (dvek[Math.Max(ncros - 1, 0)] < 1000)
                     return true;
 
                 else
