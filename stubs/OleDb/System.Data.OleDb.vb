@@ -5,7 +5,7 @@
 ' Why a VB source file and not an assembly: System.Data.dll already holds System.Data.OleDb (which throws
 ' under Mono). Two referenced assemblies with the same full type name make VB report BC30560 (ambiguous),
 ' but a type declared in the compilation's own source wins silently over a referenced one. So ZendaDor.vbproj
-' compiles this file into the program (<Compile Include="..\..\stubs\OleDb\System.Data.OleDb.vb" />) and no
+' compiles this file into the program (<Compile Include="..\stubs\OleDb\System.Data.OleDb.vb" />) and no
 ' call in the project changes. OleDbType stays System.Data's enum. Linked tables (split SRS files, written by
 ' the ADOX stand-in into the table MSysLinks) are attached on Open and shown as temporary views.
 Imports System.Data.Common

@@ -1,5 +1,5 @@
 // Stand-in for the SourceGrid grid control (not served on NuGet): only the members that
-// 006_ZendaDor/src/SourceGridExtended uses (SourceGridData snapshots a grid's cells, spans, row
+// ZendaDor/SourceGridExtended uses (SourceGridData snapshots a grid's cells, spans, row
 // heights and column widths and restores them). The grid keeps its cells in a plain array and
 // draws each cell's value as text in its row and column, a header cell on a grey ground.
 using System.Collections;

@@ -1,5 +1,5 @@
 // Stand-in for the TatukGIS toolkit (commercial, not served): only the members that
-// 003_brivodexbrutils/GISUtilsTatukExternal.cs calls. Shapes are planar polygons whose parts are
+// brivodex.br.utils.Tatuk/GISUtilsTatukExternal.cs calls. Shapes are planar polygons whose parts are
 // loose rings (even-odd); predicates and overlays are handed on to NetTopologySuite.
 // The licence stays in force: SetLicense takes no key as valid, and every operation refuses until
 // licensed. Only a test may mark it licensed (internal, visible to GISUtils.Tests alone).

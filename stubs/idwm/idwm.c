@@ -1,7 +1,7 @@
 /* Stand-in for the ITU's world-map library idwm32d.dll (Windows only, not to be had): only the
- * routines the project's C# code calls, with the signatures of 004's IIdwmLibrary.cs, on a
+ * routines the project's C# code calls, with the signatures of brivodex.br.sts's IIdwmLibrary.cs, on a
  * spherical earth. Angles in radians except azimuths (degrees clockwise from north); distances in
- * km. Built by gcc from 004's project; Mono finds it through brivodex.br.sts.dll.config. */
+ * km. Built by gcc from brivodex.br.sts's project; Mono finds it through brivodex.br.sts.dll.config. */
 #include <math.h>
 
 #define R_EARTH 6371.0

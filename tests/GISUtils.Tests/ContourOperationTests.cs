@@ -12,7 +12,7 @@ namespace GISUtils.Tests
 {
     /// <summary>
     /// The three contour operations through C_GISUtils on the README's example file
-    /// (002_GISUtilsDll/example/contours.txt: squares 10..20 and 15..25 degrees), behind the
+    /// (GISUtilsDll/example/contours.txt: squares 10..20 and 15..25 degrees), behind the
     /// TatukGIS licence, which each test sets by its own call.
     /// </summary>
     public class ContourOperationTests

@@ -7,7 +7,7 @@ Imports ZendaDor.SQL.Search
 ''' <summary>
 ''' The database layer over the OleDb stand-in (stubs/OleDb): searches on the sample SRS database, the Jet SQL
 ''' forms the program sends, the export to a new database, and the validation of database files. The sample
-''' databases are made by 006_ZendaDor/src/Data/make-databases.sh (needs sqlite3) in a folder of the test's own.
+''' databases are made by ZendaDor/Data/make-databases.sh (needs sqlite3) in a folder of the test's own.
 ''' </summary>
 Public Class DatabaseTests
     Implements IClassFixture(Of DatabaseTests.SampleData)
@@ -17,10 +17,10 @@ Public Class DatabaseTests
 
         Public Sub New()
             Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-            Do Until File.Exists(Path.Combine(dir.FullName, "006_ZendaDor", "src", "Data", "make-databases.sh"))
+            Do Until File.Exists(Path.Combine(dir.FullName, "ZendaDor", "Data", "make-databases.sh"))
                 dir = dir.Parent
             Loop
-            Dim data As String = Path.Combine(dir.FullName, "006_ZendaDor", "src", "Data")
+            Dim data As String = Path.Combine(dir.FullName, "ZendaDor", "Data")
             Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo("sh", """" & Path.Combine(data, "make-databases.sh") & """ """ & Folder & """") With {.UseShellExecute = False})
                 p.WaitForExit()
                 If p.ExitCode <> 0 Then Throw New Exception("make-databases.sh failed")

@@ -18,7 +18,7 @@ namespace brivodex.br.utils
     IntersectMultiPolygons = 1,
     DifferenceBfromA = 2,
     Union = 3,
-    intersect = IntersectMultiPolygons, intersection = IntersectMultiPolygons, difference = DifferenceBfromA, union = Union, // names used by 002 and 003
+    intersect = IntersectMultiPolygons, intersection = IntersectMultiPolygons, difference = DifferenceBfromA, union = Union, // names used by GISUtilsDll and brivodex.br.utils.Tatuk
   }
 
   /// <summary>
@@ -89,7 +89,7 @@ namespace brivodex.br.utils
     FromTruncatingByLatitude = 4,
     FromTatuk = 5,
     FromSource = 6,
-    // 003's names: unknown; both = a vertex the overlay made; intersection = a source vertex, so 003 keeps the parts DecreaseResolution can rebuild
+    // brivodex.br.utils.Tatuk's names: unknown; both = a vertex the overlay made; intersection = a source vertex, so it keeps the parts DecreaseResolution can rebuild
     unknown = Unknown, both = FromTatuk, intersection = FromSource
   }
 
