@@ -149,16 +149,16 @@ namespace brivodex.br.utils
                 // The last point takes its bearing from the segment back to the first point, so
                 // every point has a bearing even when the input was open.
                 var p2 = pix == c - 1 ? part.Points[0] : part.Points[pix + 1];
-                double theta, azi1;
+                double theta, dist;
                 // Longitudes are folded by a single turn into [-180, 180], so 190 becomes -170;
                 // values beyond ±540 stay out of range.
                 var longitude = p.X > 180.0 ? p.X - 360.0 : (p.X < -180.0 ? p.X + 360.0 : p.X);
                 var longitude2 = p2.X > 180.0 ? p2.X - 360.0 : (p2.X < -180.0 ? p2.X + 360.0 : p2.X);
-                // Only theta is kept as the stored bearing; azi1 is unused. Both ends are folded
+                // Only theta is kept as the stored bearing; dist is unused. Both ends are folded
                 // first, so a segment crossing the date line is measured between folded
                 // longitudes.
                 IdwmUtil.GEOPPDA(GISUtils.GetRadians(longitude), GISUtils.GetRadians(p.Y),
-                    GISUtils.GetRadians(longitude2), GISUtils.GetRadians(p2.Y), out azi1, out theta);
+                    GISUtils.GetRadians(longitude2), GISUtils.GetRadians(p2.Y), out dist, out theta);
                 // The origin is passed on as is; a point with Unknown origin makes
                 // GeoPointWithBearing throw.
                 Points.Add(GeoPointWithBearing.FromDegrees(longitude, p.Y, theta, p.origin));
@@ -181,11 +181,11 @@ namespace brivodex.br.utils
             {
                 var p = part.Points[pix];
                 var p2 = pix == c - 1 ? part.Points[0] : part.Points[pix + 1];
-                double theta, azi1;
+                double theta, dist;
                 var longitude = p.X > 180.0 ? p.X - 360.0 : (p.X < -180.0 ? p.X + 360.0 : p.X);
                 var longitude2 = p2.X > 180.0 ? p2.X - 360.0 : (p2.X < -180.0 ? p2.X + 360.0 : p2.X);
                 IdwmUtil.GEOPPDA(GISUtils.GetRadians(longitude), GISUtils.GetRadians(p.Y),
-                    GISUtils.GetRadians(longitude2), GISUtils.GetRadians(p2.Y), out azi1, out theta);
+                    GISUtils.GetRadians(longitude2), GISUtils.GetRadians(p2.Y), out dist, out theta);
                 Points.Add(GeoPointWithBearing.FromDegrees(longitude, p.Y, theta, p.origin));
             }
         }
@@ -231,12 +231,12 @@ namespace brivodex.br.utils
             {
                 var p = Points[pix];
                 var p2 = pix == Points.Count - 1 ? Points[0] : Points[pix + 1];
-                double john, hoo;
+                double theta, dist;
                 IdwmUtil.GEOPPDA(p.LongitudeAsRadians, p.LatitudeAsRadians, p2.LongitudeAsRadians, p2.LatitudeAsRadians,
-                    out hoo, out john);
+                    out dist, out theta);
                 // Only the bearing changes; position and origin are kept.
                 Points[pix] = GeoPointWithBearing.FromDegrees(Points[pix].LongitudeAsDegrees,
-                    Points[pix].LatitudeAsDegrees, john, Points[pix].origin);
+                    Points[pix].LatitudeAsDegrees, theta, Points[pix].origin);
             }
         }
 
