@@ -215,11 +215,11 @@ namespace brivodex.br.sts
             // found is below 25000.
             float bcdst = 24999; float ddst; float azdst;
 
-            string wogtry = _ctry;
-            while (wogtry.Length < 3)
-                wogtry = wogtry + " ";
+            string paddedCtry = _ctry;
+            while (paddedCtry.Length < 3)
+                paddedCtry = paddedCtry + " ";
 
-            _instance.IdwmGEODC9(ref rlon, ref rlat, wogtry, ref bcdst, out ddst, out azdst);
+            _instance.IdwmGEODC9(ref rlon, ref rlat, paddedCtry, ref bcdst, out ddst, out azdst);
 
             dist = FloatToDouble(ddst); azm = FloatToDouble(azdst);
 
@@ -237,11 +237,11 @@ namespace brivodex.br.sts
 
             float rrange = 1000; float ddst; float azdst;
 
-            string wogtry = _ctry;
-            while (wogtry.Length < 3)
-                wogtry = wogtry + " ";
+            string paddedCtry = _ctry;
+            while (paddedCtry.Length < 3)
+                paddedCtry = paddedCtry + " ";
 
-            _instance.IdwmGEODC1(ref rlon, ref rlat, wogtry, ref rrange, out ddst, out azdst);
+            _instance.IdwmGEODC1(ref rlon, ref rlat, paddedCtry, ref rrange, out ddst, out azdst);
 
             dist = FloatToDouble(ddst); azm = FloatToDouble(azdst);
 
@@ -262,7 +262,7 @@ namespace brivodex.br.sts
             // The output buffer holds 300 codes of 3 characters each. The loop below skips a
             // trailing piece shorter than 3. When ierror is nonzero the list stays empty, but
             // dists and azms are still filled from the arrays.
-            StringBuilder count = new StringBuilder(maxcros * 3);
+            StringBuilder countryCodes = new StringBuilder(maxcros * 3);
             int ierror = 0;
             int ncros;
 
@@ -279,13 +279,13 @@ namespace brivodex.br.sts
                            out ncros,
                            dvek,
                            avek,
-                           count,
+                           countryCodes,
                            out ierror);
 
             ctrys = new List<string>();
             if (ierror == 0)
             {
-                string cvek = count.ToString();
+                string cvek = countryCodes.ToString();
                 for (int i = 0; i < cvek.Length; i += 3)
                 {
                     if (cvek.Length >= i + 3)
@@ -459,7 +459,7 @@ namespace brivodex.br.sts
             int ncros;
             int ierror;
 
-            StringBuilder count = new StringBuilder(3 * maxcros);
+            StringBuilder countryCodes = new StringBuilder(3 * maxcros);
 
             //CALL GEOALC3 (RLON, RLAT, RRANGE, RAZIM, NQ, MAXCROS, CRD_ARR, DVEK, CVEK, NCROS, IERROR)  
             //MAXCROS   Maximum number of crossings. (Integer) 
@@ -493,7 +493,7 @@ namespace brivodex.br.sts
                      ref maxcros,
                      temp1,
                      temp2,
-                     count,
+                     countryCodes,
                      out ncros,
                      out ierror);
 
@@ -502,7 +502,7 @@ namespace brivodex.br.sts
                 List<double> _dists = new List<double>();
                 List<bool> _isLand = new List<bool>();
                 string country;
-                string ctry = count.ToString();
+                string ctry = countryCodes.ToString();
                 for (int i = 0; i < ncros; i++)
                 {
                     _dists.Add(temp2[i]);
@@ -1048,12 +1048,12 @@ namespace brivodex.br.sts
             WDBUNIT();
             List<string> adms = new List<string>();
 
-            StringBuilder lon_arr = new StringBuilder(3);
-            lon_arr.Append(g);
+            StringBuilder cty = new StringBuilder(3);
+            cty.Append(g);
             // Two spaces are appended, so a 1-character code grows to 3 characters and a
             // 2-character one to 4.
-            if (lon_arr.Length < 3)
-                lon_arr.Append("  ");
+            if (cty.Length < 3)
+                cty.Append("  ");
 
             var rrange = 1000;
 
@@ -1062,7 +1062,7 @@ namespace brivodex.br.sts
             int[] idwk = new int[NUMGE];
             int ndwk, ierr;
             int jj = 0;
-            _instance.IdwmGEOCRDN(ref lunCCDI, ref jj, lon_arr, ref rrange, ref NUMGE, cry_arr, idwk, out ndwk, out ierr);
+            _instance.IdwmGEOCRDN(ref lunCCDI, ref jj, cty, ref rrange, ref NUMGE, cry_arr, idwk, out ndwk, out ierr);
             var tst = cry_arr.ToString();
 
             for (int i = 0; i < ndwk; i++)
@@ -1096,9 +1096,9 @@ namespace brivodex.br.sts
             StringBuilder g2 = new StringBuilder();
             g2.Append(geo2);
 
-            float rdnl, rdnf, lchord, rchord;
+            float lon1, lat1, lon2, lat2;
             int ncc;
-            _instance.IdwmGEOCCD(g1, g2, out rdnl, out rdnf, out lchord, out rchord, out ncc);
+            _instance.IdwmGEOCCD(g1, g2, out lon1, out lat1, out lon2, out lat2, out ncc);
 
             return ncc;
         }
@@ -1108,7 +1108,7 @@ namespace brivodex.br.sts
         {
             float rlon, rlat;
 
-            float _rlon, _rlat;
+            float rrange, razim;
 
             // Degrees to radians: 60 degrees is 60 * pi / 180, about 1.047.
             var _radConvFactor = (Math.PI / (double)180);
@@ -1172,17 +1172,17 @@ namespace brivodex.br.sts
 
                 rlat = (float)_refPtLatRdn;
 
-                double lon = 0.00;
+                double dist = 0.00;
 
-                double lat = 0.00;
+                double azim = 0.00;
 
-                // GEOPPDA writes a distance and an azimuth here, although the locals are named lon
-                // and lat; those two values are what GEOPRC3 receives next as its second pair.
-                _instance.IdwmD_GEOPPDA(ref _refPtLonRdn, ref _refPtLatRdn, ref _testPtLonRdn, ref _testPtLatRdn, out lon, out lat);
+                // GEOPPDA gives the distance and the azimuth from the reference point to the test
+                // point; GEOPRC3 receives them next as its range and azimuth.
+                _instance.IdwmD_GEOPPDA(ref _refPtLonRdn, ref _refPtLatRdn, ref _testPtLonRdn, ref _testPtLatRdn, out dist, out azim);
 
-                _rlon = (float)lon;
+                rrange = (float)dist;
 
-                _rlat = (float)lat;
+                razim = (float)azim;
 
                 int wmaxcros = 80;
 
@@ -1199,7 +1199,7 @@ namespace brivodex.br.sts
 
                 float[] time_arr = new float[wmaxcros];
 
-                _instance.IdwmGEOPRC3(ref rlon, ref rlat, ref _rlon, ref _rlat, ref wmaxcros, crd_arr, time_arr, dvek, out ncros, out ierror);
+                _instance.IdwmGEOPRC3(ref rlon, ref rlat, ref rrange, ref razim, ref wmaxcros, crd_arr, time_arr, dvek, out ncros, out ierror);
 
                 if (ierror > 0)
                 {
@@ -1236,11 +1236,11 @@ namespace brivodex.br.sts
         public static string GEOR837(float rLon, float rLat)
         {
             WDBUNIT();
-            StringBuilder xgeo = new StringBuilder(1);
-            float[] msk = new float[7];
-            _instance.IdwmGEOR837(ref rLon, ref rLat, xgeo, msk);
+            StringBuilder rainZone = new StringBuilder(1);
+            float[] rainProb = new float[7];
+            _instance.IdwmGEOR837(ref rLon, ref rLat, rainZone, rainProb);
             // Only the first character is returned; an empty buffer makes Substring throw.
-            return xgeo.ToString().Substring(0, 1);
+            return rainZone.ToString().Substring(0, 1);
 
         }
 
