@@ -103,14 +103,14 @@ namespace brivodex.br.utils
             // -200 lies outside any valid longitude, which lets the reader tell a multi-part
             // buffer from a plain one.
             db.lon = -200.0;
-            db.lat = (double)list.Count;
+            db.lat = list.Count;
             Insert(db, result, 0);
             int k = 1;
             foreach (byte[] b in list)
             {
                 db = new DoublesAndBytes();
                 db.lon = -200.0;
-                db.lat = (double)b.Length;
+                db.lat = b.Length;
                 Insert(db, result, k++);
             }
             int start = k * 16;
