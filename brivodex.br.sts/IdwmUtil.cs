@@ -1111,7 +1111,7 @@ namespace brivodex.br.sts
             float rrange, razim;
 
             // Degrees to radians: 60 degrees is 60 * pi / 180, about 1.047.
-            var _radConvFactor = (Math.PI / (double)180);
+            var _radConvFactor = (Math.PI / 180);
 
             // The rectangles are tried in order and the first match wins, so the true boxes take
             // precedence over the false boxes below wherever they overlap. Longitude is taken from
