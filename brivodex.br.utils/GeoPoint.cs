@@ -49,17 +49,17 @@ namespace brivodex.br.utils
             // converted ones.
             if (fromDegrees)
             {
-                longitudeAsRadians = _longitude * (Math.PI / 180.0);
+                longitudeAsRadians = _longitude * GISUtils.RAD;
                 longitudeAsDegrees = _longitude;
-                latitudeAsRadians = _latitude * (Math.PI / 180.0);
+                latitudeAsRadians = _latitude * GISUtils.RAD;
                 latitudeAsDegrees = _latitude;
             }
             else
             {
                 longitudeAsRadians = _longitude;
-                longitudeAsDegrees = _longitude / (Math.PI / 180.0);
+                longitudeAsDegrees = _longitude / GISUtils.RAD;
                 latitudeAsRadians = _latitude;
-                latitudeAsDegrees = _latitude / (Math.PI / 180.0);
+                latitudeAsDegrees = _latitude / GISUtils.RAD;
             }
         }
 
