@@ -1,7 +1,7 @@
 Imports ZendaDor
 
 ''' <summary>
-''' The analysis, calculation and report jobs (issue 10): the overall Appendix 8 and aggregate
+''' The analysis, calculation and report jobs: the overall Appendix 8 and aggregate
 ''' Appendix 30B calculation forms, an analysis form fed from the sample SRS database behind its
 ''' licence, and a report file written from that database. Each test sets the module status it needs
 ''' by its own call and puts it back.

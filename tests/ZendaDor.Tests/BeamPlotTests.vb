@@ -3,7 +3,7 @@ Imports ZendaDor
 Imports ZendaDor.BeamDataObjects
 
 ''' <summary>
-''' The beam plot (issue 5): screen points and map points answer each other in two projections,
+''' The beam plot: screen points and map points answer each other in two projections,
 ''' and a click on a grid point selects it through the beam viewer, whose Remove button takes it
 ''' out of the grid's data.
 ''' </summary>

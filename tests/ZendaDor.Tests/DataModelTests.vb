@@ -3,7 +3,7 @@ Imports ZendaDor
 Imports ZendaDor.IFIC_Processing
 
 ''' <summary>
-''' The filing data model and the IFIC processing types (issue 4): an IFIC template saved and read
+''' The filing data model and the IFIC processing types: an IFIC template saved and read
 ''' back the way the IFIC processing setup keeps its template list, and the rules of the filing
 ''' data the analyses rest on.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports ZendaDor
 
 ''' <summary>
 ''' The frequency plotter's overlap job (Tools > Frequency Plotter, overlap list) and the ListView
-''' snapshot that tabs save (issue 6). The plotter test sets the Frequency Plotter module status by
+''' snapshot that tabs save. The plotter test sets the Frequency Plotter module status by
 ''' its own call and puts it back.
 ''' </summary>
 <Collection("Module licences")>
