@@ -117,8 +117,7 @@ namespace ITUAPI
             for (int i = 0; i < names.Length; i++)
                 if (p.Props[i] == R && values[i] == null) throw new APLException(names[i] + " is required by pattern '" + name + "'");
             if (d.Phi0.HasValue && d.Phi0.Value <= 0) throw new APLException("Phi0 must be positive");
-            double phi = Math.Min(Math.Abs(d.Phi), 180);
-            d.Phi = phi;
+            d.Phi = Math.Min(Math.Abs(d.Phi), 180);
             return co ? p.Co(d) : p.X(d);
         }
 

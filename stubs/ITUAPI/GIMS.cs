@@ -412,8 +412,7 @@ namespace ITUAPI
 
         public GSO_Data RetrieveGSOData(string gxtFile)
         {
-            object data = Gxt.Read(File.ReadAllText(gxtFile));
-            return data as GSO_Data ?? throw new GIMSException("'" + gxtFile + "' holds no AG/GSO diagram.");
+            return Gxt.Read(File.ReadAllText(gxtFile)) as GSO_Data ?? throw new GIMSException("'" + gxtFile + "' holds no AG/GSO diagram.");
         }
 
         public ServiceArea_Data RetrieveSAData(int ntcId, string beam, Direction dir, Polarisation pol, ServiceAreaHeader header)

@@ -73,7 +73,7 @@ namespace ITUAPI
 
         public List<LineSegment> RetrieveCountrySegments(string code)
         {
-            if (RegionWindows.TryGetValue(code, out RectangleF r))
+            if (RegionWindows.ContainsKey(code))
             {
                 var w = RetrieveCountryWindow(code);
                 return new List<LineSegment> { new LineSegment { Points = new List<PointF> { w[0], new PointF(w[1].X, w[0].Y), w[1], new PointF(w[0].X, w[1].Y), w[0] } } };

@@ -50,7 +50,7 @@ namespace ITUAPI
                     try
                     {
                         gims.OpenFile(db);
-                        data = gims.RetrieveCOData(ntcId, beam, (GIMS.Direction)(int)dir, pol == Polarisation.Cross ? GIMS.Polarisation.Cross : GIMS.Polarisation.Co);
+                        data = gims.RetrieveCOData(ntcId, beam, (GIMS.Direction)dir, pol == Polarisation.Cross ? GIMS.Polarisation.Cross : GIMS.Polarisation.Co);
                         break;
                     }
                     catch (GIMS.GIMSException) { }
