@@ -196,8 +196,8 @@ namespace DockTheme
                     _form = new Form { FormBorderStyle = FormBorderStyle.None, ShowInTaskbar = false, StartPosition = FormStartPosition.Manual, BackColor = SystemColors.Highlight, Opacity = 0.4, TopMost = true };
                 }
                 Rectangle rect = FloatWindowBounds;
-                if (DockTo is DockPane) rect = ((DockPane)DockTo).RectangleToScreen(((DockPane)DockTo).ClientRectangle);
-                else if (DockTo is DockPanel) rect = ((DockPanel)DockTo).RectangleToScreen(((DockPanel)DockTo).ClientRectangle);
+                if (DockTo is DockPane pane) rect = pane.RectangleToScreen(pane.ClientRectangle);
+                else if (DockTo is DockPanel panel) rect = panel.RectangleToScreen(panel.ClientRectangle);
                 _form.Bounds = rect;
                 if (!_form.Visible) _form.Show();
             }
