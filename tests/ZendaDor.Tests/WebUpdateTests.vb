@@ -179,7 +179,7 @@ Public Class WebUpdateTests
 
                 ' A list the site does not serve: "URL could not be found" (1).
                 ex = Assert.Throws(Of AggregateException)(Function() Task.Run(Function() New Database.SNLSuspension().Update(fiSus, p, CancellationToken.None)).Result)
-                Assert.Equal(1, Assert.IsType(Of ErrorHandling.HandledError)(ex.InnerException).intCode)
+                Assert.Equal(ErrorHandling.HandledError.ErrorType.URLNotAvailable, Assert.IsType(Of ErrorHandling.HandledError)(ex.InnerException).intCode)
             Finally
                 Delete(fiB, fiSus)
             End Try
