@@ -34,7 +34,7 @@ Namespace ADODB
             End Get
         End Property
 
-        Friend Function Open() As SqliteConnection
+        Friend Function OpenSqlite() As SqliteConnection
             Dim c As New SqliteConnection("Data Source=" & Path & ";Version=3;")
             c.Open()
             Return c
@@ -65,8 +65,8 @@ Namespace ADOX
         Public Function Create(strConnection As String) As Object
             Dim c As New ADODB.Connection With {.ConnectionString = strConnection}
             If File.Exists(c.Path) Then Throw New COMException("Database already exists.", -2147217897)
-            c.Open().Dispose()
-            c.Open()
+            c.OpenSqlite().Dispose()
+            c.OpenSqlite()
             objConnection = c
             Return c
         End Function
@@ -74,7 +74,7 @@ Namespace ADOX
         Public ReadOnly Property Tables As List(Of Table)
             Get
                 Dim lst As New List(Of Table)
-                Using db = objConnection.Open()
+                Using db = objConnection.OpenSqlite()
                     Dim links As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
                     If HasLinks(db) Then
                         Using cmd As New SqliteCommand("SELECT name, datasource FROM MSysLinks", db), rd = cmd.ExecuteReader
@@ -106,7 +106,7 @@ Namespace ADOX
         Friend Sub SetLink(strTable As String, strSource As String)
             If New FileInfo(objConnection.Path).IsReadOnly Then Throw New COMException("Cannot update. Database or object is read-only.", -2147467259)
             Try
-                Using db = objConnection.Open()
+                Using db = objConnection.OpenSqlite()
                     Using cmd As New SqliteCommand("UPDATE MSysLinks SET datasource = @s WHERE name = @n", db)
                         cmd.Parameters.Add(New SqliteParameter("@s", strSource))
                         cmd.Parameters.Add(New SqliteParameter("@n", strTable))
