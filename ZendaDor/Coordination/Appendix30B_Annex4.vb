@@ -494,10 +494,10 @@ Public Class Appendix30B_Annex4
             ''' <returns>-1, 0, 1 depending if x is less than, equal to or greater than y</returns>
             Public Function Compare(ByVal x As AssignmentOverlapData, ByVal y As AssignmentOverlapData) As Integer Implements IComparer(Of AssignmentOverlapData).Compare
                 ' Overlaps are sorted by bandwidth in kHz, then by assigned frequency in MHz.
-                Dim blnIntersectVictimBandwidth As Integer = x.overlap.Bandwidth(Frequency.enumType.kHz).CompareTo(y.overlap.Bandwidth(Frequency.enumType.kHz))
-                If blnIntersectVictimBandwidth = 0 Then
+                Dim result As Integer = x.overlap.Bandwidth(Frequency.enumType.kHz).CompareTo(y.overlap.Bandwidth(Frequency.enumType.kHz))
+                If result = 0 Then
                     Return x.overlap.Assigned(Frequency.enumType.MHz).CompareTo(y.overlap.Assigned(Frequency.enumType.MHz))
-                Else : Return blnIntersectVictimBandwidth
+                Else : Return result
                 End If
             End Function
         End Class
@@ -2077,10 +2077,10 @@ Public Class Appendix30B_Annex4
                 If Not objESGain.useDefaultPattern Then
                     Try
                         Return objESGain.Gain(offaxisAngle)
-                    Catch nasaExc As CoordinationException
+                    Catch ex As CoordinationException
                         ' A CoordinationException does not fall back to the default pattern: the
                         ' case is dropped with an error.
-                        OnErrorOccurred(New InterfaceDataEventArgs(es, nasaExc.Message))
+                        OnErrorOccurred(New InterfaceDataEventArgs(es, ex.Message))
                         Return Nothing
                     Catch apl As ITUAPI.APL.APLException
                         OnWarningOccurred(New InterfaceDataEventArgs(es, "Unable to retrieve earth station off axis gain, error: " & apl.Message & ", so default pattern used (see Appendix 8)."))
@@ -2099,8 +2099,8 @@ Public Class Appendix30B_Annex4
                 If Not objESGain.useDefaultPattern Then
                     Try
                         Return objESGain.Gain(offaxisAngle)
-                    Catch nasaExc As CoordinationException
-                        OnErrorOccurred(New InterfaceDataEventArgs(es, nasaExc.Message))
+                    Catch ex As CoordinationException
+                        OnErrorOccurred(New InterfaceDataEventArgs(es, ex.Message))
                         Return Nothing
                     Catch apl As ITUAPI.APL.APLException
                         OnWarningOccurred(New InterfaceDataEventArgs(es, "Unable to retrieve earth station off axis gain, error code: " & apl.Message & ", so default pattern used (See Appendix 8)."))

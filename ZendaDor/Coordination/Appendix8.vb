@@ -2169,8 +2169,8 @@ Namespace Coordination
 
                             ' Gain of the victim beam at the interfering earth station's location.
                             ' Stations without a gain there are skipped without a message.
-                            Dim coresg As ESPoint = Retrieve_ESPoint(iES, vGroup.Parent, False)
-                            If coresg.gain.HasValue Then
+                            Dim esPoint As ESPoint = Retrieve_ESPoint(iES, vGroup.Parent, False)
+                            If esPoint.gain.HasValue Then
                                 AP8_CASEI_Uplink(vGroup,
                                          iES,
                                          iEmiss,
@@ -2178,7 +2178,7 @@ Namespace Coordination
                                          freq,
                                          polIsolation,
                                          esLocation:=iES.Location.Value,
-                                         relGain:=coresg.gain.Value,
+                                         relGain:=esPoint.gain.Value,
                                          objNGMA:=objNGMA,
                                          objStrappedDownlinkData:=objStrappedDownlinkData,
                                          blnCacheForStrapping:=blnCacheForStrapping)

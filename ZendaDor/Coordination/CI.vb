@@ -1914,18 +1914,18 @@ Public Class CI
                 Me.cBeam = _cBeam
                 Me.SA = _SA
                 Dim lst As List(Of PointF) = SA.Grid(Options.Options.GridResolution, Nothing, True, ct)
-                Dim blnA As List(Of Single?)
+                Dim lstGain As List(Of Single?)
                 If blnWanted Then
-                    blnA = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Wanted, Nothing, ct)
+                    lstGain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Wanted, Nothing, ct)
                 Else
-                    blnA = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Interferer, Nothing, ct)
+                    lstGain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Interferer, Nothing, ct)
                 End If
                 If lst IsNot Nothing Then
                     For intCount As Integer = 0 To lst.Count - 1
                         'Make sure it is within earth and i space
-                        If blnA(intCount) IsNot Nothing Then
+                        If lstGain(intCount) IsNot Nothing Then
                             Me.grid.Add(lst(intCount))
-                            Me.gain.Add(blnA(intCount).Value)
+                            Me.gain.Add(lstGain(intCount).Value)
                         End If
                     Next
                 End If
@@ -1950,25 +1950,25 @@ Public Class CI
                 Me.cBeam2 = _cBeam2
                 Me.SA = _SA
                 Dim lst As List(Of PointF) = SA.Grid(Options.Options.GridResolution, Nothing, True, ct)
-                Dim blnA As List(Of Single?)
-                Dim blnB As List(Of Single?)
+                Dim lstGain As List(Of Single?)
+                Dim lstGain2 As List(Of Single?)
                 If blnWanted Then
-                    blnA = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Wanted, Nothing, ct)
+                    lstGain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Wanted, Nothing, ct)
                 Else
-                    blnA = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Interferer, Nothing, ct)
+                    lstGain = _cBeam.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Interferer, Nothing, ct)
                 End If
                 If blnWanted2 Then
-                    blnB = _cBeam2.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Wanted, Nothing, ct)
+                    lstGain2 = _cBeam2.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Wanted, Nothing, ct)
                 Else
-                    blnB = _cBeam2.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Interferer, Nothing, ct)
+                    lstGain2 = _cBeam2.Diagrams.antennaCO.lstGain(Nothing, lst, typGain.Interferer, Nothing, ct)
                 End If
                 If lst IsNot Nothing Then
                     For intCount As Integer = 0 To lst.Count - 1
                         'Make sure it is within earth and i space
-                        If blnA(intCount) IsNot Nothing AndAlso blnB(intCount) IsNot Nothing Then
+                        If lstGain(intCount) IsNot Nothing AndAlso lstGain2(intCount) IsNot Nothing Then
                             Me.grid.Add(lst(intCount))
-                            Me.gain.Add(blnA(intCount).Value) 'Use cBeam2 gains to be subtracted from cBeam gains
-                            Me.gain2.Add(blnB(intCount).Value)
+                            Me.gain.Add(lstGain(intCount).Value) 'Use cBeam2 gains to be subtracted from cBeam gains
+                            Me.gain2.Add(lstGain2(intCount).Value)
                         End If
                     Next
                 End If

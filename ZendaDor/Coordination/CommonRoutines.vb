@@ -195,9 +195,9 @@ Namespace Coordination
             Const r2d As Double = 180 / Math.PI 'degree/radian
             ' Ies is the interfering earth station and Ibore is the boresight of the i satellite.
             ' Both are longitude/latitude in degrees.
-            Dim WestesiLat As Double = Wes.Y * d2r, WestesiBsr As Double = Wbore.Y * d2r, IEstesiLat As Double = Ies.Y * d2r, Iestesisr As Double = Ibore.Y * d2r
-            Dim sl_es As Double = Wes.X * d2r, Westesilng As Double = Wbore.X * d2r, subsatpLong As Double = Wsatlng * d2r, ES_Inc_Long As Double = Ies.X * d2r
-            Dim Iestesilng As Double = Ibore.X * d2r, sl_subsatq As Double = Isatlng * d2r
+            Dim WestesiLat As Double = Wes.Y * d2r, boresiteWi As Double = Wbore.Y * d2r, IEstesiLat As Double = Ies.Y * d2r, boresiteIi As Double = Ibore.Y * d2r
+            Dim sl_es As Double = Wes.X * d2r, boresitelngW As Double = Wbore.X * d2r, subsatpLong As Double = Wsatlng * d2r, ES_Inc_Long As Double = Ies.X * d2r
+            Dim boresitelngI As Double = Ibore.X * d2r, sl_subsatq As Double = Isatlng * d2r
             'Satellite q is i satellite and p is v satellite
             Dim i_hat As New Vector3D(1, 0, 0)
             Dim j_hat As New Vector3D(0, 1, 0)
@@ -207,9 +207,9 @@ Namespace Coordination
             Dim uz_es = Math.Sin(WestesiLat)
             Dim u_es As New Vector3D(ux_es, uy_es, uz_es)
             Dim es As Vector3D = u_es.Clone()
-            Dim ux_p = Math.Cos(WestesiBsr) * Math.Cos(Westesilng - subsatpLong)
-            Dim uy_p = Math.Cos(WestesiBsr) * Math.Sin(Westesilng - subsatpLong)
-            Dim uz_p = Math.Sin(WestesiBsr)
+            Dim ux_p = Math.Cos(boresiteWi) * Math.Cos(boresitelngW - subsatpLong)
+            Dim uy_p = Math.Cos(boresiteWi) * Math.Sin(boresitelngW - subsatpLong)
+            Dim uz_p = Math.Sin(boresiteWi)
             Dim u_p As New Vector3D(ux_p, uy_p, uz_p)
             Dim XSatp As New Vector3D(a, 0, 0)
             Dim upz As Vector3D = (XSatp - es).Clone().Normalize()
@@ -223,9 +223,9 @@ Namespace Coordination
             Dim uz_q = Math.Sin(IEstesiLat)
             Dim u_q_loc As New Vector3D(ux_q, uy_q, uz_q)
             Dim u_q As Vector3D = u_q_loc.Clone()
-            Dim ux_qar = Math.Cos(Iestesisr) * Math.Cos(Iestesilng - subsatpLong)
-            Dim uy_qar = Math.Cos(Iestesisr) * Math.Sin(Iestesilng - subsatpLong)
-            Dim uz_qar = Math.Sin(Iestesisr)
+            Dim ux_qar = Math.Cos(boresiteIi) * Math.Cos(boresitelngI - subsatpLong)
+            Dim uy_qar = Math.Cos(boresiteIi) * Math.Sin(boresitelngI - subsatpLong)
+            Dim uz_qar = Math.Sin(boresiteIi)
             Dim u_q_bor As New Vector3D(ux_qar, uy_qar, uz_qar)
             Dim ux_XSatq = a * Math.Cos(sl_subsatq - subsatpLong)
             Dim uy_XSatq = a * Math.Sin(sl_subsatq - subsatpLong)

@@ -221,17 +221,17 @@ Partial Public Class Data
             ''' editor service or the dialog is not OK, the incoming value is returned unchanged.
             ''' </summary>
             Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
-                Dim frfs As System.Windows.Forms.Design.IWindowsFormsEditorService = CType(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), System.Windows.Forms.Design.IWindowsFormsEditorService)
+                Dim editorService As System.Windows.Forms.Design.IWindowsFormsEditorService = CType(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), System.Windows.Forms.Design.IWindowsFormsEditorService)
                 Dim objBeamData As gBeamData = Nothing
                 If TypeOf context.Instance Is gBeamData Then objBeamData = CType(context.Instance, gBeamData)
-                If objBeamData IsNot Nothing AndAlso frfs IsNot Nothing Then
+                If objBeamData IsNot Nothing AndAlso editorService IsNot Nothing Then
                     Using frm As New frmBeamData
                         ' The form needs the owning notice. It is fetched through the event
                         ' because the beam holds no reference to it.
                         Dim objArgs As gBeamData.RequestNoticeEventArgs = New gBeamData.RequestNoticeEventArgs()
                         objBeamData.OnRequestNoticeData(objArgs)
                         frm.Initialize(objBeamData, objArgs.objNotice)
-                        If frfs.ShowDialog(frm) = DialogResult.OK Then
+                        If editorService.ShowDialog(frm) = DialogResult.OK Then
                             value = frm.RetrieveData
                         End If
                     End Using
