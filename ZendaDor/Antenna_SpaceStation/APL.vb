@@ -665,20 +665,20 @@ Namespace Antenna_SpaceStation
     Public Function ToAGGSO(maxGain As Single) As AGGSO_SpaceStation.interfaceSpaceStationAGGSO Implements interfaceSpaceStationAntenna.ToAGGSO
         ' The beam is represented as a circular ellipse: major and minor are both the beamwidth,
         ' with zero orientation, rotation error and pointing error.
-        Dim elpRCSPipeline As New ITUAPI.GIMS.Elements.Ellipse
-        elpRCSPipeline.centre = boresight
-        elpRCSPipeline.beamlet = 0
+        Dim ell As New ITUAPI.GIMS.Elements.Ellipse
+        ell.centre = boresight
+        ell.beamlet = 0
         ' A beamlet that is not set is sent as 0.
-        If beamlet.HasValue Then elpRCSPipeline.beamlet = beamlet.Value
+        If beamlet.HasValue Then ell.beamlet = beamlet.Value
         ' The parameter maxGain, not the field of the same name, is passed to the Ellipse.
-        elpRCSPipeline.major = beamwidth
-        elpRCSPipeline.minor = beamwidth
-        elpRCSPipeline.orientation = 0
-        elpRCSPipeline.pattern_code = patternName
-        elpRCSPipeline.rotation_error = 0
-        elpRCSPipeline.pointing_error = 0
+        ell.major = beamwidth
+        ell.minor = beamwidth
+        ell.orientation = 0
+        ell.pattern_code = patternName
+        ell.rotation_error = 0
+        ell.pointing_error = 0
 
-        Return New AGGSO_SpaceStation.Ellipse(OrbitalLocation, elpRCSPipeline, maxGain, blnCoPolar)
+        Return New AGGSO_SpaceStation.Ellipse(OrbitalLocation, ell, maxGain, blnCoPolar)
     End Function
 
 #End Region

@@ -285,9 +285,9 @@ Namespace BeamDataObjects
     Private Sub CaptureEarthStationPlot(plot As ctrlBeamPlot)
       Dim obj As New bEarthStationChild
 
-      Dim strPoint As New ctrlBeamPlot.pPoint(New Pen(Color.Black),
+      Dim pnt As New ctrlBeamPlot.pPoint(New Pen(Color.Black),
               pPoint.enumPoint.typDiamond, GlobalRoutines.PointDegToRad(obj.Location), obj, Me)
-      plot.CreatePoint(strPoint)
+      plot.CreatePoint(pnt)
     End Sub
 
     ''' <summary>
@@ -929,11 +929,11 @@ Namespace BeamDataObjects
 
       'Create the list of pPoint items
       For Each obj In Data
-        Dim strPen As New Pen(color, width)
-        Dim strPoint As New pPoint(strPen, pPoint.enumPoint.typDiamond, GlobalRoutines.PointDegToRad(obj.Location), obj, Me)
-        strPoint.Editable = blnEditable
-        strPoint.Deleteable = blnEditable
-        array.Add(strPoint)
+        Dim pen As New Pen(color, width)
+        Dim pnt As New pPoint(pen, pPoint.enumPoint.typDiamond, GlobalRoutines.PointDegToRad(obj.Location), obj, Me)
+        pnt.Editable = blnEditable
+        pnt.Deleteable = blnEditable
+        array.Add(pnt)
       Next
       Return array
     End Function

@@ -224,11 +224,11 @@ Public Module Options
         Get
             ' The fallback is a folder named after the product inside the user's Documents folder.
             Dim strDefault As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), Application.ProductName)
-            Dim strner As String = APP_SETTINGS.LoadSetting(Of String)("General:OutputFiles", "")
+            Dim strPath As String = APP_SETTINGS.LoadSetting(Of String)("General:OutputFiles", "")
             ' A stored path is used only if the directory still exists. Otherwise the default
             ' applies, and the stored value is left unchanged.
-            If strner <> "" AndAlso (New IO.DirectoryInfo(strner)).Exists Then
-                Return strner
+            If strPath <> "" AndAlso (New IO.DirectoryInfo(strPath)).Exists Then
+                Return strPath
             Else
                 ' The default folder is created on demand. Only UnauthorizedAccessException is
                 ' caught, giving an empty string; other IO errors reach the caller.
@@ -286,11 +286,11 @@ Public Module Options
     Public Property HelpLocation As String
         Get
             Dim strDefault As String = IO.Path.Combine(Application.StartupPath, "ZendaDor Help.chm")
-            Dim strner As String = APP_SETTINGS.LoadSetting(Of String)("General:HelpLocation", "")
+            Dim strPath As String = APP_SETTINGS.LoadSetting(Of String)("General:HelpLocation", "")
             ' Lookup order is the stored file if it exists, then the help file beside the
             ' executable, else Nothing, which callers must handle.
-            If strner <> "" AndAlso (New IO.FileInfo(strner)).Exists Then
-                Return strner
+            If strPath <> "" AndAlso (New IO.FileInfo(strPath)).Exists Then
+                Return strPath
             ElseIf (New IO.FileInfo(strDefault)).Exists Then
                 Return strDefault
             Else

@@ -72,25 +72,25 @@ Namespace PFD_Downlink_Limits
                 ' it nothing is cached and LimitException is thrown on every call.
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
                     Dim R As New ServiceArea_SpaceStation.Custom
-                    Dim EE As New ITUAPI.GIMS.ServiceArea_Data
-                    R.Data = EE
-                    EE.sat_pos = iGroup.Parent.Parent.OrbitalPosition.Value
+                    Dim sas As New ITUAPI.GIMS.ServiceArea_Data
+                    R.Data = sas
+                    sas.sat_pos = iGroup.Parent.Parent.OrbitalPosition.Value
                     Try
                         ' The lock is released in Finally, so an exception from
                         ' RetrieveCountryWindow still frees it. cachedRegion then stays Nothing
                         ' and the next call rebuilds from scratch.
                         Main.ITU_IDWM.Lock()
 
-                        For Each strALU In lstApplicableCountries
+                        For Each country In lstApplicableCountries
                             Dim region1 As New ITUAPI.GIMS.Elements.ServiceArea_Region
-                            region1.Name = "IDWM:" & strALU
+                            region1.Name = "IDWM:" & country
                             ' Skips a code whose region is already present, so a repeated entry in
                             ' lstApplicableCountries adds no second region.
-                            If EE.RegionNames().Contains(region1.Name) = False Then
+                            If sas.RegionNames().Contains(region1.Name) = False Then
                                 ' RetrieveCountryWindow points are converted from radians to
                                 ' degrees before they are stored.
-                                region1.pos = ZendaDor.BeamDataObjects.GlobalRoutines.PointsRadToDeg(Main.ITU_IDWM.RetrieveCountryWindow(strALU).ToArray).ToArray
-                                EE.regions = ZendaDor.BeamDataObjects.GlobalRoutines.AddToArray(EE.regions, region1)
+                                region1.pos = ZendaDor.BeamDataObjects.GlobalRoutines.PointsRadToDeg(Main.ITU_IDWM.RetrieveCountryWindow(country).ToArray).ToArray
+                                sas.regions = ZendaDor.BeamDataObjects.GlobalRoutines.AddToArray(sas.regions, region1)
                             End If
                         Next
                     Finally

@@ -137,8 +137,8 @@ Namespace SourceGridExtended
                 Else : obj.Tag = Tag
                 End If
             End If
-            Dim strView As SourceGrid.Cells.Views.IView = ConstructView(View)
-            If strView IsNot Nothing Then obj.View = strView
+            Dim cellView As SourceGrid.Cells.Views.IView = ConstructView(View)
+            If cellView IsNot Nothing Then obj.View = cellView
             If SortComparer IsNot Nothing AndAlso SortComparer.GetType.IsSerializable Then
                 If TypeOf SortComparer Is IComparer Then
                     obj.SortComparer = CType(SortComparer, IComparer)
@@ -187,8 +187,8 @@ Namespace SourceGridExtended
                 Else : obj.Tag = Tag
                 End If
             End If
-            Dim strView As SourceGrid.Cells.Views.IView = ConstructView(View)
-            If strView IsNot Nothing Then obj.View = strView
+            Dim cellView As SourceGrid.Cells.Views.IView = ConstructView(View)
+            If cellView IsNot Nothing Then obj.View = cellView
             Return obj
         End Function
 
