@@ -1024,7 +1024,6 @@ Namespace BeamDataObjects
 
     Public Sub RemoveFromBeamPlot(sender As ctrlBeamPlot, pobj As ctrlBeamPlot.pObject) Implements ctrlBeamViewer.IBeamViewer.RemoveFromBeamPlot
         If pobj.GetType() Is GetType(ctrlBeamPlot.pPoint) Then
-            Dim pt As ctrlBeamPlot.pPoint = pobj
 
             If TypeOf (pobj.Data) Is GridPoint Then
                 ' List.Remove goes through GridPoint.Equals. It removes the first entry with the

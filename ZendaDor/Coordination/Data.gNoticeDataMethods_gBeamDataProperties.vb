@@ -124,10 +124,8 @@ Partial Public Class Data
     ''' <param name="node">Node that needs to be updated</param>
     Public Sub UpdateNode(ByVal node As SW.TreeNode)
       ' Called after edits so the node text follows the notice's current ToString.
-      Dim nd As SW.TreeNode = node
-      Dim dta As gNoticeData = Me
-      nd.Text = dta.ToString
-      nd.Tag = dta
+      node.Text = Me.ToString
+      node.Tag = Me
     End Sub
 
 #End Region
