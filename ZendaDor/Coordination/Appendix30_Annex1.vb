@@ -431,7 +431,7 @@ Namespace Coordination
                         If TypeOf Me.clsAP8.Tag Is DataAP30Annex1 Then Tag = CType(Me.clsAP8.Tag, DataAP30Annex1)
                         ' RaiseEvent is used directly, so an override of
                         ' OnPerformedCalculation_CaseI_Downlink does not see these results.
-                        RaiseEvent PerformedCalculation_CaseI_Downlink(Me, New AP8ResultEventArgs(CType(e.Result, Appendix8.ResultOutput), Tag))
+                        RaiseEvent PerformedCalculation_CaseI_Downlink(Me, New AP8ResultEventArgs(e.Result, Tag))
                     End If
                 End If
             End With
@@ -445,7 +445,7 @@ Namespace Coordination
                         Dim Tag As DataAP30Annex1 = Nothing
                         If TypeOf Me.clsAP8.Tag Is DataAP30Annex1 Then Tag = CType(Me.clsAP8.Tag, DataAP30Annex1)
                         ' Raised directly, bypassing OnPerformedCalculation_CaseI_Uplink.
-                        RaiseEvent PerformedCalculation_CaseI_Uplink(Me, New AP8ResultEventArgs(CType(e.Result, Appendix8.ResultOutput), Tag))
+                        RaiseEvent PerformedCalculation_CaseI_Uplink(Me, New AP8ResultEventArgs(e.Result, Tag))
                     End If
                 End If
             End With
@@ -458,7 +458,7 @@ Namespace Coordination
                 If .Result.strData(3) = False Then
                     Dim Tag As DataAP30Annex1 = Nothing
                     If TypeOf Me.clsAP8.Tag Is DataAP30Annex1 Then Tag = CType(Me.clsAP8.Tag, DataAP30Annex1)
-                    RaiseEvent PerformedCalculation_CaseII(Me, New AP8ResultEventArgs(CType(e.Result, Appendix8.ResultOutput), Tag))
+                    RaiseEvent PerformedCalculation_CaseII(Me, New AP8ResultEventArgs(e.Result, Tag))
                 End If
             End With
         End If

@@ -305,9 +305,9 @@ Partial Public Class Appendix5
         If UseWRCRules = WRCRules.WRC12 Then
             ' The receipt date matters only when UseWRCRules is WRC12. Any other setting is
             ' returned unchanged. A missing receipt date falls to WRC19, not WRC12.
-            If iGroup.RegulatoryDateReceipt.HasValue AndAlso CBool(iGroup.RegulatoryDateReceipt.Value < dtReceipt) Then
+            If iGroup.RegulatoryDateReceipt.HasValue AndAlso iGroup.RegulatoryDateReceipt.Value < dtReceipt Then
                 Return WRCRules.WRC12
-            ElseIf iGroup.RegulatoryDateReceipt.HasValue AndAlso CBool(iGroup.RegulatoryDateReceipt.Value < dtReceipt2) Then
+            ElseIf iGroup.RegulatoryDateReceipt.HasValue AndAlso iGroup.RegulatoryDateReceipt.Value < dtReceipt2 Then
                 Return WRCRules.WRC15
             Else
                 Return WRCRules.WRC19

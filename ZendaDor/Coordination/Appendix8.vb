@@ -87,8 +87,8 @@ Namespace Coordination
                 ' it, so the copy does not reach back into the original hierarchy through Parent.
                 ' All three Parent levels must be non-null.
                 Dim ESGroup As cGroupData = vES.Parent.Clone
-                Dim ESBeam As cBeamData = CType(vES.Parent.Parent.Clone, cBeamData)
-                Dim ESNotice As cNoticeData = CType(vES.Parent.Parent.Parent.Clone, cNoticeData)
+                Dim ESBeam As cBeamData = vES.Parent.Parent.Clone
+                Dim ESNotice As cNoticeData = vES.Parent.Parent.Parent.Clone
                 ESRes.vES.Parent = ESGroup
                 ESGroup.Parent = ESBeam
                 ESBeam.Parent = ESNotice
@@ -97,8 +97,8 @@ Namespace Coordination
                 ' The same three-level rebuild is done for the interfering emission, independently
                 ' of the victim chain.
                 Dim iEmissGroup As cGroupData = iEmiss.Parent.Clone
-                Dim iEmissBeam As cBeamData = CType(iEmiss.Parent.Parent.Clone, cBeamData)
-                Dim iEmissNotice As cNoticeData = CType(iEmiss.Parent.Parent.Parent.Clone, cNoticeData)
+                Dim iEmissBeam As cBeamData = iEmiss.Parent.Parent.Clone
+                Dim iEmissNotice As cNoticeData = iEmiss.Parent.Parent.Parent.Clone
                 ESRes.iEmiss.Parent = iEmissGroup
                 iEmissGroup.Parent = iEmissBeam
                 iEmissBeam.Parent = iEmissNotice
@@ -194,8 +194,8 @@ Namespace Coordination
                 ESRes.vGroup = vGroup.Clone
                 ' A victim group has two parent levels (beam, notice), one fewer than an earth
                 ' station.
-                Dim ESBeam As cBeamData = CType(vGroup.Parent.Clone, cBeamData)
-                Dim ESNotice As cNoticeData = CType(vGroup.Parent.Parent.Clone, cNoticeData)
+                Dim ESBeam As cBeamData = vGroup.Parent.Clone
+                Dim ESNotice As cNoticeData = vGroup.Parent.Parent.Clone
                 ESRes.vGroup.Parent = ESBeam
                 ESBeam.Parent = ESNotice
 
@@ -205,8 +205,8 @@ Namespace Coordination
                 ' therefore assumes both belong to one group, which holds for every caller here
                 ' because both are taken from the same iGroup.
                 Dim iGroup As cGroupData = iEmiss.Parent.Clone
-                Dim iESBeam As cBeamData = CType(iEmiss.Parent.Parent.Clone, cBeamData)
-                Dim iNotice As cNoticeData = CType(iEmiss.Parent.Parent.Parent.Clone, cNoticeData)
+                Dim iESBeam As cBeamData = iEmiss.Parent.Parent.Clone
+                Dim iNotice As cNoticeData = iEmiss.Parent.Parent.Parent.Clone
                 ESRes.iES.Parent = iGroup
                 ESRes.iEmiss.Parent = iGroup
                 iGroup.Parent = iESBeam
@@ -310,15 +310,15 @@ Namespace Coordination
             Public Function Clone() As ResultOutput Implements ResultOutput.Clone
                 Dim ESRes As New ResultCaseII
                 ESRes.vGroup = vGroup.Clone
-                Dim ESBeam As cBeamData = CType(vGroup.Parent.Clone, cBeamData)
-                Dim ESNotice As cNoticeData = CType(vGroup.Parent.Parent.Clone, cNoticeData)
+                Dim ESBeam As cBeamData = vGroup.Parent.Clone
+                Dim ESNotice As cNoticeData = vGroup.Parent.Parent.Clone
                 ESRes.vGroup.Parent = ESBeam
                 ESBeam.Parent = ESNotice
 
                 ESRes.iEmiss = iEmiss.Clone
                 Dim iGroup As cGroupData = iEmiss.Parent.Clone
-                Dim iESBeam As cBeamData = CType(iEmiss.Parent.Parent.Clone, cBeamData)
-                Dim iNotice As cNoticeData = CType(iEmiss.Parent.Parent.Parent.Clone, cNoticeData)
+                Dim iESBeam As cBeamData = iEmiss.Parent.Parent.Clone
+                Dim iNotice As cNoticeData = iEmiss.Parent.Parent.Parent.Clone
                 ESRes.iEmiss.Parent = iGroup
                 iGroup.Parent = iESBeam
                 iESBeam.Parent = iNotice
@@ -2083,7 +2083,7 @@ Namespace Coordination
             ' The upper bound puts the earth station at the sub-satellite point of the interfering
             ' satellite (latitude 0, longitude equal to its orbital position) with relGain 0. The
             ' inner call then uses geoAngle directly as the off-axis angle.
-            Dim esLocation As New PointF(CType(iEmiss.Parent.Parent.Parent.OrbitalPosition.Value, Single), 0)
+            Dim esLocation As New PointF(iEmiss.Parent.Parent.Parent.OrbitalPosition.Value, 0)
             Dim relGain As Single = 0
             Dim res As Result = Me.AP8_CASEI_Downlink(vES,
                                                       iEmiss,
@@ -2289,7 +2289,7 @@ Namespace Coordination
                     If objMaxGain IsNot Nothing Then
                         objMaxGain = iES.CoAntenna.GainMax
                         Dim GainMax As Nullable(Of Single) = objMaxGain.Value
-                        Dim MaxGain As Nullable(Of Single) = CType(vGroup.Parent.Gain, Nullable(Of Single))
+                        Dim MaxGain As Nullable(Of Single) = vGroup.Parent.Gain
                         If MaxGain IsNot Nothing Then
                             Dim Noise As Nullable(Of Single) = CType(vGroup.Noise, Nullable(Of Single))
                             If Noise IsNot Nothing Then
@@ -2369,7 +2369,7 @@ Namespace Coordination
             ' Uplink upper bound: the interfering earth station is put below the victim satellite
             ' at latitude 0 with relGain 0. The inner call then uses geoAngle as the off-axis
             ' angle.
-            Dim esLocation As New PointF(CType(vGroup.Parent.Parent.OrbitalPosition.Value, Single), 0)
+            Dim esLocation As New PointF(vGroup.Parent.Parent.OrbitalPosition.Value, 0)
             Dim relGain As Single = 0
             Dim res As Result = Me.AP8_CASEI_Uplink(vGroup,
                                                     iES,

@@ -371,14 +371,14 @@ Partial Class Data
                     ' Longitude is only handled when its parent grid item is the earth station
                     ' location. Under any other parent, returnValue stays False and the edit is
                     ' rolled back.
-                    If CType(obj.ChangedItem.Parent.PropertyDescriptor.Name, String) <> "Earth Station Location" Then
+                    If obj.ChangedItem.Parent.PropertyDescriptor.Name <> "Earth Station Location" Then
                     Else
                         returnValue = Me.ValidateUpdateEarthStationLongitude(objValue)
                     End If
                 Case "Latitude"
                     ' Same parent check as for Longitude; Latitude under any other parent is
                     ' rolled back.
-                    If CType(obj.ChangedItem.Parent.PropertyDescriptor.Name, String) <> "Earth Station Location" Then
+                    If obj.ChangedItem.Parent.PropertyDescriptor.Name <> "Earth Station Location" Then
                     Else
                         returnValue = Me.ValidateUpdateEarthStationLatitude(objValue)
                     End If

@@ -487,11 +487,11 @@ End Class
         lst = Split(strAdminNetworkOrg, "/")
 
         If lst.Count > 0 Then
-            strAdmin = CStr(lst(0))
+            strAdmin = lst(0)
         End If
 
         If lst.Count > 1 Then
-            strNetworkOrg = CStr(lst(1))
+            strNetworkOrg = lst(1)
         End If
 
 

@@ -813,11 +813,11 @@ Namespace SQL
                     Case typExpression.typNumeric
                         ' Invariant culture keeps "." as the decimal mark, so 3.5 is never written
                         ' as "3,5" in a culture that uses a comma.
-                        If TypeOf CType(Value, Object) Is Double Then
+                        If TypeOf Value Is Double Then
                             Return CType(Value, Double).ToString(System.Globalization.CultureInfo.InvariantCulture)
-                        ElseIf TypeOf CType(Value, Object) Is Single Then
+                        ElseIf TypeOf Value Is Single Then
                             Return CType(Value, Single).ToString(System.Globalization.CultureInfo.InvariantCulture)
-                        ElseIf TypeOf CType(Value, Object) Is Int32 Then
+                        ElseIf TypeOf Value Is Int32 Then
                             Return CType(Value, Int32).ToString(System.Globalization.CultureInfo.InvariantCulture)
                         Else
                             Throw New Exception("Invalid value type")
