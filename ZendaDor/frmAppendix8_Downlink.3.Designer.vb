@@ -1,4 +1,0 @@
-Partial Class frmAppendix8_Downlink
-    Inherits ZendaDor.frmDock
-
-End Class
