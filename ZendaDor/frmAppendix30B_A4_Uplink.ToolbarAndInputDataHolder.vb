@@ -423,41 +423,41 @@ Partial Public Class frmAppendix30B_A4_Uplink
 
             ' The default victim orbital position is zero, and that zero is also used as the
             ' longitude for every default location below.
-            Dim lngInd As Single = 0
+            Dim sngVictimOrbitalPosition As Single = 0
 
             'set victim CO
-            vCO = New bContourData(New Antenna_SpaceStation.Simple(lngInd, 0, True), lngInd, True)
+            vCO = New bContourData(New Antenna_SpaceStation.Simple(sngVictimOrbitalPosition, 0, True), sngVictimOrbitalPosition, True)
 
             'set victim ES Location
-            vES = New bEarthStationData("Victim ES Location", New PointF(lngInd, 0), bEarthStationData.typES.Specific, lngInd)
+            vES = New bEarthStationData("Victim ES Location", New PointF(sngVictimOrbitalPosition, 0), bEarthStationData.typES.Specific, sngVictimOrbitalPosition)
             vES.image = My.Resources.es_antenna_v
             vES.selectedImage = My.Resources.es_antenna_large_v
 
             'set victim test points
-            vTP = New bEarthStationList("Victim Test Points", New Coordination.Data.cGroupData, lngInd)
+            vTP = New bEarthStationList("Victim Test Points", New Coordination.Data.cGroupData, sngVictimOrbitalPosition)
             ' One placeholder test point is added, so a new list is never empty.
-            vTP.Data.Add(New bEarthStationList.bEarthStationChild("Test Point 1", New PointF(lngInd, 0), vTP, Nothing))
+            vTP.Data.Add(New bEarthStationList.bEarthStationChild("Test Point 1", New PointF(sngVictimOrbitalPosition, 0), vTP, Nothing))
             vTP.Name = "Victim Test Points"
             vTP.blnShowRefSitSE = True
 
             'create a new instance of the input data holder
-            Dim sngInd As Single = 0
+            Dim sngInterfererOrbitalPosition As Single = 0
 
             ' The interferer defaults mirror the victim's, with every position at zero.
             iData = New gInputDataInterferer
 
             'set interferer SA
-            iSA = New bServiceAreaData(New ServiceArea_SpaceStation.Simple(sngInd, "SA", "1", True), sngInd, "SA", "1", True)
+            iSA = New bServiceAreaData(New ServiceArea_SpaceStation.Simple(sngInterfererOrbitalPosition, "SA", "1", True), sngInterfererOrbitalPosition, "SA", "1", True)
 
             'set interferer ES Location
-            iES = New bEarthStationData("Interferer ES Location", New PointF(sngInd, 0), bEarthStationData.typES.Specific, sngInd)
+            iES = New bEarthStationData("Interferer ES Location", New PointF(sngInterfererOrbitalPosition, 0), bEarthStationData.typES.Specific, sngInterfererOrbitalPosition)
             iES.image = My.Resources.es_antenna_i
             iES.selectedImage = My.Resources.es_antenna_large_i
 
             'set interferer test points
-            iTP = New bEarthStationList("Victim Test Points", New Coordination.Data.cGroupData, sngInd)
+            iTP = New bEarthStationList("Victim Test Points", New Coordination.Data.cGroupData, sngInterfererOrbitalPosition)
             ' One placeholder interferer test point is added, so the list is never empty.
-            iTP.Data.Add(New bEarthStationList.bEarthStationChild("Test Point 1", New PointF(sngInd, 0), iTP, Nothing))
+            iTP.Data.Add(New bEarthStationList.bEarthStationChild("Test Point 1", New PointF(sngInterfererOrbitalPosition, 0), iTP, Nothing))
             iTP.Name = "Interferer Test Points"
             ' Only the victim test points show the reference situation; the interferer list keeps
             ' it off.
@@ -477,32 +477,32 @@ Partial Public Class frmAppendix30B_A4_Uplink
             vData = New gInputDataVictim(obj)
 
             'set victim OrbitalPosition
-            Dim sngInd As Single = obj.vES.Parent.Parent.Parent.OrbitalPosition.Value
+            Dim sngVictimOrbitalPosition As Single = obj.vES.Parent.Parent.Parent.OrbitalPosition.Value
 
             'set victim ES Location
             If obj.vESLocation.HasValue Then
                 ' vES is created only when the result carries a victim location; otherwise it
                 ' stays Nothing. Clone and Dispose both check for Nothing.
-                vES = New bEarthStationData("Victim ES Location", obj.vESLocation.Value, bEarthStationData.typES.Specific, sngInd)
+                vES = New bEarthStationData("Victim ES Location", obj.vESLocation.Value, bEarthStationData.typES.Specific, sngVictimOrbitalPosition)
                 vES.image = My.Resources.es_antenna_v
                 vES.selectedImage = My.Resources.es_antenna_large_v
             End If
 
             'set victim test points
-            vTP = New bEarthStationList("Victim Test Points", obj.vEmiss.Parent, sngInd)
+            vTP = New bEarthStationList("Victim Test Points", obj.vEmiss.Parent, sngVictimOrbitalPosition)
             vTP.blnShowRefSitSE = True
 
             'create a contour
             Dim objAntenna As Antenna_SpaceStation.interfaceSpaceStationAntenna = obj.vES.Parent.Parent.Diagrams.antennaCO
             ' The contour uses the CO antenna from the diagrams two Parent levels above the victim
             ' earth station.
-            vCO = New bContourData(objAntenna, sngInd, True)
+            vCO = New bContourData(objAntenna, sngVictimOrbitalPosition, True)
 
             'create a new instance of the input data holder
             iData = New gInputDataInterferer(obj)
 
             'set interferer OrbitalPosition
-            Dim sngInd2 As Single = obj.iES.Parent.Parent.Parent.OrbitalPosition.Value
+            Dim sngInterfererOrbitalPosition As Single = obj.iES.Parent.Parent.Parent.OrbitalPosition.Value
 
             'set interferer SA
             Dim objSA As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
@@ -510,24 +510,24 @@ Partial Public Class frmAppendix30B_A4_Uplink
                 ' The service area is looked up by the group's SA number, and its own name and
                 ' number are used for the display object.
                 objSA = obj.iES.Parent.Parent.Diagrams.FindSA(obj.iES.Parent.SANumber.Value, True)
-                iSA = New bServiceAreaData(objSA, sngInd2, objSA.SAName, objSA.SANumber, True)
+                iSA = New bServiceAreaData(objSA, sngInterfererOrbitalPosition, objSA.SAName, objSA.SANumber, True)
             Else
                 ' Without an SA number, objSA stays Nothing, and the placeholder name "SA" and
                 ' number "1" are used.
-                iSA = New bServiceAreaData(objSA, sngInd2, "SA", "1", True)
+                iSA = New bServiceAreaData(objSA, sngInterfererOrbitalPosition, "SA", "1", True)
             End If
 
             'set interferer ES Location
             If obj.iESLocation.HasValue Then
                 ' iES is created only when the result carries an interferer location; otherwise it
                 ' stays Nothing.
-                iES = New bEarthStationData("Interferer ES Location", obj.iESLocation.Value, bEarthStationData.typES.Specific, sngInd)
+                iES = New bEarthStationData("Interferer ES Location", obj.iESLocation.Value, bEarthStationData.typES.Specific, sngVictimOrbitalPosition)
                 iES.image = My.Resources.es_antenna_i
                 iES.selectedImage = My.Resources.es_antenna_large_i
             End If
 
             'set interferer test points
-            iTP = New bEarthStationList("Interferer Test Points", obj.iEmiss.Parent, sngInd)
+            iTP = New bEarthStationList("Interferer Test Points", obj.iEmiss.Parent, sngVictimOrbitalPosition)
             iTP.blnShowRefSitSE = False
 
             'set frequency

@@ -192,16 +192,16 @@ Partial Public Class frmAppendix8_Uplink
         Public AssumptionUseESInterpolation As Boolean = True
 
         Public Sub New()
-            Dim sfSFD As Single = 0
+            Dim sngVictimOrbitalPosition As Single = 0
 
             vData = New gInputDataVictim()
-            vCO = New bContourData(New Antenna_SpaceStation.Simple(sfSFD, 0, True), sfSFD, True)
+            vCO = New bContourData(New Antenna_SpaceStation.Simple(sngVictimOrbitalPosition, 0, True), sngVictimOrbitalPosition, True)
 
-            Dim sfGVS As Single = 0
+            Dim sngInterfererOrbitalPosition As Single = 0
             iData = New gInputDataInterferer()
-            iSA = New bServiceAreaData(New ServiceArea_SpaceStation.Simple(sfGVS, "SA", "1", True), sfGVS, "SA", "1", True)
-            iTP = New bEarthStationList("Interferer Test Points", New cGroupData, sfGVS)
-            iES = New bEarthStationData("ES Location", New PointF(sfGVS, 0), bEarthStationData.typES.Specific, sfGVS)
+            iSA = New bServiceAreaData(New ServiceArea_SpaceStation.Simple(sngInterfererOrbitalPosition, "SA", "1", True), sngInterfererOrbitalPosition, "SA", "1", True)
+            iTP = New bEarthStationList("Interferer Test Points", New cGroupData, sngInterfererOrbitalPosition)
+            iES = New bEarthStationData("ES Location", New PointF(sngInterfererOrbitalPosition, 0), bEarthStationData.typES.Specific, sngInterfererOrbitalPosition)
             iES.image = My.Resources.es_antenna
             iES.selectedImage = My.Resources.es_antenna_large
 
@@ -218,29 +218,29 @@ Partial Public Class frmAppendix8_Uplink
         Public Sub New(ByVal obj As ResultCaseI_Uplink)
             'Victim data
             vData = New gInputDataVictim(obj)
-            Dim sfSFD As Single = obj.vGroup.Parent.Parent.OrbitalPosition.Value
+            Dim sngVictimOrbitalPosition As Single = obj.vGroup.Parent.Parent.OrbitalPosition.Value
             Dim antSS As Antenna_SpaceStation.interfaceSpaceStationAntenna = obj.vGroup.Parent.Diagrams.antennaCO
-            vCO = New bContourData(antSS, sfSFD, True)
+            vCO = New bContourData(antSS, sngVictimOrbitalPosition, True)
 
             'Interferer data
             iData = New gInputDataInterferer(obj)
             ' The interferer's orbital position is read from the notice three parents above the
             ' earth station.
-            Dim sfGVS As Single = obj.iES.Parent.Parent.Parent.OrbitalPosition.Value
+            Dim sngInterfererOrbitalPosition As Single = obj.iES.Parent.Parent.Parent.OrbitalPosition.Value
             Dim sa As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
             ' Without an SA number, sa stays Nothing and the service area is built with the
             ' placeholder name "SA" and number "1".
             If obj.iES.Parent.SANumber.HasValue = True Then
                 sa = obj.iES.Parent.Parent.Diagrams.FindSA(obj.iES.Parent.SANumber.Value, True)
-                iSA = New bServiceAreaData(sa, sfGVS, sa.SAName, sa.SANumber, True)
+                iSA = New bServiceAreaData(sa, sngInterfererOrbitalPosition, sa.SAName, sa.SANumber, True)
             Else
-                iSA = New bServiceAreaData(sa, sfGVS, "SA", "1", True)
+                iSA = New bServiceAreaData(sa, sngInterfererOrbitalPosition, "SA", "1", True)
             End If
-            iTP = New bEarthStationList("Interferer Test Points", obj.iES.Parent, sfGVS)
+            iTP = New bEarthStationList("Interferer Test Points", obj.iES.Parent, sngInterfererOrbitalPosition)
 
             ' Without a location iES is left Nothing, which is why Clone and Dispose check it.
             If obj.iESLocation.HasValue = True Then
-                iES = New bEarthStationData("Interferer ES Location", obj.iESLocation.Value, bEarthStationData.typES.Specific, sfGVS)
+                iES = New bEarthStationData("Interferer ES Location", obj.iESLocation.Value, bEarthStationData.typES.Specific, sngInterfererOrbitalPosition)
                 iES.image = My.Resources.es_antenna
                 iES.selectedImage = My.Resources.es_antenna_large
             End If
