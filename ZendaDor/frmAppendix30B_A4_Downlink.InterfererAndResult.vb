@@ -183,7 +183,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
         <[ReadOnly](True)>
         <DisplayName("C/N")>
         <Description("C/N calculated.")>
-        Public Property CN As Single     '' Updated: 06-22-2018 for A3S-53
+        Public Property CN As Single
 
         ''' <summary>
         ''' Accepted CI
@@ -237,9 +237,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Me.ReferenceValue = Math.Round(ResultDownlink.ReferenceValueLookup(obj), 2)
             ' Set on the copy explicitly, so the stored result carries the accepted value
             ' whatever Clone copies.
-            Me.result.CIAccepted = obj.CIAccepted             ' Updated: 09-22-2018 for A3S-80: Added code for the "Accepted" fields.
+            Me.result.CIAccepted = obj.CIAccepted
             Me.Degradation = Math.Round(ResultDownlink.DegradationLookup(obj), 2)
-            Me.CN = Math.Round(obj.CoverN, 2)       '' Updated: 06-22-2018 for A3S-53
+            Me.CN = Math.Round(obj.CoverN, 2)
 
         End Sub
 
