@@ -439,8 +439,7 @@ Partial Public Class frmAnalysis_TLE
     Private Function ChartToImage() As Image
         Using ms As New MemoryStream
             ctrlChart.SaveImage(ms, ChartImageFormat.Png)
-            Dim bmp As Bitmap = New Bitmap(ms)
-            Return bmp
+            Return New Bitmap(ms)
         End Using
     End Function
 

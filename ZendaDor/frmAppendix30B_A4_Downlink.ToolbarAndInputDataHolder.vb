@@ -119,7 +119,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                         ' An empty result means no report was produced, so nothing is opened.
                         Dim strReport As String = Main.ConstructReport(Me.ParentForm, fiReport.FullName, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
                         If strReport <> "" AndAlso TypeOf Me Is frmDock Then
-                            Main.OpenLink(CType(Me, frmDock), strReport)
+                            Main.OpenLink(Me, strReport)
                         End If
                     ElseIf Main.MessageBox(Me, "frmAppendix30B_A4_Downlink.tool_Click.mnuReportDefault.PathNotFound", "Default Report Not Found", frmMessage.enumMessage.typExclamation, "The default report for an Appendix30B Annex4 Downlink Analysis was not found. Please contact support to help you solve this issue.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
                         ' Runs only when the user picks the second button, "Contact Support". The
@@ -136,7 +136,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                     If Main.OpenFileDialog(strPath, Nothing, "Appendix30B Annex 4 Downlink Analysis Template", "Rich Text File (*.rtf)|*.rtf") AndAlso (New FileInfo(strPath)).Exists Then
                         Dim strCustomReport As String = Main.ConstructReport(Me.ParentForm, strPath, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
                         If strCustomReport <> "" AndAlso TypeOf Me Is frmDock Then
-                            Main.OpenLink(CType(Me, frmDock), strCustomReport)
+                            Main.OpenLink(Me, strCustomReport)
                         End If
                     End If
 

@@ -126,7 +126,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
                         ' An empty string from ConstructReport means no report was produced, so
                         ' there is nothing to open.
                         If strReport <> "" AndAlso TypeOf Me Is frmDock Then
-                            OpenLink(CType(Me, frmDock), strReport)
+                            OpenLink(Me, strReport)
                         End If
                     ElseIf MessageBox(Me, "frmAppendix30B_A4_Uplink.tool_Click.mnuReportDefault.PathNotFound", "Default Report Not Found", frmMessage.enumMessage.typExclamation, _
                                       "The default report for an Appendix30B Annex4 Uplink Analysis was not found. Please contact support to help you solve this issue.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
@@ -142,7 +142,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
                     If OpenFileDialog(strTemplate, Nothing, "Appendix30B Annex 4 Uplink Analysis Template", "Rich Text File (*.rtf)|*.rtf") AndAlso (New IO.FileInfo(strTemplate)).Exists Then
                         Dim strReport As String = ConstructReport(Me.ParentForm, strTemplate, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
                         If strReport <> "" AndAlso TypeOf Me Is frmDock Then
-                            OpenLink(CType(Me, frmDock), strReport)
+                            OpenLink(Me, strReport)
                         End If
                     End If
             End Select

@@ -2526,7 +2526,7 @@ Public Class frmAppendix8_Bi
 
                         'open template
                         If strFilePath <> "" AndAlso TypeOf Me Is frmDock Then
-                            Call OpenLink(DirectCast(Me, frmDock), strFilePath)
+                            Call OpenLink(Me, strFilePath)
                         End If
                     Else
                         If MessageBox(Me, "frmAppendix8_Bi.tool_Click.mnuReportDefault.PathNotFound", "Default Report Not Found", frmMessage.enumMessage.typExclamation, "The default report for an Appendix8 Bidirectional Analysis was not found. Please contact support to help you solve this issue.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
@@ -2547,7 +2547,7 @@ Public Class frmAppendix8_Bi
 
                             'open template
                             If strFilePath2 <> "" AndAlso TypeOf Me Is frmDock Then
-                                Call OpenLink(DirectCast(Me, frmDock), strFilePath2)
+                                Call OpenLink(Me, strFilePath2)
                             End If
                         End If
                     End If

@@ -621,7 +621,7 @@ Partial Public Class frmAppendix8_Downlink
                         ' A non-empty result from ConstructReport is opened as a link from this
                         ' window.
                         If strError <> "" AndAlso TypeOf Me Is frmDock Then
-                            Main.OpenLink(CType(Me, frmDock), strError)
+                            Main.OpenLink(Me, strError)
                         End If
                     Else
                         ' When the default template is missing, the user can choose to contact
@@ -640,7 +640,7 @@ Partial Public Class frmAppendix8_Downlink
                         If New IO.FileInfo(strReport).Exists Then
                             Dim strError As String = Main.ConstructReport(ParentForm, strReport, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
                             If strError <> "" AndAlso TypeOf Me Is frmDock Then
-                                Main.OpenLink(CType(Me, frmDock), strError)
+                                Main.OpenLink(Me, strError)
                             End If
                         End If
                     End If

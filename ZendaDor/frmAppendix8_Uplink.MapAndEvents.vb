@@ -639,7 +639,7 @@ Partial Public Class frmAppendix8_Uplink
                         Dim link As String = Main.ConstructReport(Me.ParentForm, reportDefault.FullName, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
                         ' An empty link means no report was produced, so nothing is opened.
                         If link <> "" Then
-                            If TypeOf Me Is frmDock Then Main.OpenLink(DirectCast(Me, frmDock), link)
+                            If TypeOf Me Is frmDock Then Main.OpenLink(Me, link)
                         End If
                     Else
                         If Main.MessageBox(Me, "frmAppendix8_Uplink.tool_Click.mnuReportDefault.PathNotFound", _
@@ -662,7 +662,7 @@ Partial Public Class frmAppendix8_Uplink
                         If reportFile.Exists Then
                             Dim link As String = Main.ConstructReport(Me.ParentForm, stPath, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
                             If link <> "" Then
-                                If TypeOf Me Is frmDock Then Main.OpenLink(DirectCast(Me, frmDock), link)
+                                If TypeOf Me Is frmDock Then Main.OpenLink(Me, link)
                             End If
                         End If
                     End If

@@ -465,10 +465,7 @@ Partial Public Class frmCI_Bi
                         ' An empty output path means no report was produced, so nothing is opened.
                         Dim outputFile As String = Main.ConstructReport(Me.ParentForm, fFile.FullName, Me.ConstructLocalVariables(Me.objInit.currentData, Me.cBeamDataViewer, Nothing), "", Nothing)
                         If outputFile <> "" Then
-                            Dim childForm As frmDock = CType(Me, frmDock)
-                            If childForm IsNot Nothing Then
-                                Main.OpenLink(childForm, outputFile)
-                            End If
+                            Main.OpenLink(Me, outputFile)
                         End If
                     Else
                         ' Button2 is "Contact Support". The support request carries the error key
@@ -488,10 +485,7 @@ Partial Public Class frmCI_Bi
                         If fInfo.Exists Then
                             Dim outputFile As String = Main.ConstructReport(Me.ParentForm, fTemplate, Me.ConstructLocalVariables(Me.objInit.currentData, Me.cBeamDataViewer, Nothing), "", Nothing)
                             If outputFile <> "" Then
-                                Dim childForm As frmDock = CType(Me, frmDock)
-                                If childForm IsNot Nothing Then
-                                    Main.OpenLink(childForm, outputFile)
-                                End If
+                                Main.OpenLink(Me, outputFile)
                             End If
                         End If
                     End If

@@ -435,7 +435,7 @@ Partial Public Class frmCI_Downlink
                         Dim strFilePath As String = ConstructReport(ParentForm, objFI.FullName, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, freqPlot), "", Nothing)
                         ' An empty path from ConstructReport means no report was produced, so
                         ' nothing is opened.
-                        If strFilePath <> "" AndAlso TypeOf Me Is frmDock Then OpenLink(DirectCast(Me, frmDock), strFilePath)
+                        If strFilePath <> "" AndAlso TypeOf Me Is frmDock Then OpenLink(Me, strFilePath)
                     Else
                         If MessageBox(Me, "frmCI_Downlink.tool_Click.mnuReportDefault.PathNotFound",
                                           "Default Report Not Found", frmMessage.enumMessage.typExclamation,
@@ -453,7 +453,7 @@ Partial Public Class frmCI_Downlink
                         ' A template that no longer exists is skipped without a message.
                         If objFI.Exists Then
                             Dim strFilePath As String = ConstructReport(ParentForm, strTemplateFile, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, freqPlot), "", Nothing)
-                            If strFilePath <> "" AndAlso TypeOf Me Is frmDock Then OpenLink(DirectCast(Me, frmDock), strFilePath)
+                            If strFilePath <> "" AndAlso TypeOf Me Is frmDock Then OpenLink(Me, strFilePath)
                         End If
                     End If
             End Select

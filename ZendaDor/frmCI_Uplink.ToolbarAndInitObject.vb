@@ -355,7 +355,7 @@ Partial Public Class frmCI_Uplink
 						strReport = ConstructReport(Me.ParentForm, infFile.FullName, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
 						If strReport <> "" Then
 							If TypeOf Me Is frmDock Then
-								OpenLink(DirectCast(Me, frmDock), strReport)
+								OpenLink(Me, strReport)
 							End If
 						End If
 					Else
@@ -381,7 +381,7 @@ Partial Public Class frmCI_Uplink
 							Dim strReport As String = ConstructReport(Me.ParentForm, strInputFile, ConstructLocalVariables(objInit.currentData, cBeamDataViewer, Nothing), "", Nothing)
 							If strReport <> "" Then
 								If TypeOf Me Is frmDock Then
-									OpenLink(DirectCast(Me, frmDock), strReport)
+									OpenLink(Me, strReport)
 								End If
 							End If
 						End If

@@ -497,7 +497,7 @@ Partial Public Class frmPFD_Downlink
                         Dim NewFilename As String = Main.ConstructReport(MyBase.ParentForm, f.FullName, frmPFD_Downlink.ConstructLocalVariables(objInit.currentData, objInit.blnUsePointing, Me.cBeamDataViewer), "", Nothing)
                         ' The report is opened only when ConstructReport returned a non-empty file
                         ' name.
-                        If NewFilename <> "" AndAlso TypeOf Me Is frmDock Then Main.OpenLink(CType(Me, frmDock), NewFilename)
+                        If NewFilename <> "" AndAlso TypeOf Me Is frmDock Then Main.OpenLink(Me, NewFilename)
                     Else
                         ' Button2 is the "Contact Support" button. Its message body includes the
                         ' path that was looked for.
@@ -515,7 +515,7 @@ Partial Public Class frmPFD_Downlink
                         Dim f As New System.IO.FileInfo(strFilePath)
                         If f.Exists Then
                             Dim NewFilename As String = Main.ConstructReport(MyBase.ParentForm, strFilePath, frmPFD_Downlink.ConstructLocalVariables(objInit.currentData, objInit.blnUsePointing, Me.cBeamDataViewer), "", Nothing)
-                            If NewFilename <> "" AndAlso TypeOf Me Is frmDock Then Main.OpenLink(CType(Me, frmDock), NewFilename)
+                            If NewFilename <> "" AndAlso TypeOf Me Is frmDock Then Main.OpenLink(Me, NewFilename)
                         End If
                     End If
             End Select
