@@ -19,19 +19,19 @@ Partial Public Class frmIFICProcessing
         If curItemTag IsNot Nothing Then
             ' add data to summary data 9.12 A and Provision 8
             Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_12A)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
             ' The summary row is always written when an item is loaded. It is keyed on the victim
             ' group parent's direction, not the interferer's.
-            AddToSummaryData(CurProvision, "", e.freq, e.vGroup.Parent.Direction, False, Flag)
+            AddToSummaryData(CurProvision, "", e.freq, e.vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
             ' The notice ID is read from the victim group's grandparent. If it has no value, no
             ' notice row is written, but the summary row above is already added.
             If e.vGroup.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
             ' The group row stores whole GHz, rounded down from the average frequency in MHz. For
             ' example, an average of 11 700 MHz becomes 11.7 and is stored as 11; 3 999 MHz is
             ' stored as 3.
@@ -39,7 +39,7 @@ Partial Public Class frmIFICProcessing
             ' A group without an ID gets no group-level row, even though its summary and notice
             ' rows were written.
             If e.iGroup.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
     End Sub
@@ -51,20 +51,20 @@ Partial Public Class frmIFICProcessing
         If curItemTag IsNot Nothing Then
             ' add data to summary data 9.13 and Provision 9
             Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_13)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", e.freq, e.vGroup.Parent.Direction, False, Flag)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            AddToSummaryData(CurProvision, "", e.freq, e.vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
             If e.vGroup.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
             ' Same whole-GHz truncation as in ap5_No9_12A. For example, an average of 14 250 MHz
             ' is stored as 14.
             Dim FreqInGHz As Integer = Math.Floor((e.iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
             If e.iGroup.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
     End Sub
@@ -84,18 +84,18 @@ Partial Public Class frmIFICProcessing
             If curItemTag IsNot Nothing Then
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", Data9_21_Item.freq, e.vGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", Data9_21_Item.freq, e.vGroup.Parent.Direction, False, flgSummaryCode)
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
                 If e.vGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
                 Dim FreqInGHz As Integer = Math.Floor((e.iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If e.iGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
             End If
         End If
@@ -134,24 +134,24 @@ Partial Public Class frmIFICProcessing
                 End Select
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, flgSummaryCode)
 
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
                 ' The notice row goes to the item side's notice. The causing/receiving flags
-                ' passed in Flag2 are both False for typNone.
+                ' passed in flgNoticeCode are both False for typNone.
                 If ItemGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
                 ' Unlike the summary and notice rows, the group-level row describes the candidate
-                ' group: its name, direction, ID and frequency. Flag4's third argument is True
+                ' group: its name, direction, ID and frequency. flgGroupCode's third argument is True
                 ' here, unlike the plain ap5 handlers.
                 Dim FreqInGHz As Integer = Math.Floor((CandidateGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If CandidateGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
 
             End If
@@ -186,19 +186,19 @@ Partial Public Class frmIFICProcessing
                 End Select
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, flgSummaryCode)
 
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
                 If ItemGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
                 Dim FreqInGHz As Integer = Math.Floor((CandidateGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If CandidateGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
 
             End If
@@ -230,19 +230,19 @@ Partial Public Class frmIFICProcessing
                 End Select
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, flgSummaryCode)
 
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
                 If ItemGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
                 Dim FreqInGHz As Integer = Math.Floor((CandidateGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If CandidateGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
 
             End If
@@ -294,19 +294,19 @@ Partial Public Class frmIFICProcessing
 
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, flgSummaryCode)
 
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
                 If ItemGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
                 Dim FreqInGHz As Integer = Math.Floor((CandidateGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If CandidateGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
 
             End If
@@ -344,19 +344,19 @@ Partial Public Class frmIFICProcessing
                 End Select
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21A)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", data.freq, ItemGroup.Parent.Direction, False, flgSummaryCode)
 
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, data.blnType = Coordination.Appendix5.typInterference.typCausing, data.blnType = Coordination.Appendix5.typInterference.typReceiving, False, False)
                 If ItemGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, ItemGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
                 Dim FreqInGHz As Integer = Math.Floor((CandidateGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If CandidateGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, CandidateGroup.Parent.Name, CandidateGroup.Parent.Direction, CandidateGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
 
             End If
@@ -376,18 +376,18 @@ Partial Public Class frmIFICProcessing
             If curItemTag IsNot Nothing Then
 
                 Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_21B)
-                Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-                AddToSummaryData(CurProvision, "", Data9_21_Item.freq, e.vGroup.Parent.Direction, False, Flag)
+                Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+                AddToSummaryData(CurProvision, "", Data9_21_Item.freq, e.vGroup.Parent.Direction, False, flgSummaryCode)
                 ' add data to notice level data
-                Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+                Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
                 If e.vGroup.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, Flag2)
+                    AddToNoticeLevelData(CurProvision, e.vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
                 End If
                 ' add data to group level data
-                Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
+                Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
                 Dim FreqInGHz As Integer = Math.Floor((e.iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
                 If e.iGroup.GroupID.HasValue Then
-                    AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, Flag4)
+                    AddToGroupLevelData(CurProvision, e.iGroup.Parent.Name, e.iGroup.Parent.Direction, e.iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
                 End If
             End If
         End If
@@ -426,20 +426,20 @@ Partial Public Class frmIFICProcessing
             Dim satCan As Coordination.Data.cGroupData = e.Result.iEmiss.Parent
 
             ' add data to summary data (all data flag)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
             ' The summary row uses the victim group parent's direction. The group-level row
             ' further down uses the interferer satCan.
-            AddToSummaryData(e.Data.provision, "", e.Data.freq, satInt.Parent.Direction, False, Flag)
+            AddToSummaryData(e.Data.provision, "", e.Data.freq, satInt.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
             If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(e.Data.provision, satInt.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(e.Data.provision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
             Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
             If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(e.Data.provision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(e.Data.provision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -457,20 +457,20 @@ Partial Public Class frmIFICProcessing
             Dim CurProvision As Coordination.Space_Coordination_Provision = e.Data.provision
 
             ' add data to summary data (all data flag)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, Flag)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
             If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            ' Flag4's third argument is True in the three Appendix 8 handlers of this calculator
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+            ' flgGroupCode's third argument is True in the three Appendix 8 handlers of this calculator
             ' and False in ap30_a1_PerformedCalculation.
             Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
             If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -488,18 +488,18 @@ Partial Public Class frmIFICProcessing
             Dim CurProvision As Coordination.Space_Coordination_Provision = e.Data.provision
 
             ' add data to summary data (all data flag)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, Flag)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
             If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
             Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
             If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -519,18 +519,18 @@ Partial Public Class frmIFICProcessing
             Dim CurProvision As Coordination.Space_Coordination_Provision = e.Data.provision
 
             ' add data to summary data (all data flag)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, Flag)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
             If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
             Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
             If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -563,19 +563,19 @@ Partial Public Class frmIFICProcessing
 
             ' The provision is fixed here rather than read from e.Data.
             Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No4_5_4)
-            Dim Flag As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", e.Data.freq, satInt.Parent.Direction, False, Flag)
+            Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
+            AddToSummaryData(CurProvision, "", e.Data.freq, satInt.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
-            Dim Flag2 As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, True, False, False)
-            ' Flag2's fourth argument is True here, unlike the other non-Appendix 8 handlers.
+            Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, True, False, False)
+            ' flgNoticeCode's fourth argument is True here, unlike the other non-Appendix 8 handlers.
             If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, Flag2)
+                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
-            Dim Flag4 As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
+            Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
             Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
             If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, Flag4)
+                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
     End Sub
