@@ -14,11 +14,11 @@ Partial Public Class frmAppendix30B_A4_Downlink
             If Main.MODULE_AP30B_A4.Available() Then
                 'set/get appropriate ITU-IDWM module
                 If Main.ITU_IDWM Is Nothing Then
-                    Dim VER_AP8_I As String = ""
-                    Dim VER_AP8_II As String = ""
-                    Dim VER_AP8_IIA As String = ""
-                    Dim VER_AP8_IIB As String = ""
-                    Initialisation.Initialisation.ITUModules(VER_AP8_I, VER_AP8_II, VER_AP8_IIA, VER_AP8_IIB)
+                    Dim strAPL As String = ""
+                    Dim strGIMS As String = ""
+                    Dim strSHAPEDBEAM As String = ""
+                    Dim strIDWM As String = ""
+                    Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
                 End If
 
                 ' Checked again because the load attempt above can leave ITU_IDWM unset. In that

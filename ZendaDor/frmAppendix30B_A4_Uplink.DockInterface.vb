@@ -11,14 +11,14 @@ Partial Public Class frmAppendix30B_A4_Uplink
             objInit = obj
 
             If MODULE_AP30B_A4.Available() = True Then
-                ' The ITU modules are loaded only when IDWM is still missing. The four path
-                ' strings are not used afterwards.
+                ' The ITU modules are loaded only when IDWM is still missing. The four returned
+                ' texts are not used afterwards.
                 If ITU_IDWM Is Nothing Then
-                    Dim strITU_ITM As String = ""
-                    Dim strITU_P452 As String = ""
-                    Dim strITU_P527 As String = ""
-                    Dim strITU_P453 As String = ""
-                    Initialisation.Initialisation.ITUModules(strITU_ITM, strITU_P452, strITU_P527, strITU_P453)
+                    Dim strAPL As String = ""
+                    Dim strGIMS As String = ""
+                    Dim strSHAPEDBEAM As String = ""
+                    Dim strIDWM As String = ""
+                    Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
                 End If
 
                 ' This is checked again because the load above may still leave IDWM unset.

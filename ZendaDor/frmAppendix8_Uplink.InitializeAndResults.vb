@@ -16,14 +16,14 @@ Partial Public Class frmAppendix8_Uplink
                 'Check if ITU Ap8 module exists... Either no licence, or the required library is not installed
                 If ITU_IDWM Is Nothing Then
                     'Code to Initialisation Control
-                    Dim strITUSeries As String = ""
-                    Dim strITURevision As String = ""
-                    Dim strDRASeries As String = ""
-                    Dim strDRARevision As String = ""
+                    Dim strAPL As String = ""
+                    Dim strGIMS As String = ""
+                    Dim strSHAPEDBEAM As String = ""
+                    Dim strIDWM As String = ""
 
                     ' Tries to load the ITU modules, and ITU_IDWM is tested again below because
                     ' the loading can fail.
-                    Initialisation.ITUModules(strITUSeries, strITURevision, strDRASeries, strDRARevision)
+                    Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
                 End If
 
                 If ITU_IDWM Is Nothing Then

@@ -28,11 +28,11 @@ Partial Public Class frmCI_Bi
             If ITU_IDWM Is Nothing Then
                 ' The four values are not used here; the call is only made to try loading the ITU
                 ' modules.
-                Dim p As String = ""
-                Dim p2 As String = ""
-                Dim p3 As String = ""
-                Dim p4 As String = ""
-                Initialisation.ITUModules(p, p2, p3, p4)
+                Dim strAPL As String = ""
+                Dim strGIMS As String = ""
+                Dim strSHAPEDBEAM As String = ""
+                Dim strIDWM As String = ""
+                Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
             End If
             ' Checked again because loading the ITU modules may still leave ITU_IDWM unset.
             If ITU_IDWM Is Nothing Then

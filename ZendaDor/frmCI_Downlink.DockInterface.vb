@@ -15,8 +15,8 @@ Partial Public Class frmCI_Downlink
 
                 'Try to get the ITU modules
                 If ITU_IDWM Is Nothing Then
-                    Dim BRIFolder As String = "", IDWMFolder As String = "", ITUNeedsRegistering As String = "", SelectitufilepathText As String = ""
-                    Initialisation.Initialisation.ITUModules(BRIFolder, IDWMFolder, ITUNeedsRegistering, SelectitufilepathText)
+                    Dim strAPL As String = "", strGIMS As String = "", strSHAPEDBEAM As String = "", strIDWM As String = ""
+                    Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
                 End If
 
                 'Make sure that the IDWM dll is available

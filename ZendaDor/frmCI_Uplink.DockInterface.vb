@@ -15,11 +15,11 @@ Partial Public Class frmCI_Uplink
 
                 ' If we don't have the ITU IDWM's, then prompt for their location.
                 If ITU_IDWM Is Nothing Then
-                    Dim strHKLM As String = ""
-                    Dim strHKCU As String = ""
-                    Dim strClassesDir As String = ""
-                    Dim strWinType As String = ""
-                    Initialisation.Initialisation.ITUModules(strHKLM, strHKCU, strClassesDir, strWinType)
+                    Dim strAPL As String = ""
+                    Dim strGIMS As String = ""
+                    Dim strSHAPEDBEAM As String = ""
+                    Dim strIDWM As String = ""
+                    Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
                 End If
 
                 ' This is tested again instead of using Else, so a location found by the prompt

@@ -20,11 +20,11 @@ Partial Public Class frmPFD_Downlink
             If MODULE_PFD.Available Then
                 'display defaults from init structure
                 If ITU_IDWM Is Nothing Then
-                    Dim strP1812 As String = ""
-                    Dim strP528 As String = ""
-                    Dim strP452 As String = ""
-                    Dim strRSGB As String = ""
-                    ITUModules(strP1812, strP528, strP452, strRSGB)
+                    Dim strAPL As String = ""
+                    Dim strGIMS As String = ""
+                    Dim strSHAPEDBEAM As String = ""
+                    Dim strIDWM As String = ""
+                    ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
                 End If
 
                 ' The module lookup above may still leave ITU_IDWM empty, so it is tested again
