@@ -247,30 +247,30 @@ Public Class ctrl9_11A_AffectedNetworks
 
         ' Union removes duplicates between the ITU and SC lists, and the sort gives the rows a
         ' stable order by notice number.
-        Dim noticeSrv As List(Of Integer) = (lstNoticeITU.Union(lstNoticeSC)).ToList
-        noticeSrv.Sort()
+        Dim lstNoticeIDs As List(Of Integer) = (lstNoticeITU.Union(lstNoticeSC)).ToList
+        lstNoticeIDs.Sort()
 
         Dim setAffected As New HashSet(Of Integer)()
-        If noticeSrv IsNot Nothing Then
-            For Each itm As Integer In noticeSrv
+        If lstNoticeIDs IsNot Nothing Then
+            For Each itm As Integer In lstNoticeIDs
                 setAffected.Add(itm)
             Next
         End If
-        For Each srv As Integer In setAffected
+        For Each noticeID As Integer In setAffected
             ' The handler fills lstIndex. If nothing handles the event, the list stays empty and
             ' this notice produces no rows.
-            Dim irArgAR = New _IFIC.RequestIndexDataEventArgs(srv, New List(Of Integer))
-            OnRequestIndexData(irArgAR)
-            Dim noticeAR As List(Of Integer) = irArgAR.lstIndex
+            Dim indexArgs = New _IFIC.RequestIndexDataEventArgs(noticeID, New List(Of Integer))
+            OnRequestIndexData(indexArgs)
+            Dim lstIndex As List(Of Integer) = indexArgs.lstIndex
             Dim itemITU As _IFIC.NoticeLevelData.Item = Nothing
-            If dataITU IsNot Nothing Then itemITU = dataITU.FindItem(srv)
+            If dataITU IsNot Nothing Then itemITU = dataITU.FindItem(noticeID)
 
-            For Each AR As Integer In noticeAR
+            For Each index As Integer In lstIndex
                 Dim itemSC As _IFIC.NoticeLevelData.Item = Nothing
-                If dataSC IsNot Nothing Then itemSC = dataSC.FindItem(AR, srv)
+                If dataSC IsNot Nothing Then itemSC = dataSC.FindItem(index, noticeID)
 
                 If itemITU IsNot Nothing Or itemSC IsNot Nothing Then
-                    Dim homeDataEventArgs = New _IFIC.RequestHomeDataEventArgs(AR, New Integer?(srv), Nothing)
+                    Dim homeDataEventArgs = New _IFIC.RequestHomeDataEventArgs(index, New Integer?(noticeID), Nothing)
                     OnRequestHomeData(homeDataEventArgs)
                     Dim noticeAFF As _ITU.NoticeData = homeDataEventArgs.Notice
                     If noticeAFF IsNot Nothing Then
@@ -327,9 +327,9 @@ Public Class ctrl9_11A_AffectedNetworks
                         Next
 
                         Dim tmp As ListViewItem = (New ctrlListViewExtended.Item(Nothing, lstSubItem)).ToItem(lvData.Font)
-                        ' Index holds the related index, AR. It is later passed back with the Id.
+                        ' Index holds the related index. It is later passed back with the Id.
                         ' No. column to request this row's home data.
-                        tmp.Tag = New ItemCache(AR)
+                        tmp.Tag = New ItemCache(index)
                         lstItems.Add(tmp)
                     End If
                 End If
@@ -438,9 +438,9 @@ Public Class ctrl9_11A_AffectedNetworks
                     curItemCache = lvItem.Tag
 
                     iNotice = Data.iNotice
-                    Dim workaroundHack = New _IFIC.RequestHomeDataEventArgs(curItemCache.Index, New Integer?(intTmp), Nothing)
-                    OnRequestHomeData(workaroundHack)
-                    vNotice = workaroundHack.Notice
+                    Dim homeDataArgs = New _IFIC.RequestHomeDataEventArgs(curItemCache.Index, New Integer?(intTmp), Nothing)
+                    OnRequestHomeData(homeDataArgs)
+                    vNotice = homeDataArgs.Notice
                     Return True
                 End If
             End If
@@ -643,9 +643,9 @@ Public Class ctrl9_11A_AffectedNetworks
                 If TypeOf objItem.Tag Is ItemCache Then
                     curItemCache = DirectCast(objItem.Tag, ItemCache)
                     Dim iNotice As _ITU.NoticeData = Data.iNotice
-                    Dim workaroundHack = New _IFIC.RequestHomeDataEventArgs(curItemCache.Index, New Integer?(j), Nothing)
-                    OnRequestHomeData(workaroundHack)
-                    Dim vNotice As _ITU.NoticeData = workaroundHack.Notice
+                    Dim homeDataArgs = New _IFIC.RequestHomeDataEventArgs(curItemCache.Index, New Integer?(j), Nothing)
+                    OnRequestHomeData(homeDataArgs)
+                    Dim vNotice As _ITU.NoticeData = homeDataArgs.Notice
 
                     If vNotice IsNot Nothing AndAlso iNotice IsNot Nothing Then
                         ctrlResult.ShowProgress(0, "Retrieving data for " & vNotice.ToString)

@@ -208,10 +208,10 @@ Public Class ctrl9_7A_AffectedNetworks
         End If
 
         '// get IFIC index data
-        For Each intNoticeityId In lstIndexes
+        For Each intNoticeID In lstIndexes
 
             '// get IFIC indexes
-            Dim args = New IFIC_Processing.RequestIndexDataEventArgs(intNoticeityId, New List(Of Integer))
+            Dim args = New IFIC_Processing.RequestIndexDataEventArgs(intNoticeID, New List(Of Integer))
             ' A notice produces one row for each IFIC index the handler returns in lstIndex. If
             ' none are returned, the notice produces no rows.
             OnRequestIndexData(args)
@@ -221,19 +221,19 @@ Public Class ctrl9_7A_AffectedNetworks
             Dim itemITU As IFIC_Processing.NoticeLevelData.Item = Nothing
             ' The ITU item is looked up by notice id alone. The SC item is looked up per IFIC
             ' index, so one ITU item is compared against the SC item for each index.
-            If Me.dataITU IsNot Nothing Then itemITU = Me.dataITU.FindItem(intNoticeityId)
+            If Me.dataITU IsNot Nothing Then itemITU = Me.dataITU.FindItem(intNoticeID)
 
             '// scan each ific index
             For Each intNoticeSource In lstNoticeSource
 
                 '// get sc item
                 Dim itemSC As IFIC_Processing.NoticeLevelData.Item = Nothing
-                If Me.dataSC IsNot Nothing Then itemSC = Me.dataSC.FindItem(intNoticeSource, intNoticeityId)
+                If Me.dataSC IsNot Nothing Then itemSC = Me.dataSC.FindItem(intNoticeSource, intNoticeID)
 
                 '// check if data exists
                 If itemITU Is Nothing AndAlso itemSC Is Nothing Then Continue For
 
-                Dim homeArgs As New IFIC_Processing.RequestHomeDataEventArgs(intNoticeSource, intNoticeityId, Nothing)
+                Dim homeArgs As New IFIC_Processing.RequestHomeDataEventArgs(intNoticeSource, intNoticeID, Nothing)
                 OnRequestHomeData(homeArgs)
 
                 ' This local data shadows the field. Me.data (the notice being processed) is the
@@ -253,7 +253,7 @@ Public Class ctrl9_7A_AffectedNetworks
                 ' sources is shown through the cell colour instead.
                 Dim hasCausing As Boolean = (itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)) OrElse
                                             (itemSC IsNot Nothing AndAlso itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing))
-                Dim hasrEceiving As Boolean = (itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)) OrElse
+                Dim hasReceiving As Boolean = (itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)) OrElse
                                               (itemSC IsNot Nothing AndAlso itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving))
 
                 Dim hasArc As Boolean = If(itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Arc), True, If(itemSC IsNot Nothing AndAlso itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Arc), True, False))
@@ -313,7 +313,7 @@ Public Class ctrl9_7A_AffectedNetworks
                             End If
 
                         Case "R"
-                            If hasrEceiving Then
+                            If hasReceiving Then
                                 _si = New ctrlListViewExtended.SubItem("R", "R")
                             Else
                                 _si = New ctrlListViewExtended.SubItem("", "")

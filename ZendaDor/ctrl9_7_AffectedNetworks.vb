@@ -1074,11 +1074,11 @@ Public Class ctrl9_7_AffectedNetworks
                 Dim objFreq As ctrlRes554ResultByCategory.Res554ResultData = item.dictCRes554(strClasses)
 
                 'determine whether to add the result
-                Dim dbl3BIT As Double = objFreq.result.Limit.Delta(objFreq.result.vGroup, objFreq.result.iEmiss.Parent, objFreq.result.Result)
+                Dim dblCurrentDelta As Double = objFreq.result.Limit.Delta(objFreq.result.vGroup, objFreq.result.iEmiss.Parent, objFreq.result.Result)
                 ' The entry is created holding e.DataRes554, so on first use both deltas are equal
                 ' and nothing changes. After that, the result with the smaller Limit.Delta is
                 ' kept.
-                If e.DataRes554.Limit.Delta(e.DataRes554.vGroup, e.DataRes554.iEmiss.Parent, e.DataRes554.Result) < dbl3BIT Then objFreq.result = e.DataRes554
+                If e.DataRes554.Limit.Delta(e.DataRes554.vGroup, e.DataRes554.iEmiss.Parent, e.DataRes554.Result) < dblCurrentDelta Then objFreq.result = e.DataRes554
 
                 'add the frequency to the appropriate cell / row.
                 Select Case e.vGroup.Parent.Direction

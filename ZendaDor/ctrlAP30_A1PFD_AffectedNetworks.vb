@@ -219,24 +219,24 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
             Next
         End If
 
-        For Each itemp30 As Integer In sortedItems
+        For Each noticeID As Integer In sortedItems
             ' The host fills lstIndex. If no handler is attached, the list stays empty and the
             ' notice produces no rows.
-            Dim ies As New RequestIndexDataEventArgs(itemp30, New List(Of Integer))
-            Me.OnRequestIndexData(ies)
-            Dim lstIndex As List(Of Integer) = ies.lstIndex
+            Dim indexArgs As New RequestIndexDataEventArgs(noticeID, New List(Of Integer))
+            Me.OnRequestIndexData(indexArgs)
+            Dim lstIndex As List(Of Integer) = indexArgs.lstIndex
 
             Dim cItemITU As NoticeLevelData.Item = Nothing
             ' The ITU item is looked up by notice alone, while the SC item is looked up per index
             ' and notice.
-            If Me.dataITU IsNot Nothing Then cItemITU = Me.dataITU.FindItem(itemp30)
+            If Me.dataITU IsNot Nothing Then cItemITU = Me.dataITU.FindItem(noticeID)
 
             For Each index As Integer In lstIndex
                 Dim cItemSC As NoticeLevelData.Item = Nothing
-                If Me.dataSC IsNot Nothing Then cItemSC = Me.dataSC.FindItem(index, itemp30)
+                If Me.dataSC IsNot Nothing Then cItemSC = Me.dataSC.FindItem(index, noticeID)
 
                 If cItemITU IsNot Nothing OrElse cItemSC IsNot Nothing Then
-                    Dim hde As New RequestHomeDataEventArgs(index, itemp30, Nothing)
+                    Dim hde As New RequestHomeDataEventArgs(index, noticeID, Nothing)
                     OnRequestHomeData(hde)
 
                     Dim cNotice As FilingData.NoticeData = hde.Notice

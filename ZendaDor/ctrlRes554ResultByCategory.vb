@@ -141,19 +141,19 @@ Public Class ctrlRes554ResultByCategory
             Dim node As TreeNode = tree.Nodes.Add("ALL")
             ' The ALL entry starts with empty ranges so that, after the loop, it covers the union
             ' of every entry's uplink and downlink frequencies.
-            Dim Something As New Res554ResultData(New Frequencies, New Frequencies, Nothing)
+            Dim allData As New Res554ResultData(New Frequencies, New Frequencies, Nothing)
             For Each kvp In Data
                 node.Nodes.Add(kvp.Key).Tag = kvp.Value
-                Something.freqDn = Something.freqDn.Union(kvp.Value.freqDn)
-                Something.freqUp = Something.freqUp.Union(kvp.Value.freqUp)
+                allData.freqDn = allData.freqDn.Union(kvp.Value.freqDn)
+                allData.freqUp = allData.freqUp.Union(kvp.Value.freqUp)
                 ' The ALL entry keeps the result with the largest Limit.Delta. The first entry
                 ' always wins because result starts as Nothing, and every entry's result must be
                 ' set because its Delta is read.
-                If Something.result Is Nothing OrElse Something.result.Limit.Delta(Something.result.vGroup, Something.result.iEmiss.Parent, Something.result.Result) < kvp.Value.result.Limit.Delta(kvp.Value.result.vGroup, kvp.Value.result.iEmiss.Parent, kvp.Value.result.Result) Then
-                    Something.result = kvp.Value.result
+                If allData.result Is Nothing OrElse allData.result.Limit.Delta(allData.result.vGroup, allData.result.iEmiss.Parent, allData.result.Result) < kvp.Value.result.Limit.Delta(kvp.Value.result.vGroup, kvp.Value.result.iEmiss.Parent, kvp.Value.result.Result) Then
+                    allData.result = kvp.Value.result
                 End If
             Next
-            node.Tag = Something
+            node.Tag = allData
             node.ExpandAll()
 
             ' Selecting ALL raises AfterSelect, which fills the plot and the property grid with
