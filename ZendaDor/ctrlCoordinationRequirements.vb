@@ -658,7 +658,7 @@ Public Class ctrlCoordinationRequirements
                 Dim AffectedNetwork_D As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3A), itemTag)
                 Dim AffectedNetwork_E As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3B), itemTag)
                 ' Drives the AP30#4.2.3C tab from provision AP30_4_2_3Cmspace.
-                Dim SPSCaseExistsAP30A423Cmspace As Boolean = SPSNetworkCaseExists(itemTag) AndAlso SummaryCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_4_2_3Cmspace), itemTag)
+                Dim SPSCaseExistsAP30423Cmspace As Boolean = SPSNetworkCaseExists(itemTag) AndAlso SummaryCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_4_2_3Cmspace), itemTag)
                 Dim AffectedNetwork_E6 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3E6), itemTag)
                 Dim AffectedNetwork_E7 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3E7), itemTag)
                 Dim AffectedNetwork_F As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3F), itemTag)
@@ -675,7 +675,7 @@ Public Class ctrlCoordinationRequirements
                 Dim AffectedNetwork_AP30A4111C As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_1_1C), itemTag)
                 Dim AffectedNetwork_AP30A4111D As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_1_1D), itemTag)
                 ' Tests provision AP30A4_2_2A and drives the AP30A#4.2.2A tab.
-                Dim AffectedNetwork_AP30A4111Dln As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_2_2A), itemTag)
+                Dim AffectedNetwork_AP30A4222A As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_2_2A), itemTag)
 
                 Dim AffectedNetwork_AP30A4222B As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_2_2B), itemTag)
 
@@ -710,7 +710,7 @@ Public Class ctrlCoordinationRequirements
                     ctrlAP30423BNetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3B, itemTag)
                 End If
 
-                If SPSCaseExistsAP30A423Cmspace Then
+                If SPSCaseExistsAP30423Cmspace Then
                     tabData.TabPages.Add(tabAP30423CNetworks)
                     ctrlAP30423CNetworks.Initialize(_Admin, _NetworkOrganisation, IFIC_Processing.SPSNoticeLevelData.enumFreqBand.None, itemTag)
                 End If
@@ -748,7 +748,7 @@ Public Class ctrlCoordinationRequirements
                     ctrlAP30A411DNetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_1_1D, itemTag)
                 End If
 
-                If AffectedNetwork_AP30A4111Dln Then
+                If AffectedNetwork_AP30A4222A Then
                     tabData.TabPages.Add(tabAP30A422ANetworks)
                     ctrlAP30A422ANetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A4_2_2A, itemTag)
                 End If
@@ -774,9 +774,9 @@ Public Class ctrlCoordinationRequirements
             ' Within this group, the 9.52.1 and 23.13B tabs always follow the provision pairs.
             Case "CR/C", "CR/D", "CR/E", "CR/F"
                 Dim AffectedNetwork As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7), itemTag)
-                Dim AffectedNetworkCmSpace As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_41), itemTag)
+                Dim AffectedNetwork941 As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_41), itemTag)
                 Dim AffectedNetworkA As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7A), itemTag)
-                Dim AffectedNetworkG As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7B), itemTag)
+                Dim AffectedNetwork97B As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7B), itemTag)
                 Dim AP3071Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP307_1), itemTag)
                 Dim AP30A71Networks As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A7_1), itemTag)
                 Dim CIGroupC As Boolean = GroupCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_12), itemTag)
@@ -802,7 +802,7 @@ Public Class ctrlCoordinationRequirements
                     End If
                 End If
                 ' Provision 9.41 reuses the 9.7 control types, parameterised with No9_41.
-                If AffectedNetworkCmSpace Then
+                If AffectedNetwork941 Then
                     tabData.TabPages.Add(tab941Networks)
                     ctrl941Networks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_41, itemTag)
                     tabData.TabPages.Add(tab941Group)
@@ -814,7 +814,7 @@ Public Class ctrlCoordinationRequirements
                     tabData.TabPages.Add(tab97AGroup)
                     ctrl97AGroup.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7A, itemTag)
                 End If
-                If AffectedNetworkG Then
+                If AffectedNetwork97B Then
                     tabData.TabPages.Add(tab97BNetworks)
                     ctrl97BNetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7B, itemTag)
                     tabData.TabPages.Add(tab97BGroup)
