@@ -127,8 +127,8 @@ Partial Public Class FilingData
           Next
         Next
       Else
-        For Each bem In Beams
-          For Each grp In bem.Groups
+        For Each beam In Beams
+          For Each grp In beam.Groups
             If grp.Key = key Then Return grp
           Next
         Next

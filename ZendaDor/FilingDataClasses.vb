@@ -29,10 +29,10 @@ Partial Public Class FilingData
 
             Dim dt As DataTable = Me.ConstructDataTable(ODC, {AssociatedSpaceStationData.OutputFields})
             For Each row As DataRow In dt.Rows
-                Dim ass As New AssociatedSpaceStationData(row, dt.Columns)
-                Dim group As GroupData = FindGroup(ass.GroupLink)
+                Dim associatedSpaceStation As New AssociatedSpaceStationData(row, dt.Columns)
+                Dim group As GroupData = FindGroup(associatedSpaceStation.GroupLink)
                 ' A row whose group link matches no loaded group is skipped silently.
-                If group IsNot Nothing Then group.AssociatedSpaceStations.Add(ass)
+                If group IsNot Nothing Then group.AssociatedSpaceStations.Add(associatedSpaceStation)
                 ct.ThrowIfCancellationRequested()
             Next
 

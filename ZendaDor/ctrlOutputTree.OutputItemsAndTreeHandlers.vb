@@ -232,10 +232,10 @@ Partial Public Class ctrlOutputTree
             ' at colIndex.
             Dim freqs As New Frequencies(lstFreqs, True, Options.FreqIgnoreGap)
             For Each freq As Frequency In freqs.Data
-                Dim zz As OutputItem = item.Clone
+                Dim newItem As OutputItem = item.Clone
                 Dim rng As New Search.SQLRange(Convert.ToDouble(freq.Minimum(Frequency.enumType.MHz)), Convert.ToDouble(freq.Maximum(Frequency.enumType.MHz)), Search.typExpression.typNumeric)
-                zz.Data.Insert(colIndex, rng)
-                lstRes.Add(zz)
+                newItem.Data.Insert(colIndex, rng)
+                lstRes.Add(newItem)
             Next
 
         Next
