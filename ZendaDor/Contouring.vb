@@ -198,8 +198,8 @@ Public Class Contouring
     Dim lstCurrent As New List(Of PointF)()
     ' With no segments, an empty list is returned.
     If lstLineStart.Count > 0 AndAlso lstLineEnd.Count > 0 Then
-      lstCurrent.Add(New PointF(CSng(lstLineStart(0).X), CSng(lstLineStart(0).Y)))
-      lstCurrent.Add(New PointF(CSng(lstLineEnd(0).X), CSng(lstLineEnd(0).Y)))
+      lstCurrent.Add(New PointF(lstLineStart(0).X, lstLineStart(0).Y))
+      lstCurrent.Add(New PointF(lstLineEnd(0).X, lstLineEnd(0).Y))
       lstLineStart.RemoveAt(0)
       lstLineEnd.RemoveAt(0)
       Dim oldCount = New Integer?()
@@ -236,17 +236,17 @@ Public Class Contouring
         ' added is that segment's far end.
         If index.HasValue AndAlso indexEnd.HasValue Then
           noAdd = False
-          lstCurrent.Insert(0, New PointF(CSng(lstLineEnd(index.Value).X), CSng(lstLineEnd(index.Value).Y)))
+          lstCurrent.Insert(0, New PointF(lstLineEnd(index.Value).X, lstLineEnd(index.Value).Y))
           lstLineStart.RemoveAt(index.Value)
           lstLineEnd.RemoveAt(index.Value)
         ElseIf index.HasValue Then
           noAdd = False
-          lstCurrent.Insert(0, New PointF(CSng(lstLineEnd(index.Value).X), CSng(lstLineEnd(index.Value).Y)))
+          lstCurrent.Insert(0, New PointF(lstLineEnd(index.Value).X, lstLineEnd(index.Value).Y))
           lstLineStart.RemoveAt(index.Value)
           lstLineEnd.RemoveAt(index.Value)
         ElseIf indexEnd.HasValue Then
           noAdd = False
-          lstCurrent.Insert(0, New PointF(CSng(lstLineStart(indexEnd.Value).X), CSng(lstLineStart(indexEnd.Value).Y)))
+          lstCurrent.Insert(0, New PointF(lstLineStart(indexEnd.Value).X, lstLineStart(indexEnd.Value).Y))
           lstLineStart.RemoveAt(indexEnd.Value)
           lstLineEnd.RemoveAt(indexEnd.Value)
         End If
@@ -268,17 +268,17 @@ Public Class Contouring
 
         If index.HasValue AndAlso indexEnd.HasValue Then
           noAdd = False
-          lstCurrent.Insert(lstCurrent.Count, New PointF(CSng(lstLineEnd(index.Value).X), CSng(lstLineEnd(index.Value).Y)))
+          lstCurrent.Insert(lstCurrent.Count, New PointF(lstLineEnd(index.Value).X, lstLineEnd(index.Value).Y))
           lstLineStart.RemoveAt(index.Value)
           lstLineEnd.RemoveAt(index.Value)
         ElseIf index.HasValue Then
           noAdd = False
-          lstCurrent.Insert(lstCurrent.Count, New PointF(CSng(lstLineEnd(index.Value).X), CSng(lstLineEnd(index.Value).Y)))
+          lstCurrent.Insert(lstCurrent.Count, New PointF(lstLineEnd(index.Value).X, lstLineEnd(index.Value).Y))
           lstLineStart.RemoveAt(index.Value)
           lstLineEnd.RemoveAt(index.Value)
         ElseIf indexEnd.HasValue Then
           noAdd = False
-          lstCurrent.Insert(lstCurrent.Count, New PointF(CSng(lstLineStart(indexEnd.Value).X), CSng(lstLineStart(indexEnd.Value).Y)))
+          lstCurrent.Insert(lstCurrent.Count, New PointF(lstLineStart(indexEnd.Value).X, lstLineStart(indexEnd.Value).Y))
           lstLineStart.RemoveAt(indexEnd.Value)
           lstLineEnd.RemoveAt(indexEnd.Value)
         End If
@@ -287,8 +287,8 @@ Public Class Contouring
           lstCurrent = New List(Of PointF)()
           ' Nothing was removed in this pass, so at least one segment remains to seed the next
           ' polyline.
-          lstCurrent.Add(New PointF(CSng(lstLineStart(0).X), CSng(lstLineStart(0).Y)))
-          lstCurrent.Add(New PointF(CSng(lstLineEnd(0).X), CSng(lstLineEnd(0).Y)))
+          lstCurrent.Add(New PointF(lstLineStart(0).X, lstLineStart(0).Y))
+          lstCurrent.Add(New PointF(lstLineEnd(0).X, lstLineEnd(0).Y))
           lstLineStart.RemoveAt(0)
           lstLineEnd.RemoveAt(0)
         End If

@@ -741,7 +741,7 @@ Public Class ctrl9_11A_GroupLevel : Implements IFIC_Processing.CoordinationRequi
         For Each objClass As FilingData.ServiceClassData.typClass In e.iServiceClasses
             ' The enum converter turns the service class into its name, which becomes the
             ' dictionary key shown as the category.
-            Dim ClassName As String = CStr(TypeDescriptor.GetConverter(GetType(FilingData.ServiceClassData.typClass)).ConvertToString(objClass))
+            Dim ClassName As String = TypeDescriptor.GetConverter(GetType(FilingData.ServiceClassData.typClass)).ConvertToString(objClass)
 
             If (Not objItem.Data.ContainsKey(ClassName)) Then
                 objItem.Data.Add(ClassName, New ctrlFreqResultByCategory.FreqResultData(New Frequencies, New Frequencies))

@@ -277,7 +277,7 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
                                         subItem = New ctrlListViewExtended.SubItem("-", "-")
                                     End If
                                 Case "ntfRsn"
-                                    Dim ntfRsn As FilingData.NoticeData.typNotificationReason = CType(noticeData.NotificationReason, FilingData.NoticeData.typNotificationReason)
+                                    Dim ntfRsn As FilingData.NoticeData.typNotificationReason = noticeData.NotificationReason
                                     subItem = New ctrlListViewExtended.SubItem(ntfRsn.ToString, noticeData.NotificationReason)
                                 Case "status"
                                     Dim status As String = "T"

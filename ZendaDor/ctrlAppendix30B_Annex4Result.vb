@@ -111,7 +111,7 @@ Public Class ctrlAppendix30B_Annex4Result
         If Me.Data Is Nothing OrElse TypeOf Me.Data IsNot Appendix30BResultData Then Exit Sub
 
         '   Show data
-        Dim rsltData As Appendix30BResultData = DirectCast(Me.Data, Appendix30BResultData)
+        Dim rsltData As Appendix30BResultData = Me.Data
 
         '   Get applicable frequency
         Dim lstTrx As New List(Of ctrlFreqPlot.Transponder)

@@ -539,7 +539,7 @@ Public Class ctrlBeamDataViewer
                 Dim strErrorButton As String = Nothing
                 Dim imgError As Image = Nothing
                 If Not .IsError(strErrorText, strErrorButton, imgError) Then
-                    Dim Diagram As ctrlAGGSOViewer.Diagram = CType(obj.ToAGGSODiagram(Me, node), ctrlAGGSOViewer.Diagram)
+                    Dim Diagram As ctrlAGGSOViewer.Diagram = obj.ToAGGSODiagram(Me, node)
                     If Diagram IsNot Nothing Then
                         lstDiagram.Add(Diagram)
                     End If

@@ -1915,7 +1915,7 @@ Public Class ctrlCoordinationRequirements
             ' The child's Parent is the TabPage it was added to in New, so the child's state lands
             ' in that page's Tag, where tabData_DrawItem reads it to pick the tab colour. A child
             ' not placed directly inside its TabPage would tag the wrong control.
-            CType(DirectCast(sender, System.Windows.Forms.Control).Parent, System.Windows.Forms.Control).Tag = DirectCast(sender, IFIC_Processing.CoordinationRequirements).State
+            DirectCast(sender, System.Windows.Forms.Control).Parent.Tag = DirectCast(sender, IFIC_Processing.CoordinationRequirements).State
         End If
 
         '' update the tabcontrol to show the differences.

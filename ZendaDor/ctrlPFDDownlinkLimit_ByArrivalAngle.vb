@@ -116,11 +116,11 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
   ''' True if any numeric field carries a message; name and description are never flagged.
   ''' </summary>
   Public Function IsError() As Boolean
-    Return (CBool(Not err.GetError(txtPFD1) = "") _
-    OrElse CBool(Not err.GetError(txtPFD2) = "") _
-    OrElse CBool(Not err.GetError(txtAngle1) = "") _
-    OrElse CBool(Not err.GetError(txtAngle2) = "") _
-    OrElse CBool(Not err.GetError(txtRefBW) = ""))
+    Return (Not err.GetError(txtPFD1) = "" _
+    OrElse Not err.GetError(txtPFD2) = "" _
+    OrElse Not err.GetError(txtAngle1) = "" _
+    OrElse Not err.GetError(txtAngle2) = "" _
+    OrElse Not err.GetError(txtRefBW) = "")
   End Function
 
   Protected Overridable Sub OnDataChanged()
