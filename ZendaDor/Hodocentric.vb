@@ -231,8 +231,7 @@ Public Class Hodocentric
             Dim projGSO As PointF = Project(_Origin)
             Dim offAxisAng As Double = OffAxisAngle(projPt1, projGSO)
             ' At the limb, θ = asin(Re/G), the Asin argument is 1 and the result is 0.
-            Dim e As Double = (Math.Asin((GSORadius * Math.Sin(offAxisAng)) / EarthRadius)) - (Math.PI / 2)
-            Return e
+            Return (Math.Asin((GSORadius * Math.Sin(offAxisAng)) / EarthRadius)) - (Math.PI / 2)
         Else
             Return Nothing
         End If
@@ -373,9 +372,7 @@ Public Class Hodocentric
         'calculate length along line provided in question
         'http://math.stackexchange.com/questions/432902/how-to-get-the-radius-of-an-ellipse-at-a-specific-angle-by-knowing-its-semi-majo
         'http://sites.gsu.edu/math2200/files/2011/10/12_44-2.pdf
-        Dim r_wlm As Double = (wlm * wlm2) / Math.Sqrt((Math.Pow((wlm2 * Math.Cos(theta)), 2) + Math.Pow((wlm * Math.Sin(theta)), 2)))
-
-        Return r_wlm
+        Return (wlm * wlm2) / Math.Sqrt((Math.Pow((wlm2 * Math.Cos(theta)), 2) + Math.Pow((wlm * Math.Sin(theta)), 2)))
     End Function
 
 End Class

@@ -478,9 +478,7 @@ Public Class ctrl9_52_1_AffectedNetworks
 
     Private Function ColourCell(itemITU As NoticeLevelData.Item, itemSC As NoticeLevelData.Item, columnName As String) As Color?
 
-        Dim outColor As Color? = Nothing
-
-        Return outColor
+        Return Nothing
 
     End Function
 

@@ -375,8 +375,7 @@ Public Class ctrlCoordinationRequirements_Summary : Implements IFIC_Processing.C
 
     End Function
     Private Function ColourCell(itemITU As SummaryData.Item, objSC As SummaryData.Item, columnName As String) As Color?
-        Dim cellColour As Color? = Nothing
-        Return cellColour
+        Return Nothing
     End Function
 
     ''' <summary>
