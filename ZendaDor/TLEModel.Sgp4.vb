@@ -165,8 +165,8 @@ Partial Public Class TLEModel
             Dim zsinhl As Double = 0.089683511 * stem / zsinil
             Dim zcoshl As Double = Sqrt(1.0 - zsinhl * zsinhl)
             Dim gam As Double = 5.8351514 + 0.001944368 * day
-            Dim zx As Double = 0.39785416 * stem / zsinil
-            Dim zy As Double = zcoshl * ctem + 0.91744867 * zsinhl * stem
+            Dim zx As Double = zsinis * stem / zsinil
+            Dim zy As Double = zcoshl * ctem + zcosis * zsinhl * stem
             zx = Atan2(zx, zy)
             zx = gam + zx - xnodce
             Dim zcosgl As Double = Cos(zx), zsingl As Double = Sin(zx)

@@ -225,11 +225,11 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' WM_HSCROLL + WM_VSCROLL => lost focus.
         Select Case m.Msg
-            Case &H114
+            Case WM_HSCROLL
                 ComboBox_LostFocus(Nothing, Nothing)
-            Case &H115
+            Case WM_VSCROLL
                 ComboBox_LostFocus(Nothing, Nothing)
-            Case &H20A
+            Case WM_MOUSEWHEEL
         End Select
         MyBase.WndProc(m)
     End Sub
