@@ -50,10 +50,9 @@ Public Class RR9_21
     ''' </summary>
     Private Function CheckApplies(footnoteSC As List(Of FilingData.ServiceClassData.typClass), iGroupSC As List(Of FilingData.ServiceClassData.typClass)) As List(Of FilingData.ServiceClassData.typClass)
         Dim ascOperations = AssociatedSpaceOperations()
-        ' Example with footnote {MobileSatelliteService}: iGroupSC {MobileSatelliteService,
-        ' SpaceOperationTelemetry, FixedSatelliteService} gives SC {MobileSatelliteService,
-        ' SpaceOperationTelemetry}, and FixedSatelliteService is dropped. If iGroupSC is
-        ' {FixedSatelliteService} alone, SC is empty and the empty list is returned.
+        ' Example with footnote {MSS}: iGroupSC {MSS, Space_Telemetry, FSS} gives SC {MSS,
+        ' Space_Telemetry}, and FSS is dropped. If iGroupSC is {FSS} alone, SC is empty and the
+        ' empty list is returned.
         Dim SC = iGroupSC.Intersect(footnoteSC.Union(ascOperations)).ToList
         If SC.Count > 0 Then
             ' When at least one footnote class is present, the space-operation classes that come
@@ -197,7 +196,7 @@ Public Class RR9_21
         Dim TestFreq As Frequencies = New Frequencies(New List(Of Frequency) From {Freq1, Freq2}, False, 0L)
         Dim FreqRef = gOverlap.Intersect(TestFreq)
         ' No direction check here either. The class list differs from Applies4 in that it does not
-        ' include AeronauticalMobileSatelliteRService.
+        ' include MSS_Aeronautical_R.
         If FreqRef.Data.Count > 0 Then
             Dim footnoteSC = {FilingData.ServiceClassData.typClass.MSS,
                               FilingData.ServiceClassData.typClass.MSS_Aeronautical,
