@@ -494,9 +494,9 @@ Public Class ctrl11_28_1_AffectedNetworks
         If (lvData.SelectedItems.Count = 1) Then
             Dim item As ListViewItem = lvData.SelectedItems(0)
             If (TypeOf item.Tag Is ItemCache) Then
-                Dim strNetwork As ItemCache = item.Tag
-                strNetwork = New ItemCache(strNetwork.Index)
-                item.Tag = strNetwork
+                Dim objCache As ItemCache = item.Tag
+                objCache = New ItemCache(objCache.Index)
+                item.Tag = objCache
                 PerformNetworkAnalysis(item)
             Else
                 ctrlResult.ShowNoData()
@@ -518,10 +518,10 @@ Public Class ctrl11_28_1_AffectedNetworks
             Dim item As ListViewItem = lvData.SelectedItems(0)
 
             If (TypeOf item.Tag Is ItemCache) Then  'contains cached data
-                Dim strItem As ItemCache = item.Tag
+                Dim objCache As ItemCache = item.Tag
 
-                If (strItem.blnProcessed) Then
-                    ctrlResult.UpdateData(strItem.Data)
+                If (objCache.blnProcessed) Then
+                    ctrlResult.UpdateData(objCache.Data)
                     ' Focus goes back to the list after the result control is updated.
                     lvData.Focus()
                 Else
@@ -549,7 +549,7 @@ Public Class ctrl11_28_1_AffectedNetworks
                         Dim item As ListViewItem = lvData.SelectedItems(0)
 
                         If (TypeOf item.Tag Is ItemCache) Then  'contains cached data
-                            Dim strNetwork As ItemCache = item.Tag
+                            Dim objCache As ItemCache = item.Tag
 
                             ' These indexes follow the column order set in InitializeColumns: 7 is
                             ' the notice ID and 2 is the network name. Reordering the columns
@@ -557,7 +557,7 @@ Public Class ctrl11_28_1_AffectedNetworks
                             Dim strId As String = item.SubItems(7).Text
                             Dim strAdmin As String = item.SubItems(2).Text
 
-                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, CInt(strId), strNetwork.Index))
+                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, CInt(strId), objCache.Index))
                         End If
                     End If
             End Select

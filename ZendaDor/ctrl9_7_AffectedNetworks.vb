@@ -1103,11 +1103,11 @@ Public Class ctrl9_7_AffectedNetworks
             'generate notice data.
             If TypeOf (item.Tag) Is ItemCache Then
                 'update the cache object
-                Dim intData As ItemCache = CType(item.Tag, ItemCache)
+                Dim objCache As ItemCache = CType(item.Tag, ItemCache)
                 ' A fresh cache that keeps only Index replaces the old one, so a repeated analysis
                 ' starts from empty dictionaries instead of adding to earlier results.
-                intData = New ItemCache(intData.Index)
-                item.Tag = intData
+                objCache = New ItemCache(objCache.Index)
+                item.Tag = objCache
 
                 'display the loading message
                 ctrlResult.ShowLoading()
@@ -1135,9 +1135,9 @@ Public Class ctrl9_7_AffectedNetworks
             Dim item = lvData.SelectedItems(0)
 
             If TypeOf (item.Tag) Is ItemCache Then
-                Dim intData As ItemCache = CType(item.Tag, ItemCache)
-                If intData.blnProcessed Then
-                    ctrlResult.UpdateData(intData.dictC, intData.dictCRes554, intData.dictR, intData.dictArc, intData.dictOpt, intData.dictFO)
+                Dim objCache As ItemCache = CType(item.Tag, ItemCache)
+                If objCache.blnProcessed Then
+                    ctrlResult.UpdateData(objCache.dictC, objCache.dictCRes554, objCache.dictR, objCache.dictArc, objCache.dictOpt, objCache.dictFO)
                     lvData.Focus()
                 Else
                     ctrlResult.ShowNoData()

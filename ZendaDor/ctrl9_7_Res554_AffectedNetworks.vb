@@ -490,9 +490,9 @@ Public Class ctrl9_7_Res554_AffectedNetworks
                     Dim lvItem As ListViewItem = lvData.SelectedItems(0)
                     If TypeOf lvItem.Tag Is ItemCache Then
                         Dim itag As ItemCache = lvItem.Tag
-                        Dim intSRS As String = lvItem.SubItems(7).Text
+                        Dim strNoticeID As String = lvItem.SubItems(7).Text
                         Dim strAdmin As String = lvItem.SubItems(2).Text
-                        OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, intSRS, itag.Index))
+                        OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, strNoticeID, itag.Index))
                     End If
                 End If
             End If

@@ -433,22 +433,22 @@ Public Class ctrlAP30A_A4_GroupLevel
         ElseIf TypeOf sender Is ToolStripMenuItem Then
             Dim strName As String = DirectCast(sender, ToolStripMenuItem).Name
             If strName = toolExportText.Name Then
-                Dim strFilePath As IO.FileInfo = FileOperations.FileOperations.ConstructOutputFileName(Provision.ToString & " Affected Groups", "txt", True, Nothing)
-                Using sw As New IO.StreamWriter(strFilePath.FullName)
+                Dim fiOut As IO.FileInfo = FileOperations.FileOperations.ConstructOutputFileName(Provision.ToString & " Affected Groups", "txt", True, Nothing)
+                Using sw As New IO.StreamWriter(fiOut.FullName)
                     sw.Write(lvData.ExportData(True, False, vbTab, True))
                 End Using
                 ' The file is opened only when the control is hosted in a frmDock.
-                If TypeOf (Me.ParentForm) Is frmDock Then Call Main.OpenLink(Me.ParentForm, strFilePath.FullName)
+                If TypeOf (Me.ParentForm) Is frmDock Then Call Main.OpenLink(Me.ParentForm, fiOut.FullName)
 
             ElseIf strName = toolExportCSV.Name Then
-                Dim strFilePath As IO.FileInfo = FileOperations.FileOperations.ConstructOutputFileName(Provision.ToString & " Affected Groups", "csv", True, Nothing)
-                Using sw As New IO.StreamWriter(strFilePath.FullName)
+                Dim fiOut As IO.FileInfo = FileOperations.FileOperations.ConstructOutputFileName(Provision.ToString & " Affected Groups", "csv", True, Nothing)
+                Using sw As New IO.StreamWriter(fiOut.FullName)
                     ' Uses the current culture's list separator, which is a semicolon in many
                     ' cultures that use a comma as the decimal separator.
                     sw.Write(lvData.ExportData(True, False, Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator, True))
                 End Using
 
-                If TypeOf (Me.ParentForm) Is frmDock Then Call Main.OpenLink(Me.ParentForm, strFilePath.FullName)
+                If TypeOf (Me.ParentForm) Is frmDock Then Call Main.OpenLink(Me.ParentForm, fiOut.FullName)
 
             End If
         End If

@@ -10,10 +10,10 @@ Public Class ctrlConstraintGeneralRequiredCICap
     ReadOnly Property Data() As Constraint.iCondition Implements frmConstraint.iConstraintControl.Data
         Get
             ' create new condition
-            Dim dtmValue As Single
+            Dim sngValue As Single
 
-            If Single.TryParse(txtValue.Text, dtmValue) Then
-                Return New Constraint.ConstraintRequiredCICap(dtmValue)
+            If Single.TryParse(txtValue.Text, sngValue) Then
+                Return New Constraint.ConstraintRequiredCICap(sngValue)
             Else
                 Return New Constraint.ConstraintRequiredCICap
             End If
@@ -35,8 +35,8 @@ Public Class ctrlConstraintGeneralRequiredCICap
     End Function
 
     Private Sub ValidateData()
-        Dim dtmValue As Single
-        If Single.TryParse(txtValue.Text, dtmValue) Then
+        Dim sngValue As Single
+        If Single.TryParse(txtValue.Text, sngValue) Then
             err.SetError(txtValue, "")
         Else
             err.SetError(txtValue, "Value must be numeric.")

@@ -10,10 +10,10 @@ Public Class ctrlConstraintUplinkInterfererESOffAxisLimit
     ReadOnly Property Data() As Constraint.iCondition Implements frmConstraint.iConstraintControl.Data
         Get
             ' create new condition
-            Dim dtmValue As Single
+            Dim sngValue As Single
 
-            If Single.TryParse(txtValue.Text, dtmValue) Then
-                Return New Constraint.ConstraintUplinkInterfererESOffAxisLimit(dtmValue, chkFixed.Checked)
+            If Single.TryParse(txtValue.Text, sngValue) Then
+                Return New Constraint.ConstraintUplinkInterfererESOffAxisLimit(sngValue, chkFixed.Checked)
             Else
                 Return New Constraint.ConstraintUplinkInterfererESOffAxisLimit()
             End If
@@ -36,8 +36,8 @@ Public Class ctrlConstraintUplinkInterfererESOffAxisLimit
     End Function
 
     Private Sub ValidateData()
-        Dim dtmValue As Single
-        If Single.TryParse(txtValue.Text, dtmValue) Then
+        Dim sngValue As Single
+        If Single.TryParse(txtValue.Text, sngValue) Then
             err.SetError(txtValue, "")
         Else
             err.SetError(txtValue, "Value must be numeric.")
