@@ -1437,9 +1437,9 @@ Public Class ctrl9_7_GroupLevel
 
         Try
             '1. Generate notice data
-            Dim synGroupID As Integer
-            If Integer.TryParse(objItem.SubItems(2).Text, synGroupID) AndAlso TypeOf objItem.Tag Is ItemCache Then 'Group ID
-                Me.ctrlResult.ShowProgress(0, "Retrieving data for group " & synGroupID)
+            Dim intGroupID As Integer
+            If Integer.TryParse(objItem.SubItems(2).Text, intGroupID) AndAlso TypeOf objItem.Tag Is ItemCache Then 'Group ID
+                Me.ctrlResult.ShowProgress(0, "Retrieving data for group " & intGroupID)
                 ' curItemCache is the row's own Tag object, and the ap5 handlers fill it in place
                 ' while Run executes. Those handlers write to whatever curItemCache holds, so it
                 ' must be set before the first ap5.Run.
@@ -1450,7 +1450,7 @@ Public Class ctrl9_7_GroupLevel
                                                                                         ' the lambda runs. At that point the field still
                                                                                         ' holds this run's source, because it is only
                                                                                         ' cleared in Finally.
-                                                                                        Return ConstructGroupNoticeData(synGroupID, csCalculate.Token)
+                                                                                        Return ConstructGroupNoticeData(intGroupID, csCalculate.Token)
                                                                                     End Function)
                 Await taskNotice
                 ' A Nothing notice skips the network loop, yet the row is still marked processed
