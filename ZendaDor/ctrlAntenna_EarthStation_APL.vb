@@ -350,14 +350,14 @@ Public Class ctrlAntenna_EarthStation_APL
   Private Sub btnCompatibilityRefresh_Click(sender As Object, e As EventArgs) Handles btnCompatibilityRefresh.Click
     If Not IsInitialized Then
       'detect the ITU modules
-      Dim ITU_APL As String = ""
-      Dim ITU_REFDB_ANT_TYPE As String = ""
-      Dim ITU_REFDB_ANT_RADARPATTERN As String = ""
-      Dim ITU_REFDB_TXEMISSIONS As String = ""
+      Dim strAPL As String = ""
+      Dim strGIMS As String = ""
+      Dim strSHAPEDBEAM As String = ""
+      Dim strIDWM As String = ""
 
       ' Re-detects the ITU modules before retrying. Initialize shows the warning again if a link
       ' is still missing.
-      Initialisation.Initialisation.ITUModules(ITU_APL, ITU_REFDB_ANT_TYPE, ITU_REFDB_ANT_RADARPATTERN, ITU_REFDB_TXEMISSIONS)
+      Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
 
       'initialise
       Initialize(Data)

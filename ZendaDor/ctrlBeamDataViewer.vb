@@ -256,12 +256,12 @@ Public Class ctrlBeamDataViewer
             ' Tries to load the ITU modules when IDWM is missing. The output values are not used
             ' here.
             If ITU_IDWM Is Nothing Then
-                Dim strFile As String = ""
-                Dim strMSG As String = ""
-                Dim strTime As String = ""
-                Dim strAPIVersion As String = ""
+                Dim strAPL As String = ""
+                Dim strGIMS As String = ""
+                Dim strSHAPEDBEAM As String = ""
+                Dim strIDWM As String = ""
 
-                Initialisation.Initialisation.ITUModules(strFile, strMSG, strTime, strAPIVersion)
+                Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
             End If
 
             If ITU_IDWM Is Nothing Then

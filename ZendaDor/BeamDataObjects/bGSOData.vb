@@ -682,11 +682,11 @@ Namespace BeamDataObjects
                     tool_Click(toolCustomGenerateFromAPL, Nothing)
                 Case bGSOData.typGSO.GIMS
                     If Main.ITU_GIMS Is Nothing Then
-                        Dim strGIMSDir As String = ""
-                        Dim strGIMSDLL As String = ""
-                        Dim strIONDLL As String = ""
-                        Dim strRegDLL As String = ""
-                        Initialisation.Initialisation.ITUModules(strGIMSDir, strGIMSDLL, strIONDLL, strRegDLL)
+                        Dim strAPL As String = ""
+                        Dim strGIMS As String = ""
+                        Dim strSHAPEDBEAM As String = ""
+                        Dim strIDWM As String = ""
+                        Initialisation.Initialisation.ITUModules(strAPL, strGIMS, strSHAPEDBEAM, strIDWM)
 
 
                         cBeamDataViewer.RefreshDisplay(False)
