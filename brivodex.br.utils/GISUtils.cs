@@ -1313,9 +1313,10 @@ namespace brivodex.br.utils
                         }
                     }
 
-                    // A vertex written as +180 already lies on the line in the wide frame, so it
-                    // never gets +360, e.g. 170 -> 180 -> -170 becomes 170, 180, 190.
-                    if (shift && fromP.LongitudeAsDegrees != 180)
+                    // A vertex on the line lies at 180 in the wide frame, whichever side the ring
+                    // comes from: +180 never gets +360 and -180 always does, as for the first point
+                    // above, e.g. 170 -> 180 -> -170 becomes 170, 180, 190.
+                    if ((shift && fromP.LongitudeAsDegrees != 180) || fromP.LongitudeAsDegrees == -180)
                     {
                         plistOut.Add(new WideGeoPointWithBearing(fromP.LongitudeAsDegrees + 360, fromP.LatitudeAsDegrees, fromP.BearingInDegrees, PointOrigin.FromSource));
                     }

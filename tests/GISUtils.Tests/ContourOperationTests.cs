@@ -72,15 +72,22 @@ namespace GISUtils.Tests
         }
 
         [Fact]
-        public void Intersect_RingLeavingEastwardThroughADateLineVertex_KeepsTheBoxInIt()
+        public void Intersect_RingCrossingTheDateLineThroughAVertex_KeepsTheBoxInIt()
         {
-            // The ring crosses the date line four times, once eastward through a vertex on the
-            // line, written as -180 and as +180; the box lies inside the ring's lower arm.
+            // The ring crosses the date line four times: once eastward through a vertex on the
+            // line, written as -180 and as +180, and once westward, straight or through a vertex
+            // at -180. The box lies inside the ring's lower arm.
             string box = "nb_parts=1\nnb_points=4\n175;12;0\n175;18;88.4514\n-175;18;180\n-175;12;271.0421\n";
-            foreach (string vertex in new[] { "-180", "180" })
+            string[] middles =
             {
-                string ring = "nb_parts=1\nnb_points=8\n170;40;83.5336\n-170;40;180\n-170;30;274.5279\n172;30;142.2781\n"
-                    + vertex + ";20;88.2861\n-170;20;180\n-170;10;271.7538\n170;10;0\n";
+                "-170;30;274.5279\n172;30;142.2781\n-180;20;88.2861\n",
+                "-170;30;274.5279\n172;30;142.2781\n180;20;88.2861\n",
+                "-170;30;253.5895\n-180;27;256.2369\n172;25;122.4922\n-180;20;88.2861\n",
+            };
+            foreach (string middle in middles)
+            {
+                string ring = "nb_parts=1\nnb_points=" + (5 + middle.Split('\n').Length - 1) + "\n170;40;83.5336\n-170;40;180\n"
+                    + middle + "-170;20;180\n-170;10;271.7538\n170;10;0\n";
 
                 var part = SinglePart(new C_GISUtils().IntersectIntOp3(ring + box, ResolutionKm));
 
