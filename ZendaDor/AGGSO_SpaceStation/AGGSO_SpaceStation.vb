@@ -118,6 +118,7 @@ Namespace AGGSO_SpaceStation
             gim.Beam = Beam
             gim.Direction = Direction
             gim.NotificationReason = NotificationReason
+            gim.blnCoPolar = blnCoPolar
             Return gim
         End Function
         Public Overrides Function ToString() As String Implements interfaceSpaceStationAGGSO.ToString
@@ -295,7 +296,7 @@ Namespace AGGSO_SpaceStation
             Return lstGain
         End Function
         Public Function Clone() As interfaceSpaceStationAGGSO Implements interfaceSpaceStationAGGSO.Clone
-            Return New Simple(OrbitalLocation, Gain, True)
+            Return New Simple(OrbitalLocation, Gain, blnCoPolar)
         End Function
         Public Overrides Function ToString() As String Implements interfaceSpaceStationAGGSO.ToString
             Return "Simple AG/GSO Data"
