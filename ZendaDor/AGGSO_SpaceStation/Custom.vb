@@ -100,6 +100,7 @@ Namespace AGGSO_SpaceStation
 
             With _new
                 .Name = Me.Name
+                .blnCoPolar = Me.blnCoPolar
 
                 If Not Me.Data Is Nothing Then
                     .Data = Me.Data.Clone
