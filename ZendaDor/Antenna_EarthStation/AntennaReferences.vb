@@ -245,13 +245,14 @@ End Class
             ' Log10 needs min above 0. A min of 0 gives negative infinity.
             Dim start As Double = Log10(min) 'starts at min
             Dim [stop] As Double = Log10(max) 'stops at max
-            Dim progInterval As Integer = resolution / 100
+            Dim progInterval As Integer = Math.Max(1, CInt(resolution / 100))
             ' Accumulated Double steps can stop just short of stop. The point at max is appended
             ' after the loop for that reason.
             For x As Double = start To [stop] Step ([stop] - start) / (resolution)
                 If objProgress IsNot Nothing Then
-                    If x Mod progInterval = 0 Then
-                        objProgress.Report(New Coordination.ProgressEventArgs(CInt(x * 100 / resolution), ""))
+                    Dim stepIndex As Integer = CInt((x - start) * resolution / ([stop] - start))
+                    If stepIndex Mod progInterval = 0 Then
+                        objProgress.Report(New Coordination.ProgressEventArgs(CInt(stepIndex * 100 / resolution), ""))
                     End If
                 End If
                 Dim cur As Single = 10 ^ x
@@ -695,11 +696,12 @@ End Class
 
                 Dim start As Double = Log10(min) 'starts at min
                 Dim [stop] As Double = Log10(max) 'stops at max
-                Dim progInterval As Integer = resolution / 100
+                Dim progInterval As Integer = Math.Max(1, CInt(resolution / 100))
                 For x As Double = start To [stop] Step ([stop] - start) / (resolution)
                     If objProgress IsNot Nothing Then
-                        If x Mod progInterval = 0 Then
-                            objProgress.Report(New Coordination.ProgressEventArgs(CInt(x * 100 / resolution), ""))
+                        Dim stepIndex As Integer = CInt((x - start) * resolution / ([stop] - start))
+                        If stepIndex Mod progInterval = 0 Then
+                            objProgress.Report(New Coordination.ProgressEventArgs(CInt(stepIndex * 100 / resolution), ""))
                         End If
                     End If
                     Dim cur As Single = 10 ^ x
@@ -768,10 +770,15 @@ End Class
                 Me.strTest = "ITU APL software not installed, or not working correctly."
             ElseIf Main.ITU_REFDB_ANT_TYPE Is Nothing Then
                 Me.strTest = "ITU Space Reference Database not installed, or not working correctly."
-            ElseIf Main.ITU_REFDB_ANT_TYPE.LookupFromKey(Of Integer?)("pattern_id", Me.intCode).Item("apl_name") Is Nothing Then
-                Me.strTest = "No APL name associated with code"
+            ElseIf Me.intCode Is Nothing Then
+                Me.strTest = "No ITU Pattern Code specified"
             Else
-                Me.strTest = ""
+                Dim antType As Dictionary(Of String, Object) = Main.ITU_REFDB_ANT_TYPE.LookupFromKey(Of Integer?)("pattern_id", Me.intCode)
+                If antType Is Nothing OrElse Not antType.ContainsKey("apl_name") OrElse antType.Item("apl_name") Is Nothing Then
+                    Me.strTest = "No APL name associated with code"
+                Else
+                    Me.strTest = ""
+                End If
             End If
             Me.cachedTest = True
         End If
