@@ -294,12 +294,15 @@ Namespace Antenna_EarthStation
 
             Dim logMin As Double = Math.Log10(min)
             Dim logMax As Double = Math.Log10(max)
-            Dim inc As Integer = CInt(resolution / 100)
+            Dim inc As Integer = Math.Max(1, CInt(resolution / 100))
 
             ' Floating point steps may stop short of logMax, so max is added again after the loop.
             For log As Double = logMin To logMax Step (logMax - logMin) / resolution
 
-                If objProgress IsNot Nothing AndAlso log Mod inc = 0 Then objProgress.Report(New ProgressEventArgs(CInt(log * 100 / resolution), ""))
+                If objProgress IsNot Nothing Then
+                    Dim stepIndex As Integer = CInt((log - logMin) * resolution / (logMax - logMin))
+                    If stepIndex Mod inc = 0 Then objProgress.Report(New ProgressEventArgs(CInt(stepIndex * 100 / resolution), ""))
+                End If
 
                 Dim off_axis_angle As Single = CSng(10 ^ (log))
 
