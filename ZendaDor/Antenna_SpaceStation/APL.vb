@@ -421,7 +421,9 @@ Namespace Antenna_SpaceStation
     Public Function Clone() As interfaceSpaceStationAntenna Implements interfaceSpaceStationAntenna.Clone
         ' Always returns a new object built through the name constructor, so the ITU table is not
         ' consulted again.
-        Return New APL(OrbitalLocation, patternName, boresight, maxGain, beamwidth, beamlet, blnCoPolar)
+        Dim aplCopy As New APL(OrbitalLocation, patternName, boresight, maxGain, beamwidth, beamlet, blnCoPolar)
+        aplCopy.customRearLobe = customRearLobe
+        Return aplCopy
     End Function
 
     ''' <summary>
