@@ -86,8 +86,8 @@ Namespace Antenna_SpaceStation
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function Clone() As interfaceSpaceStationAntenna Implements interfaceSpaceStationAntenna.Clone
-        ' Rebuilt from orbital position and boresight only.
-        Return New Article21SteerableDefault(OrbitalPosition(), boresight)
+        ' Rebuilt from orbital position, boresight and co-polar flag.
+        Return New Article21SteerableDefault(OrbitalPosition(), boresight) With {.blnCoPolar = blnCoPolar}
     End Function
 
     ''' <summary>
