@@ -118,7 +118,7 @@ Namespace Antenna_SpaceStation
             ' For example, 2500 points give 3 chunks of 1000, 1000 and 500.
             Dim intChunkCount As Integer = CType(Math.Ceiling(points.Count / intMaxChunkSize), Integer)
             Dim intTotalPointsCount As Integer = points.Count
-            For intChunk As Integer = 0 To intChunkCount
+            For intChunk As Integer = 0 To intChunkCount - 1
                 ' Reported before each chunk from the points done so far. With 2500 points that
                 ' gives 0, 40 and 80 percent.
                 If objProgress IsNot Nothing Then objProgress.Report(New Coordination.ProgressEventArgs(CType(100 * intPointsProcessed / intTotalPointsCount, Integer), ""))
