@@ -437,7 +437,7 @@ Public Module GlobalRoutines
         If blnDeleteRequested Then
             node.Remove()
         Else
-            For Each child As TreeNode In node.Nodes
+            For Each child As TreeNode In node.Nodes.Cast(Of TreeNode)().ToList()
                 RetPerformMove(child, oldSatPos, newSatPos)
             Next
         End If
