@@ -279,12 +279,12 @@ Partial Public Class bContourData
         ' custom edits.
         Dim blnEditable As Boolean = Main.MODULE_BEAME.Available And Me.blnCustomEditable
         Dim list As New List(Of ctrlBeamPlot.pObject)
-        Dim pen As New Drawing.Pen(color, width)
 
         ' With no data an empty list is returned, so nothing is drawn. Contour types not handled
         ' below also give an empty list.
         If Data Is Nothing Then Return list
         If Data.Data Is Nothing Then Return list
+        Dim pen As New Drawing.Pen(color, width)
 
         Select Case Data.Data.typ
             Case ITUAPI.GIMS.contourType.CA, ITUAPI.GIMS.contourType.CO
@@ -342,7 +342,7 @@ Partial Public Class bContourData
                                 list.Add(p)
                                 'do ellipse path
                                 Dim ellipse As List(Of System.Drawing.PointF) = ITU_IDWM.SpaceEllipseContour(Data.Data.sat_pos * System.Math.PI / 180, PointDegToRad(.centre), .major, .minor, .orientation, 0)
-                                Dim l As New ctrlBeamPlot.pLine(pen, ellipse, Data.Data.ellipse, Me)
+                                Dim l As New ctrlBeamPlot.pLine(pen, ellipse, obj, Me)
                                 l.Editable = False
                                 l.Deleteable = False
                                 list.Add(l)
@@ -377,6 +377,7 @@ Partial Public Class bContourData
                 End If
         End Select
 
+        If list.Count = 0 Then pen.Dispose()
         Return list
     End Function
 
