@@ -36,6 +36,7 @@ Public Class bDataSetData
 	<NonSerialized()> Private toolRename As ToolStripButton = Nothing
 	<NonSerialized()> Private toolExportGIMS As ToolStripButton = Nothing
 	<NonSerialized()> Private toolRemove As ToolStripButton = Nothing
+	<NonSerialized()> Private objLabelEditTree As TreeView = Nothing
 
 	''' <summary>
 	''' The parameterless and criteria constructors both start with a GIMSDB in the LOADING state;
@@ -128,6 +129,7 @@ Public Class bDataSetData
 	''' have been built.
 	''' </summary>
 	Public Sub DisposeIBeamDataViewer() Implements IBeamDataViewer.DisposeIBeamDataViewer
+		DetachLabelEdit()
 		If (objMenu IsNot Nothing) Then objMenu.Dispose()
 		If (mnuAddNotice IsNot Nothing) Then mnuAddNotice.Dispose()
 		If (mnuEditDataset IsNot Nothing) Then mnuEditDataset.Dispose()
@@ -332,7 +334,8 @@ Public Class bDataSetData
 			objToolBar.Items.Add(toolRename)
 			' objNode must be in a TreeView by now. Name tracks label edits only after the toolbar
 			' has been built, since the handler is attached here.
-			AddHandler objNode.TreeView.AfterLabelEdit, AddressOf Me.nodeAfterLabelEdit
+			objLabelEditTree = objNode.TreeView
+			AddHandler objLabelEditTree.AfterLabelEdit, AddressOf Me.nodeAfterLabelEdit
 
 			objToolBar.Items.Add(New ToolStripSeparator)
 
@@ -399,6 +402,7 @@ Public Class bDataSetData
 				GlobalRoutines.ExportToGIMSDB(ParentForm, objNode)
 			ElseIf (strName = toolRemove.Name) Then
 				' This detaches the node and its children from the tree.
+				DetachLabelEdit()
 				objNode.Remove()
 			End If
 		End If
@@ -420,6 +424,13 @@ Public Class bDataSetData
 			ElseIf (strName = mnuRemove.Name) Then
 				tool_Click(toolRemove, Nothing)
 			End If
+		End If
+	End Sub
+
+	Private Sub DetachLabelEdit()
+		If (objLabelEditTree IsNot Nothing) Then
+			RemoveHandler objLabelEditTree.AfterLabelEdit, AddressOf Me.nodeAfterLabelEdit
+			objLabelEditTree = Nothing
 		End If
 	End Sub
 
