@@ -131,12 +131,12 @@ Namespace BeamDataObjects
             If type = typES.BeamPointing Then strCheckTitle = "Edit Beam Pointing"
             frm.Initialize(Name, Location, strCheckTitle)
             If frm.ShowDialog(ParentForm) = Windows.Forms.DialogResult.OK Then
-                ' Unlike ParentForm, this line does not check cBeamDataViewer for Nothing.
-                cBeamDataViewer.OnBeforeObjectChanged(strCheckTitle, Me)
+                ' Like ParentForm, the tree viewer is told only when one is attached.
+                If cBeamDataViewer IsNot Nothing Then cBeamDataViewer.OnBeforeObjectChanged(strCheckTitle, Me)
                 ' Location keeps longitude in X and latitude in Y, in degrees. The beam plot works
                 ' in radians, so ToPObjects and UpdateFromBeamPlot convert in each direction.
                 Location = New PointF(frm.Longitude, frm.Latitude)
-                cBeamDataViewer.OnAfterObjectChanged(Me)
+                If cBeamDataViewer IsNot Nothing Then cBeamDataViewer.OnAfterObjectChanged(Me)
                 Return True
             End If
         End Using
@@ -397,7 +397,7 @@ Namespace BeamDataObjects
             Return False
         ElseIf pobj.Data.GetType Is GetType(bEarthStationData) Then
             If EditEarthStationData() Then
-                UpdateNode(objNode)
+                If objNode IsNot Nothing Then UpdateNode(objNode)
                 Return True
             End If
         End If
@@ -492,12 +492,12 @@ Namespace BeamDataObjects
         If TypeOf (pobj) Is ctrlBeamPlot.pPoint Then
             Dim p As ctrlBeamPlot.pPoint = DirectCast(pobj, ctrlBeamPlot.pPoint)
             If TypeOf pobj.Data Is bEarthStationData Then
-                ' The change is reported to the tree viewer, not to cBeamViewer, so
-                ' cBeamDataViewer must be set even for an edit made on the plot.
-                cBeamDataViewer.OnBeforeObjectChanged("Edit Earth Station Location", Me)
+                ' The change is reported to the tree viewer, not to cBeamViewer, and only
+                ' when a tree viewer is attached.
+                If cBeamDataViewer IsNot Nothing Then cBeamDataViewer.OnBeforeObjectChanged("Edit Earth Station Location", Me)
                 Location = GlobalRoutines.PointRadToDeg(p.pt)
-                UpdateNode(objNode)
-                cBeamDataViewer.OnAfterObjectChanged(Me)
+                If objNode IsNot Nothing Then UpdateNode(objNode)
+                If cBeamDataViewer IsNot Nothing Then cBeamDataViewer.OnAfterObjectChanged(Me)
             End If
         End If
     End Sub
