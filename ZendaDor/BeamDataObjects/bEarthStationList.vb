@@ -63,6 +63,8 @@ Namespace BeamDataObjects
     <NonSerialized()> _
     Dim objToolBar As ToolStrip = Nothing
     <NonSerialized()> _
+    Dim objLabelEditTree As TreeView = Nothing
+    <NonSerialized()> _
     Dim toolRename As ToolStripButton = Nothing
     <NonSerialized()> _
     Dim toolExport As ToolStripDropDownButton = Nothing
@@ -329,8 +331,8 @@ Namespace BeamDataObjects
         For Each active In listofData
 
           Dim strLine As New List(Of String)
-          strLine.Add(active.Location.Y.ToString)    'latitude
-          strLine.Add(active.Location.X.ToString)    'longitude
+          strLine.Add(active.Location.Y.ToString(If(blnToTxt, Globalization.CultureInfo.CurrentCulture, Globalization.CultureInfo.InvariantCulture)))    'latitude
+          strLine.Add(active.Location.X.ToString(If(blnToTxt, Globalization.CultureInfo.CurrentCulture, Globalization.CultureInfo.InvariantCulture)))    'longitude
           If (ITU_IDWM IsNot Nothing) Then
             Dim AdminLine As New List(Of String)
             ' UnLock is in Finally so the lock is released even when a lookup throws.
@@ -404,6 +406,10 @@ Namespace BeamDataObjects
       If toolAddLatLong IsNot Nothing Then toolAddLatLong.Dispose()
       If toolAddCapture IsNot Nothing Then toolAddCapture.Dispose()
       If toolRemove IsNot Nothing Then toolRemove.Dispose()
+      If objLabelEditTree IsNot Nothing Then
+        RemoveHandler objLabelEditTree.AfterLabelEdit, AddressOf nodeAfterLabelEdit
+        objLabelEditTree = Nothing
+      End If
 
     End Sub
 
@@ -631,7 +637,8 @@ Namespace BeamDataObjects
         objToolBar.Items.Add(toolRename)
         ' The handler is attached to the whole TreeView, so it fires for every node's label edit.
         ' objNode must already be attached to a TreeView when the toolbar is first built.
-        AddHandler objNode.TreeView.AfterLabelEdit, AddressOf nodeAfterLabelEdit
+        objLabelEditTree = objNode.TreeView
+        AddHandler objLabelEditTree.AfterLabelEdit, AddressOf nodeAfterLabelEdit
 
         objToolBar.Items.Add(New ToolStripSeparator)
 
