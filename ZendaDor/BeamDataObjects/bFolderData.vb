@@ -22,6 +22,7 @@ Public Class bFolderData
 	<NonSerialized()> Private mnuRename As ToolStripMenuItem = Nothing
 	<NonSerialized()> Private objToolBar As ToolStrip = Nothing
 	<NonSerialized()> Private toolRename As ToolStripButton = Nothing
+	<NonSerialized()> Private objTreeView As TreeView = Nothing
 
 	Public Sub New()
 	End Sub
@@ -49,6 +50,10 @@ Public Class bFolderData
 	''' never exist.
 	''' </summary>
 	Public Sub DisposeIBeamDataViewer() Implements IBeamDataViewer.DisposeIBeamDataViewer
+		If (objTreeView IsNot Nothing) Then
+			RemoveHandler objTreeView.AfterLabelEdit, AddressOf Me.nodeAfterLabelEdit
+			objTreeView = Nothing
+		End If
 		If (toolRename IsNot Nothing) Then toolRename.Dispose()
 		If (objToolBar IsNot Nothing) Then objToolBar.Dispose()
 		If (objMenu IsNot Nothing) Then objMenu.Dispose()
@@ -158,7 +163,8 @@ Public Class bFolderData
 			' objNode must already be in a TreeView here. Name follows in-place edits only once
 			' the toolbar has been built, because this is the only place the AfterLabelEdit
 			' handler is attached.
-			AddHandler objNode.TreeView.AfterLabelEdit, AddressOf Me.nodeAfterLabelEdit
+			objTreeView = objNode.TreeView
+			AddHandler objTreeView.AfterLabelEdit, AddressOf Me.nodeAfterLabelEdit
 		End If
 		UpdateToolBarItems()
 	End Sub
@@ -174,9 +180,9 @@ Public Class bFolderData
 	Private Sub mnu_Click(ByVal sender As Object, ByVal e As EventArgs)
 		If (TypeOf sender Is ToolStripMenuItem) Then
 			If (DirectCast(sender, ToolStripMenuItem).Name = mnuRename.Name) Then
-				' This forwards to the toolbar handler, which matches by button name. If the
-				' toolbar was never built, toolRename is Nothing, the TypeOf test fails and the
-				' click does nothing.
+				' This forwards to the toolbar handler, which matches by button name. The
+				' toolbar is built first so toolRename exists and the label edit handler is attached.
+				ConstructToolBar()
 				tool_Click(toolRename, Nothing)
 			End If
 		End If
