@@ -103,6 +103,7 @@ Namespace BeamDataObjects
     <NonSerialized()> Private toolAddLatLong As ToolStripMenuItem = Nothing
     <NonSerialized()> Private toolAddCapture As ToolStripMenuItem = Nothing
     <NonSerialized()> Private toolRemove As ToolStripButton = Nothing
+    <NonSerialized()> Private objTreeView As TreeView = Nothing
 
     ''' <summary>
     ''' Keeps the node and viewer for later rename, refresh and toolbar use.
@@ -249,6 +250,7 @@ Namespace BeamDataObjects
             If f.ShowDialog(ParentForm()) = DialogResult.OK Then
                 obj.Longitude = f.Longitude
                 obj.Latitude = f.Latitude
+                blnModified = True
                 Return True
             End If
         End Using
@@ -313,9 +315,9 @@ Namespace BeamDataObjects
             For Each grPt In Data
                 Dim lstData As New List(Of String)
                 ' Latitude comes before longitude in the export, the reverse of GridPoint and
-                ' PointF order. Numbers use the current culture's format.
-                lstData.Add(grPt.Latitude.ToString)
-                lstData.Add(grPt.Longitude.ToString)
+                ' PointF order. Text output uses the current culture's format, CSV the invariant one.
+                lstData.Add(grPt.Latitude.ToString(If(blnToTxt, Globalization.CultureInfo.CurrentCulture, Globalization.CultureInfo.InvariantCulture)))
+                lstData.Add(grPt.Longitude.ToString(If(blnToTxt, Globalization.CultureInfo.CurrentCulture, Globalization.CultureInfo.InvariantCulture)))
 
                 ' Country, administration and region columns appear only when the IDWM is loaded.
                 ' Otherwise rows have two columns under a five-column heading.
@@ -397,6 +399,10 @@ Namespace BeamDataObjects
         If toolAddLatLong IsNot Nothing Then toolAddLatLong.Dispose()
         If toolAddCapture IsNot Nothing Then toolAddCapture.Dispose()
         If toolRemove IsNot Nothing Then toolRemove.Dispose()
+        If objTreeView IsNot Nothing Then
+            RemoveHandler objTreeView.AfterLabelEdit, AddressOf nodeAfterLabelEdit
+            objTreeView = Nothing
+        End If
     End Sub
 
     Public Function AllowNodeLabelEdit() As Boolean Implements ctrlBeamDataViewer.IBeamDataViewer.AllowNodeLabelEdit
@@ -736,7 +742,8 @@ Namespace BeamDataObjects
             ' objNode must already be set by ToNode or SetNode, or this line throws. The handler
             ' is attached once, inside the build-once block. It receives edits for every node in
             ' the tree, so nodeAfterLabelEdit filters on objNode.
-            AddHandler objNode.TreeView.AfterLabelEdit, AddressOf nodeAfterLabelEdit
+            objTreeView = objNode.TreeView
+            AddHandler objTreeView.AfterLabelEdit, AddressOf nodeAfterLabelEdit
 
             toolRefresh = New ToolStripButton
             With toolRefresh
