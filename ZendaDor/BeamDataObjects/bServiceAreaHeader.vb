@@ -313,6 +313,7 @@ Namespace BeamDataObjects
 	Private Sub mnu_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		If TypeOf (sender) Is System.Windows.Forms.ToolStripMenuItem Then
 			Dim strName As String = CType(sender, System.Windows.Forms.ToolStripMenuItem).Name
+			Me.ConstructToolBar()
 			If strName = Me.mnuAddSA.Name Then
 				Me.tool_Click(Me.toolAddSA, Nothing)
 			ElseIf strName = Me.mnuRemove.Name Then
