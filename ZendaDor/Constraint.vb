@@ -72,7 +72,7 @@ Public Class Constraint
         Dim conditionTXT As String = "(none)"
         If objCondition IsNot Nothing Then conditionTXT = objCondition.ToString
         obj.SubItems(1) = New ctrlListViewExtended.SubItem(conditionTXT, conditionTXT).ToSubItem(obj, obj.ListView.Font)
-        Dim scopeTXT As String = "(none)"
+        Dim scopeTXT As String = "(all)"
         If objScope IsNot Nothing Then scopeTXT = objScope.ToString
         obj.SubItems(2) = New ctrlListViewExtended.SubItem(scopeTXT, scopeTXT).ToSubItem(obj, obj.ListView.Font)
 
@@ -1000,7 +1000,7 @@ Public Class Constraint
         Public Sub ApplyUp(ByVal objSource As Constraint, ByRef obj As ResultUplink, ByRef objMessages As Messages) Implements iCondition.ApplyUp
             ' When this guard fails, the result is left untouched and a warning is added instead
             ' of a cut.
-            If obj.vEmiss IsNot Nothing AndAlso obj.vEmiss.Parent IsNot Nothing AndAlso obj.vEmiss.Parent.Parent IsNot Nothing AndAlso obj.vES.Parent.Parent.Gain IsNot Nothing Then
+            If obj.vEmiss IsNot Nothing AndAlso obj.vEmiss.Parent IsNot Nothing AndAlso obj.vEmiss.Parent.Parent IsNot Nothing AndAlso obj.vES IsNot Nothing AndAlso obj.vES.Parent IsNot Nothing AndAlso obj.vES.Parent.Parent IsNot Nothing AndAlso obj.vES.Parent.Parent.Gain IsNot Nothing Then
                 Dim newEIRP As Single? = Nothing
                 Dim vMaxGain As Single = obj.vES.Parent.Parent.Gain
                 If blnDensity Then
