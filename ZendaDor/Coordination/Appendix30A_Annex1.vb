@@ -13,8 +13,8 @@ Public Class Appendix30A_Annex1
     <NonSerialized()> Public Event PerformedCalculation_CaseII As EventHandler(Of AP8ResultEventArgs)
 
     Public Sub New()
-        ' clsAP8 is created only here. Its events reach this class through the Handles clauses
-        ' below.
+        ' clsAP8 is created here, and again on use if deserialization left it empty. Its events
+        ' reach this class through the Handles clauses below.
         clsAP8 = New Appendix8
     End Sub
 
@@ -36,6 +36,7 @@ Public Class Appendix30A_Annex1
     Public Function Run(ByVal vNotice As Data.cNoticeData, ByVal iNotice As Data.cNoticeData, ByVal _objProgress As IProgress(Of ProgressEventArgs), ByVal _ct As Threading.CancellationToken) As Boolean
         objProgress = _objProgress
         ct = _ct
+        If clsAP8 Is Nothing Then clsAP8 = New Appendix8
         ' The priority and conformity settings are copied on each Run, so changes between runs
         ' take effect. The Include flags are not copied; they are checked in this class.
         clsAP8.UsePriority = UsePriority
@@ -53,6 +54,7 @@ Public Class Appendix30A_Annex1
         Return True
     End Function
     Public Sub ClearCache()
+        If clsAP8 Is Nothing Then clsAP8 = New Appendix8
         clsAP8.ClearCache()
     End Sub
 
