@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Threading
+Imports System.Runtime.Serialization
 
 Namespace Coordination
 <Serializable()> _
@@ -81,6 +82,10 @@ Public Class Appendix30A_Annex4
     <NonSerialized()> Dim ct As CancellationToken
     <NonSerialized()> Dim objProgress As IProgress(Of ProgressEventArgs)
     <NonSerialized()> Private WithEvents clsAP8 As New Appendix8
+
+    <OnDeserialized()> Private Sub RestoreAP8(ByVal context As StreamingContext)
+        clsAP8 = New Appendix8
+    End Sub
 
 #End Region
 
