@@ -42,7 +42,7 @@ Namespace Coordination
 				_ResultData.iGroup = iGroup.Clone
 				Dim iBeam As Data.cBeamData = iGroup.Parent.Clone
 				Dim iNotice As Data.cNoticeData = iGroup.Parent.Parent.Clone
-				iGroup.Parent = iBeam
+				_ResultData.iGroup.Parent = iBeam
 				iBeam.Parent = iNotice
 
 				Return _ResultData
