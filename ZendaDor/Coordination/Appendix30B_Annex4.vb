@@ -1121,7 +1121,7 @@ Public Class Appendix30B_Annex4
         ' The count doubles when the aggregate pass will run, because that pass walks the same
         ' beam pairs a second time.
         Dim intTotal As Integer = vNotice.Beams.Count * iNotice.Beams.Count
-        If IncludeDownlink OrElse IncludeUplink Then
+        If IncludeDownlink OrElse IncludeDownlinkGrid OrElse IncludeUplink OrElse IncludeAggregate Then
             If IncludeAggregate Then
                 intTotal *= 2
             End If
