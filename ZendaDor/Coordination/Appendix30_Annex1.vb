@@ -147,6 +147,7 @@ Namespace Coordination
     ''' </summary>
     Public Sub ClearCache()
         Me.Data = New DataCache
+        If Me.clsAP8 Is Nothing Then Me.clsAP8 = New Appendix8
         Me.clsAP8.ClearCache()
     End Sub
 
@@ -365,6 +366,7 @@ Namespace Coordination
                         ' Settings are copied into the Appendix8 instance on every call, so it
                         ' filters groups by the same rules as this class. Downlink is switched off
                         ' for this case.
+                        If Me.clsAP8 Is Nothing Then Me.clsAP8 = New Appendix8
                         Me.clsAP8.IncludeDownlink = False
                         Me.clsAP8.UseVictimConformityWithRR = Me.UseVictimConformityWithRR
                         Me.clsAP8.UseInterfererConformityWithRR = Me.UseInterfererConformityWithRR
@@ -391,6 +393,7 @@ Namespace Coordination
                                                             Me.clsAP8.Tag = DataAP303Annexe1
                                                             Me.clsAP8.Run(New List(Of Data.cNoticeData)({vNotice}), New List(Of Data.cNoticeData)({iNotice}),
                                                                           Me.objProgress, Me.ct)
+                                                            Return
                                                         End If
                                                     End If
                                                 End If
