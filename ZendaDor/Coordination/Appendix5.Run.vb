@@ -183,8 +183,8 @@ Partial Public Class Appendix5
                                                         If Not Me.UsePriority OrElse CommonRoutines.HasPriority(vGroup, iGroup) Then
                                                             Dim gOverlap As Frequencies = vGroup.Freq.Intersect(iGroup.Freq)
                                                             ' Here the 5.328B test is made on the raw
-                                                            ' intersection, before any emptiness check.
-                                                            If Art5_328BApplies(gOverlap, vGroup, iGroup) Then
+                                                            ' intersection, before the range exclusion.
+                                                            If gOverlap.Data.Count > 0 AndAlso Me.Include9_7 AndAlso Art5_328BApplies(gOverlap, vGroup, iGroup) Then
                                                                 OnNo9_7_FO(New Appendix5.GroupResultEventArgs(vGroup, iGroup, New Appendix5.Data9_7("5.328B", False, gOverlap, vGroup.ServiceClasses, iGroup.ServiceClasses)))
                                                             Else
                                                                 ' The 1559 to 1610 MHz range is removed from the
