@@ -62,8 +62,8 @@ Public Class CI
                 If objProgress IsNot Nothing Then
                     objProgress.Report(New ProgressEventArgs(100 * intTotalNumberInit / intTotalNumber, "Calculating: " & vNotice.ToString & " vs. " & iNotice.ToString))
                 End If
-                objConstraints = objConstraints.Applies(vNotice, iNotice)
-                Run(vNotice, iNotice, objConstraints, 100 * intTotalNumberInit / intTotalNumber, 100 * (intTotalNumberInit + 1) / intTotalNumber)
+                Dim objPairConstraints As Constraints = objConstraints.Applies(vNotice, iNotice)
+                Run(vNotice, iNotice, objPairConstraints, 100 * intTotalNumberInit / intTotalNumber, 100 * (intTotalNumberInit + 1) / intTotalNumber)
                 ct.ThrowIfCancellationRequested()
                 intTotalNumberInit += 1
             Next
