@@ -64,6 +64,7 @@ Partial Public Class Data
         ''' A null item shows values in all fields.
         ''' </summary>
         Public Sub UpdateSelected(obj As GridItem)
+            If obj IsNot Nothing AndAlso obj.PropertyDescriptor Is Nothing Then obj = Nothing
             If obj IsNot Nothing AndAlso obj.PropertyDescriptor.Name = "MaxPower" AndAlso MaxPower_Maths <> "" Then
                 MaxPower = MaxPower_Maths
             Else : MaxPower = MaxPower_Value.ToString
