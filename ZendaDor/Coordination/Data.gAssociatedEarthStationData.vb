@@ -90,11 +90,11 @@ Partial Public Class Data
                 ' back to Noise_Value.
                 If Data.CommonRoutines.IsMathsExpression(MathsString) Then
                     Dim SolutionFromMaths = Data.CommonRoutines.MathsParse(MathsString)
-                    If SolutionFromMaths IsNot Nothing Then
+                    If SolutionFromMaths IsNot Nothing AndAlso Math.Round(SolutionFromMaths.Value) >= Integer.MinValue AndAlso Math.Round(SolutionFromMaths.Value) <= Integer.MaxValue Then
                         Noise_Maths = MathsString
                         ' CInt rounds a fractional result to the nearest integer, with halves
                         ' going to even: 290.5 becomes 290 and 291.5 becomes 292. A result outside
-                        ' the Integer range makes CInt throw.
+                        ' the Integer range is rejected above.
                         Noise_Value = CInt(SolutionFromMaths.Value)
                     Else
                         Call Main.MessageBox(Nothing, "Coordination.Data.gAssociatedEarthStationData.ValidateUpdateNoise.UnableToParse", "Unable to Parse", frmMessage.enumMessage.typExclamation, "Could not parse maths expression specified for Noise Temperature.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
@@ -477,7 +477,9 @@ Partial Public Class Data
                 ' A failed check writes the old value back through the descriptor. The grid has
                 ' already stored the rejected text, and the _Value fields were left untouched on
                 ' every failure path, so this brings the shown text back in line with them.
-                obj.ChangedItem.PropertyDescriptor.SetValue(Me, obj.OldValue)
+                Dim target As Object = Me
+                If Not obj.ChangedItem.PropertyDescriptor.ComponentType.IsInstanceOfType(Me) Then target = obj.ChangedItem.Parent.Value
+                obj.ChangedItem.PropertyDescriptor.SetValue(target, obj.OldValue)
             End If
 
             Return bSuccess
@@ -527,7 +529,7 @@ Partial Public Class Data
             ' An expression entry is shown as typed only while the Noise row is selected. Any
             ' other selection, or none, shows the computed integer, for example the expression's
             ' result of 300 instead of its text.
-            If obj IsNot Nothing AndAlso obj.PropertyDescriptor.Name = "Noise" AndAlso Noise_Maths <> "" Then
+            If obj IsNot Nothing AndAlso obj.PropertyDescriptor IsNot Nothing AndAlso obj.PropertyDescriptor.Name = "Noise" AndAlso Noise_Maths <> "" Then
                 Noise = Noise_Maths
             Else
                 Noise = Noise_Value.ToString
@@ -610,7 +612,7 @@ Partial Public Class Data
                 .EarthStationName = Me.EarthStationName, .EarthStationName_Default = Me.EarthStationName_Default, .showEarthStationName = Me.showEarthStationName,
                 .Noise = Me.Noise, .Noise_Default = Me.Noise_Default, .Noise_Maths = Me.Noise_Maths, .Noise_Value = Me.Noise_Value, .showNoise = Me.showNoise,
                 .ESType = Me.ESType, .ESType_Default = Me.ESType_Default, .showESType = Me.showESType,
-                .Location = Me.Location, .Location_Default = Me.Location_Default, .Location_Value = Me.Location_Value, .showLocation = Me.showLocation,
+                .Location = If(Me.Location Is Nothing, Nothing, New StringPoint(Me.Location_Value) With {.Longitude = Me.Location.Longitude, .Latitude = Me.Location.Latitude}), .Location_Default = Me.Location_Default, .Location_Value = Me.Location_Value, .showLocation = Me.showLocation,
                 .CoAntenna = Me.CoAntenna.Clone(), .CoAntenna_Default = Me.CoAntenna_Default.Clone(), .showCoAntenna = Me.showCoAntenna,
                 .RefSitSE = Me.RefSitSE, .RefSitSE_Default = Me.RefSitSE_Default, .RefSitSE_Value = Me.RefSitSE_Value, .showRefSitSE = Me.showRefSitSE}
         End Function
