@@ -374,12 +374,12 @@ Namespace Coordination
             End Function
 
             ''' <summary>
-            ''' When this finding has a date, obj must also have one, or obj.FindingDate.Value
-            ''' throws. Dates are compared as short date strings, so the time of day is ignored.
+            ''' When this finding has a date, obj must also have one to match. Dates are compared
+            ''' as short date strings, so the time of day is ignored.
             ''' </summary>
             Public Function IsEqualTo(ByVal obj As cFindingData) As Boolean
                 If FindingDate.HasValue Then
-                    Return (FindingType = obj.FindingType AndAlso Provision = obj.Provision AndAlso FindingDate.Value.ToShortDateString = obj.FindingDate.Value.ToShortDateString)
+                    Return (FindingType = obj.FindingType AndAlso Provision = obj.Provision AndAlso obj.FindingDate.HasValue AndAlso FindingDate.Value.ToShortDateString = obj.FindingDate.Value.ToShortDateString)
                 Else
                     ' When this finding has no date, it matches only a finding that also has no
                     ' date.
