@@ -151,7 +151,7 @@ Partial Public Class Data
             CommonRoutines.PropertyBrowsable(Me, "LongitudinalToleranceEast", showLongitudinalToleranceEast)
             CommonRoutines.PropertyBrowsable(Me, "LongitudinalToleranceWest", showLongitudinalToleranceWest)
 
-          Case FilingData.NoticeData.typNoticeType.NonGeo
+          Case FilingData.NoticeData.typNoticeType.NonGeo, FilingData.NoticeData.typNoticeType.NonGeo_RSL, FilingData.NoticeData.typNoticeType.NonGeo_MOD
             CommonRoutines.PropertyBrowsable(Me, "OrbitalPosition", False)
             CommonRoutines.PropertyBrowsable(Me, "LongitudinalToleranceEast", False)
             CommonRoutines.PropertyBrowsable(Me, "LongitudinalToleranceWest", False)
@@ -159,8 +159,8 @@ Partial Public Class Data
       End Select
 
       ' This block runs after the Select, so for earth station types it overrides the tolerance
-      ' visibility set above. Geo_MOD, NonGeo_MOD and NonGeo_RSL match no case in the Select, so
-      ' OrbitalPosition keeps whatever browsable state it had before.
+      ' visibility set above. Geo_MOD matches no case in the Select, so OrbitalPosition keeps
+      ' whatever browsable state it had before.
       If IsEarthStation() Then
         CommonRoutines.PropertyBrowsable(Me, "EarthStationName", showEarthStationName)
         CommonRoutines.PropertyBrowsable(Me, "EarthStationLocation", showEarthStationLocation)
