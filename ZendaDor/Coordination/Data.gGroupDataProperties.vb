@@ -22,11 +22,11 @@ Partial Public Class Data
                 ' source text so UpdateSelected can show it again, while a plain number clears it.
                 If IsMathsExpression(sNoise) Then
                     Dim dblValue As Double? = MathsParse(sNoise)
-                    If dblValue.HasValue Then
+                    If dblValue.HasValue AndAlso Math.Round(dblValue.Value) >= Integer.MinValue AndAlso Math.Round(dblValue.Value) <= Integer.MaxValue Then
                         Noise_Maths = sNoise
                         ' CInt rounds halves to even, so an expression giving 2.5 stores 2 and one
-                        ' giving 3.5 stores 4. Results outside the Integer range raise
-                        ' OverflowException.
+                        ' giving 3.5 stores 4. Results outside the Integer range are rejected
+                        ' before reaching here.
                         Noise_Value = CInt(dblValue.Value)
                     Else
                         Main.MessageBox(Nothing, "Coordination.Data.gGroupData.ValidateUpdateNoise.UnableToParse", "Unable to Parse", frmMessage.enumMessage.typExclamation, "Could not parse maths expression specified for Noise Temperature.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
@@ -175,10 +175,10 @@ Partial Public Class Data
 
                 If IsMathsExpression(sContiguousBW) Then
                     Dim dblValue As Double? = MathsParse(sContiguousBW)
-                    If dblValue.HasValue Then
+                    If dblValue.HasValue AndAlso Math.Round(dblValue.Value) >= Integer.MinValue AndAlso Math.Round(dblValue.Value) <= Integer.MaxValue Then
                         ContiguousBW_Maths = sContiguousBW
-                        ' CInt rounds halves to even and raises OverflowException outside the
-                        ' Integer range, as for Noise.
+                        ' CInt rounds halves to even, and results outside the Integer range are
+                        ' rejected before reaching here, as for Noise.
                         ContiguousBW_Value = CInt(dblValue.Value)
                     Else
                         Main.MessageBox(Nothing, "Coordination.Data.gGroupData.ValidateUpdateContiguousBW.UnableToParse", "Unable to Parse", frmMessage.enumMessage.typExclamation, "Could not parse maths expression specified for Contiguous Bandwidth.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
