@@ -109,7 +109,7 @@ Partial Public Class Data
             End If
             If showServiceClasses Then
                 Dim strClasses As New List(Of String)
-                For Each serviceClass As FilingData.ServiceClassData.typClass In Me.ServiceClasses
+                For Each serviceClass As FilingData.ServiceClassData.typClass In If(Me.ServiceClasses, New List(Of FilingData.ServiceClassData.typClass))
                     strClasses.Add(TypeDescriptor.GetConverter(serviceClass).ConvertToString(serviceClass))
                 Next
                 ' Classes are joined in list order with ", ". An empty list gives an empty string.
@@ -449,7 +449,7 @@ Partial Public Class Data
                         ' Every enum value is listed, and those already in the property are
                         ' pre-checked.
                         For Each classType As FilingData.ServiceClassData.typClass In [Enum].GetValues(GetType(FilingData.ServiceClassData.typClass))
-                            If serviceClasses.Contains(classType) = True Then
+                            If serviceClasses IsNot Nothing AndAlso serviceClasses.Contains(classType) = True Then
                                 listBox.Items.Add(TypeDescriptor.GetConverter(GetType(FilingData.ServiceClassData.typClass)).ConvertToString(classType), True)
                             Else
                                 listBox.Items.Add(TypeDescriptor.GetConverter(GetType(FilingData.ServiceClassData.typClass)).ConvertToString(classType), False)
