@@ -26,7 +26,7 @@ Namespace Coordination
 
                 For i = 0 To Math.Min(MyBase.Count - 1, other.Count() - 1)
 
-                    If Me.Item(i) Is Nothing AndAlso other.Item(i) Is Nothing Then Return 0
+                    If Me.Item(i) Is Nothing AndAlso other.Item(i) Is Nothing Then Continue For
                     If Me.Item(i) Is Nothing Then Return -1
                     If other.Item(i) Is Nothing Then Return 1
 
@@ -38,6 +38,7 @@ Namespace Coordination
                     End If
                 Next
                 If MyBase.Count > other.Count Then Return 1
+                If MyBase.Count < other.Count Then Return -1
 
 
                 Return 0
