@@ -169,7 +169,9 @@ Public Class PFD_DownlinkGSO
                     objProgress.Report(New ProgressEventArgs(dblProgress1, ""))
                 End If
 
-                If iBeam.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
+                If iBeam.Direction = FilingData.BeamData.typEmissionDirection.Downlink AndAlso iBeam.Gain Is Nothing Then
+                    OnErrorOccurred(New InterfaceDataEventArgs(iBeam, "No Satellite gain value found."))
+                ElseIf iBeam.Direction = FilingData.BeamData.typEmissionDirection.Downlink Then
                     ' An empty string means the antenna diagram passed. Any other text is reported
                     ' as the beam's error, and its groups are skipped.
                     Dim strError As String = CommonRoutines.Diagrams_SpaceStation_TestAntennaCO(iBeam.Diagrams)
@@ -964,8 +966,10 @@ Public Class PFD_DownlinkGSO
                     baseGrid.AddRange(EarthStationPoints(vGroup))
                 Else
                     Dim lGrid = limitSA.Grid(Options.Options.GridResolution, Nothing, True, ct)
-                    baseGrid.AddRange(EarthStationPoints(vGroup))
-                    baseGrid = objSA.lstInsideSA(lGrid, Nothing, ct) 'NOTE: The base grid MUST be inside the victim service area
+                    lGrid.AddRange(EarthStationPoints(vGroup))
+                    If objSA IsNot Nothing Then
+                        baseGrid = objSA.lstInsideSA(lGrid, Nothing, ct) 'NOTE: The base grid MUST be inside the victim service area
+                    End If
                     ' When no limiting-area point falls inside the victim area, the grid becomes
                     ' the victim area grid plus the group's earth stations, filtered to those
                     ' inside the limiting area. Both can be empty, which leaves an empty grid and
