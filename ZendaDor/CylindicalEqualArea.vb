@@ -103,8 +103,8 @@ Public Class CylindicalEqualArea
                             If seg.Count = 1 Then
                                 ' A lone point before the jump is dropped.
                                 seg.Clear()
+                                seg.Add(ptProject)
                             Else
-                                resList.Add(seg)
                                 resList.Add(seg)
                                 seg = New LineSegment
                                 seg.Add(ptProject)
@@ -116,8 +116,10 @@ Public Class CylindicalEqualArea
                         seg.Add(ptProject)
 
                     End If
-                ElseIf seg.Count > 1 Then
-                    resList.Add(seg)
+                ElseIf seg.Count > 0 Then
+                    If seg.Count > 1 Then
+                        resList.Add(seg)
+                    End If
                     seg = New LineSegment
                 End If
             Next
