@@ -76,7 +76,7 @@ Namespace Database
             Return Success
         End Function
 
-        Public Function Test(Optional ByVal strError As String = "") As Boolean
+        Public Function Test(Optional ByRef strError As String = "") As Boolean
             Dim Success As Boolean = True
 
             Using oCon As New System.Data.OleDb.OleDbConnection
@@ -588,7 +588,7 @@ Namespace Database
                 For Each dataRow As DataRow In DT.Rows
                     ' T must be the column's stored type or its nullable form, otherwise Field(Of
                     ' T) throws InvalidCastException.
-                    If dataRow.Field(Of T)(colName).Equals(val) Then
+                    If dataRow.Field(Of T)(colName) IsNot Nothing AndAlso dataRow.Field(Of T)(colName).Equals(val) Then
                         Dim newline As New Dictionary(Of String, Object)
                         For idx As Integer = 0 To DT.Columns.Count - 1
                             If IsDBNull(dataRow(idx)) Then
@@ -619,7 +619,7 @@ Namespace Database
                     If GetType(T) Is GetType(String) Then
                         ' Only the stored value is trimmed. A stored "AB " matches a key of "AB",
                         ' but a key of "AB " matches no trimmed value.
-                        If Not dRow.Field(Of String)(colName).Trim.Equals(val) Then
+                        If dRow.Field(Of String)(colName) Is Nothing OrElse Not dRow.Field(Of String)(colName).Trim.Equals(val) Then
                             Continue For
                         Else
                             For idx As Integer = 0 To DT.Columns.Count - 1
