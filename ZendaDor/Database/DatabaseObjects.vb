@@ -326,7 +326,7 @@ Namespace Database
             ct.ThrowIfCancellationRequested()
             objProgress.Report(New UpdateDatabaseProgress(-1, "Retrieving UCS database..."))
             Try
-                Dim objResult As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(strURL, ct)
+                Using objResult As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(strURL, ct)
                 If objResult.IsSuccessStatusCode Then
                     Dim strData As String = Await objResult.Content.ReadAsStringAsync
                     Me.AddDataFromHTML(dtData, dtSource, strData)
@@ -335,6 +335,7 @@ Namespace Database
                     ' with code 1 rather than being turned into the code 0 connection error.
                     Throw New HandledError(1, "The requested URL could not be found, please contact support for more help.", strURL)
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that UCS's website is currently active.", strURL)
             End Try
