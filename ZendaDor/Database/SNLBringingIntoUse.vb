@@ -105,7 +105,7 @@ Namespace Database
 
                         AccessDatabase.InsertValueIntoRow(strType, objNewRow, "type")
 
-                        For intColumn As Integer = 0 To astrNew.Count - 1
+                        For intColumn As Integer = 0 To Math.Min(astrNew.Count, astrColumns.Length) - 1
                             Dim strValue As String = astrNew(intColumn).Trim
                             ' Header names are compared trimmed and lowercased, so "Notice ID"
                             ' matches "notice id".
@@ -176,7 +176,7 @@ Namespace Database
 
                         AccessDatabase.InsertValueIntoRow(strType, objNewRow, "type")
 
-                        For intColumn As Integer = 0 To astrNew.Count - 1
+                        For intColumn As Integer = 0 To Math.Min(astrNew.Count, astrColumns.Length) - 1
                             Dim strValue As String = astrNew(intColumn).Trim
                             Dim astrColumn As String = astrColumns(intColumn).Trim.ToLower
                             Select Case astrColumn
@@ -268,7 +268,7 @@ Namespace Database
             objProgress.Report(New UpdateDatabaseProgress(-1, "Adding SNL Bringing Into Use Data..."))
             ' Cancellation exceptions are not caught here, so they reach the caller unchanged.
             Try
-                Dim objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(ITUUrl(URL_UNPLANNED), ct)
+                Using objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(ITUUrl(URL_UNPLANNED), ct)
                 If objReponse.IsSuccessStatusCode Then
                     Dim strHTML As String = Await objReponse.Content.ReadAsStringAsync
                     ' "Main" and "Plan Pending" in the type column record which list a row came
@@ -280,6 +280,7 @@ Namespace Database
                     ' catch below does not replace it.
                     Throw New HandledError(1, "The requested URL could not be found, please contact support for more help.", URL_UNPLANNED)
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_UNPLANNED)
             End Try
@@ -287,13 +288,14 @@ Namespace Database
             ct.ThrowIfCancellationRequested()
             objProgress.Report(New UpdateDatabaseProgress(-1, "Adding SNL Bringing Into Use Data..."))
             Try
-                Dim objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(ITUUrl(URL_PLANNED), ct)
+                Using objReponse As HttpResponseMessage = Await Main.RetrieveHttpResponseMessageAsync(ITUUrl(URL_PLANNED), ct)
                 If objReponse.IsSuccessStatusCode Then
                     Dim strHTML As String = Await objReponse.Content.ReadAsStringAsync
                     AddDataFromHTML_Planned(DT, strHTML, "Plan Pending", ct)
                 Else
                     Throw New HandledError(1, "The requested URL could Not be found, please contact support For more help.", URL_PLANNED)
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_PLANNED)
             End Try
