@@ -649,7 +649,7 @@ Namespace Database
             'Get the Latest IFIC from the ITU site
             Dim intLatestIFICOnline As Integer = 0
             Try
-                Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL_ROOT), ct)
+                Using response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL_ROOT), ct)
 
                 If response.IsSuccessStatusCode Then
                     ' Read the string.
@@ -665,6 +665,7 @@ Namespace Database
                 Else
                     Throw New ZendaDor.ErrorHandling.HandledError(1, "The requested URL could not be found, please contact support for more help.", URL_ROOT)
                 End If
+                End Using
             Catch ex As Net.Http.HttpRequestException
                 Throw New ZendaDor.ErrorHandling.HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_ROOT)
             End Try
@@ -693,7 +694,7 @@ Namespace Database
                     ' does not show.
                     Dim lstHTMLtxt As New List(Of String)
                     Try
-                        Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(strURL), ct)
+                        Using response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(strURL), ct)
 
                         If response.IsSuccessStatusCode Then
                             ' Read the string.
@@ -702,6 +703,7 @@ Namespace Database
                         Else
                             Throw New ZendaDor.ErrorHandling.HandledError(1, "The requested URL could not be found, please contact support For more help.", strURL)
                         End If
+                        End Using
                     Catch ex As Net.Http.HttpRequestException
                         Throw New ZendaDor.ErrorHandling.HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", strURL)
                     End Try
@@ -712,7 +714,7 @@ Namespace Database
 MoreData:
                     Dim strURLNxt As String = URL_IFIC_DATA & ific.ToString & "&npage=" & intCurPage.ToString
                     Try
-                        Dim response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(strURLNxt), ct)
+                        Using response As Net.Http.HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(strURLNxt), ct)
 
                         If response.IsSuccessStatusCode Then
                             ' Read the string.
@@ -726,8 +728,13 @@ MoreData:
                             Throw New ZendaDor.ErrorHandling.HandledError(1, "The requested URL could not be found, please contact support For more help.", strURLNxt)
                         End If
 
+                        End Using
                     Catch ex As Net.Http.HttpRequestException
                         Throw New ZendaDor.ErrorHandling.HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", strURLNxt)
+                    Catch ex As OperationCanceledException
+                        Throw
+                    Catch ex As ZendaDor.ErrorHandling.HandledError
+                        Throw
                     Catch ex As Exception
                         Throw New ZendaDor.ErrorHandling.HandledError(4, "Unable to correctly read data from IFIC " & ific & ", please contact support for more help", strURLNxt)
                     End Try
