@@ -209,7 +209,7 @@ Namespace Database
 							' store null.
 							If strColVal.ToLower = "ngso" Then
 								AccessDatabase.InsertValueIntoRow(Nothing, drPub, "long_nom")
-							Else
+							ElseIf strColVal <> "" Then
 								Dim nDegrees As Double
 								' The last character is the hemisphere: "13.0E" stores 13.0 and
 								' "30.5W" stores -30.5. Any other suffix leaves the column unset.
@@ -347,7 +347,7 @@ Namespace Database
 							If Trim(lstCols(0)).ToLower <> "freq from (mhz)" Then
 								Dim nMin As Double
 								Dim nMax As Double
-								If Double.TryParse(Trim(lstCols(0)), nMin) AndAlso Double.TryParse(Trim(lstCols(1)), nMax) Then
+								If Double.TryParse(Trim(lstCols(0)), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, nMin) AndAlso Double.TryParse(Trim(lstCols(1)), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, nMax) Then
 									drFreq = dtFreq.NewRow
 									idFreq += 1
 									AccessDatabase.InsertValueIntoRow(idFreq, drFreq, "id")
@@ -363,7 +363,7 @@ Namespace Database
 								Dim strEmiRcp As String = Trim(lstCols(0))
 								Dim nMin As Double
 								Dim nMax As Double
-								If Double.TryParse(Trim(lstCols(1)), nMin) AndAlso Double.TryParse(Trim(lstCols(2)), nMax) Then
+								If Double.TryParse(Trim(lstCols(1)), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, nMin) AndAlso Double.TryParse(Trim(lstCols(2)), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, nMax) Then
 									drFreq = dtFreq.NewRow
 									idFreq += 1
 									AccessDatabase.InsertValueIntoRow(idFreq, drFreq, "id")
