@@ -174,7 +174,7 @@ Namespace Database
 		' Exact string match, so "11.49 " or "11.049" fall to the other branch.
 		If strProvision = "11.49" Then
 			If dblLongNom Is Nothing Then
-				Return URL_SNS_GSO_ROOT & iNtcId.ToString
+				Return URL_SNS_NGSO_ROOT & iNtcId.ToString
 			Else
 				Return URL_SNS_GSO_ROOT & iNtcId.ToString
 			End If
@@ -182,7 +182,7 @@ Namespace Database
             If dblLongNom Is Nothing Then
                 Return URL_SNS_NGSO_ROOT & iNtcId.ToString & "&plan_id=plan"
             Else
-                Return URL_SNS_NGSO_ROOT & iNtcId.ToString & "&plan_id=plan"
+                Return URL_SNS_GSO_ROOT & iNtcId.ToString & "&plan_id=plan"
             End If
         End If
 
