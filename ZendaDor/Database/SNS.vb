@@ -79,10 +79,10 @@ Namespace Database
             Dim cat As New ADOX.Catalog
             Dim conn As New ADODB.Connection
 
-            ' The part 2 path is built by swapping the file-name suffix in part 1's full path, so
+            ' The part 2 path is built by swapping the part marker in part 1's file name, so
             ' both files must share the same folder and base name. For example,
             ' SRS123_part1of2.mdb gives SRS123_part2of2.mdb.
-            Dim strPart2 As String = objPath.FullName.Replace("part1of2.mdb", "part2of2.mdb")
+            Dim strPart2 As String = System.IO.Path.Combine(objPath.DirectoryName, objPath.Name.Replace("part1of2", "part2of2"))
             Dim objPath2 As New System.IO.FileInfo(strPart2)
             If objPath2.Exists Then
                 Try
@@ -140,6 +140,7 @@ Namespace Database
                 Finally
                     ' References to the COM catalog and connection are dropped on every path,
                     ' including after a rethrown error.
+                    If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
                     cat = Nothing
                     conn = Nothing
                 End Try
@@ -158,10 +159,10 @@ Namespace Database
         ''' get two separate messages.
         ''' </summary>
         Private Shared Sub SRSIn3Parts(ByVal objpath As System.IO.FileInfo)
-            ' Both sibling paths come from the same suffix swap on part 1's full path.
+            ' Both sibling paths come from the same part-marker swap in part 1's file name.
             ' SRS123_part1of3.mdb gives SRS123_part2of3.mdb and SRS123_part3of3.mdb.
-            Dim part2Path As String = objpath.FullName.Replace("part1of3.mdb", "part2of3.mdb")
-            Dim part3Path As String = objpath.FullName.Replace("part1of3.mdb", "part3of3.mdb")
+            Dim part2Path As String = System.IO.Path.Combine(objpath.DirectoryName, objpath.Name.Replace("part1of3", "part2of3"))
+            Dim part3Path As String = System.IO.Path.Combine(objpath.DirectoryName, objpath.Name.Replace("part1of3", "part3of3"))
 
             Dim objpath2 = New System.IO.FileInfo(part2Path)
             If objpath2.Exists Then
@@ -210,6 +211,7 @@ Namespace Database
                         Throw
                     End If
                 Finally
+                    If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
                     cat = Nothing
                     conn = Nothing
                 End Try
@@ -263,6 +265,7 @@ Namespace Database
                         Throw
                     End If
                 Finally
+                    If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
                     cat = Nothing
                     conn = Nothing
                 End Try
@@ -277,9 +280,9 @@ Namespace Database
             ' The four-part layout maps freq, history, all_aff_ntw, grp_aff_rec and emiss to part
             ' 2. It maps gpub, assgn, grp and the schema-dependent orbit_lnk to part 3, and provn
             ' to part 4.
-            Dim part2Path As String = objPath.FullName.Replace("part1of4.mdb", "part2of4.mdb")
-            Dim part3Path As String = objPath.FullName.Replace("part1of4.mdb", "part3of4.mdb")
-            Dim part4Path As String = objPath.FullName.Replace("part1of4.mdb", "part4of4.mdb")
+            Dim part2Path As String = System.IO.Path.Combine(objPath.DirectoryName, objPath.Name.Replace("part1of4", "part2of4"))
+            Dim part3Path As String = System.IO.Path.Combine(objPath.DirectoryName, objPath.Name.Replace("part1of4", "part3of4"))
+            Dim part4Path As String = System.IO.Path.Combine(objPath.DirectoryName, objPath.Name.Replace("part1of4", "part4of4"))
 
             Dim objPath2 As New System.IO.FileInfo(part2Path)
             If objPath2.Exists Then
@@ -330,6 +333,7 @@ Namespace Database
                         Throw
                     End If
                 Finally
+                    If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
                     cat = Nothing
                     conn = Nothing
                 End Try
@@ -387,6 +391,7 @@ Namespace Database
                         Throw
                     End If
                 Finally
+                    If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
                     cat = Nothing
                     conn = Nothing
                 End Try
@@ -424,6 +429,7 @@ Namespace Database
                         Throw
                     End If
                 Finally
+                    If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
                     cat = Nothing
                     conn = Nothing
                 End Try

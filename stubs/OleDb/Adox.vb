@@ -1,6 +1,6 @@
 ' Stand-in for the ADOX (Microsoft ADO Ext. for DDL and Security) and ADODB COM libraries, as plain classes
 ' the code reaches with New (no COM). Only what ZendaDor calls: Catalog.Create / ActiveConnection / Tables,
-' Table.Name and Table.Properties("Jet OLEDB:Link Datasource").Value, ADODB.Connection.Open / Close.
+' Table.Name and Table.Properties("Jet OLEDB:Link Datasource").Value, ADODB.Connection.Open / Close / State.
 ' The databases are SQLite files (see System.Data.OleDb.vb beside this file); a linked table is a row of the
 ' table MSysLinks(name, datasource) in the first file, which the OleDb stand-in attaches on Open.
 Imports System.IO
@@ -8,6 +8,11 @@ Imports System.Runtime.InteropServices
 Imports Mono.Data.Sqlite
 
 Namespace ADODB
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
     Public Class Connection
         Public Property ConnectionString As String = ""
 
