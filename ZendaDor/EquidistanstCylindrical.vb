@@ -125,8 +125,8 @@ Public Class EquidistanstCylindrical
                             If seg.Count = 1 Then
                                 ' A lone point before the jump cannot form a line and is dropped.
                                 seg.Clear()
+                                seg.Add(ptProject)
                             Else
-                                resList.Add(seg)
                                 resList.Add(seg)
                                 seg = New LineSegment
                                 seg.Add(ptProject)
@@ -138,8 +138,10 @@ Public Class EquidistanstCylindrical
                         seg.Add(ptProject)
 
                     End If
-                ElseIf seg.Count > 1 Then
-                    resList.Add(seg)
+                ElseIf seg.Count > 0 Then
+                    If seg.Count > 1 Then
+                        resList.Add(seg)
+                    End If
                     seg = New LineSegment
                 End If
             Next
