@@ -121,8 +121,8 @@ Public Class EquidistantConic
                             If seg.Count = 1 Then
                                 ' A lone point before the wrap is dropped.
                                 seg.Clear()
+                                seg.Add(ptProject)
                             Else
-                                resList.Add(seg)
                                 resList.Add(seg)
                                 seg = New LineSegment
                                 seg.Add(ptProject)
@@ -134,8 +134,10 @@ Public Class EquidistantConic
                         seg.Add(ptProject)
 
                     End If
-                ElseIf seg.Count > 1 Then
-                    resList.Add(seg)
+                ElseIf seg.Count > 0 Then
+                    If seg.Count > 1 Then
+                        resList.Add(seg)
+                    End If
                     seg = New LineSegment
                 End If
             Next
