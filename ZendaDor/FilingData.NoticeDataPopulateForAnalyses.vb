@@ -228,7 +228,7 @@ Partial Public Class FilingData
               If blnPopulatedAssociatedEarthStationData = False Then PopulateAssociatedEarthStationData(dbCon)
               If blnPopulatedEmissionData = False Then PopulateEmissionData(dbCon)
             Case typNoticeType.NonGeo
-              If blnPopulatedGeoData = False Then PopulateNonGeoData(dbCon)
+              If blnPopulatedNonGeoData = False Then PopulateNonGeoData(dbCon)
               If blnPopulatedBeamData = False Then PopulateBeamData(dbCon)
               If blnPopulatedGroupData = False Then PopulateGroupData(dbCon)
               If blnPopulatedServiceClassData = False Then PopulateServiceClassData(dbCon)
