@@ -46,8 +46,11 @@ Public Class GeneralPerspective
     Public Function DeProject(pt As PointF) As PointF Implements CoordinateSystem.DeProject
         pt = New PointF(pt.X / SCALE_FACTOR, pt.Y / SCALE_FACTOR)
         Dim r As Double = Math.Sqrt(Math.Pow(pt.X, 2) + Math.Pow(pt.Y, 2))
+        If r = 0 Then
+            Return Origin
+        End If
         ' The inner square root turns negative past the horizon radius sqrt((P−1)/(P+1)), so
-        ' points outside the disc give NaN. r = 0 also gives NaN.
+        ' points outside the disc give NaN. r = 0 is the centre and maps to the origin.
         Dim c As Double = Math.Asin((P - Math.Pow(1 - (((Math.Pow(r, 2) * (P + 1)) / (P - 1))), 0.5)) / (((P - 1) / r) + (r / (P - 1))))
         Dim φ As Double = Math.Asin(Math.Cos(c) * Math.Sin(origLat) + pt.Y * Math.Sin(c) * Math.Cos(origLat) / r)
         Dim λ As Double = origLng + Math.Atan2(pt.X * Math.Sin(c), r * cosOrigLat * Math.Cos(c) - pt.Y * sinOrigLat * Math.Sin(c))
