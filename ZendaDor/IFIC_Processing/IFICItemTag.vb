@@ -36,6 +36,7 @@ Namespace IFIC_Processing
         If noticeSC IsNot Nothing Then noticeSC.Clear()
         If groupSC IsNot Nothing Then groupSC.Clear()
         If ap30bnoticeSC IsNot Nothing Then ap30bnoticeSC.Clear()
+        saDataSC = Nothing
     End Sub
     ''' <summary>
     ''' InProcess on either side wins, so ITU Completed with SC InProcessing gives False. Otherwise
@@ -220,11 +221,12 @@ End Class
     End Function
     Public Function FindItem(strAdminNetworkOrg As String) As Item
         ' Expects t to hold at least two parts. The second part is tried first as network
-        ' organisation, then as country, and finally the admin's own entry is taken; this reverses
-        ' ToAdminName.
+        ' organisation, then as country, then any item whose ToAdminName equals the string, and
+        ' finally the admin's own entry is taken; this reverses ToAdminName.
         Dim t = CommonRoutines.AdminNetworkOrg_Separate(strAdminNetworkOrg)
         Dim rval = FindItem(t(0), t(1), "")
         If rval Is Nothing Then rval = FindItem(t(0), "", t(1))
+        If rval Is Nothing Then rval = Data.Find(Function(n) n.ToAdminName = strAdminNetworkOrg)
         If rval Is Nothing Then rval = FindItem(t(0), "", t(0))
         Return rval
     End Function
@@ -341,9 +343,9 @@ End Class
             Return rval
         End Function
         Public Function CompareTo(other As Item) As Integer Implements IComparable(Of Item).CompareTo
-            If Admin <> other.Admin Then Return Admin.CompareTo(other.Admin)
-            If NetworkOrganisation <> other.NetworkOrganisation Then Return NetworkOrganisation.CompareTo(other.NetworkOrganisation)
-            Return Country.CompareTo(other.Country)
+            If Admin <> other.Admin Then Return String.Compare(Admin, other.Admin)
+            If NetworkOrganisation <> other.NetworkOrganisation Then Return String.Compare(NetworkOrganisation, other.NetworkOrganisation)
+            Return String.Compare(Country, other.Country)
         End Function
     End Class
     Public Shared Function RequireComment(lst As List(Of SummaryData)) As Boolean
