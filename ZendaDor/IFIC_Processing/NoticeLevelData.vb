@@ -338,9 +338,9 @@ Namespace IFIC_Processing
             ' Orders by Admin, then NetworkOrganisation, then NoticeID, then Index. The = tests
             ' treat Nothing and "" as equal, so such pairs fall through to the next key.
             If Not Admin = other.Admin Then
-                Return Admin.CompareTo(other.Admin)
+                Return String.Compare(Admin, other.Admin)
             ElseIf Not NetworkOrganisation = other.NetworkOrganisation Then
-                Return NetworkOrganisation.CompareTo(other.NetworkOrganisation)
+                Return String.Compare(NetworkOrganisation, other.NetworkOrganisation)
             ElseIf Not NoticeID = other.NoticeID Then
                 Return NoticeID.CompareTo(other.NoticeID)
             Else
