@@ -23,7 +23,7 @@ Public Class LimitedStack(Of T)
     Public Function Pop() As T
         If Me.Count = 0 Then Return Nothing
         Dim obj As T = Me.Last()
-        Me.Remove(Me.Last())
+        Me.RemoveAt(Me.Count - 1)
         Return obj
     End Function
     Public Function Peek() As T
