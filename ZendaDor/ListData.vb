@@ -37,6 +37,8 @@ Public Class ctrlListViewExtended
 #Region "Sorting"
 
     Public Sub SortColumn(ByVal col As Integer, Optional ByVal sortOrder As SortOrder = SortOrder.None)
+        EnsureSorter()
+
         If sortOrder = SortOrder.None Then
             lvwColumnSorter.Update(col)
         Else
@@ -47,6 +49,7 @@ Public Class ctrlListViewExtended
     End Sub
 
     Public Sub SortColumn(ByVal dictData As Dictionary(Of Integer, SortOrder))
+        EnsureSorter()
         lvwColumnSorter.Update(dictData)
 
         Sort()
@@ -85,7 +88,9 @@ Public Class ctrlListViewExtended
                 For i = 0 To Columns.Count - 1
                     If Columns(i).Text <> "" Then
 
-                        If OutputLinks = False Then
+                        If i >= itm.SubItems.Count Then
+                            currentLine.Add("")
+                        ElseIf OutputLinks = False Then
                             currentLine.Add(EscapeText(itm.SubItems(i).Text, Delimiter))
                         ElseIf itm.SubItems(i).Tag IsNot Nothing AndAlso TypeOf itm.SubItems(i).Tag Is SubItem Then
                             Dim sub1 As SubItem = itm.SubItems(i).Tag
@@ -126,11 +131,18 @@ Public Class ctrlListViewExtended
     Protected Overrides Sub OnCreateControl()
         MyBase.OnCreateControl()
 
-        ' The sorter is created here, not in the constructor, so SortColumn before the control
-        ' is created finds no sorter and RetrieveSort returns Nothing.
-        lvwColumnSorter = New ListViewMultipleColumnSorter()
-        ListViewItemSorter = lvwColumnSorter
+        ' The sorter is created here or on the first SortColumn, not in the constructor, so
+        ' RetrieveSort returns Nothing until one of those has run. A sort set earlier is kept.
+        EnsureSorter()
+        Sort()
 
+    End Sub
+
+    Private Sub EnsureSorter()
+        If lvwColumnSorter Is Nothing Then
+            lvwColumnSorter = New ListViewMultipleColumnSorter()
+            ListViewItemSorter = lvwColumnSorter
+        End If
     End Sub
 
     Protected Overrides Sub OnColumnClick(e As ColumnClickEventArgs)
@@ -185,7 +197,7 @@ Public Class ctrlListViewExtended
             Dim info As ListViewHitTestInfo = Me.HitTest(e.X, e.Y)
 
             If info.SubItem IsNot Nothing Then
-                Dim sub1 As SubItem = info.SubItem.Tag
+                Dim sub1 As SubItem = TryCast(info.SubItem.Tag, SubItem)
 
                 If sub1 IsNot Nothing Then
                     If sub1.isLink Then
@@ -367,6 +379,10 @@ Public Class ctrlListViewExtended
         End Sub
 
         Public Sub Update(ByVal _dictData As Dictionary(Of Integer, SortOrder))
+            If _dictData Is dictData Then
+                Exit Sub
+            End If
+
             dictData.Clear()
 
             If _dictData IsNot Nothing Then
