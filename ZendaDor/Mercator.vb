@@ -100,8 +100,8 @@ Public Class Mercator
                             If seg.Count = 1 Then
                                 ' A lone point before the jump is dropped.
                                 seg.Clear()
+                                seg.Add(ptProject)
                             Else
-                                resList.Add(seg)
                                 resList.Add(seg)
                                 seg = New LineSegment
                                 seg.Add(ptProject)
@@ -113,8 +113,10 @@ Public Class Mercator
                         seg.Add(ptProject)
 
                     End If
-                ElseIf seg.Count > 1 Then
-                    resList.Add(seg)
+                ElseIf seg.Count > 0 Then
+                    If seg.Count > 1 Then
+                        resList.Add(seg)
+                    End If
                     seg = New LineSegment
                 End If
             Next
