@@ -482,7 +482,7 @@ Public Module Options
     End Property
     Public Property BeamGainContourWidth As Single
         Get
-            Return APP_SETTINGS.LoadSetting(Of Integer)("BeamPlotter:GainContourWidth", 1)
+            Return APP_SETTINGS.LoadSetting(Of Single)("BeamPlotter:GainContourWidth", 1)
         End Get
         Set(ByVal value As Single)
             APP_SETTINGS.SaveSetting("BeamPlotter:GainContourWidth", value)
@@ -498,7 +498,7 @@ Public Module Options
     End Property
     Public Property BeamServiceAreaIncWidth As Single
         Get
-            Return APP_SETTINGS.LoadSetting(Of Integer)("BeamPlotter:ServiceAreaIncWidth", 2)
+            Return APP_SETTINGS.LoadSetting(Of Single)("BeamPlotter:ServiceAreaIncWidth", 2)
         End Get
         Set(ByVal value As Single)
             APP_SETTINGS.SaveSetting("BeamPlotter:ServiceAreaIncWidth", value)
@@ -514,7 +514,7 @@ Public Module Options
     End Property
     Public Property BeamServiceAreaExcWidth As Single
         Get
-            Return APP_SETTINGS.LoadSetting(Of Integer)("BeamPlotter:ServiceAreaExcWidth", 2)
+            Return APP_SETTINGS.LoadSetting(Of Single)("BeamPlotter:ServiceAreaExcWidth", 2)
         End Get
         Set(ByVal value As Single)
             APP_SETTINGS.SaveSetting("BeamPlotter:ServiceAreaExcWidth", value)
