@@ -35,8 +35,11 @@ Public Class OrthographicProjection
     Public Function DeProject(pt As PointF) As PointF Implements CoordinateSystem.DeProject
         pt = New PointF(pt.X / SCALE_FACTOR, pt.Y / SCALE_FACTOR)
         Dim r As Double = Math.Sqrt(Math.Pow(pt.X, 2) + Math.Pow(pt.Y, 2))
-        ' r above 1 lies outside the disc, and Asin gives NaN. At the exact centre r is 0, and the
-        ' division by r gives NaN latitude.
+        ' r above 1 lies outside the disc, and Asin gives NaN. At the exact centre r is 0, and that
+        ' point is the origin itself.
+        If r = 0 Then
+            Return Origin
+        End If
         Dim c As Double = Math.Asin(r)
         Dim φ1 As Double = Origin.Y
         Dim λ0 As Double = Origin.X
