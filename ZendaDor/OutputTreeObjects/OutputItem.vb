@@ -226,6 +226,7 @@ Public Class OutputItem
                     Return -1 'move label to the top
                 ElseIf TypeOf y.Tag Is LabelItem Then 'y is a label item
                     Dim itemX As LabelItem = TryCast(x.Tag, LabelItem)
+                    If itemX Is Nothing Then Return 1 'move label to the top
 
                 Else
                     ' Other tag combinations, such as NullOutputItem, compare equal.
@@ -272,7 +273,7 @@ Public Class OutputItem
                     lstValues.Add(SearchOutputLongForm(objSearch.Output(i), Data(i)))
                 Next
 
-                Return Join(lstValues.ToArray, DELIMITER)
+                Return Join(lstValues.ToArray, strDelimiter)
             Else
                 Throw New Exception("Error outputting search data")
             End If
