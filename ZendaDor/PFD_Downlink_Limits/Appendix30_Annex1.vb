@@ -310,6 +310,8 @@ End Class
 			Else
 				strMessage = "Interferer data required"
 			End If
+		Else
+			strMessage = "This limit only applies when no victim is specified"
 		End If
 
 		Return False
@@ -412,7 +414,7 @@ End Class
 					' Every piece except this floor is the case 3b curve shifted down by 28.3
 					' (-164 against -135.7, -165 against -136.7, -157.5 against -129.2). The floor
 					' of -186.5 is not shifted by that amount.
-					If dAlpha.Value < 0.0054 Then
+					If dAlpha.Value < 0.054 Then
 						PFD = -186.5
 					ElseIf dAlpha.Value < 2 Then
 						PFD = -164 + 17.74 * Math.Log10(dAlpha.Value)
@@ -554,10 +556,13 @@ End Class
 	''' first use.
 	''' </summary>
 	<NonSerialized()> Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+	<NonSerialized()> Private cachedGroup As Coordination.Data.cGroupData
 	Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-		' Built from the first call's iGroup and then returned unchanged, whatever iGroup later
-		' calls pass.
-		If cachedRegion Is Nothing Then cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, iGroup.Parent.Parent.Admin)
+		' Built from the call's iGroup and returned unchanged while the same iGroup is passed again.
+		If cachedRegion Is Nothing OrElse cachedGroup IsNot iGroup Then
+			cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, iGroup.Parent.Parent.Admin)
+			cachedGroup = iGroup
+		End If
 		Return cachedRegion
 	End Function
 
@@ -572,7 +577,7 @@ End Class
 				If dAlpha.HasValue Then
 					' Like case 6a, but the middle pieces use case 3a's 1.8 and 5 degree
 					' breakpoints, again shifted down by 28.3.
-					If dAlpha.Value < 0.0054 Then
+					If dAlpha.Value < 0.054 Then
 						PFD = -186.5
 					ElseIf dAlpha.Value < 1.8 Then
 						PFD = -164 + 17.74 * Math.Log10(dAlpha.Value)
