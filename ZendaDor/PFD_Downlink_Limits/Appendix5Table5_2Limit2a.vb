@@ -52,11 +52,11 @@ Namespace PFD_Downlink_Limits
             PFD_ReferenceBandwidth = 1000
             Dim pfd2 As Double = value2 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
 
-            ' The mask with the larger margin wins, and a tie goes to the 4 mask. The bandwidth is
+            ' The mask with the smaller margin wins, and a tie goes to the 4 mask. The bandwidth is
             ' set again here so that PFD and PFD_ReferenceBandwidth leave this call as a matching
             ' pair. Without this step the bandwidth would stay at 1000 even when the first mask is
             ' returned.
-            If pfd1 >= pfd2 Then
+            If pfd1 <= pfd2 Then
                 PFD = value1
                 PFD_ReferenceBandwidth = 4
             Else
