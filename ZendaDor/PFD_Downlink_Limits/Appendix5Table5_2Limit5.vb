@@ -35,11 +35,11 @@ Namespace PFD_Downlink_Limits
                                 Return True
                             End If
                         ElseIf iGroup.Parent.Parent.NotificationReason = FilingData.NoticeData.typNotificationReason.N Then
-                            ' For reason N the K finding is looked up on the victim group, and its
+                            ' For reason N the K finding is looked up on the interferer group, and its
                             ' date must be on or after the cut-off. The C test is strictly after
                             ' one day and the N test is from the next day on, so both start on the
                             ' same day when dates carry no time part.
-                            Dim f As Coordination.Data.cFindingData = vGroup.FindFinding("K")
+                            Dim f As Coordination.Data.cFindingData = iGroup.FindFinding("K")
                             If f IsNot Nothing AndAlso f.FindingDate.HasValue AndAlso f.FindingDate.Value >= #2/18/2012# Then
                                 strMessage = ""
                                 Return True
@@ -73,7 +73,7 @@ Namespace PFD_Downlink_Limits
             PFD_ReferenceBandwidth = 1000
             Dim pfd2 As Double = value2 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
 
-            If pfd1 >= pfd2 Then
+            If pfd1 <= pfd2 Then
                 PFD = value1
                 PFD_ReferenceBandwidth = 4
             Else
