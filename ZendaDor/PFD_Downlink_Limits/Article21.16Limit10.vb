@@ -18,12 +18,14 @@ Namespace PFD_Downlink_Limits
         Inherits StandardFixed
 
         ''' <summary>
-        ''' The area is built on first use and then reused, even if a later call passes a different
-        ''' interferer. Because it is not serialized and Clone makes a new instance, copies rebuild
-        ''' it.
+        ''' The area is built on first use and then reused until a later call passes an interferer
+        ''' at a different orbital position. Because it is not serialized and Clone makes a new
+        ''' instance, copies rebuild it.
         ''' </summary>
         <NonSerialized()> _
         Private cachedRegion As interfaceSpaceStationSA
+        <NonSerialized()> _
+        Private cachedPos As Object
 
         Public Sub New()
             Name = "Article 21.16 Limit (Case 2)"
@@ -82,14 +84,14 @@ Namespace PFD_Downlink_Limits
             Return False
         End Function
         Public Overrides Function ApplicableRegion(iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As interfaceSpaceStationSA
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse (Not iGroup Is Nothing AndAlso Not iGroup.Parent Is Nothing AndAlso Not iGroup.Parent.Parent Is Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not Object.Equals(cachedPos, iGroup.Parent.Parent.OrbitalPosition.Value)) Then
                 ' The orbital position comes from the notice two levels up. Without it, no area is
                 ' built and a LimitException is thrown.
                 If Not iGroup Is Nothing AndAlso Not iGroup.Parent Is Nothing AndAlso Not iGroup.Parent.Parent Is Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
                     Try
                         ' Finally always releases the IDWM lock. cachedRegion is assigned only
-                        ' after every step succeeds, so a failure leaves the cache empty and the
-                        ' next call retries.
+                        ' after every step succeeds, so a failure leaves the cache as it was and
+                        ' the next call retries.
                         ITU_IDWM.Lock()
                         Dim x As New ServiceArea_SpaceStation.Custom
                         Dim y As New ITUAPI.GIMS.ServiceArea_Data
@@ -98,7 +100,7 @@ Namespace PFD_Downlink_Limits
                         'Add USA Limits as serv region
                         Dim z As New ITUAPI.GIMS.Elements.ServiceArea_Region
                         z.Name = "IDWM:USA"
-                        z.pos = GlobalRoutines.PointsRadToDeg((New List(Of PointF) From {New PointF(-125, 0), New PointF(71, 90)}).ToArray).ToArray
+                        z.pos = (New List(Of PointF) From {New PointF(-125, 0), New PointF(-71, 90)}).ToArray
                         y.regions = GlobalRoutines.AddToArray(y.regions, z)
                         'Add XR1 limits as ex_region
                         z = New ITUAPI.GIMS.Elements.ServiceArea_Region
@@ -113,6 +115,7 @@ Namespace PFD_Downlink_Limits
                         z.pos = GlobalRoutines.PointsRadToDeg(ITU_IDWM.RetrieveCountryWindow("XR3").ToArray).ToArray
                         y.ex_regions = GlobalRoutines.AddToArray(y.ex_regions, z)
                         cachedRegion = x
+                        cachedPos = iGroup.Parent.Parent.OrbitalPosition.Value
                     Finally
                         ITU_IDWM.UnLock()
                     End Try
