@@ -18,11 +18,13 @@ Namespace PFD_Downlink_Limits
         Inherits StandardFixed
 
         ''' <summary>
-        ''' Cached the same way as in Case 2: built once and never carried over by Clone or
-        ''' serialization.
+        ''' Cached the same way as in Case 2: rebuilt for a different orbital position and never
+        ''' carried over by Clone or serialization.
         ''' </summary>
         <NonSerialized()> _
         Private cachedRegion As interfaceSpaceStationSA
+        <NonSerialized()> _
+        Private cachedPos As Object
 
         Public Sub New()
             Name = "Article 21.16 Limit (Case 3)"
@@ -83,7 +85,7 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function ApplicableRegion(iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As interfaceSpaceStationSA
             ' The orbital position is required. Without it a LimitException is thrown and nothing
             ' is cached.
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse (Not iGroup Is Nothing AndAlso Not iGroup.Parent Is Nothing AndAlso Not iGroup.Parent.Parent Is Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not Object.Equals(cachedPos, iGroup.Parent.Parent.OrbitalPosition.Value)) Then
                 If Not iGroup Is Nothing AndAlso Not iGroup.Parent Is Nothing AndAlso Not iGroup.Parent.Parent Is Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
                     Try
                         ' The lock is released in Finally. The cache is set only after the XR1 and
@@ -96,7 +98,7 @@ Namespace PFD_Downlink_Limits
                         'Add USA Limits as serv region
                         Dim z As New ITUAPI.GIMS.Elements.ServiceArea_Region
                         z.Name = "IDWM:USA"
-                        z.pos = GlobalRoutines.PointsRadToDeg((New List(Of PointF) From {New PointF(71, 0), New PointF(-125, 90)}).ToArray).ToArray
+                        z.pos = GlobalRoutines.PointsRadToDeg(ITU_IDWM.RetrieveCountryWindow("USA").ToArray).ToArray
                         y.regions = GlobalRoutines.AddToArray(y.regions, z)
                         'Add XR1 limits as ex_region
                         z = New ITUAPI.GIMS.Elements.ServiceArea_Region
@@ -109,6 +111,7 @@ Namespace PFD_Downlink_Limits
                         z.pos = GlobalRoutines.PointsRadToDeg(ITU_IDWM.RetrieveCountryWindow("XR3").ToArray).ToArray
                         y.ex_regions = GlobalRoutines.AddToArray(y.ex_regions, z)
                         cachedRegion = x
+                        cachedPos = iGroup.Parent.Parent.OrbitalPosition.Value
                     Finally
                         ITU_IDWM.UnLock()
                     End Try
@@ -159,6 +162,8 @@ Namespace PFD_Downlink_Limits
 
         <NonSerialized()> _
         Private cachedRegion As interfaceSpaceStationSA
+        <NonSerialized()> _
+        Private cachedPos As Object
 
         Public Sub New()
             Name = "Article 21.16 Limit (Case 4A)"
@@ -224,10 +229,10 @@ Namespace PFD_Downlink_Limits
         End Function
         ''' <summary>
         ''' Unlike Cases 2 and 3, XR1 and XR3 are served regions here, not exclusions. It is built
-        ''' once, needs the orbital position, and otherwise throws LimitException.
+        ''' once per orbital position, needs it, and otherwise throws LimitException.
         ''' </summary>
         Public Overrides Function ApplicableRegion(iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As interfaceSpaceStationSA
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse (Not iGroup Is Nothing AndAlso Not iGroup.Parent Is Nothing AndAlso Not iGroup.Parent.Parent Is Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not Object.Equals(cachedPos, iGroup.Parent.Parent.OrbitalPosition.Value)) Then
                 If Not iGroup Is Nothing AndAlso Not iGroup.Parent Is Nothing AndAlso Not iGroup.Parent.Parent Is Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
                     Try
                         ITU_IDWM.Lock()
@@ -249,6 +254,7 @@ Namespace PFD_Downlink_Limits
                         ' The cache is set only after both windows are read, so a failure leaves
                         ' it empty and the next call retries.
                         cachedRegion = x
+                        cachedPos = iGroup.Parent.Parent.OrbitalPosition.Value
                     Finally
                         ITU_IDWM.UnLock()
                     End Try
