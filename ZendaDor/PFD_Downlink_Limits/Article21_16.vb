@@ -55,6 +55,12 @@ Public Class LimitList
             End If
             lstTN.Add(tnLimitList)
         Next
+        For Each Limit In CustomData
+            Dim tnCustom As New TreeNode(Limit.Name & " - " & Limit.Description)
+            tnCustom.Tag = Limit
+            tnCustom.Checked = Limit.blnEnabled
+            lstTN.Add(tnCustom)
+        Next
         Return lstTN
     End Function
 
@@ -333,7 +339,8 @@ Public Class CustomAngleOfArrival
 
     Public Overrides Function Clone() As interfaceLimit
         Return New CustomAngleOfArrival With {.Name = Name, .Description = Description, .blnEnabled = blnEnabled,
-                                              .PFD1 = PFD1, .Angle1 = Angle1, .PFD2 = PFD2, .Angle2 = Angle2}
+                                              .PFD1 = PFD1, .Angle1 = Angle1, .PFD2 = PFD2, .Angle2 = Angle2,
+                                              .PFD_ReferenceBandwidth = PFD_ReferenceBandwidth}
     End Function
 
     Public Overrides Function SortOrder() As Integer
@@ -591,6 +598,8 @@ Public Class Appendix5Table5_2Limit1bNote4_1
 
     <NonSerialized()> _
     Dim cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+    <NonSerialized()> _
+    Dim cachedGroup As Coordination.Data.cGroupData
 
     Public Sub New()
         Name = "Appendix 5, Table 5-2 Coordination Trigger (Note 4.1)"
@@ -629,11 +638,11 @@ Public Class Appendix5Table5_2Limit1bNote4_1
     End Function
 
     Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-        ' The region is built from the iGroup of the first call and then reused for every later
-        ' call, even if a different iGroup is passed. It is not serialized, so it is rebuilt after
-        ' deserialization and in clones.
-        If cachedRegion Is Nothing Then
+        ' The region is built from the iGroup of the call and reused while the same iGroup is
+        ' passed again. It is not serialized, so it is rebuilt after deserialization and in clones.
+        If cachedRegion Is Nothing OrElse cachedGroup IsNot iGroup Then
             cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, "J")
+            cachedGroup = iGroup
         End If
         Return cachedRegion
     End Function
@@ -661,6 +670,8 @@ Public Class Appendix5Table5_2Limit1bNote4_2
 
     <NonSerialized()> _
     Dim cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+    <NonSerialized()> _
+    Dim cachedGroup As Coordination.Data.cGroupData
 
     Public Sub New()
         Name = "Appendix 5, Table 5-2 Coordination Trigger (Note 4.2)"
@@ -698,9 +709,10 @@ Public Class Appendix5Table5_2Limit1bNote4_2
     End Function
 
     Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-        ' Cached from the first iGroup only, as in Note 4.1.
-        If cachedRegion Is Nothing Then
+        ' Cached per iGroup, as in Note 4.1.
+        If cachedRegion Is Nothing OrElse cachedGroup IsNot iGroup Then
             cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, lstAdmin)
+            cachedGroup = iGroup
         End If
         Return cachedRegion
     End Function
@@ -721,6 +733,8 @@ Public Class Appendix5Table5_2Limit1bNote4_3
 
     <NonSerialized()> _
     Dim cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+    <NonSerialized()> _
+    Dim cachedGroup As Coordination.Data.cGroupData
 
     Public Sub New()
         Name = "Appendix 5, Table 5-2 Coordination Trigger (Note 4.3)"
@@ -756,9 +770,10 @@ Public Class Appendix5Table5_2Limit1bNote4_3
     End Function
 
     Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-        ' Cached from the first iGroup only, as in Note 4.1.
-        If cachedRegion Is Nothing Then
+        ' Cached per iGroup, as in Note 4.1.
+        If cachedRegion Is Nothing OrElse cachedGroup IsNot iGroup Then
             cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, "NZL")
+            cachedGroup = iGroup
         End If
         Return cachedRegion
     End Function
