@@ -18,6 +18,9 @@ Namespace PFD_Downlink_Limits
         ''' </summary>
         Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
 
+        ''' <summary>Orbital position the cached area was built for.</summary>
+        <NonSerialized()> Private cachedSatPos As Double? = Nothing
+
         Public Sub New()
             Name = "Article 21.16 Limit (Case 17) Region 1"
             Description = "12.5 - 12.75 GHz (some countries of Region 1). Fixed-satellite (space-to-earth) service for geostationary-satellite orbit."
@@ -98,7 +101,7 @@ Namespace PFD_Downlink_Limits
         End Function
 
         Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse (iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not cachedSatPos.Equals(CDbl(iGroup.Parent.Parent.OrbitalPosition))) Then
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
                     ' The area object is built before the IDWM lock is taken; only the shape
                     ' lookups run while it is held.
@@ -127,6 +130,7 @@ Namespace PFD_Downlink_Limits
                         ' Set only after every country has been added. An exception part-way
                         ' leaves the cache empty, and the lock is still released in Finally.
                         cachedRegion = ret
+                        cachedSatPos = sas.sat_pos
                     Finally
                         Main.ITU_IDWM.UnLock()
                     End Try
