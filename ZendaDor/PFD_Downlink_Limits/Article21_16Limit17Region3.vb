@@ -10,6 +10,11 @@ Namespace PFD_Downlink_Limits
         ''' </summary>
         Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
 
+        ''' <summary>
+        ''' Orbital position the cached area was built for.
+        ''' </summary>
+        <NonSerialized()> Private cachedSatPos As Double? = Nothing
+
         Public Sub New()
             Name = "Article 21.16 Limit (Case 17) Region 3"
             Description = "12.2 - 12.75 GHz (Region 3). Fixed-satellite (space-to-earth) service for geostationary-satellite orbit."
@@ -72,8 +77,8 @@ Namespace PFD_Downlink_Limits
         End Function
 
         Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-            ' Once built, the same area is returned whatever iGroup later calls pass.
-            If cachedRegion Is Nothing Then
+            ' Once built, the same area is returned until a call passes a different orbital position.
+            If cachedRegion Is Nothing OrElse (iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso (Not cachedSatPos.HasValue OrElse cachedSatPos.Value <> CDbl(iGroup.Parent.Parent.OrbitalPosition))) Then
                 ' An orbital position is required to fill sat_pos; otherwise a LimitException is
                 ' thrown.
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
@@ -94,6 +99,7 @@ Namespace PFD_Downlink_Limits
 
                         ' Set only on success, so a failed lookup is retried on the next call.
                         cachedRegion = ret
+                        cachedSatPos = sas.sat_pos
                     Finally
                         Main.ITU_IDWM.UnLock()
                     End Try
