@@ -11,6 +11,7 @@ Namespace PFD_Downlink_Limits
         ''' deserialized instance builds it again.
         ''' </summary>
         <NonSerialized()> Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
+        <NonSerialized()> Private cachedSatPos As Double
 
         Public Sub New()
             Name = "Article 21.16 Limit (Case 17bis)"
@@ -81,9 +82,13 @@ Namespace PFD_Downlink_Limits
         End Function
 
         Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-            ' Cached per instance: once built, the same area is returned whatever iGroup later
-            ' calls pass.
-            If cachedRegion Is Nothing Then
+            ' Cached per instance: once built, the same area is returned until iGroup gives a
+            ' different orbital position.
+            Dim curPos As Double? = Nothing
+            If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
+                curPos = CDbl(iGroup.Parent.Parent.OrbitalPosition)
+            End If
+            If cachedRegion Is Nothing OrElse (curPos.HasValue AndAlso curPos.Value <> cachedSatPos) Then
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue Then
                     Try
                         ' UnLock runs in Finally, so a failed shape lookup does not leave the IDWM
@@ -103,6 +108,7 @@ Namespace PFD_Downlink_Limits
                         sas.regions = BeamDataObjects.GlobalRoutines.AddToArray(sas.regions, toAdd)
 
                         cachedRegion = ret
+                        cachedSatPos = sas.sat_pos
                     Finally
                         Main.ITU_IDWM.UnLock()
                     End Try
