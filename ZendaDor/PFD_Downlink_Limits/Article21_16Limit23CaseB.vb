@@ -18,6 +18,9 @@ Namespace PFD_Downlink_Limits
         ''' </summary>
         <NonSerialized()> Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
 
+        ''' <summary>The interferer group that cachedRegion was built for.</summary>
+        <NonSerialized()> Private cachedGroup As Coordination.Data.cGroupData
+
         Public Sub New()
             Name = "Article 21.16 Limit (Case 23B)"
             Description = "34.7 - 35.2 GHz. Space research service."
@@ -66,9 +69,12 @@ Namespace PFD_Downlink_Limits
         End Function
 
         Public Overrides Function ApplicableRegion(ByVal iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
-            ' Built once from lstAdmin and reused for any later iGroup. A Nothing result leaves
+            ' Built from lstAdmin and reused only while the same iGroup is asked for again. A Nothing result leaves
             ' the cache empty, so the next call builds it again.
-            If cachedRegion Is Nothing Then cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, lstAdmin)
+            If cachedRegion Is Nothing OrElse cachedGroup IsNot iGroup Then
+                cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, lstAdmin)
+                cachedGroup = iGroup
+            End If
 
             Return cachedRegion
         End Function
