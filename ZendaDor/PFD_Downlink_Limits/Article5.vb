@@ -76,9 +76,10 @@ Namespace PFD_Downlink_Limits
 
         ''' <summary>
         ''' Not serialized, so after deserialization or Clone the region is rebuilt on first use.
-        ''' Once built, it is reused for every iGroup passed in.
+        ''' Once built, it is reused while the same iGroup is passed in.
         ''' </summary>
         <NonSerialized()> Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+        <NonSerialized()> Private cachedGroup As Coordination.Data.cGroupData
 
         Sub New()
 
@@ -144,13 +145,14 @@ Namespace PFD_Downlink_Limits
         End Function
 
         ''' <summary>
-        ''' The ARG area is built from the first iGroup seen. Later calls return the cached area
-        ''' whatever iGroup is passed, and strMessage is left unchanged.
+        ''' The ARG area is built from the iGroup passed. Later calls with the same iGroup return the
+        ''' cached area, and strMessage is left unchanged.
         ''' </summary>
         Public Overrides Function ApplicableRegion(iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
 
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse cachedGroup IsNot iGroup Then
                 cachedRegion = SharedRoutines.ConstructApplicableAreaByITUCode(iGroup, "ARG")
+                cachedGroup = iGroup
             End If
 
             Return cachedRegion
@@ -175,10 +177,11 @@ Namespace PFD_Downlink_Limits
         Inherits StandardFixed
 
         ''' <summary>
-        ''' Not serialized, so a clone or deserialized copy rebuilds the region. The first iGroup's
-        ''' orbital position fixes the cached area.
+        ''' Not serialized, so a clone or deserialized copy rebuilds the region. The cached area is
+        ''' rebuilt when an iGroup at a different orbital position is passed.
         ''' </summary>
         <NonSerialized()> Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+        <NonSerialized()> Private cachedData As ITUAPI.GIMS.ServiceArea_Data
 
         Sub New()
 
@@ -238,14 +241,16 @@ Namespace PFD_Downlink_Limits
         End Function
 
         ''' <summary>
-        ''' Built once: Regions 1 and 3 (XR1, XR3) as included areas and Japan as an excluded area,
+        ''' Built once per orbital position: Regions 1 and 3 (XR1, XR3) as included areas and Japan as an excluded area,
         ''' placed at the interferer's orbital position. Without an orbital position a
         ''' LimitException is thrown.
         ''' </summary>
         Public Overrides Function ApplicableRegion(iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
 
 
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse cachedData Is Nothing OrElse _
+                (iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso _
+                 iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso cachedData.sat_pos <> iGroup.Parent.Parent.OrbitalPosition.Value) Then
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
                     If iGroup.Parent.Parent.OrbitalPosition.HasValue Then
 
@@ -284,6 +289,7 @@ Namespace PFD_Downlink_Limits
                             ' Assigned only after all areas are added, so a failure part-way
                             ' leaves the cache empty and the next call tries again.
                             cachedRegion = gims
+                            cachedData = o
 
                         Finally
                             ITU_IDWM.UnLock()
@@ -348,10 +354,11 @@ Namespace PFD_Downlink_Limits
         Inherits StandardFixed
 
         ''' <summary>
-        ''' Not serialized, so the region is rebuilt after deserialization or Clone. The first
-        ''' iGroup's orbital position fixes it.
+        ''' Not serialized, so the region is rebuilt after deserialization or Clone. It is rebuilt
+        ''' when an iGroup at a different orbital position is passed.
         ''' </summary>
         <NonSerialized()> Private cachedRegion As ServiceArea_SpaceStation.interfaceSpaceStationSA
+        <NonSerialized()> Private cachedData As ITUAPI.GIMS.ServiceArea_Data
 
         Sub New()
 
@@ -426,7 +433,9 @@ Namespace PFD_Downlink_Limits
         ''' </summary>
         Public Overrides Function ApplicableRegion(iGroup As Coordination.Data.cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
 
-            If cachedRegion Is Nothing Then
+            If cachedRegion Is Nothing OrElse cachedData Is Nothing OrElse _
+                (iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso _
+                 iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso cachedData.sat_pos <> iGroup.Parent.Parent.OrbitalPosition.Value) Then
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
                     If iGroup.Parent.Parent.OrbitalPosition.HasValue Then
 
@@ -444,6 +453,7 @@ Namespace PFD_Downlink_Limits
                             o.regions = ZendaDor.BeamDataObjects.GlobalRoutines.AddToArray(o.regions, x1)
 
                             cachedRegion = gims
+                            cachedData = o
                         Finally
                             ' Released even if the country window lookup throws.
                             ITU_IDWM.UnLock()
