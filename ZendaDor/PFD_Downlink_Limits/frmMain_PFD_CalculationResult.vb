@@ -14,11 +14,12 @@ Namespace PFD_Downlink_Limits
         ''' </summary>
         Private lstApplicableCountries As New List(Of String)(New String() {"AFG", "CUB", "IND", "IRN", "PAK", "ARS", "ARM", "AZE", "BHR", "BLR", "COG", "EGY", "UAE", "ERI", "ETH", "RUS", "GUI", "IRQ", "ISR", "JOR", "KAZ", "KWT", "MKD", "LBN", "MTN", "MDA", "MNG", "OMA", "UZB", "POL", "QAT", "SYR", "KGZ", "SOM", "TJK", "TZA", "TKM", "UKR", "YEM", "KRE"})
         ''' <summary>
-        ''' Filled by the first successful ApplicableRegion call, using that call's iGroup orbital
-        ''' position. Later calls on this instance return it unchanged, whatever iGroup they pass.
+        ''' Filled by a successful ApplicableRegion call, using that call's iGroup orbital
+        ''' position. It is rebuilt when a later call passes a different orbital position.
         ''' Clone does not copy it, so a clone builds its own.
         ''' </summary>
         Private cachedRegion As ZendaDor.ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
+        <NonSerialized()> Private cachedRegionPos As Object = Nothing
         Public Sub New()
             Me.Name = "Article 21.16 Limit (Case 4C)"
             Me.Description = "1690 - 1700 MHz. Meteorological-satellite (space-to-earth) service."
@@ -67,6 +68,9 @@ Namespace PFD_Downlink_Limits
             Return False
         End Function
         Public Overrides Function ApplicableRegion(ByVal iGroup As cGroupData, ByRef strMessage As String) As ServiceArea_SpaceStation.interfaceSpaceStationSA
+            If cachedRegion IsNot Nothing AndAlso iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing AndAlso iGroup.Parent.Parent.OrbitalPosition.HasValue AndAlso Not Object.Equals(cachedRegionPos, iGroup.Parent.Parent.OrbitalPosition.Value) Then
+                cachedRegion = Nothing
+            End If
             If cachedRegion Is Nothing Then
                 ' The orbital position of the grandparent is required to build the region; without
                 ' it nothing is cached and LimitException is thrown on every call.
@@ -99,6 +103,7 @@ Namespace PFD_Downlink_Limits
                     ' Assigned only after every country region has been added, so a partly built
                     ' region is never cached.
                     cachedRegion = R
+                    cachedRegionPos = iGroup.Parent.Parent.OrbitalPosition.Value
 
                 Else
                     Throw New LimitException("Unable to retrieve orbital location")
@@ -528,7 +533,7 @@ Namespace PFD_Downlink_Limits
 		Public Overrides Function CanApply(ByVal vGroup As cGroupData, ByVal iGroup As cGroupData, ByRef strMessage As String) As Boolean
             Dim rangeC1 As New Frequency(8025000000, 8500000000)
             If (iGroup.Freq.IsOverlap(rangeC1)) Then
-                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.EESS_Pas_Earth_to_space) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SRS_Passive) Then
+                If iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.EESS_Pas_Space_to_Earth) OrElse iGroup.ServiceClasses.Contains(FilingData.ServiceClassData.typClass.SRS_Passive) Then
                     strMessage = ""
                     Return True
                 Else
