@@ -839,12 +839,16 @@ Namespace SQL
                     Case typExpression.typBoolean
                         If Value Is Nothing Then
                             Return NothingString
+                        ElseIf IsPrompt() Then
+                            Return PromptString
                         Else
                             Return CType(Value, Boolean).ToString
                         End If
                     Case typExpression.typDate
                         If Value Is Nothing Then
                             Return NothingString
+                        ElseIf IsPrompt() Then
+                            Return PromptString
                         Else
                             Dim dat As Date = CType(Value, Date)
                             ' A date with a zero time part is shown as a short date only.
@@ -995,10 +999,17 @@ Namespace SQL
                 Next
             End Function
             Public Function ToCriteriaSQL(ByVal input As SQLExpression, ByVal typOp As SQLCriteria.typCompOperator) As String Implements interfaceCriteriaValue.ToCriteriaSQL
-                ' Every item is compared with the same operator, and the items are joined with OR.
+                ' Every item is compared with the same operator, and the items are joined with OR,
+                ' or with AND for the negative operators.
                 ' For example, equals with 1 and 2 gives (x = 1 OR x = 2).
                 Dim sqlLogical As New Search.SQLLogical()
                 sqlLogical.Type = Search.SQLLogical.typLogical.typOR
+                Select Case typOp
+                    Case SQLCriteria.typCompOperator.doesnotequal, SQLCriteria.typCompOperator.doesnotbeginwith, _
+                        SQLCriteria.typCompOperator.doesnotendwith, SQLCriteria.typCompOperator.doesnotcontain, _
+                        SQLCriteria.typCompOperator.isnotlike
+                        sqlLogical.Type = Search.SQLLogical.typLogical.typAND
+                End Select
                 For Each obj In Value
                     Dim newCriteria As New Search.SQLCriteria
                     newCriteria.ExpressionA = input.Clone
@@ -1508,7 +1519,7 @@ Namespace SQL
                     Case typExpression.typCUSTOMFREQBAND
                         Dim stBand As String
                         If TypeOf ExpressionB Is SQLValue Then
-                            stBand = CType(ExpressionB, SQLValue).Value.ToString
+                            stBand = CType(ExpressionB, SQLValue).ToString
                         Else
                             Exit Select
                         End If
