@@ -1495,7 +1495,7 @@ Public Class Scope
                         If Single.TryParse(lst2(0), f) Then
                             If Single.TryParse(lst2(1), f) Then
                                 'All ok
-                                Return True
+                                Continue For
                             Else
                                 strError = "Invalid maximum value specified"
                             End If
@@ -1507,6 +1507,7 @@ Public Class Scope
                     End If
                     Return False
                 Next
+                Return True
             Else
                 strError = "Value of incorrect type"
             End If
