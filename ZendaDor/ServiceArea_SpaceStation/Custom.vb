@@ -104,7 +104,7 @@ Namespace ServiceArea_SpaceStation
                         End If
                     Else
                         If Region.pos IsNot Nothing Then
-                            Dim line As New ctrlBeamPlot.pLine(pen, Antenna.GlobalRoutines.PtsDegToRad(Region.pos.ToList), Region, objParent)
+                            Dim line As New ctrlBeamPlot.pLine(excPen, Antenna.GlobalRoutines.PtsDegToRad(Region.pos.ToList), Region, objParent)
                             line.Editable = blnEditable
                             line.Deleteable = blnEditable
 
@@ -132,8 +132,10 @@ Namespace ServiceArea_SpaceStation
     Public Function Clone() As interfaceSpaceStationSA Implements interfaceSpaceStationSA.Clone
         Dim newD As ITUAPI.GIMS.ServiceArea_Data = Me.Data.Clone
 
-        ' blnCoPolar is not carried over; the new Custom starts with True from its constructor.
-        Return New Custom(newD)
+        ' blnCoPolar is carried over from this instance.
+        Dim rtn As New Custom(newD)
+        rtn.blnCoPolar = Me.blnCoPolar
+        Return rtn
     End Function
 
     Public Function CountriesInside() As List(Of String) Implements interfaceSpaceStationSA.CountriesInside
@@ -587,7 +589,7 @@ Namespace ServiceArea_SpaceStation
             rtn.Add(pt)
         Next
 
-        For i As Integer = 1 To rtn.Count - 1
+        For i As Integer = 0 To rtn.Count - 1
             ' j runs downward so RemoveAt(j) leaves the indices still to be visited in place.
             ' Every pair is measured, so the cost grows with the square of the count.
             For j As Integer = rtn.Count - 1 To i + 1 Step -1
