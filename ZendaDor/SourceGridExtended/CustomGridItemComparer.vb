@@ -17,8 +17,10 @@ Namespace SourceGridExtended
                     Return CType(a.Value, Double).CompareTo(CType(b.Value, Double))
                 ElseIf TypeOf a.Value Is Double Then 'only a is double the greater is a
                     Return -1
-                Else 'only b is double the greater is a
+                ElseIf TypeOf b.Value Is Double Then 'only b is double the greater is a
                     Return 1
+                Else
+                    Return 0
                 End If
             Else
                 Return -1
