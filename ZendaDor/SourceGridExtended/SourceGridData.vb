@@ -82,6 +82,7 @@ Namespace SourceGridExtended
         Private Value As interfaceSourceGridItem
 
         Public Sub New(ByVal obj As SourceGrid.Cells.ICell)
+            If obj Is Nothing Then Return
             Select Case obj.GetType
                 Case GetType(SourceGrid.Cells.ColumnHeader)
                     Value = New SourceGridItemColHeader(CType(obj, SourceGrid.Cells.ColumnHeader))
@@ -99,6 +100,7 @@ Namespace SourceGridExtended
         End Sub
 
         Public Function ToCell() As SourceGrid.Cells.ICell
+            If Value Is Nothing Then Return Nothing
             Return Value.ToCell
         End Function
     End Class
