@@ -254,7 +254,10 @@ Public Class TreeNodeData
         End If
 
         ' This replaces the ComboBox that the TreeNodeCombo constructor created.
-        If cmb IsNot Nothing Then rNode.ComboBox = cmb.ToComboBox
+        If cmb IsNot Nothing Then
+            rNode.ComboBox.Dispose()
+            rNode.ComboBox = cmb.ToComboBox
+        End If
 
         Return rNode
     End Function
