@@ -655,9 +655,9 @@ Public Class ctrl9_21_AffectedNetworks
         If csCalculateB IsNot Nothing Then
 
             ' Calculation is currently running
-            objQueuePerformNetworkAnalysisB = objItem
             ' Asking again for the item already being analysed does not cancel that run.
-            If objItem Is objPerformNetworkAnalysisB Then Exit Sub
+            If objItem Is objPerformNetworkAnalysisB AndAlso Not csCalculateB.IsCancellationRequested Then Exit Sub
+            objQueuePerformNetworkAnalysisB = objItem
 
             ' Expect function to run again after cancellation
             csCalculateB.Cancel()
@@ -752,7 +752,9 @@ Public Class ctrl9_21_AffectedNetworks
 
             ' After cancelling, the row keeps its unprocessed tag, so it shows no data until it is
             ' double-clicked again.
-            ctrlResultB.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResultB.ShowNoData()
+            End If
 
         Finally
 
@@ -793,8 +795,8 @@ Public Class ctrl9_21_AffectedNetworks
         If csCalculateC IsNot Nothing Then
 
             ' Calculation is currently running
+            If objItem Is objPerformNetworkAnalysisC AndAlso Not csCalculateC.IsCancellationRequested Then Exit Sub
             objQueuePerformNetworkAnalysisC = objItem
-            If objItem Is objPerformNetworkAnalysisC Then Exit Sub
 
             ' Expect function to run again after cancellation
             csCalculateC.Cancel()
@@ -890,7 +892,9 @@ Public Class ctrl9_21_AffectedNetworks
 
         Catch ex As OperationCanceledException
 
-            ctrlResultC.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResultC.ShowNoData()
+            End If
 
         Finally
 
@@ -1045,6 +1049,11 @@ Public Class ctrl9_21_AffectedNetworks
             ElseIf TypeOf lvItem.Tag Is ItemCacheC Then
 
                 Dim Cache As ItemCacheC = CType(lvItem.Tag, ItemCacheC)
+
+                If Not ctrlResultC.Visible Then
+                    ctrlResultC.Visible = True
+                    ctrlResultB.Visible = False
+                End If
 
                 If Cache.blnProcessed Then
                     ctrlResultC.UpdateData(Cache.Data)
