@@ -336,7 +336,7 @@ Public Class ctrl9_52_1_AffectedNetworks
                                         cell = New ctrlListViewExtended.SubItem("", "")
                                     End If
                                 Case "Opt"
-                                    If boolArcNetwork Then
+                                    If boolOptCommentNetwork Then
                                         cell = New ctrlListViewExtended.SubItem("O", "O")
                                     Else
                                         cell = New ctrlListViewExtended.SubItem("", "")
@@ -720,7 +720,9 @@ Public Class ctrl9_52_1_AffectedNetworks
             End If
 
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             ' Order matters here. The token source must be disposed and set to Nothing before the
             ' queued item is started, or the guard at the top of this method would queue it again
