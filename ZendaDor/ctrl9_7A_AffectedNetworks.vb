@@ -463,7 +463,7 @@ Public Class ctrl9_7A_AffectedNetworks
 
         ' Uses the same completion gate as ColourRow, so cells are never coloured before both
         ' analyses complete.
-        If Me.analysisITU = IFIC_Processing.ItemTag.enumprocessState.Completed AndAlso Me.analysisSC = IFIC_Processing.ItemTag.enumprocessState.Completed Then
+        If Me.analysisITU = IFIC_Processing.ItemTag.enumprocessState.Completed AndAlso Me.analysisSC = IFIC_Processing.ItemTag.enumprocessState.Completed AndAlso itemITU IsNot Nothing AndAlso itemSC IsNot Nothing Then
 
             Select Case columnName
                 Case "C"
@@ -572,10 +572,9 @@ Public Class ctrl9_7A_AffectedNetworks
         Dim intID As Integer
 
         If csCalculate IsNot Nothing Then
+            ' When the same item is already running, it is left running and not cancelled.
+            If objItem Is objPerformNetworkAnalysis AndAlso Not csCalculate.IsCancellationRequested Then Exit Sub
             objQueuePerformNetworkAnalysis = objItem
-            ' When the same item is already running, it is left running and not cancelled, but it
-            ' stays queued, so it runs again after this run ends.
-            If objItem Is objPerformNetworkAnalysis Then Exit Sub
 
             csCalculate.Cancel()
             Exit Sub
@@ -601,7 +600,10 @@ Public Class ctrl9_7A_AffectedNetworks
         Try
             '// get notice id
             If Not Integer.TryParse(objItem.SubItems(8).Text, intID) OrElse
-                    TypeOf objItem.Tag IsNot ItemCache Then Exit Try
+                    TypeOf objItem.Tag IsNot ItemCache Then
+                Me.ctrlResult.ShowNoData()
+                Exit Try
+            End If
 
             '// save current query
             Me.curItemCache = CType(objItem.Tag, ItemCache)
@@ -615,7 +617,10 @@ Public Class ctrl9_7A_AffectedNetworks
 
             Dim noticeSC As FilingData.NoticeData = args.Notice
 
-            If noticeSC Is Nothing OrElse noticeITU Is Nothing Then Exit Try
+            If noticeSC Is Nothing OrElse noticeITU Is Nothing Then
+                Me.ctrlResult.ShowNoData()
+                Exit Try
+            End If
 
             Me.ctrlResult.ShowProgress(0, "Retrieving data for " & noticeSC.ToString)
             ' The SC notice is populated first, then the ITU notice. Both use the run's token, so
@@ -643,7 +648,9 @@ Public Class ctrl9_7A_AffectedNetworks
         Catch ex As OperationCanceledException
             ' After a cancel, the row's cache keeps blnProcessed False. Any partial frequencies
             ' already in its Data are therefore never displayed.
-            Me.ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                Me.ctrlResult.ShowNoData()
+            End If
 
         Finally
             RemoveHandler objProgress.ProgressChanged, AddressOf ProgressChanged
