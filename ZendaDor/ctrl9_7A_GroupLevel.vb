@@ -273,7 +273,7 @@ Public Class ctrl9_7A_GroupLevel : Implements IFIC_Processing.CoordinationRequir
                         End Select
 
                         Dim objCellColour As Color? = Nothing
-                        If objRowColour Is Nothing Then objCellColour = ColourCell(itemITU, itemSC, objColumn.Name)
+                        If objRowColour Is Nothing AndAlso itemITU IsNot Nothing AndAlso itemSC IsNot Nothing Then objCellColour = ColourCell(itemITU, itemSC, objColumn.Name)
 
                         ' A row colour takes precedence over any cell colour.
                         If objRowColour IsNot Nothing Then
@@ -332,6 +332,8 @@ Public Class ctrl9_7A_GroupLevel : Implements IFIC_Processing.CoordinationRequir
                     End If
                 Next
             Next
+
+            If objBeamData Is Nothing Then Return Nothing
 
             ' Removal runs backwards so that RemoveAt does not shift the indices still to be
             ' visited.
@@ -741,8 +743,8 @@ Public Class ctrl9_7A_GroupLevel : Implements IFIC_Processing.CoordinationRequir
         If csCalculate IsNot Nothing Then
             ' The newest request replaces any earlier queued one, so only the last row asked for
             ' is run next.
+            If objItem Is objPerformNetworkAnalysis AndAlso Not csCalculate.IsCancellationRequested Then Exit Sub
             objQueuePerformNetworkAnalysis = objItem
-            If objItem Is objPerformNetworkAnalysis Then Exit Sub
             csCalculate.Cancel()
         Else
             objQueuePerformNetworkAnalysis = Nothing
@@ -805,7 +807,9 @@ Public Class ctrl9_7A_GroupLevel : Implements IFIC_Processing.CoordinationRequir
                     End If
                 End If
             Catch ex As OperationCanceledException
-                ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    ctrlResult.ShowNoData()
+                End If
             Finally
                 ' Always runs, so csCalculate is cleared and the queued row is started even after
                 ' a cancel or a failure.
