@@ -467,7 +467,7 @@ Public Class ctrl9_7B_AffectedNetworks
             Select Case columnName
 
                 Case "C" 'causing
-                    Dim itemITU_Causing As Boolean = itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
+                    Dim itemITU_Causing As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
                     Dim itemSC_Causing As Boolean = itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
 
                     ' The empty branch is deliberate: when both analyses agree on the flag, the
@@ -480,7 +480,7 @@ Public Class ctrl9_7B_AffectedNetworks
                     End If
 
                 Case "R" 'receiving
-                    Dim itemITU_Receiving As Boolean = itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
+                    Dim itemITU_Receiving As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
                     Dim itemSC_Receiving As Boolean = itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
 
                     If itemITU_Receiving AndAlso itemSC_Receiving Then
@@ -803,7 +803,9 @@ Public Class ctrl9_7B_AffectedNetworks
             End If
 
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler prog.ProgressChanged, AddressOf ProgressChanged
             If csCalculate IsNot Nothing Then
