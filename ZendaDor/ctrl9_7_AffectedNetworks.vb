@@ -479,7 +479,7 @@ Public Class ctrl9_7_AffectedNetworks
             Select Case columnName
 
                 Case "C"
-                    Dim ITU_C As Boolean = itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Causing)
+                    Dim ITU_C As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Causing)
                     Dim SC_C As Boolean = itemSC.code.HasFlag(NoticeLevelData.Item.flagsCode.Causing)
                     If ITU_C AndAlso SC_C Then
                         'Do nothing - already default colour.
@@ -488,7 +488,7 @@ Public Class ctrl9_7_AffectedNetworks
                     End If
 
                 Case "R"
-                    Dim ITU_R As Boolean = itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Receiving)
+                    Dim ITU_R As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Receiving)
                     Dim SC_R As Boolean = itemSC.code.HasFlag(NoticeLevelData.Item.flagsCode.Receiving)
                     If ITU_R AndAlso SC_R Then
                         'Do nothing - already default colour.
@@ -497,7 +497,7 @@ Public Class ctrl9_7_AffectedNetworks
                     End If
 
                 Case "Arc"
-                    Dim ITU_A As Boolean = itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Arc)
+                    Dim ITU_A As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Arc)
                     Dim SC_A As Boolean = itemSC.code.HasFlag(NoticeLevelData.Item.flagsCode.Arc)
                     If ITU_A AndAlso SC_A Then
                         'Do nothing - already default colour.
@@ -506,7 +506,7 @@ Public Class ctrl9_7_AffectedNetworks
                     End If
 
                 Case "Opt"
-                    Dim ITU_O As Boolean = itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Opt)
+                    Dim ITU_O As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(NoticeLevelData.Item.flagsCode.Opt)
                     Dim SC_O As Boolean = itemSC.code.HasFlag(NoticeLevelData.Item.flagsCode.Opt)
                     If ITU_O AndAlso SC_O Then
                         'do nothing - matched case.
@@ -538,11 +538,11 @@ Public Class ctrl9_7_AffectedNetworks
             If TypeOf (item.Tag) Is ItemCache AndAlso Integer.TryParse(item.SubItems(7).Text, tagInt) Then
                 If TypeOf (item.Tag) Is ItemCache Then
 
-                    curItemCache = DirectCast(item.Tag, ItemCache)
+                    Dim selCache As ItemCache = DirectCast(item.Tag, ItemCache)
                     iNotice = data.iNotice
                     ' The victim notice is requested with the row's cached index and the Id. No.
                     ' value. The interferer is always this filing's own notice.
-                    Dim reqArgsVictim As New RequestHomeDataEventArgs(curItemCache.Index, tagInt, Nothing)
+                    Dim reqArgsVictim As New RequestHomeDataEventArgs(selCache.Index, tagInt, Nothing)
                     OnRequestHomeData(reqArgsVictim)
                     vNotice = reqArgsVictim.Notice
 
@@ -695,7 +695,9 @@ Public Class ctrl9_7_AffectedNetworks
                 End If
             End If
         Catch ex As System.OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler progress.ProgressChanged, AddressOf ProgressChanged
 
@@ -763,7 +765,7 @@ Public Class ctrl9_7_AffectedNetworks
                             End If
                             If objReqData.result Is Nothing Then
                                 objReqData.result = result
-                            ElseIf result.CalculateDeltaT < result.CalculateDeltaT Then
+                            ElseIf objReqData.result.DeltaT < result.CalculateDeltaT Then
                                 objReqData.result = result
                             End If
 
@@ -782,7 +784,7 @@ Public Class ctrl9_7_AffectedNetworks
                             End If
                             If objReqData.result Is Nothing Then
                                 objReqData.result = result
-                            ElseIf result.CalculateDeltaT < result.CalculateDeltaT Then
+                            ElseIf objReqData.result.DeltaT < result.CalculateDeltaT Then
                                 objReqData.result = result
                             End If
 
@@ -837,7 +839,7 @@ Public Class ctrl9_7_AffectedNetworks
                                 Case FilingData.BeamData.typEmissionDirection.Uplink : objReqData.freqUp = objReqData.freqUp.Union(data.freq)
                             End Select
                         Case Appendix5.typInterference.typReceiving
-                            If Not item.dictR.ContainsKey(strClasses) Then item.dictR.Add(strClasses, New ctrlAppendix8ResultByCategory.Appendix8ResultData(New Frequencies, New Frequencies, Nothing))
+                            If Not data.blnOptional AndAlso Not item.dictR.ContainsKey(strClasses) Then item.dictR.Add(strClasses, New ctrlAppendix8ResultByCategory.Appendix8ResultData(New Frequencies, New Frequencies, Nothing))
                             Dim objReqData As ctrlAppendix8ResultByCategory.Appendix8ResultData
                             If data.blnOptional Then
                                 If Not item.dictOpt.ContainsKey(strClasses) Then item.dictOpt.Add(strClasses, New ctrlAppendix8ResultByCategory.Appendix8ResultData(New Frequencies, New Frequencies, Nothing))
