@@ -373,8 +373,8 @@ Public Class ctrl9_7_GroupLevel
                         'Determine colour of cell
                         Dim cellColor As Color? = Nothing
                         ' A row colour overrides any cell colour. Cells are compared only when
-                        ' ColourRow gave none.
-                        If rowColour Is Nothing Then
+                        ' ColourRow gave none and both analyses hold the item.
+                        If rowColour Is Nothing AndAlso itemITU IsNot Nothing AndAlso itemSC IsNot Nothing Then
                             cellColor = ColourCell(itemITU, itemSC, col.Name)
                         End If
 
@@ -447,6 +447,8 @@ Public Class ctrl9_7_GroupLevel
                     End If
                 Next
             Next
+
+            If beamRemove Is Nothing Then Return Nothing
 
             ' These loops run backwards so RemoveAt never shifts an index that is still to be
             ' visited.
@@ -1052,7 +1054,7 @@ Public Class ctrl9_7_GroupLevel
                                 End Select
 
                             Case Coordination.Appendix5.typInterference.typReceiving
-                                If Not .dictR.ContainsKey(strCategory) Then
+                                If Not passData.blnOptional AndAlso Not .dictR.ContainsKey(strCategory) Then
                                     .dictR.Add(strCategory, New ctrlAppendix8ResultByCategory.Appendix8ResultData(New Frequencies, New Frequencies, Nothing))
                                 End If
                                 Dim dictData As ctrlAppendix8ResultByCategory.Appendix8ResultData
@@ -1522,7 +1524,9 @@ Public Class ctrl9_7_GroupLevel
         Catch ex As OperationCanceledException
             ' Cancellation comes from a new request, a selection change or CancelRunningProcesses.
             ' It leaves the panel empty, and the row is not marked processed.
-            Me.ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                Me.ctrlResult.ShowNoData()
+            End If
         Finally
             ' The early-exit path returns before Try, so objProgress is always set whenever this
             ' Finally block runs.
