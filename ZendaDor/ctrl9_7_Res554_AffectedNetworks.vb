@@ -414,7 +414,7 @@ Public Class ctrl9_7_Res554_AffectedNetworks
     End Function
     ''' <summary>
     ''' Fills vNotice and iNotice for the single selected row. Returns False when there is not
-    ''' exactly one selection or the ID cell is not numeric. It also sets curItemCache.
+    ''' exactly one selection or the ID cell is not numeric. It leaves curItemCache alone.
     ''' </summary>
     Private Function RetrieveVictimInterfererData(ByRef vNotice As FilingData.NoticeData, ByRef iNotice As FilingData.NoticeData) As Boolean
         If lvData.SelectedItems.Count = 1 Then
@@ -422,11 +422,11 @@ Public Class ctrl9_7_Res554_AffectedNetworks
             If TypeOf lvItem.Tag Is ItemCache Then
                 Dim intUID As Integer
                 If Integer.TryParse(lvItem.SubItems(7).Text, intUID) AndAlso TypeOf lvItem.Tag Is ItemCache Then
-                    curItemCache = lvItem.Tag
+                    Dim selCache As ItemCache = lvItem.Tag
                     iNotice = Me.Data.iNotice
 
                     ' Determine notice to be viewed
-                    Dim args As New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, intUID, Nothing)
+                    Dim args As New IFIC_Processing.RequestHomeDataEventArgs(selCache.Index, intUID, Nothing)
                     OnRequestHomeData(args)
                     vNotice = args.Notice
                     Return True
@@ -577,7 +577,7 @@ Public Class ctrl9_7_Res554_AffectedNetworks
             ' Update boundaries
             Select Case e.vGroup.Parent.Direction
                 Case FilingData.BeamData.typEmissionDirection.Uplink
-                    .data.freqDn = .data.freqDn.Union(e.Data.freq)
+                    .data.freqUp = .data.freqUp.Union(e.Data.freq)
                 Case FilingData.BeamData.typEmissionDirection.Downlink
                     .data.freqDn = .data.freqDn.Union(e.Data.freq)
             End Select
@@ -663,7 +663,9 @@ Public Class ctrl9_7_Res554_AffectedNetworks
             Catch ex As OperationCanceledException
                 ' A cancelled run leaves the row's tag unchanged, so blnProcessed stays False for
                 ' that row.
-                Me.ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    Me.ctrlResult.ShowNoData()
+                End If
             Finally
                 RemoveHandler progress.ProgressChanged, AddressOf ProgressChanged
                 If Not Me.csCalculate Is Nothing Then
