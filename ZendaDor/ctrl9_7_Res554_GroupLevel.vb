@@ -305,6 +305,7 @@ Public Class ctrl9_7_Res554_GroupLevel
                     End If
                 Next
             Next
+            If victimBeam Is Nothing Then Return Nothing
             ' Removal runs backwards so that RemoveAt does not shift entries not yet visited.
             ' Matching is by reference, not by value.
             For j As Integer = noticeVictim.Beams.Count - 1 To 0 Step -1
@@ -661,7 +662,9 @@ Public Class ctrl9_7_Res554_GroupLevel
                     lvData_SelectedIndexChanged(Nothing, Nothing)
                 End If
             Catch ex As OperationCanceledException
-                Me.ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    Me.ctrlResult.ShowNoData()
+                End If
             End Try
         Finally
             RemoveHandler progress.ProgressChanged, AddressOf ProgressChanged
@@ -744,7 +747,7 @@ Public Class ctrl9_7_Res554_GroupLevel
             End If
             Select Case e.vGroup.Parent.Direction
                 Case FilingData.BeamData.typEmissionDirection.Uplink
-                    .data.freqDn = .data.freqDn.Union(e.Data.freq)
+                    .data.freqUp = .data.freqUp.Union(e.Data.freq)
                 Case FilingData.BeamData.typEmissionDirection.Downlink
                     .data.freqDn = .data.freqDn.Union(e.Data.freq)
             End Select
