@@ -138,6 +138,7 @@ Public Class ctrlAGGSOViewer
 
 
                 For Each d As Diagram In Data
+                    If d.Data Is Nothing Then Continue For
                     Try
                         Dim gain As Single? = d.Data.GainGSO(pos.Value.X)
                         If gain IsNot Nothing Then
