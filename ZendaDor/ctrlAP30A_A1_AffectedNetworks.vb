@@ -343,10 +343,10 @@ Public Class ctrlAP30A_A1_AffectedNetworks
             Dim itm As ListViewItem = lvData.SelectedItems(0)
             Dim intNtc As Integer
             If TypeOf (itm.Tag) Is ItemCache AndAlso Integer.TryParse(itm.SubItems(7).Text, intNtc) AndAlso TypeOf (itm.Tag) Is ItemCache Then
-                Me.curItemCache = itm.Tag
+                Dim selCache As ItemCache = itm.Tag
                 iNotice = Me.Data.iNotice
                 ' ATTENTION: Home Space Station should always be comming from the ITU IFIC
-                Dim arg0 As New IFIC_Processing.RequestHomeDataEventArgs(Me.curItemCache.Index, New Integer?(intNtc), Nothing)
+                Dim arg0 As New IFIC_Processing.RequestHomeDataEventArgs(selCache.Index, New Integer?(intNtc), Nothing)
                 OnRequestHomeData(arg0)
                 vNotice = arg0.Notice
                 Return True
@@ -486,10 +486,10 @@ Public Class ctrlAP30A_A1_AffectedNetworks
             Me.Index = intIndex
         End Sub
         ''' <summary>
-        ''' Clone calls Data.Clone, so Data must be set before cloning.
+        ''' Clone calls Data.Clone when Data is set, and leaves Data as Nothing otherwise.
         ''' </summary>
         Public Function Clone() As ItemCache
-            Return New ItemCache With {.Data = Me.Data.Clone, .Index = Me.Index, .blnProcessed = Me.blnProcessed}
+            Return New ItemCache With {.Data = If(Me.Data Is Nothing, Nothing, Me.Data.Clone), .Index = Me.Index, .blnProcessed = Me.blnProcessed}
         End Function
     End Class
     Private WithEvents ap30a_a1 As New Coordination.Appendix30A_Annex1
@@ -564,7 +564,9 @@ Public Class ctrlAP30A_A1_AffectedNetworks
                 End If
             End If
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler progress.ProgressChanged, AddressOf ProgressChanged
             ' csCalculate must be disposed and set to Nothing before the queued item is restarted
@@ -655,10 +657,10 @@ Public Class ctrlAP30A_A1_AffectedNetworks
         OnErrorOccurred(e)
     End Sub
     Private Sub ap30a_a1_MessageOccurred(sender As Object, e As Coordination.InterfaceDataEventArgs) Handles ap30a_a1.MessageOccurred
-        OnErrorOccurred(e)
+        OnMessageOccurred(e)
     End Sub
     Private Sub ap30a_a1_WarningOccurred(sender As Object, e As Coordination.InterfaceDataEventArgs) Handles ap30a_a1.WarningOccurred
-        OnErrorOccurred(e)
+        OnWarningOccurred(e)
     End Sub
 #End Region
 
