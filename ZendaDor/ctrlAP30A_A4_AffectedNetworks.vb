@@ -16,7 +16,7 @@ Public Class ctrlAP30A_A4_AffectedNetworks
     Private WithEvents ap30a_a4 As New Coordination.Appendix30A_Annex4
     ''' <summary>
     ''' Set to the tag of the row being analysed before Run, and read by the calculation handlers.
-    ''' RetrieveVictimInterfererData also assigns it.
+    ''' RetrieveVictimInterfererData does not assign it.
     ''' </summary>
     Private curItemCache As ItemCache
 
@@ -57,7 +57,7 @@ Public Class ctrlAP30A_A4_AffectedNetworks
         End Sub
 
         Public Function Clone() As ItemCache
-            Return New ItemCache With {.Data = Data.Clone, .Index = Index, .blnProcessed = blnProcessed}
+            Return New ItemCache With {.Data = If(Data Is Nothing, Nothing, Data.Clone), .Index = Index, .blnProcessed = blnProcessed}
         End Function
     End Class
 
@@ -461,11 +461,11 @@ Public Class ctrlAP30A_A4_AffectedNetworks
             If TypeOf (item.Tag) Is ItemCache AndAlso
                 Integer.TryParse(item.SubItems(7).Text, ntcID) AndAlso
                 TypeOf (item.Tag) Is ItemCache Then
-                Me.curItemCache = CType(item.Tag, ItemCache)
+                Dim selCache As ItemCache = CType(item.Tag, ItemCache)
 
                 iNotice = Data.iNotice
 
-                Dim e As New IFIC_Processing.RequestHomeDataEventArgs(Me.curItemCache.Index, ntcID, Nothing)
+                Dim e As New IFIC_Processing.RequestHomeDataEventArgs(selCache.Index, ntcID, Nothing)
                 OnRequestHomeData(e)
                 vNotice = e.Notice
                 Return True
@@ -797,7 +797,9 @@ Public Class ctrlAP30A_A4_AffectedNetworks
 
                 ' A cancelled run leaves the row's blnProcessed False. Selecting the row again
                 ' therefore shows no data.
-                ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    ctrlResult.ShowNoData()
+                End If
             Finally
                 RemoveHandler prog.ProgressChanged, AddressOf ProgressChanged
                 ' Clearing the source comes before the queued item is started. The busy check at
@@ -818,9 +820,9 @@ Public Class ctrlAP30A_A4_AffectedNetworks
         Else
             'currently processing, so queue this item and cancel the 
             'currently processing object, unless it is the same item.
+            ' Asking again for the item already running does not cancel it, nor queue it again.
+            If objItem Is objPerformNetworkAnalysis AndAlso Not csCalculate.IsCancellationRequested Then Exit Sub
             objQueuePerformNetworkAnalysis = objItem
-            ' Asking again for the item already running does not cancel it. The item stays queued,
-            ' though, so the Finally block analyses it once more after the current run ends.
             If Not objItem Is objPerformNetworkAnalysis Then
                 csCalculate.Cancel()
             End If
