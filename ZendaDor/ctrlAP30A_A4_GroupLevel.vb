@@ -278,6 +278,8 @@ Public Class ctrlAP30A_A4_GroupLevel
                 Next
             Next
 
+            If objBeamTarget Is Nothing Then Return Nothing
+
             ' Walks backwards so RemoveAt does not shift entries not yet visited. Afterwards only
             ' the target beam remains, and the next loop leaves only the target group in it.
             For b As Integer = objGRXNoticeData.Beams.Count - 1 To 0 Step -1
@@ -650,7 +652,9 @@ Public Class ctrlAP30A_A4_GroupLevel
             Catch ex As OperationCanceledException
                 ' On cancellation the row keeps an ItemCache with blnProcessed False, so selecting
                 ' it shows no data until it is double-clicked again.
-                ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    ctrlResult.ShowNoData()
+                End If
             Finally
                 RemoveHandler progressData.ProgressChanged, AddressOf ProgressChanged
                 If Not (csCalculate Is Nothing) Then
@@ -726,7 +730,7 @@ Public Class ctrlAP30A_A4_GroupLevel
         End Sub
         Public Function Clone() As ItemCacheB
             Return New ItemCacheB(objNoticeIndex.Clone) With {
-                .Data = Data.Clone
+                .Data = If(Data Is Nothing, Nothing, Data.Clone)
             }
         End Function
     End Class
