@@ -415,7 +415,7 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
     ''' <summary>
     ''' Returns True only for a single selected row with an ItemCache tag and a numeric ID column;
     ''' otherwise the ByRef arguments are left as passed. vNotice can still be Nothing after True
-    ''' when the host finds no notice. The call also repoints curItemCache to the row's cache.
+    ''' when the host finds no notice. The call leaves curItemCache alone.
     ''' </summary>
     Private Function RetrieveVictimInterfererData(ByRef vNotice As FilingData.NoticeData, ByRef iNotice As FilingData.NoticeData) As Boolean
         If lvData.SelectedItems.Count = 1 Then
@@ -423,12 +423,12 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
             Dim ntfID As Integer
             If (TypeOf (selItem.Tag) Is ItemCache) AndAlso (Integer.TryParse(selItem.SubItems(7).Text, ntfID)) Then
                 If TypeOf (selItem.Tag) Is ItemCache Then
-                    curItemCache = CType(selItem.Tag, ItemCache)
+                    Dim selCache As ItemCache = CType(selItem.Tag, ItemCache)
 
                     iNotice = Me.Data.iNotice
 
                     ' Find Data in Database
-                    Dim reqData As New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, ntfID, Nothing)
+                    Dim reqData As New IFIC_Processing.RequestHomeDataEventArgs(selCache.Index, ntfID, Nothing)
                     OnRequestHomeData(reqData)
                     vNotice = reqData.Notice
 
@@ -597,7 +597,7 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
         End Sub
 
         Public Function Clone() As ItemCache
-            Return New ItemCache With {.Data = Me.Data.Clone, .Index = Me.Index, .blnProcessed = Me.blnProcessed}
+            Return New ItemCache With {.Data = If(Me.Data Is Nothing, Nothing, Me.Data.Clone), .Index = Me.Index, .blnProcessed = Me.blnProcessed}
         End Function
     End Class
 
@@ -678,7 +678,9 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
             End If
 
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler pr.ProgressChanged, AddressOf Me.ProgressChanged
             If (csCalculate IsNot Nothing) Then
