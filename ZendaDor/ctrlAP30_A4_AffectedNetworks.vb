@@ -396,8 +396,8 @@ Public Class ctrlAP30_A4_AffectedNetworks
         If analysisITU = IFIC_Processing.ItemTag.enumprocessState.Completed AndAlso analysisSC = IFIC_Processing.ItemTag.enumprocessState.Completed Then
             Select Case columnName
                 Case "C"
-                    Dim causeITU As Boolean = itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
-                    Dim causeSC As Boolean = itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
+                    Dim causeITU As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
+                    Dim causeSC As Boolean = itemSC IsNot Nothing AndAlso itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Causing)
                     If Not (causeITU AndAlso causeSC) Then
                         If causeITU Then
                             Return My.Forms.frmIFICProcessing.COLOUR_YELLOW
@@ -406,8 +406,8 @@ Public Class ctrlAP30_A4_AffectedNetworks
                         End If
                     End If
                 Case "R"
-                    Dim receiveITU As Boolean = itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
-                    Dim receiveSC As Boolean = itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
+                    Dim receiveITU As Boolean = itemITU IsNot Nothing AndAlso itemITU.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
+                    Dim receiveSC As Boolean = itemSC IsNot Nothing AndAlso itemSC.code.HasFlag(IFIC_Processing.NoticeLevelData.Item.flagsCode.Receiving)
                     If Not (receiveITU AndAlso receiveSC) Then
                         If receiveITU Then
                             Return My.Forms.frmIFICProcessing.COLOUR_YELLOW
@@ -427,12 +427,10 @@ Public Class ctrlAP30_A4_AffectedNetworks
             Dim notice As Integer
 
             If TypeOf item.Tag Is ItemCache AndAlso Integer.TryParse(item.SubItems(7).Text, notice) Then
-                If TypeOf item.Tag Is ItemCache Then
-                    curItemCache = item.Tag
-                End If
+                Dim selCache As ItemCache = CType(item.Tag, ItemCache)
 
                 iNotice = Data.iNotice
-                Dim eventHome As IFIC_Processing.RequestHomeDataEventArgs = New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, notice, Nothing)
+                Dim eventHome As IFIC_Processing.RequestHomeDataEventArgs = New IFIC_Processing.RequestHomeDataEventArgs(selCache.Index, notice, Nothing)
                 OnRequestHomeData(eventHome)
                 ' A return value of True means a row with a numeric ID was selected. vNotice is
                 ' Nothing if no handler supplied a notice.
@@ -670,15 +668,14 @@ Public Class ctrlAP30_A4_AffectedNetworks
     ''' </summary>
     Private Async Sub PerformNetworkAnalysis(ByVal objItem As ListViewItem)
         If csCalculate IsNot Nothing Then
-            'Newly selected item
-            objQueuePerformNetworkAnalysis = objItem
-
             'There is a calculation in progress
             'If the selected object is the currently queued item, do nothing
             'Otherwise, cancel the current process and try again
-            If objItem Is objPerformNetworkAnalysis Then
+            If objItem Is objPerformNetworkAnalysis AndAlso Not csCalculate.IsCancellationRequested Then
                 Return
             Else
+                'Newly selected item
+                objQueuePerformNetworkAnalysis = objItem
                 csCalculate.Cancel()
                 Return
             End If
@@ -726,7 +723,7 @@ Public Class ctrlAP30_A4_AffectedNetworks
                     Await Task.Run(Function() ap30_a4.Run(New ZendaDor.Coordination.Data.cNoticeData(objNewHome.Notice), New ZendaDor.Coordination.Data.cNoticeData(objNewInter), myProgress, csCalculate.Token))
 
                     ' The result is stored on the row as a clone. Later writes through
-                    ' curItemCache, from another run or from RetrieveVictimInterfererData, then
+                    ' curItemCache, from another run, then
                     ' cannot change a result that has already been shown.
                     curItemCache.blnProcessed = True
                     objItem.Tag = curItemCache.Clone()
@@ -740,7 +737,9 @@ Public Class ctrlAP30_A4_AffectedNetworks
             End If
 
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             'Release handler
             RemoveHandler myProgress.ProgressChanged, AddressOf ProgressChanged
