@@ -262,6 +262,8 @@ Public Class ctrlAP30_A4_GroupLevel
 
             ' Removal runs backwards so RemoveAt does not shift entries that have not been checked
             ' yet. The match is by reference, not by value.
+            If tmpBeamData Is Nothing Then Return Nothing
+
             For i = tmpItuData.Beams.Count - 1 To 0 Step -1
                 If tmpItuData.Beams(i) IsNot tmpBeamData Then
                     tmpItuData.Beams.RemoveAt(i)
@@ -644,7 +646,9 @@ Public Class ctrlAP30_A4_GroupLevel
         Catch ex As OperationCanceledException
             ' After a cancel, the row keeps its ItemCache with blnProcessed False, so
             ' double-clicking it starts a fresh run.
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
 
         Finally
             RemoveHandler objProgress.ProgressChanged, AddressOf ProgressChanged
@@ -707,7 +711,7 @@ Public Class ctrlAP30_A4_GroupLevel
 
         Public Function Clone() As ItemCacheB
             Return New ItemCacheB(objNoticeIndex.Clone) With {
-                .Data = Data.Clone
+                .Data = If(Data Is Nothing, Nothing, Data.Clone)
             }
         End Function
     End Class
