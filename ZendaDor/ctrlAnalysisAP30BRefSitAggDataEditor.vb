@@ -24,7 +24,9 @@ Public Class ctrlAnalysisAP30BRefSitAggDataEditor
 			Next
 		End If
 
+		blnInitializing = True
 		PopulateForm()
+		blnInitializing = False
 	End Sub
 	Protected Overridable Sub OnPropertyValueChanged(ByVal e As ctrlAnalysisData.ChangedEventArgs)
 		RaiseEvent PropertyValueChanged(Me, e)
@@ -38,7 +40,7 @@ Public Class ctrlAnalysisAP30BRefSitAggDataEditor
 			tree.Nodes.Add(obj.ToString()).Tag = obj
 		Next
 		' Selecting the first node raises AfterSelect, which fills the text boxes; their
-		' TextChanged handlers write the values back and raise PropertyValueChanged while loading.
+		' TextChanged handlers write the values back, but PropertyValueChanged is not raised while loading.
 		If tree.Nodes.Count > 0 Then tree.SelectedNode = tree.Nodes(0)
 		'-------------------------------------------------------------------------------------------
 
@@ -55,7 +57,7 @@ Public Class ctrlAnalysisAP30BRefSitAggDataEditor
 			End If
 		Next
 
-		OnPropertyValueChanged(New ctrlAnalysisData.ChangedEventArgs(Data, "AP30B Aggregate Reference Situation Data Change"))
+		If Not blnInitializing Then OnPropertyValueChanged(New ctrlAnalysisData.ChangedEventArgs(Data, "AP30B Aggregate Reference Situation Data Change"))
 	End Sub
 
 	Private Sub UpdateButtons()
@@ -65,11 +67,13 @@ Public Class ctrlAnalysisAP30BRefSitAggDataEditor
 	End Sub
 	Private Sub DisplayRefSitData(ByVal obj As Coordination.Data.cAP30BRefSitAggData)
 		If obj IsNot Nothing Then
+			blnInitializing = True
 			txtGroupDown.Text = obj.GrpDn.ToString()
 			txtGroupUp.Text = obj.GrpUp.ToString()
 			txtSeqPt.Text = obj.SeqPt.ToString()
 			txtFreqBand.Text = obj.FreqBand.ToString()
 			txtRefSit.Text = obj.RefSitAgg.ToString()
+			blnInitializing = False
 		End If
 		' When nothing is shown, the old text stays in the boxes and only the panel is hidden.
 		groupRefSit.Visible = (obj IsNot Nothing)
@@ -197,6 +201,7 @@ Public Class ctrlAnalysisAP30BRefSitAggDataEditor
 	End Sub
 	Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
 		tree.SelectedNode.Remove()
+		If tree.SelectedNode Is Nothing Then DisplayRefSitData(Nothing)
 
 		CreateDataFromForm()
 		UpdateButtons()
