@@ -482,6 +482,7 @@ End Class
         toolRedo.Text = objUndo.RedoText
         ' Beam import is available only while the shared ITU_GIMS connection exists.
         toolBeamReset.Enabled = ITU_GIMS IsNot Nothing
+        toolNoticeBeamReset.Enabled = ITU_GIMS IsNot Nothing
     End Sub
 
     Private Function GetNoticeID() As Integer
