@@ -242,6 +242,11 @@ Public Class ctrlAnalysisDataEditor
         Dim obj As GridItem = Me.pg.SelectedGridItem
         Dim strValue As String = ""
         Dim blnCanReset As Boolean = False
+        If obj Is Nothing OrElse obj.PropertyDescriptor Is Nothing Then
+            Me.mnuReset.Text = "Reset"
+            Me.mnuReset.Enabled = False
+            Exit Sub
+        End If
 
         ' Data must already be set by Initialize, because it is not checked for Nothing before
         ' GetType.
