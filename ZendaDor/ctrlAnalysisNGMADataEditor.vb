@@ -81,6 +81,7 @@ Public Class ctrlAnalysisNGMADataEditor
 
     Private Sub DisplayNGMAData(obj As Coordination.Data.cNGMAData)
         If obj IsNot Nothing Then
+            blnInitializing = True
             Me.txtStrapID_From.Text = obj.StrapID_From.ToString
             Me.txtStrapID_To.Text = obj.StrapID_To.ToString
             Me.txtNoiseLow.Text = obj.NoiseTemperature_Low.ToString
@@ -88,10 +89,11 @@ Public Class ctrlAnalysisNGMADataEditor
             Me.txtNoiseHigh.Text = obj.NoiseTemperature_High.ToString
             Me.txtGainHigh.Text = obj.Gain_High.ToString
             Me.txtESName.Text = obj.EarthStationName
+            blnInitializing = False
 
         End If
-        ' Setting the text boxes above can fire their TextChanged handlers, which write the same
-        ' values back and raise PropertyValueChanged.
+        ' Setting the text boxes above fires their TextChanged handlers, which return without
+        ' writing values back while blnInitializing is set.
         Me.groupNGMA.Visible = (obj IsNot Nothing)
     End Sub
 
@@ -114,6 +116,7 @@ Public Class ctrlAnalysisNGMADataEditor
     End Sub
 
     Private Sub txtESName_TextChanged(sender As Object, e As System.EventArgs) Handles txtESName.TextChanged
+        If blnInitializing Then Exit Sub
         If TypeOf Me.tree.SelectedNode.Tag Is Coordination.Data.cNGMAData Then
             DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).EarthStationName = Me.txtESName.Text
             CreateDataFromForm()
@@ -124,6 +127,7 @@ Public Class ctrlAnalysisNGMADataEditor
         If TypeOf sender Is TextBox Then
             Dim txt As TextBox = DirectCast(sender, TextBox)
             Me.err.SetError(txt, "")
+            If blnInitializing Then Exit Sub
             Dim nNMGAID As Integer
             ' Strap IDs and noise temperatures take whole numbers only, so "12.5" or empty text is
             ' flagged and the entry keeps its last valid value.
@@ -152,6 +156,7 @@ Public Class ctrlAnalysisNGMADataEditor
         If TypeOf sender Is TextBox Then
             Dim txt As TextBox = DirectCast(sender, TextBox)
             Me.err.SetError(txt, "")
+            If blnInitializing Then Exit Sub
             Dim dblNMGAID As Single
             ' Gains take decimals, parsed with the current culture settings.
             If Single.TryParse(txt.Text, dblNMGAID) = True Then
