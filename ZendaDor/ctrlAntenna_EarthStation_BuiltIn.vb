@@ -103,7 +103,7 @@ Public Class ctrlAntenna_EarthStation_BuiltIn
             End If
 
             'Check the range
-            If decValue < -99.9 OrElse decValue > 99.9 Then
+            If decValue < -99.9F OrElse decValue > 99.9F Then
                 err.SetError(txtGain, "Gain must be set to a value between -99.9 and 99.9 dBi.")
                 Return False
             Else
@@ -172,7 +172,7 @@ Public Class ctrlAntenna_EarthStation_BuiltIn
             End If
 
             'Check the range
-            If decValue < 0.01 OrElse decValue > 100 Then
+            If decValue < 0.01F OrElse decValue > 100 Then
                 err.SetError(txtDiameter, "Diameter must be set to a value between 0.01 and 100 metres.")
                 Return False
             Else
@@ -249,8 +249,8 @@ Public Class ctrlAntenna_EarthStation_BuiltIn
 
             'Gain
             lblGain.Enabled = Data.GainMaxNeeded
-            ' Only the Enabled states change here. The text boxes are not revalidated, so error
-            ' marks and stored values stay until their text changes.
+            ' The Enabled states change here, and every text box is revalidated below so error
+            ' marks and stored values follow the new type.
             txtGain.Enabled = Data.GainMaxNeeded
             lblGainUnit.Enabled = Data.GainMaxNeeded
 
@@ -268,6 +268,12 @@ Public Class ctrlAntenna_EarthStation_BuiltIn
             lblBeamWidth.Enabled = Data.BeamwidthNeeded
             txtBeamwidth.Enabled = Data.BeamwidthNeeded
             lblBeamwidthUnit.Enabled = Data.BeamwidthNeeded
+
+            'Revalidate for the new type
+            ValidateGain()
+            ValidateEfficiency()
+            ValidateDiameter()
+            ValidateBeamwidth()
 
             'Notify change
             If blnInitializing = False Then OnDataChanged()
