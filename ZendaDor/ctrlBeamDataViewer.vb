@@ -302,10 +302,10 @@ Public Class ctrlBeamDataViewer
 
     Public Sub AddNodes(lstNodes As List(Of TreeNode))
         Me.treeData.Nodes.AddRange(lstNodes.ToArray)
-        If Me.treeData.Nodes.Count > 0 Then
+        If lstNodes.Count > 0 Then
             Me.treeData.SelectedNode = lstNodes(0)
+            Me.treeData.SelectedNode.EnsureVisible()
         End If
-        Me.treeData.SelectedNode.EnsureVisible()
     End Sub
 
     Public Sub AddNode(node As TreeNode)
@@ -359,8 +359,8 @@ Public Class ctrlBeamDataViewer
         ' Resets the caption to "Refresh" so the next click re-initialises instead of cancelling.
         Me.btnCompatibilityRefresh.Text = "Refresh"
         Me.btnCompatibilityRefresh.Visible = False
-        Me.splitCompatibility.Panel1Collapsed = False
-        Me.splitCompatibility.Panel2Collapsed = True
+        Me.splitCompatibility.Panel2Collapsed = False
+        Me.splitCompatibility.Panel1Collapsed = True
     End Sub
 
     Protected Overridable Sub OnSelectedNodeChanged(ByVal e As NodeEventArgs)
@@ -786,7 +786,7 @@ Public Class ctrlBeamDataViewer
                 Main.MessageBox(Me.ParentForm, "ctrlBeamDataViewer.ImportFromGIMS.toomanyNetworks", "Too Many Networks", frmMessage.enumMessage.typError, "Too many networks in selected database. Please select a GIMS database with less than 100 networks included." & vbNewLine & vbNewLine & "If you are trying to add networks from the GIMS reference database then send them to the beam plotter from a database browser window.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
             End If
         Catch gimsEx As Exception
-
+            Main.MessageBox(Me.ParentForm, "ctrlBeamDataViewer.ImportFromGIMS.Exception", "Error Importing GIMS Beam", frmMessage.enumMessage.typError, "The following error occurred trying to import the GIMS Beam: " & gimsEx.Message, frmMessage.enumButton.Button1, "OK", "", "", "", False)
         Finally
             ' Closes the connection whether or not the open succeeded.
             ITU_GIMS.Close()
