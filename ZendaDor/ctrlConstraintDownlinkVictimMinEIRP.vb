@@ -43,10 +43,10 @@ Public Class ctrlConstraintDownlinkVictimMinEIRP
     End Sub
 
     ''' <summary>
-    ''' This reports only the last ValidateData result, so text that was never edited carries no
-    ''' error.
+    ''' This validates the current text first, so text that was never edited is checked too.
     ''' </summary>
     Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return err.GetError(txtValue) <> ""
     End Function
 
