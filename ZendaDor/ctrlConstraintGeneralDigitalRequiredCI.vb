@@ -31,6 +31,7 @@ Public Class ctrlConstraintGeneralDigitalRequiredCI
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return (err.GetError(txtValue) <> "")
     End Function
 
@@ -61,6 +62,7 @@ Public Class ctrlConstraintGeneralDigitalRequiredCI
             lblValueUnit.Text = "dB"
 
         End If
+        RaiseEvent DataChanged(Me, EventArgs.Empty)
     End Sub
 #End Region
 
