@@ -32,6 +32,7 @@ Public Class ctrlConstraintUplinkInterfererESOffAxisLimit
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return (err.GetError(txtValue) <> "")
     End Function
 
@@ -59,5 +60,6 @@ Public Class ctrlConstraintUplinkInterfererESOffAxisLimit
         Else
             lblValueUnit.Text = "-25log(phi) dBi"
         End If
+        RaiseEvent DataChanged(Me, EventArgs.Empty)
     End Sub
 End Class
