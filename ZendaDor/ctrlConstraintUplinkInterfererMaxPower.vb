@@ -4,8 +4,9 @@ Public Class ctrlConstraintUplinkInterfererMaxPower
    Public Event DataChanged As EventHandler Implements frmConstraint.iConstraintControl.DataChanged
 
    Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
-      ' Valid means the ErrorProvider message is empty. Nothing is set before the first text
-      ' change, so a new control reports no error.
+      ' Valid means the ErrorProvider message is empty. The text is validated first, so text
+      ' that was never edited is checked too.
+      ValidateData()
       Return Me.err.GetError(Me.txtValue) <> ""
    End Function
 
@@ -59,5 +60,6 @@ Public Class ctrlConstraintUplinkInterfererMaxPower
          lblValue.Text = "Uplink Max Power Limit:"
          lblValueUnit.Text = "dBW"
       End If
+      RaiseEvent DataChanged(Me, EventArgs.Empty)
    End Sub
 End Class
