@@ -58,6 +58,7 @@ Public Class ctrlConstraintUplinkVictimMinPower
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
 
+        Call ValidateData()
         ' ValidateData clears the error by setting an empty message, so empty means valid.
         If err.GetError(txtValue) <> "" Then
             Return True
@@ -103,6 +104,7 @@ Public Class ctrlConstraintUplinkVictimMinPower
             lblValueUnit.Text = "dBW"
         End If
 
+        RaiseEvent DataChanged(Me, EventArgs.Empty)
 
     End Sub
 
