@@ -224,6 +224,7 @@ Public Class ctrlCoordinationRequirements_Summary : Implements IFIC_Processing.C
             ' analyse this provision itself.
             If analysisITU = enumprocessState.Completed AndAlso analysisSC = enumprocessState.Completed Then
                 If Not Space_Coordination_Provision.AnalysedByZendaDor.Contains(provn) Then
+                    fnt.Dispose()
                     fnt = New Font(lvData.Font.Name, lvData.Font.Size, FontStyle.Italic)
                 End If
             End If
