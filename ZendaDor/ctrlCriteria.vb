@@ -100,7 +100,7 @@ Public Class ctrlCriteria
                 Dim objNewCriteria As New SQLCriteria(objCriteria.ExpressionA,
                           objCriteria.typOperator,
                           node.Nodes(2).Text,
-                          strError, True)
+                          strError, AllowPrompt)
             End If
 
             'No errors were generated
@@ -225,10 +225,11 @@ Public Class ctrlCriteria
             'Return SQLCriteria at leaf nodes
             CriteriaRec = node.Tag
         ElseIf TypeOf (node.Tag) Is SQLLogical Then
-            Dim objParent As SQLLogical = node.Tag
+            Dim objParent As SQLLogical = CType(node.Tag, SQLLogical).Clone
+            objParent.Children.Clear()
 
             For Each child As TreeNode In node.Nodes
-                ' The group object is taken from the tag itself, not copied, and each child is
+                ' The group object is a copy of the tag with no children, and each child is
                 ' appended to it.
                 objParent.Children.Add(CriteriaRec(child))
             Next
@@ -283,7 +284,7 @@ Public Class ctrlCriteria
     Private Function DeleteEmptyLogicNode(node As TreeNode) As Boolean
         Dim blnReturn As Boolean = False
         ' A group with no children is removed, but a comparison is kept. For a node with children,
-        ' the result is that of the child at index 0, the last one visited.
+        ' the result is True when a node was removed under any of its children.
         If node.Nodes.Count = 0 Then
             If TypeOf (node.Tag) Is SQLLogical Then
                 blnReturn = True
@@ -293,7 +294,7 @@ Public Class ctrlCriteria
             ' Children are visited from the last index down so that removing one does not skip the
             ' next.
             For n = node.Nodes.Count - 1 To 0 Step -1
-                blnReturn = DeleteEmptyLogicNode(node.Nodes(n))
+                If DeleteEmptyLogicNode(node.Nodes(n)) Then blnReturn = True
             Next
         End If
         Return blnReturn
@@ -555,7 +556,7 @@ Public Class ctrlCriteria
             objNewCriteria = New SQLCriteria(objCriteria.ExpressionA,
                                                      SQLCriteria.OperatorFromString(node.Nodes(1).Text),
                                                      node.Nodes(2).Text,
-                                                     strError, True)
+                                                     strError, AllowPrompt)
         End If
 
         'Update the criteria objects
@@ -678,6 +679,7 @@ Public Class ctrlCriteria
             Else
                 ' Other parts, such as the operator, rebuild the comparison from the texts of its
                 ' nodes.
+                treeCriteria.SelectedNode.Text = e.Label
                 UpdateSQLCriteria(treeCriteria.SelectedNode.Parent)
             End If
         End If
@@ -695,6 +697,7 @@ Public Class ctrlCriteria
         ' or by the Edit button.
         If CanEdit(e.Node) Then
             Me.blnInEdit = True
+            UpdateButtons()
         Else
             e.CancelEdit = True
         End If
@@ -712,7 +715,7 @@ Public Class ctrlCriteria
         For n = treeCriteria.Nodes.Count - 1 To 0 Step -1
             ' This repeats while a pass reports a removal, because a group whose children were all
             ' empty groups becomes empty only after they are gone.
-            While DeleteEmptyLogicNode(treeCriteria.Nodes(n))
+            While n < treeCriteria.Nodes.Count AndAlso DeleteEmptyLogicNode(treeCriteria.Nodes(n))
                 'do nothing
             End While
         Next
