@@ -304,9 +304,9 @@ Public Class ctrlFindingData
 
             ' Save the field back to our data store
             Dim dat As cFindingData = Me.tree.SelectedNode.Tag
-            ' Choosing "(none)" stores the literal text "(none)", not Nothing. DisplayData maps it
-            ' back to index 0 through Case Else.
-            dat.FindingType = Me.cmbType.SelectedItem.ToString
+            ' Choosing "(none)" stores Nothing. DisplayData maps it back to index 0.
+            Dim strType As String = Me.cmbType.SelectedItem.ToString
+            dat.FindingType = If(strType = "(none)", Nothing, strType)
             Me.tree.SelectedNode.Text = dat.ToString
 
             ' Update the description
