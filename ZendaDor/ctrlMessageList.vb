@@ -314,11 +314,19 @@ Public Class ctrlMessageList
                 Case ItemType.typMessage : line.Add("Message")
                 Case ItemType.typWarning : line.Add("Warning")
             End Select
-            line.Add(elem.strDescription)
-            line.Add(elem.itemString)
+            line.Add(QuoteField(elem.strDescription, delimiter))
+            line.Add(QuoteField(elem.itemString, delimiter))
             OutList.Add(Join(line.ToArray(), delimiter))
         Next
         Return OutList
+    End Function
+
+    Private Shared Function QuoteField(value As String, delimiter As String) As String
+        If value Is Nothing Then Return ""
+        If value.Contains(delimiter) OrElse value.Contains("""") OrElse value.Contains(vbCr) OrElse value.Contains(vbLf) Then
+            Return """" & value.Replace("""", """""") & """"
+        End If
+        Return value
     End Function
 
     Private Sub lv_DoubleClick(sender As Object, e As EventArgs) Handles lv.DoubleClick
