@@ -174,7 +174,7 @@ Public Class ctrlOutput
                 ' DataChanged is raised once for each copied field. A search with no output fields
                 ' adds nothing and raises nothing.
                 For Each obj As SQLExpression In CType(nodeSearch.Tag, SearchTreeObjects.SearchItem).Data.Output
-                    AddOutput(obj)
+                    AddOutput(CType(obj.Clone, SQLExpression))
                     OnDataChanged()
                 Next
             End If
