@@ -131,13 +131,13 @@ Partial Public Class ctrlOutputTree
         ' Expansion to bands runs before merging, so merging works on the already expanded rows.
         If lstFreqBandCols.Count > 0 Then
             lstPrimary.Clear()
-            lstPrimary.AddRange(TransformOutputFreqBand(lstFreqBandCols(0), lstPreProcess))
+            lstPrimary.AddRange(TransformOutputFreqBand(ShiftedColumnIndex(lstFreqBandCols(0), lstFreqBandCols, lstFreqMerged), lstPreProcess))
         End If
 
         If lstFreqMerged.Count > 0 Then
-            lstPreProcess = CloneOutputItemList(lstPrimary)
+            If lstFreqBandCols.Count > 0 Then lstPreProcess = CloneOutputItemList(lstPrimary)
             lstPrimary.Clear()
-            lstPrimary.AddRange(TransformOutputFreqMerged(lstFreqMerged(0), lstPreProcess))
+            lstPrimary.AddRange(TransformOutputFreqMerged(ShiftedColumnIndex(lstFreqMerged(0), lstFreqBandCols, lstFreqMerged), lstPreProcess))
         End If
 
         'Add back in the merged and bands again if more than one
@@ -250,6 +250,18 @@ Partial Public Class ctrlOutputTree
         Return lstRes
     End Function
 
+    ' Index of a column once the extra band and merge columns before it have been removed.
+    Private Function ShiftedColumnIndex(intCol As Integer, lstFreqBandCols As List(Of Integer), lstFreqMerged As List(Of Integer)) As Integer
+        Dim intRes As Integer = intCol
+        For intInx = 1 To lstFreqBandCols.Count - 1
+            If lstFreqBandCols(intInx) < intCol Then intRes -= 1
+        Next
+        For intInx = 1 To lstFreqMerged.Count - 1
+            If lstFreqMerged(intInx) < intCol Then intRes -= 1
+        Next
+        Return intRes
+    End Function
+
     Private Sub RecLabels(node As TreeNode, blnShow As Boolean)
         If TypeOf node.Tag Is SearchResult Then
             Dim result As SearchResult = node.Tag
@@ -312,7 +324,7 @@ Partial Public Class ctrlOutputTree
         If blnShowLabels Then
             ' A label line is written once per sibling group, before its first child. The parent's
             ' Tag is used as a SearchResult here.
-            If isFirstNode AndAlso node.Parent IsNot Nothing Then
+            If isFirstNode AndAlso node.Parent IsNot Nothing AndAlso TypeOf node.Parent.Tag Is SearchResult AndAlso CType(node.Parent.Tag, SearchResult).Search IsNot Nothing Then
                 Dim result As SearchResult = node.Parent.Tag
                 Dim objLabel As New LabelItem(result.Search)
                 Dim strLabel As String = ""
@@ -351,7 +363,7 @@ Partial Public Class ctrlOutputTree
         If lstTitle Is Nothing Then lstTitle = New List(Of String)
         If blnShowLabels Then
             Dim strTitle As String = ""
-            If node.Parent IsNot Nothing Then
+            If node.Parent IsNot Nothing AndAlso TypeOf node.Parent.Tag Is SearchResult AndAlso CType(node.Parent.Tag, SearchResult).Search IsNot Nothing Then
                 Dim result As SearchResult = node.Parent.Tag
                 Dim objLabel As New LabelItem(result.Search)
                 strTitle = objLabel.ToOutput(delimiter)
@@ -379,9 +391,9 @@ Partial Public Class ctrlOutputTree
                     titleLocation = output.Count - 1
                 End If
             End If
+        End If
 
-            ' Only leaves produce data rows, and only when blnShowLabels is True. Otherwise this
-            ' method just recurses.
+            ' Only leaves produce data rows.
             If TypeOf node.Tag IsNot LabelItem AndAlso node.Nodes.Count = 0 Then
                 Dim nodeAddStr = node
                 Dim objStrs As New List(Of String)
@@ -404,7 +416,6 @@ Partial Public Class ctrlOutputTree
                 output.Add(Join(objStrs.ToArray, delimiter))
 
             End If
-        End If
 
         For Each childNode As TreeNode In node.Nodes
             RecCopyBranchTabular(childNode, output, blnShowLabels, delimiter, lstTitle, titleLocation, indent + 1)
