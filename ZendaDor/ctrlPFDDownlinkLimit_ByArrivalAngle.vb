@@ -168,8 +168,8 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
       Dim Value As Single = Angle2
       If Value < 0 OrElse Value > 90 Then err.SetError(txtAngle2, "Angle must be between 0 and 90")
       ' SetError replaces any earlier message, so an order error hides a range error. Angle1 is
-      ' parsed again here; if it fails, the exception lands in this Catch.
-      If Value < Angle1 Then err.SetError(txtAngle2, "Angle must be greatr than the first angle specified")
+      ' parsed again here, and the order check is skipped when its text is not numeric.
+      If IsNumeric(txtAngle1.Text) AndAlso Value < Angle1 Then err.SetError(txtAngle2, "Angle must be greatr than the first angle specified")
       Data.Angle2 = Value
     Catch ex As InvalidCastException
       err.SetError(txtAngle2, "Unable to convert '" & txtAngle2.Text & "' to numeric data.")
