@@ -23,6 +23,7 @@ Public Class ctrlProgressCircular
             ' zero.
             If Value < 1 Then Value = 1
             _Maximum = Value
+            If _Value > _Maximum Then _Value = _Maximum
             Invalidate()
         End Set
     End Property
