@@ -156,6 +156,12 @@ Public Class ctrlProgressCircularMarquee
         timer.Interval = _interval
     End Sub
 
+    Private Sub ctrlProgressCircularMarquee_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If timer IsNot Nothing Then
+            timer.Dispose()
+        End If
+    End Sub
+
     Public Sub ProgressStart()
         If timer IsNot Nothing Then
             ' The Interval property only stores the field, so a changed interval takes effect
@@ -185,12 +191,12 @@ Public Class ctrlProgressCircularMarquee
         Dim minSize As Integer = Math.Min(Me.Width, Me.Height)
         centrePt = New PointF(Me.Width / 2, Me.Height / 2)
 
-        ' Pen width and radii follow Width only. Width 80 gives pen 5, inner radius 14 and outer
+        ' Pen width and radii follow the smaller side. A side of 80 gives pen 5, inner radius 14 and outer
         ' radius 25.
-        pen.Width = Math.Max(CInt(Me.Width / 15), MINIMUM_PEN_WIDTH)
+        pen.Width = Math.Max(CInt(minSize / 15), MINIMUM_PEN_WIDTH)
 
-        innerRadius = Math.Max(CInt(Me.Width * INNER_RADIUS_FACTOR), MINIMUM_INNER_RADIUS)
-        outerRadius = Math.Max(CInt(Me.Width * OUTER_RADIUS_FACTOR), MINIMUM_OUTER_RADIUS)
+        innerRadius = Math.Max(CInt(minSize * INNER_RADIUS_FACTOR), MINIMUM_INNER_RADIUS)
+        outerRadius = Math.Max(CInt(minSize * OUTER_RADIUS_FACTOR), MINIMUM_OUTER_RADIUS)
 
         Dim angle As Double = 0
 
@@ -251,8 +257,8 @@ Public Class ctrlProgressCircularMarquee
         Next
 
         'undoing the current transform
-        e.Graphics.RotateTransform(-CSng(AngleStart), Drawing2D.MatrixOrder.Append)
         e.Graphics.TranslateTransform(-centrePt.X, -centrePt.Y, System.Drawing.Drawing2D.MatrixOrder.Append)
+        e.Graphics.RotateTransform(-CSng(AngleStart), Drawing2D.MatrixOrder.Append)
 
         MyBase.OnPaint(e)
     End Sub
