@@ -158,7 +158,7 @@ Partial Class ctrlResultByNetwork
         '
         'splitSideBar.Panel1
         '
-        Me.splitCompatibility.Panel1.Controls.Add(Me.tableSideBar)
+        Me.splitSideBar.Panel1.Controls.Add(Me.tableSideBar)
         Me.splitSideBar.Size = New System.Drawing.Size(308, 310)
         Me.splitSideBar.SplitterDistance = 159
         Me.splitSideBar.TabIndex = 4
