@@ -253,7 +253,8 @@ Public Class ctrlSA_GroupLevel
         End If
     End Sub
     ''' <summary>
-    ''' Runs on a worker thread. It returns Nothing when the filing has no notice. Otherwise it
+    ''' Runs on a worker thread. It returns Nothing when the filing has no notice or no group's
+    ''' GroupID equals intGroupID. Otherwise it
     ''' trims adminNotice down to the one beam and group whose GroupID equals intGroupID. If several
     ''' groups match, the last one found is kept.
     ''' </summary>
@@ -276,6 +277,8 @@ Public Class ctrlSA_GroupLevel
                 End If
             Next
         Next
+
+        If beamIndex Is Nothing Then Return Nothing
 
         ' Both loops run backwards so that RemoveAt does not shift indices that are still to be
         ' visited.
@@ -471,7 +474,9 @@ Public Class ctrlSA_GroupLevel
 ' run for skipped items.
 skipItem:
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler objProgress.ProgressChanged, AddressOf ProgressChanged
             ' csCalculate must be disposed and set to Nothing before the queued call below.
