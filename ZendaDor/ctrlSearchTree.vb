@@ -187,7 +187,10 @@ Public Class ctrlSearchTree
                     objTreeData = LoadTree(objF, True)
                 End If
                 ' The master search tree is shipped as text (Data\<key>.searchtree.csv, the Load from file format).
-                If objTreeData Is Nothing AndAlso IO.File.Exists(objFM.FullName & ".csv") Then objTreeData = New SearchTreeData(SearchTreeDataFromFile(objFM.FullName & ".csv"), "", New List(Of String), False, 0)
+                If objTreeData Is Nothing AndAlso IO.File.Exists(objFM.FullName & ".csv") Then
+                    Dim objCsvData As TreeData = SearchTreeDataFromFile(objFM.FullName & ".csv")
+                    If objCsvData IsNot Nothing Then objTreeData = New SearchTreeData(objCsvData, "", New List(Of String), False, 0)
+                End If
                 If objTreeData Is Nothing Then
                     If Main.MessageBox(Me.ParentForm, "ctrlSearchTree.noSearchTree", "No Search Tree File", frmMessage.enumMessage.typExclamation, "No search data exists for this database type. Please contact ZendaDor Support to help you fix this problem.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
                         Dim strSubject As String = "ZendaDor Support Request"
@@ -308,7 +311,6 @@ Public Class ctrlSearchTree
                                         If fields.Count > 7 AndAlso fields(7) = "1" Then
                                             objS.UserGenerated = True
                                         End If
-                                        objS.UserGenerated = False
                                         If objFolder.ContainsKey(fields(1)) Then
                                             objFolder.Item(fields(1)).Children.Add(objS)
                                         ElseIf objSubFolder.ContainsKey(fields(1)) Then
@@ -322,6 +324,7 @@ Public Class ctrlSearchTree
             End Using
         Catch ex As Exception
             Main.MessageBox(Nothing, "ctrlSearchTree.SearchTreeDataFromFile.Error", "Error Occurred", frmMessage.enumMessage.typError, "The following error occurred importing search tree data from file: " & ex.Message, frmMessage.enumButton.Button1, "OK", "", "", "", False)
+            Return Nothing
         End Try
 
         Return data
@@ -1064,10 +1067,13 @@ Public Class ctrlSearchTree
                 Case toolLoadFromFile.Name
                     Dim S As String = ""
                     If Main.OpenFileDialog(S, Nothing, "Search Tree Data File", "Search Tree Data File (*.csv)|*.csv") Then
-                        tree.Data = SearchTreeDataFromFile(S)
-                        storedSearches.Clear()
-                        DrawTree()
-                        OnSearchTreeUpdated(New SearchTreeUpdatedEventArgs(RetrieveSearchTreeData))
+                        Dim objLoaded As TreeData = SearchTreeDataFromFile(S)
+                        If objLoaded IsNot Nothing Then
+                            tree.Data = objLoaded
+                            storedSearches.Clear()
+                            DrawTree()
+                            OnSearchTreeUpdated(New SearchTreeUpdatedEventArgs(RetrieveSearchTreeData))
+                        End If
                     End If
                 Case toolVersion.Name
                     Using frm As New frmInputText
