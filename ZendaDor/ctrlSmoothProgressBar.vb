@@ -234,6 +234,7 @@ Public Class ctrlSmoothProgressBar
 
         ' Integer division with / yields a Double fraction of the range. Example: min 0, max 100,
         ' width 150, segment 20..50 gives X 30 and width CInt(75) - 30 = 45.
+        If (max = min) Then Return Rectangle.Empty
         dblPercentageStart = (intMin - min) / (max - min)
         dblPercentageEnd = (intMax - min) / (max - min)
 
@@ -249,7 +250,7 @@ Public Class ctrlSmoothProgressBar
         ' The segment is reset only when the marquee was not already running.
         If (Not Me.blnMarquee) Then
             Me.valMin = min
-            Me.valMax = MarqueeSize
+            Me.valMax = min + MarqueeSize
         End If
 
         Me.blnMarquee = True
@@ -297,11 +298,17 @@ Public Class ctrlSmoothProgressBar
         g.DrawLine(penLight, New Point(rect.Left, rect.Height - size), New Point(rect.Width - size, rect.Height - size))
         'Right.
         g.DrawLine(penLight, New Point(rect.Width - size, rect.Top), New Point(rect.Width - size, rect.Height - size))
+
+        If Me.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D Then
+            penDark.Dispose()
+            penLight.Dispose()
+        End If
     End Sub
 #End Region
 
 #Region "OnResize"
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Invalidate()
     End Sub
 #End Region
@@ -325,7 +332,7 @@ Public Class ctrlSmoothProgressBar
         ' below.
         UpdateValue(valMin, valMax)
 
-        If (valMax < MarqueeSize) Then
+        If (valMax < MarqueeSize AndAlso valMax < max) Then
             valMax += 1
         Else
             valMin += 1
