@@ -203,7 +203,7 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
     ''' string 84.6 px, CInt gives 85, result 115.
     ''' </summary>
     Private Function GetWidth(ByVal obj As ComboBox) As Integer
-        Dim gr As Graphics = obj.CreateGraphics()
+        Using gr As Graphics = obj.CreateGraphics()
         'get something to begin with to prevent IF statement in loop
         Dim sz As SizeF = gr.MeasureString(obj.Text, obj.Font)
         For Each txt As Object In obj.Items
@@ -215,6 +215,7 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
         Next
 
         Return CInt(sz.Width) + 30
+        End Using
     End Function
 
     ''' <summary>
@@ -483,6 +484,7 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
 
     Private Sub PerformDragLeave(ByVal sender As Object, ByVal e As EventArgs)
         Dim treeDestination As TreeView = CType(sender, TreeView)
+        If blnCursor = True Then NativeMethods.DragHelper.ImageList_DragLeave(treeDestination.Handle)
         treeDestination.Refresh()
     End Sub
 
@@ -565,6 +567,9 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
                 nodeTo = nodeDestination
                 moveMode = moveStyle
             End If
+        Else
+            nodeTo = Nothing
+            moveMode = moveStyle
         End If
 
     End Sub
@@ -713,12 +718,16 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
     ''' </summary>
     Private Sub DrawLeafTopPlaceholders(ByVal NodeOver As TreeNode)
         NodeOver.TreeView.Refresh()
-        NodeOver.TreeView.CreateGraphics.DrawLine(New System.Drawing.Pen(Color.Blue, 2), New System.Drawing.Point((NodeOver.Bounds.Left), NodeOver.Bounds.Top), New System.Drawing.Point(NodeOver.Bounds.Right, NodeOver.Bounds.Top))
+        Using gr As Graphics = NodeOver.TreeView.CreateGraphics, markerPen As New System.Drawing.Pen(Color.Blue, 2)
+            gr.DrawLine(markerPen, New System.Drawing.Point((NodeOver.Bounds.Left), NodeOver.Bounds.Top), New System.Drawing.Point(NodeOver.Bounds.Right, NodeOver.Bounds.Top))
+        End Using
     End Sub
 
     Private Sub DrawLeafBottomPlaceholders(ByVal NodeOver As TreeNode)
         NodeOver.TreeView.Refresh()
-        NodeOver.TreeView.CreateGraphics.DrawLine(New System.Drawing.Pen(Color.Blue, 2), New System.Drawing.Point((NodeOver.Bounds.Left), NodeOver.Bounds.Bottom), New System.Drawing.Point(NodeOver.Bounds.Right, NodeOver.Bounds.Bottom))
+        Using gr As Graphics = NodeOver.TreeView.CreateGraphics, markerPen As New System.Drawing.Pen(Color.Blue, 2)
+            gr.DrawLine(markerPen, New System.Drawing.Point((NodeOver.Bounds.Left), NodeOver.Bounds.Bottom), New System.Drawing.Point(NodeOver.Bounds.Right, NodeOver.Bounds.Bottom))
+        End Using
     End Sub
 
     Private Sub DrawAddToFolderPlaceholder(ByVal NodeOver As TreeNode)
@@ -734,6 +743,7 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
         stPoints(2) = New Point(startPoint + 4, CInt(NodeOver.Bounds.Y + (NodeOver.Bounds.Height / 2)) + 4)
 
         e.FillPolygon(Brushes.Blue, stPoints)
+        e.Dispose()
     End Sub
 
 #End Region
