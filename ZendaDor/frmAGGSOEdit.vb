@@ -73,7 +73,7 @@ Public Class frmAGGSOEdit
 
     Private Function GSOPointsToString(ByVal lstPoints As List(Of ITUAPI.GIMS.Elements.GSO_Point)) As String
         Dim lst As New List(Of String)
-        For Each pt As ITUAPI.GIMS.Elements.GSO_Point In Me.Data.Data.points
+        For Each pt As ITUAPI.GIMS.Elements.GSO_Point In lstPoints
             ' Uses the current culture's list separator, the same one FromTextLine splits on, so
             ' displayed text parses back. For example, en-US gives "3.50,-81.0000".
             lst.Add(Format(pt.gain, "0.00") & System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator & Format(pt.lng, "0.0000"))
