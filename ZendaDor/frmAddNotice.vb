@@ -118,6 +118,8 @@ Public Class frmAddNotice
             sngOrbLoc = OrbitalLocation
         Catch ex As InvalidCastException
             err.SetError(txtOrbitalLocation, "Unable to convert '" & txtOrbitalLocation.Text & "' to an orbital location.")
+        Catch ex As OverflowException
+            err.SetError(txtOrbitalLocation, "Unable to convert '" & txtOrbitalLocation.Text & "' to an orbital location.")
         End Try
 
         btnOK.Enabled = Not IsError()
@@ -145,10 +147,10 @@ Public Class frmAddNotice
     End Sub
 
     ''' <summary>
-    ''' cmbAdmin is not handled here, so the administration check only reruns when one of these text
-    ''' boxes changes.
+    ''' cmbAdmin is handled here too, so the administration check reruns when any of these fields
+    ''' changes.
     ''' </summary>
-    Private Sub txt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNoticeID.TextChanged, txtOrbitalLocation.TextChanged, txtNetworkName.TextChanged
+    Private Sub txt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNoticeID.TextChanged, txtOrbitalLocation.TextChanged, txtNetworkName.TextChanged, cmbAdmin.TextChanged
         Call ValidateData()
     End Sub
 
