@@ -16,6 +16,7 @@ Partial Public Class frmAnalysis_TLE
             objInit = CType(obj, frmAnalysis_TLE.InitObject)
 
             If MODULE_SATELLITE.Available Then
+                RemoveHandler ctrlBeamPlot.plot.SelectedObjectChanged, AddressOf plot_SelectedObjectChanged
                 AddHandler ctrlBeamPlot.plot.SelectedObjectChanged, AddressOf plot_SelectedObjectChanged
                 Initialize_Chart()
 
@@ -181,7 +182,8 @@ Partial Public Class frmAnalysis_TLE
         ctrlChart.Palette = DataVisualization.Charting.ChartColorPalette.EarthTones
 
         'Chart Area setup
-        Dim ca As DataVisualization.Charting.ChartArea = ctrlChart.ChartAreas.Add("Default")
+        Dim ca As DataVisualization.Charting.ChartArea = ctrlChart.ChartAreas.FindByName("Default")
+        If ca Is Nothing Then ca = ctrlChart.ChartAreas.Add("Default")
 
         'setup x chart area
         ca.CursorX.IsUserEnabled = True

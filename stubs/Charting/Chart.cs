@@ -30,6 +30,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
         internal NamedCollection(Chart owner) { this.owner = owner; }
         public T Add(string name) { var item = new T { Name = name }; Add(item); return item; }
         public T this[string name] { get { return this.FirstOrDefault(i => i.Name == name); } }
+        public T FindByName(string name) { return this[name]; }
         protected override void InsertItem(int index, T item) { base.InsertItem(index, item); owner.Invalidate(); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); owner.Invalidate(); }
         protected override void ClearItems() { base.ClearItems(); owner.Invalidate(); }
