@@ -452,6 +452,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
         ConstructLocalVariables.Add("ESLOCATIONLAT", Math.Round(obj.vES.Location.Y, 2).ToString)
 
         'setup beam data viewer
+        Dim blnTempBeamViewer As Boolean = (cBeamDataViewer Is Nothing)
         If cBeamDataViewer Is Nothing Then
             ' With no viewer supplied, a temporary one is built and zoomed to fit. This lets
             ' report variables be produced without an open form.
@@ -465,8 +466,10 @@ Partial Public Class frmAppendix30B_A4_Downlink
         ConstructLocalVariables.Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         ConstructLocalVariables.Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         ConstructLocalVariables.Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnTempBeamViewer Then cBeamDataViewer.Dispose()
 
         'setup freq plot viewer
+        Dim blnTempFreqViewer As Boolean = (cFreqPlotViewer Is Nothing)
         If cFreqPlotViewer Is Nothing Then
             cFreqPlotViewer = New ctrlFreqPlotViewer
             ShowFreqData(obj, cFreqPlotViewer)
@@ -476,6 +479,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
         ConstructLocalVariables.Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
         ConstructLocalVariables.Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
         ConstructLocalVariables.Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        If blnTempFreqViewer Then cFreqPlotViewer.Dispose()
 
         'add associated data
         With obj
