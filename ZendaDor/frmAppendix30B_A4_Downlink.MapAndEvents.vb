@@ -26,6 +26,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
 
             If lstGrid.Count > 0 Then
                 Dim lstResults As List(Of Result) = ConstructResults(objInit.currentData, lstGrid, strError, Nothing, Nothing)
+                If lstResults Is Nothing Then lstResults = New List(Of Result)
 
                 'find the worst case result
                 Dim vWorstDegradation As Double?
@@ -228,7 +229,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
             End If
         End If
 
-        If blnIncludeTP Then
+        If blnIncludeTP AndAlso obj.vTP IsNot Nothing Then
             'include the victim test points in the grid
             For Each objP As bEarthStationList.bEarthStationChild In obj.vTP.Data
                 ' PointF equality is exact, so a test point that differs from a grid point by any
@@ -417,6 +418,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
             For i As Integer = 0 To objData.vTP.Data.Count - 1
                 'find the test point result
                 objData.vES.Location = objData.vTP.Data(i).Location
+                strError = ""
                 Dim objTPResult As Result = ConstructResult(objData, strError, Nothing)
 
                 If strError = "" Then
@@ -608,6 +610,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
     Private Sub cBeamDataViewer_AfterObjectChanged(sender As Object, e As ctrlBeamDataViewer.AfterEventArgs) Handles cBeamDataViewer.AfterObjectChanged
         ' Skipped during initialisation because map regeneration and refresh are costly.
         If IsInitialized Then
+            Me.prevData = objInit.currentData.Clone
             'updates of the map and the window can be very intensive, don't refresh map if being initialized.
             If TypeOf (e.obj) Is bAppendix30BA4DownlinkMap Then
                 Me.toolShowMap.Checked = False
@@ -691,8 +694,10 @@ Partial Public Class frmAppendix30B_A4_Downlink
             objInit.currentData.vData.Freq_Value = vFreq
 
             If objOverlapData IsNot Nothing Then objInit.currentData.assData = objOverlapData
+            Me.prevData = objInit.currentData.Clone
 
             Me.pgInputVictim.Refresh()
+            Me.UpdateToolbar()
 
             ShowFreqData(objInit.currentData, freqPlot)
 
