@@ -466,14 +466,14 @@ Partial Public Class frmAppendix30B_A4_Downlink
             With retObject
                 If Me.vData IsNot Nothing Then .vData = Me.vData.Clone()
 
-                If vSA IsNot Nothing Then .vSA = vSA.Clone()
-                If vCO IsNot Nothing Then .vCO = vCO.Clone()
-                If vES IsNot Nothing Then .vES = vES.Clone()
-                If vTP IsNot Nothing Then .vTP = vTP.Clone()
+                If vSA IsNot Nothing Then .vSA.Dispose() : .vSA = vSA.Clone()
+                If vCO IsNot Nothing Then .vCO.Dispose() : .vCO = vCO.Clone()
+                If vES IsNot Nothing Then .vES.Dispose() : .vES = vES.Clone()
+                If vTP IsNot Nothing Then .vTP.Dispose() : .vTP = vTP.Clone()
 
                 If Me.iData IsNot Nothing Then .iData = Me.iData.Clone()
 
-                If iCO IsNot Nothing Then .iCO = iCO.Clone()
+                If iCO IsNot Nothing Then .iCO.Dispose() : .iCO = iCO.Clone()
 
                 ' Unlike the parts above, assData is cloned without a Nothing check, so it must be
                 ' set before Clone is called.
