@@ -508,7 +508,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                             Return (New FrequencyConverter).ConvertToString(FreqData_Default)
                         Case "Note"
                             ' Note_Default is only ever assigned in Clone, from another instance.
-                            Return Note_Default.ToString
+                            Return If(Note_Default, "")
                         Case Else
                             Return ""
                     End Select
