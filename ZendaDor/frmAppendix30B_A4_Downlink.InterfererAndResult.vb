@@ -341,8 +341,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
                 Public Property TransmitGain As Single
 
                 Public Overrides Function ToString() As String
-                    ' This sum is not rounded, so its text can show more than 2 decimals.
-                    Return (TransmitPSD + TransmitGain).ToString
+                    ' Rounded again because a sum of two rounded Single values can carry extra
+                    ' binary digits into the text.
+                    Return Math.Round(TransmitPSD + TransmitGain, 2).ToString
                 End Function
 
             End Class
