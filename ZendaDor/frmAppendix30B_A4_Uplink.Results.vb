@@ -214,7 +214,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
                                                             If Not .vCO.Antenna Is Nothing Then
                                                                 If Not objProgress Is Nothing Then objProgress.Report(New Coordination.ProgressEventArgs(0, "Calculating Victim Gain..."))
                                                                 'lookup the victim gain
-                                                                Dim vGain As List(Of Single?) = obj.vCO.Antenna.lstGain(Nothing, pts, Antenna_SpaceStation.typGain.Wanted, objProgress, ct)
+                                                                Dim vGain As List(Of Single?) = obj.vCO.Antenna.lstGain(Nothing, pts, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, objProgress, ct)
                                                                 'lookup interferer value
                                                                 If Not objProgress Is Nothing Then objProgress.Report(New Coordination.ProgressEventArgs(100, "Calculating Appendix30B Annex 4..."))
                                                                 If vGain Is Nothing Then Return Nothing
@@ -326,6 +326,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
         locals.Add("IESLOCATIONLONG", Math.Round(obj.iES.Location.X, 2).ToString)
         locals.Add("IESLOCATIONLAT", Math.Round(obj.iES.Location.Y, 2).ToString)
         'image
+        Dim blnOwnBeamViewer As Boolean = cBeamDataViewer Is Nothing
         If cBeamDataViewer Is Nothing Then
             cBeamDataViewer = New ctrlBeamDataViewer
             cBeamDataViewer.Initialize(Nothing)
@@ -338,7 +339,9 @@ Partial Public Class frmAppendix30B_A4_Uplink
         locals.Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         locals.Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         locals.Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
         'plot
+        Dim blnOwnFreqViewer As Boolean = cFreqPlotViewer Is Nothing
         If cFreqPlotViewer Is Nothing Then
             cFreqPlotViewer = New ctrlFreqPlotViewer
             ShowFreqData(obj, cFreqPlotViewer)
@@ -346,6 +349,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
         locals.Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
         locals.Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
         locals.Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        If blnOwnFreqViewer Then cFreqPlotViewer.Dispose()
         'data
         If Not obj.vData Is Nothing Then
             'notice data
@@ -581,6 +585,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
                 Else
                     'construct the results
                     Dim results As List(Of Coordination.Appendix30B_Annex4.Result) = ConstructResults(objInit.currentData, lst, strError, Nothing, Nothing)
+                    If results Is Nothing Then results = New List(Of Coordination.Appendix30B_Annex4.Result)
 
                     'find the best result
                     Dim bestValue As Double? = Nothing
