@@ -455,8 +455,8 @@ Partial Public Class frmAppendix30B_A4_Uplink
 
 #Region "Beam Data"
     ''' <summary>
-    ''' The snapshot is pushed before the viewer applies its change. It also becomes the baseline
-    ''' for the next grid edit.
+    ''' The snapshot is pushed before the viewer applies its change. The baseline for the next
+    ''' grid edit is refreshed once the change has been applied.
     ''' </summary>
     Private Sub cBeamDataViewer_BeforeObjectChanged(sender As Object, e As ctrlBeamDataViewer.BeforeEventArgs) Handles cBeamDataViewer.BeforeObjectChanged
         'add undo operation to beam data
@@ -466,6 +466,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
     Private Sub cBeamDataViewer_AfterObjectChanged(sender As Object, e As ctrlBeamDataViewer.AfterEventArgs) Handles cBeamDataViewer.AfterObjectChanged
         ' Ignores changes raised while the form is still being set up.
         If Not Me.IsInitialized Then Return
+        prevData = objInit.currentData.Clone
         'check if map has been removed,  if so then update
         If TypeOf (e.obj) Is BeamDataObjects.bAppendix30BA4UplinkMap Then
             'if the map has been removed, then uncheck the menustrip...
@@ -550,7 +551,9 @@ Partial Public Class frmAppendix30B_A4_Uplink
             If assFreqData IsNot Nothing Then
                 objInit.currentData.assData = assFreqData
             End If
+            prevData = objInit.currentData.Clone
             Me.pgInputVictim.Refresh()
+            UpdateToolbar()
             Call ShowFreqData(objInit.currentData, freqPlot)
             Call UpdateResult(Nothing)
             Call UpdateMap()
