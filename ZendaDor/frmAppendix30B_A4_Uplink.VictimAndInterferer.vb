@@ -513,6 +513,8 @@ System.ComponentModel.TypeConverter(GetType(modExpandableObjectConverter))> _
                         Return obj.PropertyDescriptor.ShouldSerializeValue(Me.Group)
                     Case "Emiss" 'Covers Both
                         Return obj.PropertyDescriptor.ShouldSerializeValue(Me.Emiss)
+                    Case "ES"
+                        Return obj.PropertyDescriptor.ShouldSerializeValue(Me.ES)
                     Case ""
                         Return obj.PropertyDescriptor.ShouldSerializeValue(Me)
                 End Select
