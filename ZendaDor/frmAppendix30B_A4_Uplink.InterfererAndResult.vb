@@ -46,7 +46,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
                             ' text compares directly with the displayed FreqData.
                             Return (New Coordination.Data.FrequencyConverter).ConvertToString(FreqData_Default)
                         Case "Note"
-                            Return Note_Default.ToString
+                            Return If(Note_Default, "")
                     End Select
             End Select
 
@@ -324,7 +324,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
             list.Add("ACCEPTEDCI", Me.AcceptedCI.ToString)
             list.Add("REFERENCECI", Me.ReferenceValue.ToString)
             list.Add("DEGRADATION", Me.Degradation.ToString)
-            list.Add("DEGRADATIONFULL", Coordination.Appendix30B_Annex4.ResultDownlink.DegradationLookup(Me.result).ToString)
+            list.Add("DEGRADATIONFULL", Coordination.Appendix30B_Annex4.ResultUplink.DegradationLookup(Me.result).ToString)
             list.Add("CN", Me.CN.ToString)
             list.Add("CNFULL", Me.result.CoverN.ToString)
             list.Add("TOPOANGLE", Me.I.TransmitEIRPd.TransmitGain.TopocentricAngle)
