@@ -150,8 +150,10 @@ Public Class frmAppendix8_Bi
             ' The interferer pattern follows the same order as the victim: aggsoCO if present,
             ' otherwise antennaCO converted with the beam gain.
             If obj.iEmiss.Parent.Parent.Diagrams.aggsoCO Is Nothing Then
-                Dim AGGSO As AGGSO_SpaceStation.interfaceSpaceStationAGGSO = obj.iEmiss.Parent.Parent.Diagrams.antennaCO.ToAGGSO(obj.iEmiss.Parent.Parent.Gain.Value)
-                iGSO = New bGSOData(AGGSO, iOrbPos, True)
+                If obj.iEmiss.Parent.Parent.Diagrams.antennaCO IsNot Nothing AndAlso obj.iEmiss.Parent.Parent.Gain.HasValue Then
+                    Dim AGGSO As AGGSO_SpaceStation.interfaceSpaceStationAGGSO = obj.iEmiss.Parent.Parent.Diagrams.antennaCO.ToAGGSO(obj.iEmiss.Parent.Parent.Gain.Value)
+                    iGSO = New bGSOData(AGGSO, iOrbPos, True)
+                End If
             Else
                 Dim AGGSO As AGGSO_SpaceStation.interfaceSpaceStationAGGSO = obj.iEmiss.Parent.Parent.Diagrams.aggsoCO
                 iGSO = New bGSOData(AGGSO, iOrbPos, True)
@@ -1810,8 +1812,10 @@ Public Class frmAppendix8_Bi
         Dim dict As New Dictionary(Of String, String)
 
         ' With no viewer given, one is built offscreen from obj.
+        Dim blnOwnBeamViewer As Boolean = False
         If cBeamDataViewer Is Nothing Then
             cBeamDataViewer = New ctrlBeamDataViewer()
+            blnOwnBeamViewer = True
             cBeamDataViewer.Initialize(Nothing)
             InitializeBeamData(obj, cBeamDataViewer)
             cBeamDataViewer.RefreshDisplay(True)
@@ -1822,16 +1826,24 @@ Public Class frmAppendix8_Bi
         dict.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         dict.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         dict.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnOwnBeamViewer Then
+            cBeamDataViewer.Dispose()
+        End If
 
         ' Both report menus pass Nothing here, so the plot is always redrawn offscreen from obj.
+        Dim blnOwnFreqPlot As Boolean = False
         If cFreqPlotViewer Is Nothing Then
             cFreqPlotViewer = New ctrlFreqPlotViewer()
+            blnOwnFreqPlot = True
             ShowFreqData(obj, cFreqPlotViewer)
         End If
 
         dict.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
         dict.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
         dict.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        If blnOwnFreqPlot Then
+            cFreqPlotViewer.Dispose()
+        End If
 
         If obj.vData IsNot Nothing Then
             Dim dictVictim As Dictionary(Of String, String) = obj.vData.ReportVariables()
@@ -1894,13 +1906,17 @@ Public Class frmAppendix8_Bi
         objInit.currentData.vData.HideFieldsNotNeeded()
         ' The relay goes on before the form handler. Reset, undo and redo give a new vData object,
         ' so both must be attached again.
+        objInit.currentData.vData.RemoveEventHandlers()
         objInit.currentData.vData.AddEventHandlers()
         pgInputVictim.SelectedObject = objInit.currentData.vData
+        RemoveHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
         AddHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
 
         objInit.currentData.iData.HideFieldsNotNeeded()
+        objInit.currentData.iData.RemoveEventHandlers()
         objInit.currentData.iData.AddEventHandlers()
         pgInputInterferer.SelectedObject = objInit.currentData.iData
+        RemoveHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         AddHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
 
         ' Recalculates straight away so the result always matches the data on display.
@@ -2418,6 +2434,9 @@ Public Class frmAppendix8_Bi
 
             'update the freq plot viewer
             ShowFreqData(objInit.currentData, Me.freqPlot)
+
+            prevData = objInit.currentData.Clone()
+            UpdateToolbar()
 
             UpdateResult()
         End If
