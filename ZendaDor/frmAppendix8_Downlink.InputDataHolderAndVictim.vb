@@ -313,8 +313,8 @@ Partial Class frmAppendix8_Downlink
 #Region "ClassCloner"
         ''' <summary>
         ''' Starts from New InputDataHolder(), so a field that is Nothing here keeps the
-        ''' constructor's default in the copy instead of becoming Nothing. For example, a holder
-        ''' built without an ES location gets the default "ES Location" point when cloned.
+        ''' constructor's default in the copy instead of becoming Nothing. The ES location is the
+        ''' exception: a holder built without an ES location gives a copy without one.
         ''' </summary>
         Public Function Clone() As InputDataHolder
             Dim obj As New InputDataHolder()
@@ -323,11 +323,15 @@ Partial Class frmAppendix8_Downlink
                     .vData = vData.Clone()
                 End If
                 If vSA IsNot Nothing Then
+                    .vSA.Dispose()
                     .vSA = vSA.Clone()
                 End If
                 If vTP IsNot Nothing Then
+                    .vTP.Dispose()
                     .vTP = vTP.Clone()
                 End If
+                .vES.Dispose()
+                .vES = Nothing
                 If vES IsNot Nothing Then
                     .vES = vES.Clone()
                 End If
@@ -336,6 +340,7 @@ Partial Class frmAppendix8_Downlink
                     .iData = iData.Clone()
                 End If
                 If iCO IsNot Nothing Then
+                    .iCO.Dispose()
                     .iCO = iCO.Clone()
                 End If
 
