@@ -289,7 +289,7 @@ Partial Public Class frmAppendix8_Uplink
             If objProgress IsNot Nothing Then objProgress.Report(New ProgressEventArgs(100, "Calculating ΔT/T..."))
 
             If lstFVaztGainreceiving Is Nothing Then
-                Exit Function
+                Return res
             End If
 
             ' One DataCache is shared by all points so off-axis gain lookups can reuse it, whereas
@@ -342,8 +342,10 @@ Partial Public Class frmAppendix8_Uplink
         vars.Add("ESLOCATIONLAT", Math.Round(obj.iES.Location.Y, 2).ToString)
 
         'Add Beam Image
+        Dim blnOwnBeamViewer As Boolean = False
         If cBeamDataViewer Is Nothing Then
             cBeamDataViewer = New ctrlBeamDataViewer
+            blnOwnBeamViewer = True
             cBeamDataViewer.Initialize(Nothing)
             InitializeBeamData(obj, cBeamDataViewer)
             cBeamDataViewer.RefreshDisplay(True)
@@ -354,15 +356,19 @@ Partial Public Class frmAppendix8_Uplink
         vars.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750)) '9750, 9750 are 15cm x 15cm in twips (twentieths of points) 650 is 10cm internal resolution
         vars.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875)) '4875, 4875 are 7.5cm x 7.5cm in twips (twentieths of points) 325 is 5cm internal resolution
         vars.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500)) '19500, 19500 are 30cm x 30cm in twips (twentieths of points) 1300 is 20cm internal resolution
+        If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
         'Add Frequency Plot
+        Dim blnOwnFreqPlot As Boolean = False
         If cFreqPlotViewer Is Nothing Then
             cFreqPlotViewer = New ctrlFreqPlotViewer
+            blnOwnFreqPlot = True
             ShowFreqData(obj, cFreqPlotViewer)
         End If
         vars.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500)) '9750 is 15cm internal resolution 4500 is 7cm
         vars.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000)) '325 is 5cm internal resolution 3000 is 4.67cm
         vars.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000)) '1300 is 20cm internal resolution 9000 is 14cm
+        If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
 
         'Add input data items
         If Not obj.vData Is Nothing Then
@@ -411,14 +417,18 @@ Partial Public Class frmAppendix8_Uplink
         'NOTE: We need to wrap each data object in a grid to view only particular parameters
 
         objInit.currentData.vData.HideFieldsNotNeeded()
+        objInit.currentData.vData.RemoveEventHandlers()
         objInit.currentData.vData.AddEventHandlers()
         ' The grids edit the currentData objects directly, not copies.
         pgInputVictim.SelectedObject = objInit.currentData.vData
+        RemoveHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
         AddHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
 
         objInit.currentData.iData.HideFieldsNotNeeded()
+        objInit.currentData.iData.RemoveEventHandlers()
         objInit.currentData.iData.AddEventHandlers()
         pgInputInterferer.SelectedObject = objInit.currentData.iData
+        RemoveHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         AddHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
 
         UpdateResult()
