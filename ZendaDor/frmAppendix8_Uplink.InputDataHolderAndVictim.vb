@@ -289,18 +289,19 @@ Partial Public Class frmAppendix8_Uplink
         End Sub
 
         Public Function Clone() As InputDataHolder
-            ' The default constructor runs first, so any field that is Nothing in the source keeps
-            ' the default object built there rather than becoming Nothing.
+            ' The default constructor runs first, so any field other than iES that is Nothing in the
+            ' source keeps the default object built there; iES becomes Nothing.
             Dim obj As New InputDataHolder
 
             With obj
                 If vData Is Nothing = False Then .vData = vData.Clone
-                If vCO Is Nothing = False Then .vCO = vCO.Clone
+                If vCO Is Nothing = False Then .vCO.Dispose() : .vCO = vCO.Clone
 
                 If iData Is Nothing = False Then .iData = iData.Clone
-                If iSA Is Nothing = False Then .iSA = iSA.Clone
-                If iTP Is Nothing = False Then .iTP = iTP.Clone
-                If iES Is Nothing = False Then .iES = iES.Clone
+                If iSA Is Nothing = False Then .iSA.Dispose() : .iSA = iSA.Clone
+                If iTP Is Nothing = False Then .iTP.Dispose() : .iTP = iTP.Clone
+                .iES.Dispose()
+                If iES Is Nothing = False Then .iES = iES.Clone Else .iES = Nothing
 
                 If assData Is Nothing = False Then .assData = assData.Clone
 
