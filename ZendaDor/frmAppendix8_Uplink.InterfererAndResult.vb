@@ -172,13 +172,13 @@ Partial Class frmAppendix8_Uplink
                 If (Not (obj.Parent Is Nothing)) AndAlso (Not (obj.Parent.PropertyDescriptor Is Nothing)) Then
                     ControlName = obj.Parent.PropertyDescriptor.Name
                 End If
-                ' ES has no case here, so items under ES, like items under any unlisted group,
-                ' reach the final Return True.
+                ' Items under any unlisted group reach the final Return True.
                 Select Case ControlName
                     Case "Notice" : Return obj.PropertyDescriptor.ShouldSerializeValue(Notice)
                     Case "Beam" : Return obj.PropertyDescriptor.ShouldSerializeValue(Beam)
                     Case "Group" : Return obj.PropertyDescriptor.ShouldSerializeValue(Group)
                     Case "Emiss" : Return obj.PropertyDescriptor.ShouldSerializeValue(Emiss)
+                    Case "ES" : Return obj.PropertyDescriptor.ShouldSerializeValue(ES)
                     Case ""
                         Return obj.PropertyDescriptor.ShouldSerializeValue(Me)
                 End Select
