@@ -589,7 +589,7 @@ Partial Public Class frmCI_Bi
         UpdateSelectedInterferer(pgInputInterferer.SelectedGridItem)
     End Sub
 
-    Private Sub pgInputInterferer_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pgInputVictim.Leave
+    Private Sub pgInputInterferer_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pgInputInterferer.Leave
         UpdateSelectedInterferer(Nothing)
     End Sub
 
@@ -746,6 +746,7 @@ Partial Public Class frmCI_Bi
             ' previous frequency.
             prevData = objInit.currentData.Clone()
             objInit.AddUndoOperation("Modify Analysed Frequency", prevData)
+            UpdateToolbar()
             ' Text and numeric forms are both set so the grid display and the calculation agree.
             objInit.currentData.vData.Freq = dblNewFreq_MHz.Value.ToString
             objInit.currentData.vData.Freq_Value = dblNewFreq_MHz.Value
@@ -761,6 +762,7 @@ Partial Public Class frmCI_Bi
 
             'Show the freq data again (highlights the selected frequency ELEMENT)
             ShowFreqData(objInit.currentData, freqPlot)
+            prevData = objInit.currentData.Clone()
 
             'calculate CI data and update the result
             UpdateResult(Nothing)
