@@ -166,11 +166,13 @@ Partial Public Class frmCI_Bi
             iData = New gInputDataInterferer(obj)
 
             Dim i_gso As Single = obj.iEmiss.Parent.Parent.Parent.OrbitalPosition.Value
-            ' Same fallback on the interferer side, but antennaCO and Gain are read without a
-            ' check. A result with neither aggsoCO nor antennaCO and Gain fails here.
+            ' Same fallback on the interferer side. If either antennaCO or Gain is missing,
+            ' iGSO stays Nothing.
             If obj.iEmiss.Parent.Parent.Diagrams.aggsoCO Is Nothing Then
-                Dim cAggsoCO As interfaceSpaceStationAGGSO = obj.iEmiss.Parent.Parent.Diagrams.antennaCO.ToAGGSO(obj.iEmiss.Parent.Parent.Gain.Value)
-                iGSO = New bGSOData(cAggsoCO, i_gso, True)
+                If obj.iEmiss.Parent.Parent.Diagrams.antennaCO IsNot Nothing AndAlso obj.iEmiss.Parent.Parent.Gain.HasValue Then
+                    Dim cAggsoCO As interfaceSpaceStationAGGSO = obj.iEmiss.Parent.Parent.Diagrams.antennaCO.ToAGGSO(obj.iEmiss.Parent.Parent.Gain.Value)
+                    iGSO = New bGSOData(cAggsoCO, i_gso, True)
+                End If
             Else
                 Dim cAggsoCO As interfaceSpaceStationAGGSO = obj.iEmiss.Parent.Parent.Diagrams.aggsoCO
                 iGSO = New bGSOData(cAggsoCO, i_gso, True)
@@ -231,18 +233,23 @@ Partial Public Class frmCI_Bi
                     .vData = Me.vData.Clone
                 End If
                 If Me.vGSO IsNot Nothing Then
+                    .vGSO.Dispose()
                     .vGSO = Me.vGSO.Clone
                 End If
                 If Me.vSA IsNot Nothing Then
+                    .vSA.Dispose()
                     .vSA = Me.vSA.Clone
                 End If
                 If Me.vTP IsNot Nothing Then
+                    .vTP.Dispose()
                     .vTP = Me.vTP.Clone
                 End If
                 If Me.vCO IsNot Nothing Then
+                    .vCO.Dispose()
                     .vCO = Me.vCO.Clone
                 End If
                 If Me.vES IsNot Nothing Then
+                    .vES.Dispose()
                     .vES = Me.vES.Clone
                 End If
 
@@ -250,6 +257,7 @@ Partial Public Class frmCI_Bi
                     .iData = Me.iData.Clone
                 End If
                 If Me.iGSO IsNot Nothing Then
+                    .iGSO.Dispose()
                     .iGSO = Me.iGSO.Clone
                 End If
 
