@@ -201,7 +201,7 @@ Partial Public Class frmCI_Bi
         ''' equals the stored default.
         ''' </summary>
         Private Function ShouldSerializeFreqData() As Boolean
-            Return FreqData.Equals(FreqData_Default)
+            Return Object.Equals(FreqData, FreqData_Default)
         End Function
 
         Private Sub ResetFreqData()
