@@ -288,7 +288,7 @@ Partial Public Class frmCI_Downlink
                 objProgress.Report(New Coordination.ProgressEventArgs(100, "Calculating C/I..."))
             End If
 
-            If vGains Is Nothing OrElse iGains Is Nothing Then Return Nothing
+            If vGains Is Nothing OrElse iGains Is Nothing Then Return retVal
 
             ' A single cache is shared by every point. ConstructResult creates a new one on each
             ' call.
@@ -335,7 +335,7 @@ Partial Public Class frmCI_Downlink
                     End With
 
                     If ConstraintsToApply Then
-                        Dim resultMeeting As New Coordination.CI.ResultDownlink(vES, obj.vES.Location, vEmission, iEmission, obj.assData,
+                        Dim resultMeeting As New Coordination.CI.ResultDownlink(vES, pts(p), vEmission, iEmission, obj.assData,
                                                                                 result, obj.objConstraints, obj.AssumptionUseESInterpolation)
                         objConstraints.ApplyDown(resultMeeting, New Coordination.CI.Messages)
                         retVal.Add(resultMeeting.Result)
@@ -424,13 +424,17 @@ Partial Public Class frmCI_Downlink
     Private Sub DisplayData()
         prevData = objInit.currentData.Clone()
         objInit.currentData.vData.HideFieldsNotNeeded()
+        objInit.currentData.vData.RemoveEventHandlers()
         objInit.currentData.vData.AddEventHandlers()
         pgInputVictim.SelectedObject = objInit.currentData.vData
+        RemoveHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
         AddHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
 
         objInit.currentData.iData.HideFieldsNotNeeded()
+        objInit.currentData.iData.RemoveEventHandlers()
         objInit.currentData.iData.AddEventHandlers()
         pgInputInterferer.SelectedObject = objInit.currentData.iData
+        RemoveHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         AddHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
 
         UpdateResult()
