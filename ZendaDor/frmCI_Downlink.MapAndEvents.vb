@@ -27,7 +27,7 @@ Partial Public Class frmCI_Downlink
             Else
                 Dim lst As List(Of PointF) = ConstructGridPoints(objInit.currentData, blnTPOnly)
                 If lst.Count = 0 Then
-                    strError = "No visible points found within service area for beam " & .iData.Beam.BeamName & "."
+                    strError = "No visible points found within service area for beam " & .vData.Beam.BeamName & "."
                 Else
                     ' lstResults is read by the same index as lst, so results(i) belongs to grid
                     ' point lst(i). ConstructResults may also fill strError even when usable
