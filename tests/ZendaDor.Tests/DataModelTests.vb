@@ -108,4 +108,24 @@ Public Class DataModelTests
         Assert.Same(notice, notice.Straps(0).Parent)
     End Sub
 
+    <Fact>
+    Public Sub EarthStationCopy_KeepsItsOwnLocationRows()
+        ' An input snapshot clones the earth station; the grid then edits the Longitude row of the
+        ' live one.
+        Dim es As New Coordination.Data.gAssociatedEarthStationData(New Coordination.Data.cAssociatedEarthStationData With {.Location = New PointF(10.5F, 45.25F)})
+        Dim copy As Coordination.Data.gAssociatedEarthStationData = es.Clone()
+        es.Location.Longitude = "12"
+        Assert.Equal(10.5F.ToString, copy.Location.Longitude)
+        Assert.Equal("12", es.Location.Longitude)
+    End Sub
+
+    <Fact>
+    Public Sub Findings_WithAndWithoutADate_CompareUnequalBothWays()
+        Dim dated As New Coordination.Data.cFindingData With {.FindingType = "F", .Provision = "9.7", .FindingDate = New Date(2020, 3, 1)}
+        Dim undated As New Coordination.Data.cFindingData With {.FindingType = "F", .Provision = "9.7"}
+        Assert.False(dated.IsEqualTo(undated))
+        Assert.False(undated.IsEqualTo(dated))
+        Assert.True(dated.IsEqualTo(New Coordination.Data.cFindingData(dated)))
+    End Sub
+
 End Class
