@@ -261,4 +261,27 @@ Public Class AnalysisTests
         Assert.False(pd.IsBrowsable)
         Assert.True(pd.IsReadOnly)
     End Sub
+
+    ''' <summary>Appendix 8 Case I results for one class pair reach the 9.7 tab one by one; the pair keeps the worst (largest DeltaT).</summary>
+    <Fact>
+    Public Sub No9_7AffectedNetworks_KeepsTheWorstAppendix8CaseIResultOfAClassPair()
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Using ctrl As New ctrl9_7_AffectedNetworks
+            Dim tCache As Type = GetType(ctrl9_7_AffectedNetworks).GetNestedType("ItemCache", Reflection.BindingFlags.NonPublic)
+            Dim cache As Object = Activator.CreateInstance(tCache, 0)
+            GetType(ctrl9_7_AffectedNetworks).GetField("curItemCache", Flags).SetValue(ctrl, cache)
+            Dim classes As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS}
+            Dim results As New List(Of Coordination.Appendix8.ResultOverall_CaseI)
+            For Each sngPSD As Single In {-210.0F, -200.0F, -205.0F}    ' downlink DeltaT about 72, 724 and 229 K
+                Dim down As New Coordination.Appendix8.ResultCaseI_Downlink With {.Result = New Coordination.Appendix8.Result With {.iPSD = sngPSD, .Noise = 500}}
+                Dim res As New Coordination.Appendix8.ResultOverall_CaseI(down, Nothing, New Coordination.Data.cNGMAData, FilingData.BeamData.typEmissionDirection.Downlink)
+                Dim data As New Coordination.Appendix5.Data9_7("", False, New Frequencies, classes, classes) With {.blnType = Coordination.Appendix5.typInterference.typCausing}
+                GetType(ctrl9_7_AffectedNetworks).GetMethod("ap5_No9_7_AP8_CaseI_Overall", Flags).Invoke(ctrl, {Nothing, New Coordination.Appendix5.AP8ResultEventArgs(res, data)})
+                results.Add(res)
+            Next
+            Dim dictC = CType(tCache.GetField("dictC").GetValue(cache), Dictionary(Of String, ctrlAppendix8ResultByCategory.Appendix8ResultData))
+            Assert.Single(dictC)
+            Assert.Same(results(1), dictC.Values.First.result)
+        End Using
+    End Sub
 End Class
