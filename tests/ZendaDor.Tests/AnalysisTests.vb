@@ -284,4 +284,18 @@ Public Class AnalysisTests
             Assert.Same(results(1), dictC.Values.First.result)
         End Using
     End Sub
+
+    ''' <summary>The SA group analysis cuts the filing down to the asked group; a group the filing lacks gives no notice, not a crash.</summary>
+    <Fact>
+    Public Sub SAGroupLevel_GroupNoticeOfAGroupTheFilingLacksIsNothing()
+        SampleSource()
+        Dim filing As New FilingData(Nothing, New Database.AccessDatabase(SampleSRS), "SNS7_0")
+        Using ctrl As New ctrlSA_GroupLevel
+            ctrl.Data = New IFIC_Processing.ItemTag With {.iNotice = filing.FindNotice(100001)}
+            Dim construct = Function(intGroupID As Integer) GetType(ctrlSA_GroupLevel).GetMethod("ConstructGroupNoticeData", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctrl, New Object() {intGroupID, Threading.CancellationToken.None})
+            Dim notice = CType(construct(1001), Coordination.Data.cNoticeData)
+            Assert.Equal(1001, notice.Beams.Single.Groups.Single.GroupID.Value)
+            Assert.Null(construct(999))
+        End Using
+    End Sub
 End Class
