@@ -59,4 +59,18 @@ Public Class CalculationTests
         Assert.Empty(applies({FilingData.ServiceClassData.typClass.FSS}.ToList))
         Assert.Equal(2, applies({FilingData.ServiceClassData.typClass.Space_Telemetry}.ToList).Count)
     End Sub
+
+    <Fact>
+    Public Sub Appendix8_CopyOfAHolderWithoutEarthStationLocationGainsNone()
+        ' Undo, redo and reset restore such copies: the downlink copy must still have no location to calculate at.
+        Dim down As New frmAppendix8_Downlink.InitObject
+        down.currentData.vES = Nothing
+        Dim strError As String = ""
+        Assert.Null(frmAppendix8_Downlink.ConstructResult(down.currentData.Clone(), strError))
+        Assert.Equal("No victim earth station location.", strError)
+
+        Dim up As New frmAppendix8_Uplink.InitObject
+        up.currentData.iES = Nothing
+        Assert.Null(up.currentData.Clone().iES)
+    End Sub
 End Class
