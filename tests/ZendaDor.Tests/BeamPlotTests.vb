@@ -105,4 +105,37 @@ Public Class BeamPlotTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MapProjections_CutLinesAtTheMapEdgeAndAtHiddenPoints()
+        Dim deg = Function(lng As Double, lat As Double) New PointF(CSng(lng * ToRad), CSng(lat * ToRad))
+        Dim wholeMap As New RectangleF(-40, 40, 80, 80)
+        ' A flat view: a point at 80N is out of it, points on the equator are in it.
+        Dim flatView As New RectangleF(-40, 1, 80, 2)
+        For Each proj As CoordinateSystem In {New Mercator(0), New EquidistanstCylindrical(0, 0), New CylindicalEqualArea(0, 0), New EquidistantConic(0, 0)}
+            ' A line across the 180 degree edge is drawn as two pieces, each once.
+            Dim lines As List(Of LineSegment) = proj.ConstructLines({deg(170, 0), deg(175, 0), deg(-175, 0), deg(-170, 0)}.ToList, wholeMap)
+            Assert.Equal({2, 2}, lines.Select(Function(l) l.Count))
+            ' A lone point before the edge is dropped; the points after the edge are kept.
+            lines = proj.ConstructLines({deg(175, 0), deg(-175, 0), deg(-170, 0)}.ToList, wholeMap)
+            Assert.Equal(2, Assert.Single(lines).Count)
+            ' A lone point before a hidden one is not joined to the points after the gap.
+            lines = proj.ConstructLines({deg(0, 0), deg(5, 80), deg(10, 0), deg(15, 0)}.ToList, flatView)
+            Assert.Equal(proj.Project(deg(10, 0)), Assert.Single(lines)(0))
+            Assert.Equal(2, lines(0).Count)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EarthStation_MovedOnAPlotWithoutADataTreeTakesTheNewLocation()
+        ' The analysis forms draw their earth station on a beam plot with no data tree behind it.
+        Dim es As New bEarthStationData("Victim ES Location", New PointF(10, 5), bEarthStationData.typES.Specific, 10)
+        Dim pnt As ctrlBeamPlot.pPoint = CType(Assert.Single(es.ToPObjects(Nothing, Color.Red, 1)), ctrlBeamPlot.pPoint)
+        pnt.pt = New PointF(CSng(12 * ToRad), CSng(-3 * ToRad))
+
+        es.UpdateFromBeamPlot(Nothing, pnt)
+
+        Assert.Equal(12, es.Location.X, 3)
+        Assert.Equal(-3, es.Location.Y, 3)
+    End Sub
+
 End Class
