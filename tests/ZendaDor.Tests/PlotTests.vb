@@ -104,4 +104,19 @@ Public Class PlotTests
         Assert.Null(lv2.Items(1).Tag)
     End Sub
 
+    <Fact>
+    Public Sub ListViewExtended_SortSetBeforeShowingAndExportOfRowsWithEmptyLastCells()
+        Using lv As New ctrlListViewExtended
+            lv.Columns.Add("Network") : lv.Columns.Add("Frequency") : lv.Columns.Add("Notes")
+            lv.Items.Add(New ListViewItem({"SAT-1", "10700", "draft"}))
+            lv.Items.Add(New ListViewItem({"SAT-2", "3700"}))   ' no notes
+
+            ' A saved sort is put on the list before it is first shown.
+            lv.SortColumn(New Dictionary(Of Integer, SortOrder) From {{1, SortOrder.Descending}})
+            Assert.Equal(SortOrder.Descending, lv.RetrieveSort()(1))
+
+            Assert.Equal("Network,Frequency,Notes" & vbCrLf & "SAT-1,10700,draft" & vbCrLf & "SAT-2,3700,", lv.ExportData(True, False, ","))
+        End Using
+    End Sub
+
 End Class
