@@ -125,7 +125,7 @@ Namespace Antenna_SpaceStation
                 objWanted = ITUAPI.SHAPEDBEAM.Wanted.Interferer
             End If
             Dim numPoints As Integer = points.Count
-            For chunk As Integer = 0 To numChunks
+            For chunk As Integer = 0 To numChunks - 1
                 If objProgress IsNot Nothing Then
                     ' Progress is the share of points sent before this chunk, so the first report
                     ' is 0.
