@@ -386,6 +386,8 @@ Public Class ctrl9_11A_GroupLevel : Implements IFIC_Processing.CoordinationRequi
                 Next
             Next
 
+            If icBeam Is Nothing Then Return Nothing
+
             ' Both pruning loops walk backwards, so RemoveAt does not shift entries that are still
             ' to be visited.
             For i As Integer = icNotice.Beams.Count - 1 To 0 Step -1

@@ -434,6 +434,7 @@ Public Class ctrl9_21_GroupLevel
                     End If
                 Next
             Next
+            If retBeam Is Nothing Then Return Nothing
             ' Removal runs backwards so that RemoveAt does not shift entries not yet visited.
             For i As Integer = NewGroupNoticeData.Beams.Count - 1 To 0 Step -1
                 If NewGroupNoticeData.Beams(i) IsNot retBeam Then NewGroupNoticeData.Beams.RemoveAt(i)

@@ -351,6 +351,8 @@ Public Class ctrl9_7B_GroupLevel
                 Next
             Next
 
+            If vFoundBeam Is Nothing Then Return Nothing
+
             For i As Integer = vNotice.Beams.Count - 1 To 0 Step -1
                 If vNotice.Beams(i) IsNot vFoundBeam Then vNotice.Beams.RemoveAt(i)
             Next
