@@ -426,7 +426,7 @@ Public Class ctrl9_11A_AffectedNetworks
     ''' <summary>
     ''' The victim is the affected network, looked up from the row's Index and Id. No. The
     ''' interferer is always Data.iNotice. This returns True once the lookup has been made, even if
-    ''' vNotice comes back Nothing. It also sets curItemCache.
+    ''' vNotice comes back Nothing. It leaves curItemCache alone.
     ''' </summary>
     Private Function RetrieveVictimInterfererData(ByRef vNotice As _ITU.NoticeData, ByRef iNotice As _ITU.NoticeData) As Boolean
         If lvData.SelectedItems.Count = 1 Then
@@ -435,10 +435,10 @@ Public Class ctrl9_11A_AffectedNetworks
             If TypeOf lvItem.Tag Is ItemCache AndAlso
                     Integer.TryParse(lvItem.SubItems(7).Text, intTmp) Then
                 If TypeOf lvItem.Tag Is ItemCache Then
-                    curItemCache = lvItem.Tag
+                    Dim selCache As ItemCache = lvItem.Tag
 
                     iNotice = Data.iNotice
-                    Dim homeDataArgs = New _IFIC.RequestHomeDataEventArgs(curItemCache.Index, New Integer?(intTmp), Nothing)
+                    Dim homeDataArgs = New _IFIC.RequestHomeDataEventArgs(selCache.Index, New Integer?(intTmp), Nothing)
                     OnRequestHomeData(homeDataArgs)
                     vNotice = homeDataArgs.Notice
                     Return True

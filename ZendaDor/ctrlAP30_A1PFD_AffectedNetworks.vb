@@ -453,8 +453,8 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
     End Class
 
     ''' <summary>
-    ''' Assigning curItemCache here also changes the cache that ap30_a1_PerformedCalculation writes
-    ''' into.
+    ''' The call leaves curItemCache alone, so the cache that ap30_a1_PerformedCalculation writes
+    ''' into is not changed.
     ''' </summary>
     Private Function RetrieveVictimInterfererData(ByRef vNotice As NoticeData, ByRef iNotice As NoticeData) As Boolean
         'Retrieve the Interferer Data
@@ -465,11 +465,11 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
             ' InitializeColumns.
             If TypeOf objItem.Tag Is ItemCache AndAlso Integer.TryParse(objItem.SubItems(7).Text, ntcID) Then
                 If TypeOf objItem.Tag Is ItemCache Then
-                    Me.curItemCache = DirectCast(objItem.Tag, ItemCache)
+                    Dim selCache As ItemCache = DirectCast(objItem.Tag, ItemCache)
 
                     iNotice = Me.Data.iNotice
 
-                    Dim hde As New RequestHomeDataEventArgs(Me.curItemCache.Index, ntcID, Nothing)
+                    Dim hde As New RequestHomeDataEventArgs(selCache.Index, ntcID, Nothing)
                     Me.OnRequestHomeData(hde)
                     vNotice = hde.Notice
 
