@@ -719,7 +719,9 @@ Public Class ctrl11_28_1_AffectedNetworks
                     End If
                 End If
             Catch ex As OperationCanceledException
-                Me.ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    Me.ctrlResult.ShowNoData()
+                End If
             Finally
                 RemoveHandler progress.ProgressChanged, AddressOf ProgressChanged
 

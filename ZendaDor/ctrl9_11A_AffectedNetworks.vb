@@ -679,7 +679,9 @@ Public Class ctrl9_11A_AffectedNetworks
                 End If
             End If
         Catch ex As OperationCanceledException
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             ' Detaches the handler so that progress reports posted after the run do not reach
             ' ctrlResult.

@@ -918,7 +918,9 @@ Public Class ctrl9_11A_GroupLevel : Implements IFIC_Processing.CoordinationRequi
 
             Catch ex As OperationCanceledException
                 'Searching process has been canceled.
-                Me.ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    Me.ctrlResult.ShowNoData()
+                End If
 
             Finally
                 ' Clean-up runs on every exit: success, Exit Try, or cancellation. The token

@@ -618,7 +618,9 @@ Public Class ctrl9_1_AffectedNetworks
                     End If
                 End If
             Catch ex As OperationCanceledException
-                ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    ctrlResult.ShowNoData()
+                End If
             Finally
                 RemoveHandler progress.ProgressChanged, AddressOf ProgressChanged
                 'get rid of token

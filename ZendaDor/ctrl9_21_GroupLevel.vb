@@ -709,7 +709,9 @@ Public Class ctrl9_21_GroupLevel
                     Me.lvData_SelectedIndexChanged(Nothing, Nothing)
                 End If
             Catch ex As OperationCanceledException
-                Me.ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    Me.ctrlResult.ShowNoData()
+                End If
             End Try
         Finally
             RemoveHandler objProgress.ProgressChanged, AddressOf Me.ProgressChanged

@@ -853,7 +853,9 @@ Public Class ctrl9_7B_GroupLevel
             ' another row, that row is shown instead.
             Me.lvData_SelectedIndexChanged(Nothing, Nothing)
         Catch ex As OperationCanceledException
-            Me.ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                Me.ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler objProgress.ProgressChanged, AddressOf Me.ProgressChanged
             If Me.csCalculate IsNot Nothing Then

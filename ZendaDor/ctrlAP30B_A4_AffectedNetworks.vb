@@ -957,7 +957,9 @@ Public Class ctrlAP30B_A4_AffectedNetworks
         Catch ex As OperationCanceledException
             ' A cancelled run leaves the cache with blnProcessed False, so selecting the row again
             ' shows no data.
-            ctrlResult.ShowNoData()
+            If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                ctrlResult.ShowNoData()
+            End If
         Finally
             RemoveHandler PC_Progress.ProgressChanged, AddressOf ProgressChanged
             ' The token source must be disposed and set to Nothing before the queued run is

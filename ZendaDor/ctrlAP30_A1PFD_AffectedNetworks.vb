@@ -748,7 +748,9 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
                 End If
 
             Catch ex As OperationCanceledException
-                Me.ctrlResult.ShowNoData()
+                If lvData.SelectedItems.Count = 1 AndAlso lvData.SelectedItems(0) Is objItem Then
+                    Me.ctrlResult.ShowNoData()
+                End If
 
             Finally
                 RemoveHandler progAP30_A1.ProgressChanged, AddressOf Me.ProgressChanged
