@@ -383,6 +383,7 @@ Public Class ctrlAP30B_A4_AffectedNetworks
         If analysisITU = ItemTag.enumprocessState.Completed _
                 AndAlso analysisSC = ItemTag.enumprocessState.Completed _
                 AndAlso Not Space_Coordination_Provision.AnalysedByZendaDor.Contains(prov) Then
+            lvFont.Dispose()
             lvFont = New Font(lvData.Font.Name, lvData.Font.Size, FontStyle.Italic)
         End If
         For Each intIDNo As Integer In lstNeworks
