@@ -404,7 +404,9 @@ Partial Class Data
             Else
                 ' Rollback path: the grid item is set back to the value it held before the edit,
                 ' so a rejected entry never stays visible.
-                obj.ChangedItem.PropertyDescriptor.SetValue(Me, obj.OldValue)
+                Dim target As Object = Me
+                If Not obj.ChangedItem.PropertyDescriptor.ComponentType.IsInstanceOfType(Me) Then target = obj.ChangedItem.Parent.Value
+                obj.ChangedItem.PropertyDescriptor.SetValue(target, obj.OldValue)
             End If
             Return returnValue
         End Function
