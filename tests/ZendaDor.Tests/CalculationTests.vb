@@ -73,4 +73,16 @@ Public Class CalculationTests
         up.currentData.iES = Nothing
         Assert.Null(up.currentData.Clone().iES)
     End Sub
+
+    <Fact>
+    Public Sub Appendix30BAnnex4UplinkReport_GivesTheUplinkDegradationInFull()
+        ' C -170 dBW/Hz (PSD -50, gains 50 + 30, FSL 200), I -185 dBW/Hz: C/I 15 dB. 500 K: C/N 31.6 dB, so the
+        ' uplink reference is its cap of 30 dB (the downlink one would be 26.65), a degradation of 15 dB.
+        Dim res As New Coordination.Appendix30B_Annex4.Result(-50, -55, 50, 500, 30, 200, 38000, 45, 25, 200, 38500, 3, Nothing)
+        Dim g As New frmAppendix30B_A4_Uplink.gResult(res, 14000)
+        Dim vars As Dictionary(Of String, String) = g.ReportVariables()
+        Assert.Equal(15.0F, g.Degradation, 2)
+        Assert.Equal(15.0, CDbl(vars("DEGRADATIONFULL")), 2)
+        Assert.Equal(30.0, CDbl(vars("REFERENCECI")), 2)
+    End Sub
 End Class
