@@ -128,4 +128,26 @@ Public Class DataModelTests
         Assert.True(dated.IsEqualTo(New Coordination.Data.cFindingData(dated)))
     End Sub
 
+    <Fact>
+    Public Sub NoticeDialog_RechecksTheAdministrationAndOrbitalLocationAsTheyAreTyped()
+        Using dlg As New frmAddNotice
+            dlg.Initialize(New List(Of Integer) From {1}, New BeamDataObjects.bNoticeData(2, "F", "HOME-SAT", "C", 13))
+            Dim field = Function(strName As String) dlg.Controls.Find(strName, True)(0)
+            Dim btnOK As Control = field("btnOK")
+            Assert.True(btnOK.Enabled)
+
+            ' Administration codes are at most three characters.
+            field("cmbAdmin").Text = "FRAN"
+            Assert.False(btnOK.Enabled)
+            field("cmbAdmin").Text = "F"
+            Assert.True(btnOK.Enabled)
+
+            ' A position too large for a Single is refused like any other unreadable one.
+            field("txtOrbitalLocation").Text = "1E+40"
+            Assert.False(btnOK.Enabled)
+            field("txtOrbitalLocation").Text = "13"
+            Assert.True(btnOK.Enabled)
+        End Using
+    End Sub
+
 End Class
