@@ -493,6 +493,8 @@ Partial Public Class frmAppendix8_Downlink
 
             pgInputVictim.Refresh()
             ShowFreqData(objInit.currentData, freqPlot)
+            prevData = objInit.currentData.Clone()
+            UpdateToolbar()
             UpdateResult(Nothing)
             UpdateMap()
         End If

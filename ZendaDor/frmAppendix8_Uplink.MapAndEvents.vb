@@ -517,6 +517,8 @@ Partial Public Class frmAppendix8_Uplink
 
             ' Redrawn so the highlight follows the new assigned pair.
             ShowFreqData(objInit.currentData, freqPlot)
+            prevData = objInit.currentData.Clone
+            UpdateToolbar()
             UpdateResult(Nothing)
             UpdateMap()
         End If

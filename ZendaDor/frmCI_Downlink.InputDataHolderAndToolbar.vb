@@ -260,6 +260,8 @@ Partial Public Class frmCI_Downlink
 
             ' Update the frequency plot and the map
             ShowFreqData(objInit.currentData, freqPlot)
+            prevData = objInit.currentData.Clone
+            UpdateToolbar()
             ' UpdateResult is called with Nothing, as in the other edit handlers.
             UpdateResult(Nothing)
             UpdateMap()

@@ -487,6 +487,8 @@ Partial Public Class frmCI_Uplink
 
             ' Redrawn so the highlight moves to the newly assigned pair and overlap.
             ShowFreqData(objInit.currentData, freqPlot)
+            prevData = objInit.currentData.Clone
+            UpdateToolbar()
             UpdateResult(Nothing)
             UpdateMap()
         End If
