@@ -426,15 +426,19 @@ Partial Public Class frmAppendix8_Downlink
         prevData = objInit.currentData.Clone
 
         Call objInit.currentData.vData.HideFieldsNotNeeded()
+        Call objInit.currentData.vData.RemoveEventHandlers()
         Call objInit.currentData.vData.AddEventHandlers()   ' Updates the location of the orbital position if it is locked and the orbital position is updated.
         pgInputVictim.SelectedObject = objInit.currentData.vData  ' Need to set the selectedobject to the geostationary data, so only it is displayed and not the inherited class (notice data).
         ' Need to add this handler after the property grid has been updated so that the notice values are not updated.
+        RemoveHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
         AddHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
 
         Call objInit.currentData.iData.HideFieldsNotNeeded()
+        Call objInit.currentData.iData.RemoveEventHandlers()
         Call objInit.currentData.iData.AddEventHandlers()   ' Updates the location of the orbital position if it is locked and the orbital position is updated.
         pgInputInterferer.SelectedObject = objInit.currentData.iData  ' Need to set the selectedobject to the geostationary data, so only it is displayed and not the inherited class (notice data).
         ' Need to add this handler after the property grid has been updated so that the notice values are not updated.
+        RemoveHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         AddHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
 
         ' Display the results.

@@ -479,13 +479,17 @@ Partial Public Class frmCI_Bi
         'set target objects and display on property grid
         With objInit.currentData
             .vData.HideFieldsNotNeeded()
+            .vData.RemoveEventHandlers()
             .vData.AddEventHandlers()
             pgInputVictim.SelectedObject = .vData
+            RemoveHandler .vData.MoveOrbitalPositionRoutine, AddressOf Me.MoveVictimOrbitalPosition
             AddHandler .vData.MoveOrbitalPositionRoutine, AddressOf Me.MoveVictimOrbitalPosition
 
             .iData.HideFieldsNotNeeded()
+            .iData.RemoveEventHandlers()
             .iData.AddEventHandlers()
             pgInputInterferer.SelectedObject = .iData
+            RemoveHandler .iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
             AddHandler .iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         End With
 

@@ -93,13 +93,17 @@ Partial Public Class frmPFD_Downlink
 
         'display defaults from init structure
         objInit.currentData.vData.HideFieldsNotNeeded()
+        objInit.currentData.vData.RemoveEventHandlers()
         objInit.currentData.vData.AddEventHandlers()
         Me.pgInputVictim.SelectedObject = objInit.currentData.vData
+        RemoveHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
         AddHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
 
         objInit.currentData.iData.HideFieldsNotNeeded()
+        objInit.currentData.iData.RemoveEventHandlers()
         objInit.currentData.iData.AddEventHandlers()
         Me.pgInputInterferer.SelectedObject = objInit.currentData.iData
+        RemoveHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         AddHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
 
         'Initialize beam data
