@@ -347,8 +347,10 @@ Partial Public Class frmAppendix8_Downlink
 
         ' Without a viewer from an open form, a temporary one is built and filled so the beam
         ' images can still be rendered.
+        Dim blnOwnBeamViewer As Boolean = False
         If cBeamDataViewer Is Nothing Then
             cBeamDataViewer = New ctrlBeamDataViewer
+            blnOwnBeamViewer = True
             cBeamDataViewer.Initialize(Nothing)
             Call InitializeBeamData(obj, cBeamDataViewer)
             cBeamDataViewer.RefreshDisplay(True)
@@ -358,15 +360,19 @@ Partial Public Class frmAppendix8_Downlink
         objVariables.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         objVariables.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         objVariables.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
         ' Add the frequency plot variable.
+        Dim blnOwnFreqPlot As Boolean = False
         If cFreqPlotViewer Is Nothing Then
             cFreqPlotViewer = New ctrlFreqPlotViewer
+            blnOwnFreqPlot = True
             Call ShowFreqData(obj, cFreqPlotViewer)
         End If
         objVariables.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
         objVariables.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
         objVariables.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
 
         ' Retrieve the values from the enumerations.
         With obj

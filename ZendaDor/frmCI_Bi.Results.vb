@@ -402,8 +402,10 @@ Partial Public Class frmCI_Bi
 
             ' When no viewer is passed, a separate viewer is built and fully refreshed, so the map
             ' images can still be produced.
+            Dim blnOwnBeamViewer As Boolean = False
             If cBeamDataViewer Is Nothing Then
                 cBeamDataViewer = New ctrlBeamDataViewer()
+                blnOwnBeamViewer = True
                 cBeamDataViewer.Initialize(Nothing)
 
                 InitializeBeamData(obj, cBeamDataViewer)
@@ -416,9 +418,12 @@ Partial Public Class frmCI_Bi
             .Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
             .Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
             .Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+            If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
             ' When no plot viewer is passed, a new one is filled from obj.
+            Dim blnOwnFreqPlot As Boolean = False
             If cFreqPlotViewer Is Nothing Then
                 cFreqPlotViewer = New ctrlFreqPlotViewer()
+                blnOwnFreqPlot = True
 
                 ShowFreqData(obj, cFreqPlotViewer)
             End If
@@ -427,6 +432,7 @@ Partial Public Class frmCI_Bi
 
             .Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
             .Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+            If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
         End With
 
         If Not obj.vData Is Nothing Then

@@ -22,8 +22,10 @@ Partial Public Class frmCI_Uplink
 
         ' With no viewer supplied, a temporary one is built and filled from obj, so a report can
         ' be produced without this form open.
+        Dim blnOwnBeamViewer As Boolean = False
         If cBeamDataViewer Is Nothing Then
             cBeamDataViewer = New ctrlBeamDataViewer
+            blnOwnBeamViewer = True
             cBeamDataViewer.Initialize(Nothing)
             InitializeBeamData(obj, cBeamDataViewer)
             cBeamDataViewer.RefreshDisplay(True)
@@ -34,9 +36,12 @@ Partial Public Class frmCI_Uplink
         LocalVariableRoutines.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         LocalVariableRoutines.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         LocalVariableRoutines.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
+        Dim blnOwnFreqPlot As Boolean = False
         If cFreqPlotViewer Is Nothing Then
             cFreqPlotViewer = New ctrlFreqPlotViewer
+            blnOwnFreqPlot = True
 
             ShowFreqData(obj, cFreqPlotViewer)
         End If
@@ -44,6 +49,7 @@ Partial Public Class frmCI_Uplink
         LocalVariableRoutines.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
         LocalVariableRoutines.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
         LocalVariableRoutines.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
 
         If Not obj.vData Is Nothing Then
             Dim nVar As Dictionary(Of String, String) = obj.vData.ReportVariables

@@ -585,8 +585,10 @@ Partial Public Class frmPFD_Downlink
 
         ' Without a viewer, an offscreen one is built so that images can still be rendered for the
         ' report.
+        Dim blnOwnBeamViewer As Boolean = False
         If cBeamDataViewer Is Nothing Then
             cBeamDataViewer = New ctrlBeamDataViewer
+            blnOwnBeamViewer = True
             cBeamDataViewer.Initialize(Nothing)
             InitializeBeamData(obj, cBeamDataViewer)
             cBeamDataViewer.RefreshDisplay(True)
@@ -597,6 +599,7 @@ Partial Public Class frmPFD_Downlink
         res.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         res.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         res.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
         'add Victim variables
         If obj.vData IsNot Nothing Then
