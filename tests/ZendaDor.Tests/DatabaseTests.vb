@@ -243,4 +243,30 @@ Public Class DatabaseTests
         Assert.Equal(8, db1.PerformQuery("SELECT * FROM freq").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub Criteria_GroupReadAgainKeepsEachComparisonOnce()
+        ' Each read of Data rebuilds the group from the tree, and the search form reads it each time its own Data is read.
+        Using ctrl As New ctrlCriteria
+            Dim objAdm As New SQLExpression("Administration", "[com_el].[adm]", typExpression.typString)
+            Dim objSat As New SQLExpression("Satellite", "[com_el].[sat_name]", typExpression.typString)
+            ctrl.Initialize(New SQLLogical(New SQLCriteria(objAdm, SQLCriteria.typCompOperator.equals, New SQLValue("F", typExpression.typString)),
+                                           New SQLCriteria(objSat, SQLCriteria.typCompOperator.equals, New SQLValue("SAMPLESAT-13E", typExpression.typString))))
+            Dim strSQL As String = ctrl.Data.ToSQL
+            Assert.Equal(strSQL, ctrl.Data.ToSQL)
+            Assert.Equal(2, CType(ctrl.Data, SQLLogical).Children.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchTree_LoadFromFileKeepsTheUsersOwnSearches()
+        ' A search marked 1 in the eighth field is the user's own, kept when the master tree is updated.
+        Dim strFile As String = Path.Combine(data.Folder, Guid.NewGuid.ToString("N") & ".csv")
+        File.WriteAllText(strFile, String.Join(vbCrLf, "FOLDER,1,Notice", "SEARCH,1,com_el,sat_name,130,Satellite Name,1", "SEARCH,1,com_el,adm,130,My Administration,0,1"))
+        Using ctrl As New ctrlSearchTree
+            Dim objFolder As TreeItem = ctrl.SearchTreeDataFromFile(strFile).Children(0)
+            Assert.False(CType(objFolder.Children(0), SearchTreeObjects.SearchItem).UserGenerated)
+            Assert.True(CType(objFolder.Children(1), SearchTreeObjects.SearchItem).UserGenerated)
+        End Using
+    End Sub
+
 End Class
