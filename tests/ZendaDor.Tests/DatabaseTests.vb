@@ -269,4 +269,26 @@ Public Class DatabaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OutputTree_ExtraMergeColumnBeforeTheBandColumn()
+        ' A search with two merged frequency columns before a band column: the band column moves left once the
+        ' second merged column is set aside.
+        Dim objSearch As New Search
+        objSearch.Output = New List(Of SQLExpression) From {
+            New SQLExpression("Uplink", "[grp].[freq_up]", typExpression.typCUSTOMFREQRANGEMERGE),
+            New SQLExpression("Downlink", "[grp].[freq_dn]", typExpression.typCUSTOMFREQRANGEMERGE),
+            New SQLExpression("Band", "[grp].[freq_band]", typExpression.typCUSTOMFREQBAND)}
+        Dim dt As New DataTable
+        dt.Columns.Add("up") : dt.Columns.Add("dn") : dt.Columns.Add("band")
+        dt.Rows.Add("10700|11200", "10700|11200", "11450|11700")
+        Using tree As New ctrlOutputTree
+            Dim lst As List(Of OutputTreeObjects.OutputItem) = GetType(ctrlOutputTree).GetMethod("ConstructOutputItemsFromDataTable", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tree, {dt, objSearch, CancellationToken.None})
+            Assert.Single(lst)
+            Assert.Equal(3, lst(0).Data.Count)
+            Assert.Equal("Ku-Band", lst(0).Data(2).ToString)
+            Assert.IsType(Of SQLRange)(lst(0).Data(0))
+            Assert.IsType(Of SQLRange)(lst(0).Data(1))
+        End Using
+    End Sub
+
 End Class
