@@ -271,7 +271,7 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub OutputTree_ExtraMergeColumnBeforeTheBandColumn()
-        ' A search with two merged frequency columns before a band column: the band column moves left once the
+        ' A search with two merged frequency columns, then a band column: the band column moves left once the
         ' second merged column is set aside.
         Dim objSearch As New Search
         objSearch.Output = New List(Of SQLExpression) From {
@@ -288,6 +288,12 @@ Public Class DatabaseTests
             Assert.Equal("Ku-Band", lst(0).Data(2).ToString)
             Assert.IsType(Of SQLRange)(lst(0).Data(0))
             Assert.IsType(Of SQLRange)(lst(0).Data(1))
+
+            ' With no band column, the second merged column comes back once.
+            objSearch.Output.RemoveAt(2)
+            dt.Columns.RemoveAt(2)
+            lst = GetType(ctrlOutputTree).GetMethod("ConstructOutputItemsFromDataTable", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tree, {dt, objSearch, CancellationToken.None})
+            Assert.Equal(2, lst(0).Data.Count)
         End Using
     End Sub
 
