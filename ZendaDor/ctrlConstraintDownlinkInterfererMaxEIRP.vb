@@ -57,8 +57,7 @@ Public Class ctrlConstraintDownlinkInterfererMaxEIRP
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
-        ' This reflects the last ValidateData run, so no error is set until the text first
-        ' changes.
+        ValidateData()
         Return Me.err.GetError(Me.txtValue) <> ""
     End Function
 

@@ -33,9 +33,10 @@ Public Class ctrlConstraintDownlinkInterfererMaxEIRPTowardGSO
     End Sub
 
     ''' <summary>
-    ''' Reflects only the last ValidateData, which runs only on text changes.
+    ''' This validates the current text first, so text that was never edited is checked too.
     ''' </summary>
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return (err.GetError(txtValue) <> "")
     End Function
 

@@ -40,7 +40,7 @@ Public Class ctrlConstraintDownlinkInterfererMaxPFD
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
-        ' Reads only the messages ValidateData last set.
+        ValidateData()
         Return (err.GetError(txtValue) <> "") OrElse (err.GetError(txtValue2) <> "")
     End Function
 

@@ -30,6 +30,7 @@ Public Class ctrlConstraintDownlinkInterfererMaxPower
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return err.GetError(txtValue) <> ""
     End Function
 

@@ -39,6 +39,7 @@ Public Class ctrlConstraintDownlinkVictimESOffAxisLimit
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         ' Only the value box is validated; the check box has no error state.
         Return (err.GetError(txtValue) <> "")
     End Function

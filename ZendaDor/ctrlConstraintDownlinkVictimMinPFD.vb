@@ -31,9 +31,10 @@ Public Class ctrlConstraintDownlinkVictimMinPFD
     End Sub
 
     ''' <summary>
-    ''' Reads the error text that ValidateData left, so it reflects only the last TextChanged.
+    ''' This validates the current text first, so text that was never edited is checked too.
     ''' </summary>
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return err.GetError(txtValue) <> "" OrElse err.GetError(txtValue2) <> ""
     End Function
 

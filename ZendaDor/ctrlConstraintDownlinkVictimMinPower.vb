@@ -43,9 +43,10 @@ Public Class ctrlConstraintDownlinkVictimMinPower
     End Sub
 
     ''' <summary>
-    ''' Only the last ValidateData result counts, and untouched text has no error set.
+    ''' This validates the current text first, so text that was never edited is checked too.
     ''' </summary>
     Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return err.GetError(txtValue) <> ""
     End Function
 

@@ -31,6 +31,7 @@ Public Class ctrlConstraintGeneralRequiredCICap
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return (err.GetError(txtValue) <> "")
     End Function
 

@@ -30,6 +30,7 @@ Public Class ctrlConstraintUplinkInterfererMaxOffAxisEIRP
     ''' An empty error string means valid; only ValidateData sets it.
     ''' </summary>
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return err.GetError(txtValue) <> ""
     End Function
 

@@ -28,6 +28,7 @@ Public Class ctrlConstraintUplinkInterfererMaxOffAxisEIRPPlusX
     End Sub
 
     Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
+        ValidateData()
         Return err.GetError(txtValue) <> ""
     End Function
 

@@ -4,8 +4,8 @@ Public Class ctrlConstraintUplinkVictimMinEIRP
    Public Event DataChanged As EventHandler Implements frmConstraint.iConstraintControl.DataChanged
 
    Public Function IsError() As Boolean Implements frmConstraint.iConstraintControl.IsError
-      ' An empty ErrorProvider message means the value is valid. No message is set until the text
-      ' first changes, so a fresh control reports no error.
+      ValidateData()
+      ' An empty ErrorProvider message means the value is valid.
       Return Me.err.GetError(Me.txtValue) <> ""
    End Function
 
