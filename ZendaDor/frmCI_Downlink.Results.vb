@@ -365,17 +365,21 @@ Partial Public Class frmCI_Downlink
         retVal.Add("ESLOCATIONLONG", Math.Round(obj.vES.Location.X, 2).ToString)
         retVal.Add("ESLOCATIONLAT", Math.Round(obj.vES.Location.Y, 2).ToString)
 
+        Dim blnTempBeamViewer As Boolean = (cBeamDataViewer Is Nothing)
         If cBeamDataViewer Is Nothing Then cBeamDataViewer = New ctrlBeamDataViewer() : cBeamDataViewer.Initialize(Nothing) : InitializeBeamData(obj, cBeamDataViewer) : cBeamDataViewer.RefreshDisplay(True)
         ' Images are sized in pixels and in RTF twips at 15 twips per pixel. For example, 650 px
         ' becomes 9750 twips, which is 1440 twips per inch at 96 dpi.
         retVal.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
         retVal.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
         retVal.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        If blnTempBeamViewer Then cBeamDataViewer.Dispose()
 
+        Dim blnTempFreqViewer As Boolean = (cFreqPlotViewer Is Nothing)
         If cFreqPlotViewer Is Nothing Then cFreqPlotViewer = New ctrlFreqPlotViewer() : ShowFreqData(obj, cFreqPlotViewer)
         retVal.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
         retVal.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
         retVal.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        If blnTempFreqViewer Then cFreqPlotViewer.Dispose()
 
         ' The first value added for a key wins. So the location and image keys override victim
         ' values, victim values override interferer values, and both override result values.
