@@ -585,25 +585,25 @@ Partial Public Class frmAppendix30B_A4_Uplink
                 If Not Me.vData Is Nothing Then .vData = Me.vData.Clone()
 
                 'copy CO data
-                If Not Me.vCO Is Nothing Then .vCO = Me.vCO.Clone
+                If Not Me.vCO Is Nothing Then .vCO.Dispose() : .vCO = Me.vCO.Clone
 
                 'copy victim ES Location
-                If Not Me.vES Is Nothing Then .vES = Me.vES.Clone
+                If Not Me.vES Is Nothing Then .vES.Dispose() : .vES = Me.vES.Clone
 
                 'copy victim test points
-                If Not Me.vTP Is Nothing Then .vTP = Me.vTP.Clone
+                If Not Me.vTP Is Nothing Then .vTP.Dispose() : .vTP = Me.vTP.Clone
 
                 'copy the idata
                 If Not Me.iData Is Nothing Then .iData = Me.iData.Clone()
 
                 'copy SA
-                If Not Me.iSA Is Nothing Then .iSA = Me.iSA.Clone
+                If Not Me.iSA Is Nothing Then .iSA.Dispose() : .iSA = Me.iSA.Clone
 
                 'copy interferer ES Location
-                If Not Me.iES Is Nothing Then .iES = Me.iES.Clone
+                If Not Me.iES Is Nothing Then .iES.Dispose() : .iES = Me.iES.Clone
 
                 'copy interferer test points
-                If Not Me.iTP Is Nothing Then .iTP = Me.iTP.Clone
+                If Not Me.iTP Is Nothing Then .iTP.Dispose() : .iTP = Me.iTP.Clone
 
                 'copy the frequency data
                 If Not Me.assData Is Nothing Then .assData = Me.assData.Clone()
