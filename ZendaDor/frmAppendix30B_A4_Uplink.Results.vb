@@ -437,14 +437,18 @@ Partial Public Class frmAppendix30B_A4_Uplink
 
         'victim notice data
         objInit.currentData.vData.HideFieldsNotNeeded()
+        objInit.currentData.vData.RemoveEventHandlers()
         objInit.currentData.vData.AddEventHandlers()
         pgInputVictim.SelectedObject = objInit.currentData.vData
+        RemoveHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
         AddHandler objInit.currentData.vData.MoveOrbitalPositionRoutine, AddressOf MoveVictimOrbitalPosition
 
         'interferer notice data
         objInit.currentData.iData.HideFieldsNotNeeded()
+        objInit.currentData.iData.RemoveEventHandlers()
         objInit.currentData.iData.AddEventHandlers()
         pgInputInterferer.SelectedObject = objInit.currentData.iData
+        RemoveHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
         AddHandler objInit.currentData.iData.MoveOrbitalPositionRoutine, AddressOf MoveInterfererOrbitalPosition
 
         'results
