@@ -85,4 +85,25 @@ Public Class CalculationTests
         Assert.Equal(15.0, CDbl(vars("DEGRADATIONFULL")), 2)
         Assert.Equal(30.0, CDbl(vars("REFERENCECI")), 2)
     End Sub
+
+    <Fact>
+    Public Sub PFDDownlinkLimits_Appendix30Annex1Case6aFloor_AndArticle21_16Case2Longitudes()
+        Dim group = Function(sngPosition As Single)
+                        Dim notice As New cNoticeData With {.OrbitalPosition = sngPosition}
+                        Dim beam As New cBeamData, grp As New cGroupData
+                        notice.AddBeam(beam) : beam.AddGroup(grp)
+                        Return grp
+                    End Function
+
+        ' Case 6a: below 0.054° of separation the limit is the floor of -186.5, where the log curve meets it.
+        ' 10° and 10.12°, each with the default 0.05° tolerances, are 0.02° apart.
+        Dim case6a As New PFD_Downlink_Limits.Appendix30Annex1Case6a
+        Assert.Equal(-186.5, case6a.PFDLimitInsideReferenceBandwidth(group(10), group(10.12F), Nothing), 2)
+
+        ' Case 2 covers the United States between 125°W and 71°W: Kansas is in its region, Maine (68.5°W) is not.
+        If Main.ITU_IDWM Is Nothing Then Main.ITU_IDWM = New ITUAPI.IDWM()
+        Dim sa = New PFD_Downlink_Limits.Article21_16Limit2().ApplicableRegion(group(-100), "")
+        Assert.True(sa.InsideSA(New PointF(-98, 38)).Value)
+        Assert.False(sa.InsideSA(New PointF(-68.5, 45.5)).Value)
+    End Sub
 End Class
