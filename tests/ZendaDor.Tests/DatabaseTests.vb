@@ -297,4 +297,15 @@ Public Class DatabaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Search_NegativeOperatorWithAList_ExcludesEveryItem()
+        ' "Does not equal" SAMPLESAT-128E and SAMPLESAT-13E: neither of the two is left.
+        Dim objSearch As New Search
+        objSearch.Output.Add(New SQLExpression("Satellite", "[com_el].[sat_name]", typExpression.typString))
+        objSearch.Criteria = New SQLCriteria(New SQLExpression("Name", "[com_el].[sat_name]", typExpression.typString), SQLCriteria.typCompOperator.doesnotequal,
+                                             New SQLList(New SQLValue("SAMPLESAT-128E", typExpression.typString), New SQLValue("SAMPLESAT-13E", typExpression.typString)))
+        Dim dt As DataTable = AccessDatabase.PerformQuery(objSearch.ToSQL(Main.SCHEMAS("SNS7_0")), SampleSRS())
+        Assert.Equal({"SAMPLE-LEO", "SAMPLE-MEO", "SAMPLESAT-16E", "SAMPLESAT-45W"}, Names(dt))
+    End Sub
+
 End Class
