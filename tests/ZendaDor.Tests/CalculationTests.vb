@@ -106,4 +106,20 @@ Public Class CalculationTests
         Assert.True(sa.InsideSA(New PointF(-98, 38)).Value)
         Assert.False(sa.InsideSA(New PointF(-68.5, 45.5)).Value)
     End Sub
+
+    <Fact>
+    Public Sub PFDDownlinkLimits_Appendix5Table5_2TwoMasks_TheExceededOneIsTheLimit()
+        ' A 2 kHz carrier at the sub-satellite point (90° of arrival), PFD 22 - 162.05 = -140.05 in either reference bandwidth.
+        Dim res As New Coordination.PFD_DownlinkGSO.Result With {.satLong = 0, .esLocation = New PointF(0, 0), .sGain = 0, .FiledPower = 22, .NecessaryBandwidth = 2}
+
+        ' Case 5: -152 in 4 kHz is exceeded, -128 in 1 MHz is not.
+        Dim case5 As New PFD_Downlink_Limits.Appendix5Table5_2Limit5
+        Assert.Equal(-152.0, case5.PFDLimitInsideReferenceBandwidth(Nothing, Nothing, res))
+        Assert.Equal(4.0, case5.PFD_ReferenceBandwidth)
+
+        ' Case 2a: -136 in 4 kHz is exceeded, -118 in 1 MHz is not.
+        Dim case2a As New PFD_Downlink_Limits.Appendix5Table5_2Limit2a
+        Assert.Equal(-136.0, case2a.PFDLimitInsideReferenceBandwidth(Nothing, Nothing, res), 3)
+        Assert.Equal(4.0, case2a.PFD_ReferenceBandwidth)
+    End Sub
 End Class
