@@ -35,7 +35,7 @@ Namespace PFD_Downlink_Limits
         ''' <summary>
         ''' Two masks are compared by margin, each in its own reference bandwidth. The bandwidth is
         ''' assigned before each PFDInsideReferenceBandwidth call so that the measured PFD matches
-        ''' the mask. The larger margin wins, and a tie goes to the 4 mask.
+        ''' the mask. The smaller margin wins, and a tie goes to the 4 mask.
         ''' </summary>
         Public Overrides Function PFDLimitInsideReferenceBandwidth(ByVal vGroup As ZendaDor.Coordination.Data.cGroupData, ByVal iGroup As ZendaDor.Coordination.Data.cGroupData, ByVal objResult As Coordination.PFD_DownlinkGSO.Result) As Double
             Dim value1 As Double = PFDLimitInsideReferenceBandwidth1(vGroup, iGroup, objResult)
@@ -47,7 +47,7 @@ Namespace PFD_Downlink_Limits
 
             ' The bandwidth is reset to match the chosen limit. Otherwise it would be left at 1000
             ' even when value1 is returned.
-            If pfd1 >= pfd2 Then
+            If pfd1 <= pfd2 Then
                 PFD = value1
                 PFD_ReferenceBandwidth = 4
             Else

@@ -50,7 +50,7 @@ Namespace PFD_Downlink_Limits
         ''' <summary>
         ''' Both masks are evaluated against the interferer's PFD, each in its own reference
         ''' bandwidth. The bandwidth is set before each PFDInsideReferenceBandwidth call so that the
-        ''' measurement matches the mask. The mask with the larger margin is kept, and a tie goes to
+        ''' measurement matches the mask. The mask with the smaller margin is kept, and a tie goes to
         ''' 4.
         ''' </summary>
         Public Overrides Function PFDLimitInsideReferenceBandwidth(ByVal vGroup As ZendaDor.Coordination.Data.cGroupData, ByVal iGroup As ZendaDor.Coordination.Data.cGroupData, ByVal objResult As Coordination.PFD_DownlinkGSO.Result) As Double
@@ -63,7 +63,7 @@ Namespace PFD_Downlink_Limits
 
             ' The bandwidth is reassigned to the winner, so PFD and PFD_ReferenceBandwidth stay a
             ' consistent pair after the call.
-            If pfd1 >= pfd2 Then
+            If pfd1 <= pfd2 Then
                 PFD = value1
                 PFD_ReferenceBandwidth = 4
             Else
