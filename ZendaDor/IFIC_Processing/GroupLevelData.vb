@@ -452,9 +452,9 @@ Namespace IFIC_Processing
         ''' </summary>
         Public Function CompareTo(other As Item) As Integer Implements IComparable(Of Item).CompareTo
             If Admin <> other.Admin Then
-                Return Admin.CompareTo(other.Admin)
+                Return String.Compare(Admin, other.Admin)
             ElseIf NetworkOrganisation <> other.NetworkOrganisation Then
-                Return NetworkOrganisation.CompareTo(other.NetworkOrganisation)
+                Return String.Compare(NetworkOrganisation, other.NetworkOrganisation)
             Else
                 Return GroupID.CompareTo(other.GroupID)
             End If

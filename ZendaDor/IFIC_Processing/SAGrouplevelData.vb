@@ -51,9 +51,9 @@ Namespace IFIC_Processing
                 ' Items with the same Admin, NetworkOrganisation and GroupID compare equal even
                 ' when Country or BeamName differ.
                 If Admin <> other.Admin Then
-                    Return Admin.CompareTo(other.Admin)
+                    Return String.Compare(Admin, other.Admin)
                 ElseIf NetworkOrganisation <> other.NetworkOrganisation Then
-                    Return NetworkOrganisation.CompareTo(other.NetworkOrganisation)
+                    Return String.Compare(NetworkOrganisation, other.NetworkOrganisation)
                 Else
                     Return GroupID.CompareTo(other.GroupID)
                 End If
