@@ -162,13 +162,14 @@ Namespace Database
             ct.ThrowIfCancellationRequested()
             objProgress.Report(New UpdateDatabaseProgress(-1, "Adding SNL Resolution 40 Data..."))
             Try
-                Dim HTTPResponse As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL_DATA), ct)
+                Using HTTPResponse As HttpResponseMessage = Await RetrieveHttpResponseMessageAsync(ITUUrl(URL_DATA), ct)
                 If HTTPResponse.IsSuccessStatusCode Then
                     Dim strHTML As String = Await HTTPResponse.Content.ReadAsStringAsync
                     AddDataFromHTML(SNLRes40DT, strHTML, ct)
                 Else
                     Throw New HandledError(1, "The requested URL could not be found, please contact support for more help.", URL_DATA)
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_DATA)
             End Try

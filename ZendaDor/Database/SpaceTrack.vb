@@ -572,7 +572,7 @@ Namespace Database
             Try
                 ' Cancellation and timeouts from GetAsync are not HttpRequestException, so they
                 ' pass through this Catch unchanged.
-                Dim response As HttpResponseMessage = Await client.GetAsync(SiteUrl(URL_SATCAT), ct)
+                Using response As HttpResponseMessage = Await client.GetAsync(SiteUrl(URL_SATCAT), ct)
                 If response.IsSuccessStatusCode Then
                     Dim resultString As String = Await response.Content.ReadAsStringAsync
 
@@ -594,6 +594,7 @@ Namespace Database
                                                              URL_SATCAT)
                     End If
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Logout(client)
                 Throw New ErrorHandling.HandledError(HttpError.FAILED_TO_CONNECT,
@@ -605,7 +606,7 @@ Namespace Database
 
             objProgress.Report(New UpdateDatabaseProgress(-1, "Retrieving TLE Information from Space-Track online..."))
             Try
-                Dim response As HttpResponseMessage = Await client.GetAsync(SiteUrl(URL_TLE), ct)
+                Using response As HttpResponseMessage = Await client.GetAsync(SiteUrl(URL_TLE), ct)
                 If response.IsSuccessStatusCode Then
 
                     Dim resultString As String = Await response.Content.ReadAsStringAsync
@@ -624,6 +625,7 @@ Namespace Database
                                                              URL_TLE)
                     End If
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Logout(client)
                 Throw New ErrorHandling.HandledError(HttpError.FAILED_TO_CONNECT,
@@ -659,7 +661,7 @@ Namespace Database
 
                 'Do stuff with the client
                 ct.ThrowIfCancellationRequested()
-                Dim response As HttpResponseMessage = Await client.GetAsync(strUrl, ct).ConfigureAwait(False)
+                Using response As HttpResponseMessage = Await client.GetAsync(strUrl, ct).ConfigureAwait(False)
                 If response.IsSuccessStatusCode Then
                     ' The 3le format gives a name line and two element lines separated by CRLF,
                     ' and that order matches the TLE constructor.
@@ -677,6 +679,7 @@ Namespace Database
                                                              strUrl)
                     End If
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Throw New ErrorHandling.HandledError(HttpError.FAILED_TO_CONNECT,
                                                      "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that Space-Track's website is currently active.",
@@ -712,7 +715,7 @@ Namespace Database
 
                 'Do stuff with the client
                 ct.ThrowIfCancellationRequested()
-                Dim response As HttpResponseMessage = Await client.GetAsync(strUrl, ct).ConfigureAwait(False)
+                Using response As HttpResponseMessage = Await client.GetAsync(strUrl, ct).ConfigureAwait(False)
                 If response.IsSuccessStatusCode Then
                     Dim objResult As List(Of String) = Split(Await response.Content.ReadAsStringAsync, vbCrLf).ToList()
                     If objResult.Count > 2 Then
@@ -738,6 +741,7 @@ Namespace Database
                                                              strUrl)
                     End If
                 End If
+                End Using
             Catch ex As HttpRequestException
                 Throw New ErrorHandling.HandledError(HttpError.FAILED_TO_CONNECT,
                                                      "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that Space-Track's website is currently active.",
