@@ -823,9 +823,7 @@ Public Class ctrlAP30A_A4_AffectedNetworks
             ' Asking again for the item already running does not cancel it, nor queue it again.
             If objItem Is objPerformNetworkAnalysis AndAlso Not csCalculate.IsCancellationRequested Then Exit Sub
             objQueuePerformNetworkAnalysis = objItem
-            If Not objItem Is objPerformNetworkAnalysis Then
-                csCalculate.Cancel()
-            End If
+            csCalculate.Cancel()
         End If
     End Sub
     Private Sub ProgressChanged(ByVal sender As Object, ByVal e As Coordination.ProgressEventArgs)
