@@ -232,6 +232,7 @@ Partial Public Class frmCI_Uplink
                     Case "Beam" : Return obj.PropertyDescriptor.ShouldSerializeValue(Me.Beam)
                     Case "Group" : Return obj.PropertyDescriptor.ShouldSerializeValue(Me.Group)
                     Case "Emiss" : Return obj.PropertyDescriptor.ShouldSerializeValue(Me.Emiss)
+                    Case "ES" : Return obj.PropertyDescriptor.ShouldSerializeValue(Me.ES)
                     Case "" : Return obj.PropertyDescriptor.ShouldSerializeValue(Me)
                 End Select
             End If
