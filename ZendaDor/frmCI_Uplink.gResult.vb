@@ -152,13 +152,13 @@ Partial Public Class frmCI_Uplink
             d.Add("VEIRPDFULL", (result.vPSD + result.vTransmitGain).ToString)
 
             d.Add("VPOWER", Math.Round(result.vPower, 2).ToString)
-            ' VPOWERFULL, VPSDFULL and VTRANSMITGAINFULL receive the same rounded text as their
+            ' VPOWERFULL, VPSDFULL and VTRANSMITGAINFULL receive the unrounded values of their
             ' plain keys.
-            d.Add("VPOWERFULL", Math.Round(result.vPower, 2).ToString)
+            d.Add("VPOWERFULL", result.vPower.ToString)
             d.Add("VPSD", Math.Round(result.vPSD, 2).ToString)
-            d.Add("VPSDFULL", Math.Round(result.vPSD, 2).ToString)
+            d.Add("VPSDFULL", result.vPSD.ToString)
             d.Add("VTRANSMITGAIN", Math.Round(result.vTransmitGain, 2).ToString)
-            d.Add("VTRANSMITGAINFULL", Math.Round(result.vTransmitGain, 2).ToString)
+            d.Add("VTRANSMITGAINFULL", result.vTransmitGain.ToString)
 
             d.Add("VFSL", C.FSL.ToString)
             d.Add("VFSLFULL", result.vFSL.ToString)
@@ -173,13 +173,13 @@ Partial Public Class frmCI_Uplink
             d.Add("IEIRPDFULL", (result.iPSD + result.iTransmitGain).ToString)
 
             d.Add("IPOWER", Math.Round(result.iPower, 2).ToString)
-            ' IPOWERFULL, IPSDFULL and ITRANSMITGAINFULL receive the same rounded text as their
+            ' IPOWERFULL, IPSDFULL and ITRANSMITGAINFULL receive the unrounded values of their
             ' plain keys.
-            d.Add("IPOWERFULL", Math.Round(result.iPower, 2).ToString)
+            d.Add("IPOWERFULL", result.iPower.ToString)
             d.Add("IPSD", Math.Round(result.iPSD, 2).ToString)
-            d.Add("IPSDFULL", Math.Round(result.iPSD, 2).ToString)
+            d.Add("IPSDFULL", result.iPSD.ToString)
             d.Add("ITRANSMITGAIN", Math.Round(result.iTransmitGain, 2).ToString)
-            d.Add("ITRANSMITGAINFULL", Math.Round(result.iTransmitGain, 2).ToString)
+            d.Add("ITRANSMITGAINFULL", result.iTransmitGain.ToString)
 
             d.Add("IFSL", I.FSL.ToString)
             d.Add("IFSLFULL", result.iFSL.ToString)
