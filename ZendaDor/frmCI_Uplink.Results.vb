@@ -184,7 +184,11 @@ Partial Public Class frmCI_Uplink
                                             Else
                                                 strError = "Victim Emission has no maximum power"
                                             End If
+                                        Else
+                                            strError = "Interferer Earth Station has no maximum gain"
                                         End If
+                                    Else
+                                        strError = "Interferer Earth Station antenna is not defined."
                                     End If
                                 Else
                                     strError = "Victim Earth Station has no maximum gain"
@@ -356,7 +360,7 @@ Partial Public Class frmCI_Uplink
                                                                             ' obj.objConstraints, so every point takes the same
                                                                             ' branch.
                                                                             If (ConstraintsExist) Then
-                                                                                Dim objResultUplink As Coordination.CI.ResultUplink = New Coordination.CI.ResultUplink(vAssociatedES, New PointF?(.vES.Location), vEmissionData, iAssociatedES, New PointF?(.iES.Location), iEmissionData, .assData, objResult, .objConstraints, .AssumptionUseESInterpolation)
+                                                                                Dim objResultUplink As Coordination.CI.ResultUplink = New Coordination.CI.ResultUplink(vAssociatedES, New PointF?(pts.Item(i)), vEmissionData, iAssociatedES, New PointF?(.iES.Location), iEmissionData, .assData, objResult, .objConstraints, .AssumptionUseESInterpolation)
                                                                                 vConstraints.ApplyUp(objResultUplink, New ZendaDor.Coordination.CI.Messages)
                                                                                 objResultList.Add(objResultUplink.Result)
                                                                             Else
@@ -394,7 +398,11 @@ Partial Public Class frmCI_Uplink
                                             Else
                                                 strError = "Victim Emission has no maximum power"
                                             End If
+                                        Else
+                                            strError = "Interferer Earth Station has no maximum gain"
                                         End If
+                                    Else
+                                        strError = "Interferer Earth Station antenna is not defined."
                                     End If
                                 Else
                                     strError = "Victim Earth Station has no maximum gain"
@@ -570,7 +578,7 @@ Partial Public Class frmCI_Uplink
                                                                             ' obj.objConstraints, so every point takes the same
                                                                             ' branch.
                                                                             If (ConstraintsExist) Then
-                                                                                Dim objResultUplink As Coordination.CI.ResultUplink = New Coordination.CI.ResultUplink(vAssociatedES, New PointF?(.vES.Location), vEmissionData, iAssociatedES, New PointF?(.iES.Location), iEmissionData, .assData, objResult, .objConstraints, .AssumptionUseESInterpolation)
+                                                                                Dim objResultUplink As Coordination.CI.ResultUplink = New Coordination.CI.ResultUplink(vAssociatedES, New PointF?(.vES.Location), vEmissionData, iAssociatedES, New PointF?(pts.Item(i)), iEmissionData, .assData, objResult, .objConstraints, .AssumptionUseESInterpolation)
                                                                                 vConstraints.ApplyUp(objResultUplink, New ZendaDor.Coordination.CI.Messages)
                                                                                 objResultList.Add(objResultUplink.Result)
                                                                             Else
@@ -608,7 +616,11 @@ Partial Public Class frmCI_Uplink
                                             Else
                                                 strError = "Victim Emission has no maximum power"
                                             End If
+                                        Else
+                                            strError = "Interferer Earth Station has no maximum gain"
                                         End If
+                                    Else
+                                        strError = "Interferer Earth Station antenna is not defined."
                                     End If
                                 Else
                                     strError = "Victim Earth Station has no maximum gain"
