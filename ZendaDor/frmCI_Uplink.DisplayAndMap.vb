@@ -317,7 +317,7 @@ Partial Public Class frmCI_Uplink
             End If
 
             If lst.Count = 0 Then
-                errstr = "No visible points found within service area for beam " & obj.iData.Beam.BeamName & "."
+                errstr = "No visible points found within service area for beam " & If(blnVictim, obj.vData.Beam.BeamName, obj.iData.Beam.BeamName) & "."
             Else
                 Dim lstResults As List(Of Coordination.CI.Result)
 
