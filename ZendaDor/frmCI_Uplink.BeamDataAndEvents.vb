@@ -399,6 +399,7 @@ Partial Public Class frmCI_Uplink
                 objInit.blnShowMapV = False
             Else
                 toolShowMapI.Checked = False
+                objInit.blnShowMapI = False
             End If
         End If
 
