@@ -48,7 +48,7 @@ Partial Public Class frmCI_Uplink
             iData = New gInputDataInterferer
 
             iSA = New bServiceAreaData(New ServiceArea_SpaceStation.Simple(ilon, "SA", "1", True), ilon, "SA", "1", True)
-            iTP = New bEarthStationList("Victim Test Points", New cGroupData, ilon)
+            iTP = New bEarthStationList("Interferer Test Points", New cGroupData, ilon)
             iES = New bEarthStationData("Interferer ES Location", New PointF(ilon, 0.0), bEarthStationData.typES.Specific, ilon)
             iES.Image = My.Resources.es_antenna_i
             iES.SelectedImage = My.Resources.es_antenna_large_i
@@ -115,7 +115,7 @@ Partial Public Class frmCI_Uplink
 
             iTP = New bEarthStationList("Interferer Test Points", obj.iEmiss.Parent, ilon)
             If obj.iESLocation Is Nothing = False Then
-                iES = New bEarthStationData("Interferer ES Location", CType(obj.iESLocation, PointF), bEarthStationData.typES.Specific, vlon)
+                iES = New bEarthStationData("Interferer ES Location", CType(obj.iESLocation, PointF), bEarthStationData.typES.Specific, ilon)
                 iES.Image = My.Resources.es_antenna_i
                 iES.SelectedImage = My.Resources.es_antenna_large_i
             End If
