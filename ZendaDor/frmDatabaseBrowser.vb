@@ -657,10 +657,10 @@ Public Class frmDatabaseBrowser
 
 #Region "Search"
     ''' <summary>
-    ''' Holds the SQL of the most recently built search. It is written from the background thread
+    ''' Holds the SQL of each running search by its key. It is written from the background thread
     ''' and read when a search error is reported.
     ''' </summary>
-    Private strGeneratedSQL As String = ""
+    Private dictGeneratedSQL As New System.Collections.Concurrent.ConcurrentDictionary(Of String, String)
 
     ''' <summary>
     ''' Walks from the node up to, but not including, the root. Each OutputItem under a SearchResult
@@ -717,9 +717,8 @@ Public Class frmDatabaseBrowser
             ' placeholder, so cancellation or failure can put the original back.
             Dim objNodeData As New TreeNodeData(objNode)
             dictSearchCT.Add(strKey, New StoredSearchData(cs, objNode, objNodeData))
-            ' Cleared so that a failure before the SQL is built does not report the statement of
-            ' an earlier search.
-            strGeneratedSQL = ""
+            ' Set so that a failure before the SQL is built reports an empty statement.
+            dictGeneratedSQL(strKey) = ""
             ' Captured before StartSearch changes the tree, and handed to CompleteSearch.
             Dim objTreeData As New TreeViewData(objNode.TreeView)
             treeOutput.StartSearch(strKey, objNode, objSearch.Data, New OutputTreeObjects.LabelItem(New String() {"performing search..."}).ToNode(Nothing))
@@ -757,13 +756,15 @@ Public Class frmDatabaseBrowser
                     ' support.
                     If TypeOf ex Is System.Data.OleDb.OleDbException AndAlso CType(ex, System.Data.OleDb.OleDbException).ErrorCode = -2147217833 Then
                         MessageBox(Me, "frmDatabaseBrowser.RunSearch.LongTextIssue", "Error Performing Search", frmMessage.enumMessage.typExclamation, "ZendaDor was unable to output the results of the search." & vbCrLf & vbCrLf & "Due to a database limitation, for cases where long text fields have cases of greater than 255 charaters in length, Microsoft Access can raise an error comparing them with each other." & vbCrLf & vbCrLf & "Please try to restrict your data before performing the long text search.", frmMessage.enumButton.Button1, "OK", "", "", "", False)
-                    ElseIf MessageBox(Me, "frmDatabaseBrowser.RunSearch", "Error Performing Search", frmMessage.enumMessage.typError, "The following error occured: " & ex.Message & vbCrLf & vbCrLf & "The following SQL statement was generated: " & strGeneratedSQL & vbCrLf & vbCrLf & "Please contact support if you do not know how to fix this issue.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
-                        ContactSupport("ZendaDor Support Request", "Error Source: frmDatabaseBrowser.RunSearch" & vbCrLf & "Error Message: " & ex.Message & vbCrLf & "SQL Statement: " & strGeneratedSQL)
+                    ElseIf MessageBox(Me, "frmDatabaseBrowser.RunSearch", "Error Performing Search", frmMessage.enumMessage.typError, "The following error occured: " & ex.Message & vbCrLf & vbCrLf & "The following SQL statement was generated: " & dictGeneratedSQL(strKey) & vbCrLf & vbCrLf & "Please contact support if you do not know how to fix this issue.", frmMessage.enumButton.Button1, "Cancel", "Contact Support", "", "", False) = frmMessage.enumButton.Button2 Then
+                        ContactSupport("ZendaDor Support Request", "Error Source: frmDatabaseBrowser.RunSearch" & vbCrLf & "Error Message: " & ex.Message & vbCrLf & "SQL Statement: " & dictGeneratedSQL(strKey))
                     End If
                     statusLabel.Text = "An error occurred performing search which resulted in the search being cancelled. Time taken: " & TimeSpanToString(New TimeSpan(Now.Ticks - lngStart)) & "."
                 End If
             Finally
                 RemoveHandler objProgress.ProgressChanged, AddressOf ProgressChanged_Search
+                Dim strRemovedSQL As String = Nothing
+                dictGeneratedSQL.TryRemove(strKey, strRemovedSQL)
                 If dictSearchCT.ContainsKey(strKey) Then
                     dictSearchCT(strKey).cs.Dispose()
                     dictSearchCT.Remove(strKey)
@@ -788,7 +789,7 @@ Public Class frmDatabaseBrowser
         objProgress.Report(New ProgressEventArgs(strKey, "Performing search..."))
         ' SCHEMAS is indexed directly; Initialize only shows the trees when the key is present.
         Dim strSQL As String = treeOutput.SearchFromTreeNode(objSearch.Data, objNode).ToSQL(SCHEMAS(treeOutput.objDataSource.SCHEMAKEY))
-        strGeneratedSQL = strSQL
+        dictGeneratedSQL(strKey) = strSQL
         ' The query runs across every database of the data source.
         Dim dtResults As DataTable = Database.AccessDatabase.PerformQuery(strSQL, treeOutput.objDataSource.Data.ToArray)
         ' The query itself is not given the token, so a cancel during a long query takes effect
