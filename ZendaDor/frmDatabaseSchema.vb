@@ -205,8 +205,9 @@ Public Class frmDatabaseSchema
         If Main.OpenFileDialog(filename, Nothing, "Import Linking Data", "Text File (*.txt)|*.txt") = True Then
             Me.Cursor = Cursors.WaitCursor
             ' Keeps the imported tables and fields but replaces all links and linking tables with
-            ' the file's contents. This needs a schema to be loaded first.
-            Dim objNewSchema As SQL.Schema = objInit.objSchema.Clone
+            ' the file's contents. Without a loaded schema it starts from an empty one.
+            Dim objNewSchema As New SQL.Schema
+            If objInit.objSchema IsNot Nothing Then objNewSchema = objInit.objSchema.Clone
             objNewSchema.Links.Clear()
             objNewSchema.LinkingTables.Clear()
 
@@ -267,7 +268,7 @@ Public Class frmDatabaseSchema
         If Main.SaveFileDialog(filename, Nothing, "Export Table/Field Data", "Text File (*.txt)|*.txt") = True Then
             ' This writes the schema last given to Initialize or Load, not the one rebuilt from
             ' the trees.
-            objInit.objSchema.OutputTableFieldToFile(filename)
+            Call If(objInit.objSchema, New SQL.Schema).OutputTableFieldToFile(filename)
         End If
     End Sub
 
@@ -435,7 +436,7 @@ Public Class frmDatabaseSchema
 
     Private Sub tree_AfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs) Handles treeLinks.AfterLabelEdit, treeTableLinks.AfterLabelEdit
         ' ConstructData reads names from Tag, not Text, so the edited label is copied here.
-        e.Node.Tag = e.Label
+        If e.Label IsNot Nothing Then e.Node.Tag = e.Label
     End Sub
 
     ''' <summary>
@@ -450,6 +451,7 @@ Public Class frmDatabaseSchema
         toolTableLinksTableA.Enabled = False
         toolTableLinksTableB.Enabled = False
         toolTableLinksIgnore.Enabled = False
+        toolTableLinksRemove.Enabled = False
 
         ' Only root nodes can be renamed. The BeforeLabelEdit handlers rely on this flag.
         If treeLinks.SelectedNode Is Nothing = False AndAlso treeLinks.SelectedNode.Parent Is Nothing Then
@@ -475,7 +477,7 @@ Public Class frmDatabaseSchema
                     toolTableLinksIgnore.Enabled = True
                     toolTableLinksTableA.Enabled = True
                     toolTableLinksTableB.Enabled = True
-                    If treeFields.SelectedNode.Parent Is Nothing = False AndAlso treeFields.SelectedNode.Parent.Parent Is Nothing = False Then
+                    If treeTableLinks.SelectedNode.Parent Is Nothing = False AndAlso treeTableLinks.SelectedNode.Parent.Parent Is Nothing = False Then
                         toolTableLinksRemove.Enabled = True
                     End If
                 End If
