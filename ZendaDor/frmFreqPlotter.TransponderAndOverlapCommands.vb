@@ -39,6 +39,7 @@ Partial Public Class frmFreqPlotter
                             ' Data is re-sorted before the tree is rebuilt so the child nodes come
                             ' out in sorted order.
                             objDiagram.Data.Sort()
+                            If objDiagram.blnShowMerged Then objDiagram.GenerateMerge()
                             Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
                             ' The tree root's children are assumed to be in the same order as
                             ' plot.Data, so the diagram's index in plot.Data picks its tree node.
