@@ -201,8 +201,10 @@ Partial Public Class frmIFICProcessing
             Await RunQueue()
         ElseIf blnPerformItemProcessingInQueue Then
             blnPerformItemProcessingInQueue = False
+            Dim lvQueuedItem As ListViewItem = objPerformItemProcessingInQueue
+            objPerformItemProcessingInQueue = Nothing
             summary.ShowLoading()
-            Await PerformItemProcessing(objPerformItemProcessingInQueue, objPerformitemProcessingInQueueOptions)
+            Await PerformItemProcessing(lvQueuedItem, objPerformitemProcessingInQueueOptions)
             Await RunQueue()
         ElseIf blnPerformIFICProcessingInQueue Then
             blnPerformIFICProcessingInQueue = False
