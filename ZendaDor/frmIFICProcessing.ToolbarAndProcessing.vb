@@ -267,7 +267,7 @@ Partial Public Class frmIFICProcessing
         intCurrentItemInProcessing = 0
 
         For Each lvi As ListViewItem In lvis
-            Dim objItemTag As ItemTag = lvi.Tag
+            Dim objItemTag As ItemTag = TryCast(lvi.Tag, ItemTag)
 
             Try
                 ' Items run one at a time. Each record is built off the UI thread, and the list
@@ -300,9 +300,9 @@ Partial Public Class frmIFICProcessing
 
                 Return False
             Catch ex As Exception
-                ' Any other failure marks only this item, with both states set to HadError and the
-                ' message kept, and the loop goes on to the next item.
-                If Not blnClose Then
+                ' Any other failure marks only this item, when it has an ItemTag, with both states
+                ' set to HadError and the message kept, and the loop goes on to the next item.
+                If Not blnClose AndAlso objItemTag IsNot Nothing Then
                     objItemTag.processStateITU = ItemTag.enumprocessState.HadError
                     objItemTag.processStateSC = ItemTag.enumprocessState.HadError
                     objItemTag.strError = ex.Message
