@@ -234,6 +234,8 @@ Partial Public Class frmIFICProcessing
                 ' String data is a relative SNL PDF path and is resolved again here. Items without
                 ' data open their link as stored.
                 OpenLink(Me, ConstructSNLPDFPath(e.obj.Data.ToString))
+            Else
+                OpenLink(Me, e.obj.Link)
             End If
         End If
     End Sub
