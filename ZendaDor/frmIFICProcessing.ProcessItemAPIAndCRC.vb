@@ -335,6 +335,7 @@ Partial Public Class frmIFICProcessing
 
                                         objProgress?.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(intCountRunning, vNoticeCount), "Performing Appendix 30 Annex 4 Analysis (" & .iNotice.ToString & " vs. " & itmNotice.ToString & ")"))
                                         ap30_a4.Run(New cNoticeData(itmNotice), cND, Nothing, ct)
+                                        ap30_a4.ClearCache()
 
                                         objProgress?.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(intCountRunning, vNoticeCount), "Performing Appendix 30A Annex 4 Analysis (" & .iNotice.ToString & " vs. " & itmNotice.ToString & ")"))
                                         ap30a_a4.Run(New cNoticeData(itmNotice), cND, Nothing, ct)
@@ -434,8 +435,11 @@ Partial Public Class frmIFICProcessing
                     ap5.Include9_21B = True
                     ap5.Include9_7_AP8 = False
                     ap5.Include9_7_Arc = False
+                    ap5.Include9_7_FO = False
                     ap5.Include9_7Causing = False
                     ap5.Include9_7Receiving = False
+                    ap5.Include9_7A = False
+                    ap5.Include9_7B = False
                     ap5.Include9_7_Optional = False
                     ap5.UsePriority = True
                     For iHomeData As Integer = 0 To homeData.Count - 1
