@@ -295,6 +295,8 @@ Partial Public Class frmIFICProcessing
 
 										ap30a_a4.Run(New Coordination.Data.cNoticeData(objNotice), Ntc, Nothing, ct)
 										ap30a_a4.ClearCache()
+
+										objNotice.UnPopulateAllData()
 									End If
 								Case FilingData.NoticeData.typPlanID.None
 									If bool51 Then
