@@ -259,7 +259,7 @@ Partial Public Class frmIFICProcessing
 
                     .processStateSC = IFIC_Processing.ItemTag.enumprocessState.InProcessing
 
-                    .iNotice.PopulateNResolutionOfDifficulties(Nothing, Nothing)
+                    .iNotice.PopulateNResolutionOfDifficulties(Nothing, ct)
 
                     Dim counter = 0
 
@@ -296,6 +296,7 @@ Partial Public Class frmIFICProcessing
             Else
 
                 .processStateITU = IFIC_Processing.ItemTag.enumprocessState.Ignored
+                .processStateSC = IFIC_Processing.ItemTag.enumprocessState.Ignored
 
             End If
 
