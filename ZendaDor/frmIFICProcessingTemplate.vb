@@ -407,7 +407,8 @@ Public Class frmIFICProcessingTemplate
             If Me.cmbOperator.Items.Count > 0 Then Me.cmbOperator.SelectedIndex = 0
 
             Me.UpdateCountry()
-            Me.ValidateData()
+            Me.btnOK.Enabled = Me.ValidateData()
+            Me.btnExamine.Enabled = Me.btnOK.Enabled
         End If
     End Sub
 
