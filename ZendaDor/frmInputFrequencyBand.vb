@@ -45,6 +45,8 @@ Public Class frmInputFrequencyBand
             If Double.TryParse(txtStartFreq.Text, D) Then ' It's numeric
                 If D < 0 Then ' It's negative
                     err.SetError(txtStartFreq, "Start Frequency must be a value greater than or equal to zero.")
+                ElseIf Not (D * 1000000 < Long.MaxValue) Then
+                    err.SetError(txtStartFreq, "Start Frequency is too large.")
                 Else
                     ' Converts MHz to Hz, e.g. 2.4 becomes 2400000. CLng rounds to the nearest
                     ' whole number and throws an OverflowException if the product exceeds the Long
@@ -64,6 +66,8 @@ Public Class frmInputFrequencyBand
             If Double.TryParse(txtStopFreq.Text, D) Then ' It's numeric
                 If D < 0 Then ' It's negative
                     err.SetError(txtStopFreq, "Stop Frequency must be a value greater than or equal to zero.")
+                ElseIf Not (D * 1000000 < Long.MaxValue) Then
+                    err.SetError(txtStopFreq, "Stop Frequency is too large.")
                 Else
                     Data.stopFreq = CLng(D * 1000000)
                     ' VALIDATE STOP FREQ > START FREQ
