@@ -77,6 +77,7 @@ Public Class frmInputUserVariable
         If Me.DialogResult = DialogResult.OK Then
             ' OK closes the dialog through its DialogResult, so any error cancels the close.
             ' Settings are saved only on an accepted OK, never on Cancel.
+            ValidateData()
             e.Cancel = IsError()
             If e.Cancel = False Then APP_SETTINGS.SaveFormSettings(Me, Me.Name, False, False)
         End If
