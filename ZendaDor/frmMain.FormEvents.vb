@@ -477,7 +477,7 @@ Partial Public Class frmMain
 
         Dim datToday As Date = Now
 
-        For Each objContent As IDockContent In dockPanel.Contents
+        For Each objContent As IDockContent In New List(Of IDockContent)(dockPanel.Contents)
             If TypeOf objContent Is frmDock Then
                 Dim obj As frmDock = CType(objContent, frmDock)
                 ' A form that fails here is closed, which removes it from Contents.
@@ -559,6 +559,7 @@ Partial Public Class frmMain
             Catch ex As Exception
                 If frmMessage.ShowDialog(Me, "Error saving form data.", frmMessage.enumMessage.typError, "ZendaDor has encountered a problem saving your data. If you close ZendaDor your data will be lost." & vbNewLine & vbNewLine & "Do you want to continue closing ZendaDor?", "Cancel", "Close", "", "", False, frmMessage.enumButton.Button1) = frmMessage.enumButton.Button1 Then
                     e.Cancel = True
+                    blnClose = False
                     Me.Show()
                 Else
                     Try
