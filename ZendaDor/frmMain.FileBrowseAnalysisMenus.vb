@@ -329,7 +329,7 @@ Partial Public Class frmMain
 
                 Case "mnuBrowseOtherDB"
                     Dim strPath As String = ""
-                    If Main.OpenFileDialog(strPath, Nothing, "Open Database", "Access Database File (*.mdb)|*.mdb") Then
+                    If Main.OpenFileDialog(strPath, CType(CType(sender, ToolStripMenuItem).Tag, IO.DirectoryInfo).FullName, "Open Database", "Access Database File (*.mdb)|*.mdb") Then
                         If OpenDatabaseFromFile(strPath, IO.Path.GetFileNameWithoutExtension(strPath)) Then
                             ' Most-recent-first list: an existing entry is moved to the front
                             ' rather than duplicated, then the list is cut to MAX_DATABASE_ITEMS.
