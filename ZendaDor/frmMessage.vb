@@ -139,6 +139,7 @@ Public Class frmMessage
         ' collapsed.
         Me.Message = strMessage
 
+        _result = enumButton.None
         MyBase.ShowDialog(owner)
 
         Return Result
@@ -180,7 +181,10 @@ Public Class frmMessage
         'calculate maximum width (for message label)
         Dim max As Integer = 500
 
-        Dim size As SizeF = lbl.CreateGraphics().MeasureString(lbl.Text, lbl.Font)
+        Dim size As SizeF
+        Using g As Graphics = lbl.CreateGraphics()
+            size = g.MeasureString(lbl.Text, lbl.Font)
+        End Using
 
         'resize form width
         Me.Width = CInt(Math.Min(Math.Max(buttonsTotalWidth, size.Width), max))
