@@ -104,8 +104,10 @@ Partial Public Class frmOptions
                     ITU_GIMS.Dispose()
                     ITU_GIMS = Nothing
                 End If
-                ITU_SHAPEDBEAM.Dispose()
-                ITU_SHAPEDBEAM = Nothing
+                If ITU_SHAPEDBEAM IsNot Nothing Then
+                    ITU_SHAPEDBEAM.Dispose()
+                    ITU_SHAPEDBEAM = Nothing
+                End If
 
                 Call OutputITULink()
 
