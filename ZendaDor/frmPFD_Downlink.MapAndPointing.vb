@@ -33,10 +33,11 @@ Partial Public Class frmPFD_Downlink
                                           objResult = Await Task.Run(Function() Me.FindPointingLocation(blnWorstCase, blnTPOnly, objProgress, ctsSource.Token))
                                       Catch ex As OperationCanceledException
                                           blnCancelled = True
+                                      Finally
+                                          ' After the Await this runs back on the UI thread, and
+                                          ' closing ends the ShowDialog call below.
+                                          frmWait.Close()
                                       End Try
-                                      ' After the Await this runs back on the UI thread, and
-                                      ' closing ends the ShowDialog call below.
-                                      frmWait.Close()
                                   End Sub
 
         If blnWorstCase Then
