@@ -28,7 +28,11 @@ Partial Public Class frmPFD_Downlink
             Dim vSA As ZendaDor.ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
             If obj.vGroup.SANumber.HasValue Then
                 vSA = obj.vGroup.Parent.Diagrams.FindSA(obj.vGroup.SANumber.Value, True)
-                Me.vSA = New BeamDataObjects.bServiceAreaData(vSA, orbitPosition, vSA.SAName, vSA.SANumber, True)
+                If vSA Is Nothing Then
+                    Me.vSA = New BeamDataObjects.bServiceAreaData(vSA, orbitPosition, "SA", "1", True)
+                Else
+                    Me.vSA = New BeamDataObjects.bServiceAreaData(vSA, orbitPosition, vSA.SAName, vSA.SANumber, True)
+                End If
             Else
                 Me.vSA = New BeamDataObjects.bServiceAreaData(vSA, orbitPosition, "SA", "1", True)
             End If
