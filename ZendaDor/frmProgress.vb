@@ -57,7 +57,7 @@ Public Class frmProgress
         ' May be Nothing. Cancel then only disables the button.
         cs = _cs
         Title = strTitle
-        ' typWarning and typCustom match no case, so any image set earlier is kept.
+        ' typCustom matches no case, so any image set earlier is kept.
         Select Case typ
             Case enumMessage.typError
                 Image = System.Drawing.SystemIcons.Error.ToBitmap()
@@ -67,6 +67,8 @@ Public Class frmProgress
                 Image = System.Drawing.SystemIcons.Information.ToBitmap()
             Case enumMessage.typQuestion
                 Image = System.Drawing.SystemIcons.Question.ToBitmap()
+            Case enumMessage.typWarning
+                Image = System.Drawing.SystemIcons.Warning.ToBitmap()
             Case enumMessage.typNone
                 Image = Nothing
         End Select
