@@ -252,7 +252,7 @@ Public Class frmProperties
     End Sub
 
     Private Sub treeSearchData_AfterSelect(sender As Object, e As System.Windows.Forms.TreeViewEventArgs) Handles treeSearchData.AfterSelect
-        If Me.treeSearchData.SelectedNode IsNot Nothing Then
+        If Me.treeSearchData.SelectedNode IsNot Nothing AndAlso Me.treeSearchData.SelectedNode.Tag IsNot Nothing Then
             Select Case Me.treeSearchData.SelectedNode.Tag.GetType
                 Case GetType(SQL.Search.SQLExpression)
                     Me.btnSearchDataDescription.Enabled = True
@@ -605,19 +605,21 @@ Public Class frmProperties
     ''' </summary>
     Private Sub pnl_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlSearchSimple.Paint, pnlSearchComplex.Paint, pnlDB.Paint, pnlOutput.Paint
         If lines.Count > 0 Then
-            Dim pen As New System.Drawing.Pen(System.Drawing.SystemColors.ControlDark)
-            For Each Y As Integer In lines
-                e.Graphics.DrawLine(pen, New System.Drawing.PointF(9, Y), New System.Drawing.PointF(328, Y))
-            Next
+            Using pen As New System.Drawing.Pen(System.Drawing.SystemColors.ControlDark)
+                For Each Y As Integer In lines
+                    e.Graphics.DrawLine(pen, New System.Drawing.PointF(9, Y), New System.Drawing.PointF(328, Y))
+                Next
+            End Using
         End If
     End Sub
 
     Private Sub pnl2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlSearchData.Paint
         If lines2.Count > 0 Then
-            Dim pen As New System.Drawing.Pen(System.Drawing.SystemColors.ControlDark)
-            For Each Y As Integer In lines2
-                e.Graphics.DrawLine(pen, New System.Drawing.PointF(9, Y), New System.Drawing.PointF(328, Y))
-            Next
+            Using pen As New System.Drawing.Pen(System.Drawing.SystemColors.ControlDark)
+                For Each Y As Integer In lines2
+                    e.Graphics.DrawLine(pen, New System.Drawing.PointF(9, Y), New System.Drawing.PointF(328, Y))
+                Next
+            End Using
         End If
     End Sub
 
