@@ -375,6 +375,9 @@ Public Class frmReport_CoordinationAnalysis
                 Me.lstFrequencyTemplates = tmp.Data
                 Me.DisplayFrequencyTemplates(selKeyString)
 
+                'Enable or disable the OK button accordingly
+                Me.btnOK.Enabled = Me.ValidateData()
+
             End If
 
         End Using
@@ -428,7 +431,7 @@ Public Class frmReport_CoordinationAnalysis
             For Each row As DataRow In searchResult.Rows
                 ' Trimmed and upper-cased so that "e " still counts as "E". Rows whose value is
                 ' neither "E" nor "R" are dropped.
-                Dim rowEmiRcp As String = row.Field(Of String)("emi_rcp").Trim.ToUpper
+                Dim rowEmiRcp As String = If(row.Field(Of String)("emi_rcp"), "").Trim.ToUpper
                 Dim objFreq As New Frequency(row.Field(Of Double)("freq_min").ToString, row.Field(Of Double)("freq_max").ToString, ZendaDor.Frequency.enumType.MHz)
                 Select Case rowEmiRcp
                     Case "E" : tmpFreqUp.Add(objFreq)
