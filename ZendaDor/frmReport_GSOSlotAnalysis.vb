@@ -379,6 +379,8 @@ Public Class frmReport_GSOSlotAnalysis
 
                 lstFrequencyTemplates = frm.Data
                 DisplayFrequencyTemplates(SelectKey)
+
+                btnOK.Enabled = ValidateData()
             End If
         End Using
     End Sub
