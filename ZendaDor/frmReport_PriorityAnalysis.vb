@@ -160,8 +160,9 @@ Public Class frmReport_PriorityAnalysis
         End If
 
         'orbital arc 
+        err.SetError(txtOrbArcStart, "")
+        err.SetError(txtOrbArcStop, "")
         If chkArc.Checked Then
-            err.SetError(txtOrbArcStart, "")
             Dim start As Single
             If Not Single.TryParse(txtOrbArcStart.Text, start) Then
                 err.SetError(txtOrbArcStart, "Please specify a numeric value")
