@@ -341,6 +341,9 @@ Public Class frmReport_RegulatoryAnalysis
 
                 'Re-display the template list
                 DisplayFrequencyTemplates(newKey)
+
+                'Validate the data
+                btnOK.Enabled = ValidateData()
             End If
         End Using
     End Sub
