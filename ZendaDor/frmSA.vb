@@ -44,7 +44,7 @@ Public Class frmSA
             If lstNumbers.Contains(strNum) Then err.SetError(txtNumber, "The Service Area Number specified is already included in this database. Please choose a Service Area Number that does not already exist.")
 
             ' Catch any conversion error
-        Catch ex As System.InvalidCastException
+        Catch ex As System.Exception When TypeOf ex Is System.InvalidCastException OrElse TypeOf ex Is System.OverflowException
             ' Conversion error
             err.SetError(txtNumber, "Unable to convert '" & txtNumber.Text & "' to a Service Area Number.")
         End Try
