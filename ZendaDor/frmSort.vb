@@ -489,6 +489,7 @@ Public Class frmSort
                             End If
                             ' The tree is rebuilt from the list, so the tree selection is lost.
                             LoadSavedTree(lstData)
+                            UpdateToolButtons()
                         End If
                     End If
                     ' The handler is detached before the input form is disposed.
@@ -582,6 +583,7 @@ Public Class frmSort
             Case Is = toolSavedRemove.Name
                 treeSaved.SelectedNode.Remove()
         End Select
+        UpdateToolButtons()
     End Sub
 #End Region
 
