@@ -84,8 +84,9 @@ Public Class frmTLEOrbPosAnalysis
         End If
 
         ' A start date equal to or later than the stop date fails validation.
+        err.SetError(dateRangeStop, "")
         If Date.Compare(dateRangeStart.Value, dateRangeStop.Value) >= 0 Then
-            err.SetError(txtOrbArcStop, "Please specify a value greater than or equal to the start of the orbital arc")
+            err.SetError(dateRangeStop, "Please specify a stop date later than the start date")
             ValidateData = False
         End If
 
