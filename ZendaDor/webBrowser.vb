@@ -187,22 +187,34 @@ Public Class frmWebBrowser
     End Sub
 
     Private Function GetFavIcon() As Image
-        ' Create a new WebRequest to get the URL http://host/favicon.ico
+        ' Create a new WebRequest to get the URL http(s)://host[:port]/favicon.ico
         Try
-            Return Image.FromStream(WebRequest.Create("http://" + browser.Url.Host + "/favicon.ico").GetResponse().GetResponseStream())
+            Using response As WebResponse = WebRequest.Create(If(browser.Url.Scheme = Uri.UriSchemeHttps, "https://", "http://") + browser.Url.Authority + "/favicon.ico").GetResponse()
+                Using stream As Stream = response.GetResponseStream()
+                    Using img As Image = Image.FromStream(stream)
+                        Return New Bitmap(img)
+                    End Using
+                End Using
+            End Using
+        Catch ex As WebException
+            If Not ex.Response Is Nothing Then
+                ex.Response.Close()
+            End If
+            Return Nothing
         Catch ex As Exception
             Return Nothing
         End Try
     End Function
 
     Private Function ResizeIcon(ByVal image As Image, ByVal iconSize As Size) As Icon
-        Dim bmp As New Bitmap(iconSize.Width, iconSize.Height)
-        Using g As Graphics = Graphics.FromImage(bmp)
-            g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            g.DrawImage(image, New Rectangle(Point.Empty, iconSize))
-        End Using
+        Using bmp As New Bitmap(iconSize.Width, iconSize.Height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                g.DrawImage(image, New Rectangle(Point.Empty, iconSize))
+            End Using
 
-        Return Icon.FromHandle(bmp.GetHicon())
+            Return Icon.FromHandle(bmp.GetHicon())
+        End Using
     End Function
 End Class
 
