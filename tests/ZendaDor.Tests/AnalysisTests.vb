@@ -300,6 +300,21 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub CIUplinkAndDownlinkReports_FullKeysHoldTheUnroundedPowersDensitiesAndGains()
+        Dim res As New Coordination.CI.Result With {
+            .vPower = 10.12345F, .vPSD = -50.98765F, .vTransmitGain = 30.55555F, .vReceiveGain = 40, .vFSL = 200, .vNoise = 200, .vNecessaryBandwidth = 36000,
+            .iPower = 7.77777F, .iPSD = -55.4321F, .iTransmitGain = 25.12345F, .iReceiveGain = 20, .iFSL = 200, .iNecessaryBandwidth = 36000}
+        For Each vars As Dictionary(Of String, String) In {New frmCI_Uplink.gResult(res, 6000).ReportVariables(), New frmCI_Downlink.gResult(res, 3800).ReportVariables()}
+            Assert.Equal(10.12345F.ToString, vars("VPOWERFULL"))
+            Assert.Equal((-50.98765F).ToString, vars("VPSDFULL"))
+            Assert.Equal(30.55555F.ToString, vars("VTRANSMITGAINFULL"))
+            Assert.Equal(7.77777F.ToString, vars("IPOWERFULL"))
+            Assert.Equal((-55.4321F).ToString, vars("IPSDFULL"))
+            Assert.Equal(25.12345F.ToString, vars("ITRANSMITGAINFULL"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CIBidirectionalReport_FullKeysHoldTheUnroundedPowersDensitiesAndGains()
         Dim res As New Coordination.CI.Result With {
             .vPower = 10.12345F, .vPSD = -50.98765F, .vTransmitGain = 30.55555F, .vReceiveGain = 40, .vFSL = 200, .vNoise = 200, .vNecessaryBandwidth = 36000,
