@@ -315,6 +315,23 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub CIUplink_InterfererEarthStationWithoutAntenna_GivesAnErrorMessage()
+        Dim obj As New frmCI_Uplink.InputDataHolder
+        obj.vData.Freq_Value = 6000
+        obj.vData.Notice.OrbitalPosition_Value = 0
+        obj.iData.Notice.OrbitalPosition_Value = 10
+        obj.vData.Beam.Gain_Value = 30
+        obj.vData.Group.Noise_Value = 500
+        obj.iData.ES.CoAntenna = Nothing
+        Dim strError As String = ""
+        Assert.Null(frmCI_Uplink.ConstructResult(obj, strError))
+        Assert.Equal("Interferer Earth Station antenna is not defined.", strError)
+        strError = ""
+        Assert.Empty(frmCI_Uplink.ConstructResults_InterfererES(obj, New List(Of PointF) From {New PointF(5, 0)}, strError, Nothing, Threading.CancellationToken.None))
+        Assert.Equal("Interferer Earth Station antenna is not defined.", strError)
+    End Sub
+
+    <Fact>
     Public Sub CIBidirectionalReport_FullKeysHoldTheUnroundedPowersDensitiesAndGains()
         Dim res As New Coordination.CI.Result With {
             .vPower = 10.12345F, .vPSD = -50.98765F, .vTransmitGain = 30.55555F, .vReceiveGain = 40, .vFSL = 200, .vNoise = 200, .vNecessaryBandwidth = 36000,
