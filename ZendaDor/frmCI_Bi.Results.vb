@@ -360,7 +360,7 @@ Partial Public Class frmCI_Bi
                                 vICResult.RequiredCI = .vData.RequiredCI_Value
 
                                 If bConstraintsExist Then
-                                    Dim locResultBi As New ResultBI(vAssocES, New PointF?(.vES.Location), vEmission, iEmission, .assData, vICResult, .objConstraints)
+                                    Dim locResultBi As New ResultBI(vAssocES, New PointF?(pts(i)), vEmission, iEmission, .assData, vICResult, .objConstraints)
                                     sortConstraints.ApplyBi(locResultBi, New CI.Messages)
                                     vICResults.Add(locResultBi.Result)
                                 Else
