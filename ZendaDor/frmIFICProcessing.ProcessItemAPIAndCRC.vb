@@ -139,7 +139,7 @@ Partial Public Class frmIFICProcessing
                     api_res.Include9_5B = bolSTC
                     api_res.IgnoreIncumbent44NewNot = bolIgnoreNEWVisibilityTest
                     api_res.IgnoreNew44IncumbentNot = bolIgnoreINCUMBENTVisibilityTest
-                    .iNotice.PopulateAPIResolutionOfDifficulties(Nothing, Nothing)
+                    .iNotice.PopulateAPIResolutionOfDifficulties(Nothing, ct)
                     Dim intCountRunning As Integer = 0
                     For iHomeData As Integer = 0 To homeData.Count - 1
                         ' Updated before any analysis runs for this home filing, so the value read
@@ -206,7 +206,7 @@ Partial Public Class frmIFICProcessing
                     api_res.Include9_5B = False
                     api_res.IgnoreIncumbent44NewNot = bolIgnoreNEWVisibilityTest
                     api_res.IgnoreNew44IncumbentNot = bolIgnoreINCUMBENTVisibilityTest
-                    .iNotice.PopulateAPIResolutionOfDifficulties(Nothing, Nothing)
+                    .iNotice.PopulateAPIResolutionOfDifficulties(Nothing, ct)
                     Dim intCountRunning As Integer = 0
                     For iHomeData As Integer = 0 To homeData.Count - 1
                         curIndex = iHomeData
