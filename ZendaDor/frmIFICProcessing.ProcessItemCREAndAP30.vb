@@ -59,6 +59,8 @@ Partial Public Class frmIFICProcessing
 					ap5.Include9_7_Arc = False
 					ap5.Include9_7Causing = True
 					ap5.Include9_7Receiving = True
+					ap5.Include9_7A = False
+					ap5.Include9_7B = False
 					ap5.Include9_7_Optional = True
 					ap5.UsePriority = True
 
@@ -160,6 +162,8 @@ Partial Public Class frmIFICProcessing
 					ap5.Include9_7_Arc = True
 					ap5.Include9_7Causing = True
 					ap5.Include9_7Receiving = True
+					ap5.Include9_7A = False
+					ap5.Include9_7B = False
 					ap5.Include9_7_Optional = False
 					ap5.UsePriority = True
 					ap30_a4.UsePriority = True
@@ -256,6 +260,8 @@ Partial Public Class frmIFICProcessing
 					ap5.Include9_7_Arc = True
 					ap5.Include9_7Causing = True
 					ap5.Include9_7Receiving = True
+					ap5.Include9_7A = False
+					ap5.Include9_7B = False
 					ap5.Include9_7_Optional = False
 					ap5.UsePriority = True
 
