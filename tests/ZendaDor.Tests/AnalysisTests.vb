@@ -247,6 +247,69 @@ Public Class AnalysisTests
         End Try
     End Sub
 
+    ''' <summary>An item asked for while a worker is busy waits in the queue; once the queue has run it, asking for it again runs it again.</summary>
+    <Fact>
+    Public Sub IFICProcessing_AnItemRunFromTheQueue_RunsAgainWhenAskedAgain()
+        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until File.Exists(Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql")) : dir = dir.Parent : Loop
+        Dim strSNL As String = Path.GetTempFileName
+        Using p = Process.Start(New ProcessStartInfo("sh", "-c ""sqlite3 '" & strSNL & "' < '" & Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql") & "'""") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+        Dim strOldSNL As String = Options.Options.SNLPartBLocation
+        Options.Options.SNLPartBLocation = strSNL
+        Main.PATH_USER = New DirectoryInfo(Path.GetTempPath)
+        Main.DB_SNLB = New Database.SNLPartB
+        Main.SCHEMAS("SNL_B") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNL_B.schema.txt")))
+        SampleSource()
+        Dim setup As New IFIC_Processing.IFICSetupData
+        setup.IFICData = New IFIC_Processing.IFICInformation(New Database.AccessDatabase(strSNL).PerformQuery("SELECT wic_no, d_wic FROM publication WHERE ntc_id = 100001").Rows(0))
+        setup.IFICDatabase = New IFIC_Processing.DatabaseData("SNS7_0", Path.Combine(DataDir, "Samples", "IFIC2900.mdb"), Nothing)
+        setup.Template = New IFIC_Processing.IFICTemplate With {.Name = "France sample"}
+        setup.Template.Admin = New IFIC_Processing.AdminInformation(New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")).PerformQuery("SELECT * FROM adm WHERE adm = 'F'").Rows(0))
+        setup.Template.lstData.Add(New IFIC_Processing.DatabaseData("SNS7_0", SampleSRS, Nothing))
+
+        Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Dim t As Type = GetType(frmIFICProcessing)
+        Dim frm As New frmIFICProcessing
+        Dim run = Sub(strMethod As String, args As Object())
+                      Dim job = CType(t.GetMethod(strMethod, Flags).Invoke(frm, args), Task)
+                      Dim sw As Stopwatch = Stopwatch.StartNew
+                      Do Until job.IsCompleted OrElse sw.Elapsed.TotalSeconds > 60 : Application.DoEvents() : Loop
+                      Assert.True(job.IsCompleted)
+                  End Sub
+        Try
+            Dim strStatus As String = WithModule(Main.MODULE_IFIC, Function()
+                                                                       ' The tab opens, lists and processes its one item.
+                                                                       frm.Initialize(New frmIFICProcessing.InitObject(setup))
+                                                                       Dim lv = CType(t.GetProperty("lv", Flags).GetValue(frm), ListView)
+                                                                       Dim sw As Stopwatch = Stopwatch.StartNew
+                                                                       Do
+                                                                           Application.DoEvents()
+                                                                       Loop Until (lv.Items.Count = 1 AndAlso CType(lv.Items(0).Tag, IFIC_Processing.ItemTag).Processed AndAlso Not CBool(t.GetMethod("ThreadIsActive", Flags).Invoke(frm, Nothing))) OrElse sw.Elapsed.TotalSeconds > 60
+                                                                       Dim h As IntPtr = lv.Handle ' Mono selects an item only once the list has its handle.
+                                                                       lv.Items(0).Selected = True
+                                                                       Dim asOptions As Object = [Enum].ToObject(t.GetNestedType("enumIFICOptions", Reflection.BindingFlags.NonPublic), 2)
+                                                                       ' Double-clicked while a worker is busy: the item waits in the queue, which runs it once the worker is done.
+                                                                       Dim fBusy = t.GetField("csPerformItemProcess", Flags)
+                                                                       fBusy.SetValue(frm, New Threading.CancellationTokenSource)
+                                                                       run("ProcessSelectedItem", {asOptions})
+                                                                       fBusy.SetValue(frm, Nothing)
+                                                                       run("RunQueue", Nothing)
+                                                                       ' Double-clicked again: it runs again.
+                                                                       Dim lbl = CType(t.GetProperty("statusProgressLabel", Flags).GetValue(frm), ToolStripStatusLabel)
+                                                                       lbl.Text = ""
+                                                                       run("ProcessSelectedItem", {asOptions})
+                                                                       Return lbl.Text
+                                                                   End Function)
+            Assert.StartsWith("Completed Item processing.", strStatus)
+        Finally
+            frm.Dispose()
+            Options.Options.SNLPartBLocation = strOldSNL
+            File.Delete(strSNL)
+        End Try
+    End Sub
+
     Private Class Shown
         <ComponentModel.Browsable(True), ComponentModel.ReadOnly(False)> Public Property Field As String
     End Class
