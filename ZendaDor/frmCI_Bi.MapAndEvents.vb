@@ -22,7 +22,7 @@ Partial Public Class frmCI_Bi
                 ' points this list is empty, and the "No visible points" error below is shown.
                 Dim lstPoints As List(Of PointF) = ConstructGridPoints(objInit.currentData, blnTPOnly)
                 If lstPoints.Count = 0 Then
-                    strError = "No visible points found within service area for beam " & .iData.Beam.BeamName & "."
+                    strError = "No visible points found within service area for beam " & .vData.Beam.BeamName & "."
                 Else
                     ' Results line up by index with lstPoints, so the index chosen below selects
                     ' both the point and its result. Any text left in strError is reported after
