@@ -664,7 +664,7 @@ Partial Public Class frmAppendix8_Downlink
 
                 Dim objPtList As List(Of PointF) = ConstructGridPoints(objInit.currentData, blnTPonly)
                 If objPtList.Count = 0 Then
-                    strError = "No visible points found within service area for beam " & .iData.Beam.BeamName & "."
+                    strError = "No visible points found within service area for beam " & .vData.Beam.BeamName & "."
                 Else
                     ' Send to the function.
                     Dim objRes As List(Of Coordination.Appendix8.Result) = ConstructResults(objInit.currentData, objPtList, strError, Nothing, Nothing)
