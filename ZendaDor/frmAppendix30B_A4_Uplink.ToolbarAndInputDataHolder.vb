@@ -521,13 +521,13 @@ Partial Public Class frmAppendix30B_A4_Uplink
             If obj.iESLocation.HasValue Then
                 ' iES is created only when the result carries an interferer location; otherwise it
                 ' stays Nothing.
-                iES = New bEarthStationData("Interferer ES Location", obj.iESLocation.Value, bEarthStationData.typES.Specific, sngVictimOrbitalPosition)
+                iES = New bEarthStationData("Interferer ES Location", obj.iESLocation.Value, bEarthStationData.typES.Specific, sngInterfererOrbitalPosition)
                 iES.image = My.Resources.es_antenna_i
                 iES.selectedImage = My.Resources.es_antenna_large_i
             End If
 
             'set interferer test points
-            iTP = New bEarthStationList("Interferer Test Points", obj.iEmiss.Parent, sngVictimOrbitalPosition)
+            iTP = New bEarthStationList("Interferer Test Points", obj.iEmiss.Parent, sngInterfererOrbitalPosition)
             iTP.blnShowRefSitSE = False
 
             'set frequency
