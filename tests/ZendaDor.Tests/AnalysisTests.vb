@@ -362,6 +362,32 @@ Public Class AnalysisTests
         End Using
     End Sub
 
+    ''' <summary>A C/I or Appendix 30B uplink result opened in its tab: each earth station belongs to its own network's satellite.</summary>
+    <Fact>
+    Public Sub UplinkResults_OpenedInTheirTabsKeepTheInterfererEarthStationAtTheInterferersSatellite()
+        Dim network = Function(sngLon As Single)
+                          Dim notice As New Coordination.Data.cNoticeData With {.OrbitalPosition = sngLon}
+                          Dim beam As New Coordination.Data.cBeamData(sngLon)
+                          Dim group As New Coordination.Data.cGroupData
+                          notice.AddBeam(beam) : beam.AddGroup(group)
+                          group.AddEmission(New Coordination.Data.cEmissionData)
+                          group.AddAssociatedEarthStation(New Coordination.Data.cAssociatedEarthStationData)
+                          Return group
+                      End Function
+        ' Victim network at 13E, interferer at 16E, both earth stations in Paris.
+        Dim v As Coordination.Data.cGroupData = network(13), i As Coordination.Data.cGroupData = network(16)
+        Dim res As New Coordination.CI.ResultUplink(v.AssociatedEarthStations(0), New PointF(2.35F, 48.85F), v.Emissions(0),
+                                                    i.AssociatedEarthStations(0), New PointF(2.35F, 48.85F), i.Emissions(0), New frmCI_Uplink.InputDataHolder().assData, Nothing, Nothing, True)
+        Dim data As New frmCI_Uplink.InputDataHolder(res)
+        Assert.Equal(13.0F, data.vES.OrbitalLocation)
+        Assert.Equal(16.0F, data.iES.OrbitalLocation)
+        ' The Appendix 30B Annex 4 uplink tab opens its results the same way.
+        Dim ap30b As New frmAppendix30B_A4_Uplink.InputDataHolder(New Coordination.Appendix30B_Annex4.ResultUplink(v.AssociatedEarthStations(0), New PointF(2.35F, 48.85F), v.Emissions(0),
+                                                                  i.AssociatedEarthStations(0), New PointF(2.35F, 48.85F), i.Emissions(0), New frmAppendix30B_A4_Uplink.InputDataHolder().assData, Nothing))
+        Assert.Equal(13.0F, ap30b.vES.OrbitalLocation)
+        Assert.Equal(16.0F, ap30b.iES.OrbitalLocation)
+    End Sub
+
     <Fact>
     Public Sub CIUplinkAndDownlinkReports_FullKeysHoldTheUnroundedPowersDensitiesAndGains()
         Dim res As New Coordination.CI.Result With {
