@@ -135,6 +135,8 @@ Public Class frmReport_RegulatoryAnalysis
         End If
         ' Arc bounds are only checked when both GSO and the arc limit are on. Otherwise the text
         ' boxes may hold anything.
+        err.SetError(txtOrbArcStart, "")
+        err.SetError(txtOrbArcStop, "")
         If chkGSO.Checked AndAlso chkArc.Checked Then
             Dim arcStart As Single
             'Check the orbital arc start is valid
