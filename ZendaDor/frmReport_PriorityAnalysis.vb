@@ -411,6 +411,9 @@ Public Class frmReport_PriorityAnalysis
                 lstAdminTemplates = frmEdit.Data
                 DisplayAdminTemplates(selKey)
 
+                'errors
+                btnOK.Enabled = ValidateData()
+
             End If
         End Using
     End Sub
@@ -433,6 +436,9 @@ Public Class frmReport_PriorityAnalysis
 
                 lstFrequencyTemplates = frmEdit.Data
                 DisplayFrequencyTemplates(selKey)
+
+                'errors
+                btnOK.Enabled = ValidateData()
 
             End If
         End Using
