@@ -459,6 +459,9 @@ Public Class frmReport_CoordinationAnalysis
                 ' Reselecting by the new key puts the imported template into the dropdown and
                 ' selects it.
                 Me.DisplayFrequencyTemplates(objTemplate.Key)
+
+                'Enable or disable the OK button accordingly
+                Me.btnOK.Enabled = Me.ValidateData()
             End If
 
             Me.Cursor = Cursors.Default
