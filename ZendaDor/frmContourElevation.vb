@@ -36,7 +36,7 @@ Public Class frmContourElevation
             If fVal < -999 OrElse fVal > 0 Then
                 err.SetError(txtGain, "The specified gain value must be between 0 and -999")
             End If
-        Catch ex As System.InvalidCastException
+        Catch ex As System.Exception When TypeOf ex Is System.InvalidCastException OrElse TypeOf ex Is System.OverflowException
             err.SetError(txtGain, "Unable to convert '" + txtGain.Text + "' to numeric data.")
         End Try
 
@@ -47,7 +47,7 @@ Public Class frmContourElevation
             If fVal < 0 OrElse fVal > 90 Then
                 err.SetError(txtElevation, "The specified elevation angle value must be between 0 and 90")
             End If
-        Catch ex As System.InvalidCastException
+        Catch ex As System.Exception When TypeOf ex Is System.InvalidCastException OrElse TypeOf ex Is System.OverflowException
 
             err.SetError(txtElevation, "Unable to convert '" + txtElevation.Text + "' to numeric data.")
         End Try

@@ -45,7 +45,7 @@ Public Class frmSatellitePosition
         Try
             ' Position is read only to test the conversion; the value is discarded.
             Dim f As Single = Me.Position
-        Catch ex As System.InvalidCastException
+        Catch ex As System.Exception When TypeOf ex Is System.InvalidCastException OrElse TypeOf ex Is System.OverflowException
             Me.err.SetError(txtPos, "Unable to convert '" & _
                                      txtPos.Text & "' to numeric data.")
 
