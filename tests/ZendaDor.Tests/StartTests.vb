@@ -39,6 +39,34 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub MainFormShown_ClosesEveryRestoredTabThatHasNoSavedData()
+        ' A saved layout of two tabs whose form data is missing: each is reported and closed at start-up.
+        Dim strConfig As String = TempDir()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strConfig)
+        Assert.True(Initialisation.Initialisation.Startup(Nothing))
+        Using frmHost As New Form, panel As New DockPanel With {.Dock = DockStyle.Fill}
+            panel.Theme = New DockTheme.PlainTheme()
+            frmHost.Controls.Add(panel)
+            frmHost.Show()
+            For Each strName As String In {"First", "Second"}
+                Main.OpenFormInDockPanel(panel, New frmDatabaseSchema With {.Text = strName}, New frmDatabaseSchema.InitObject(New SQL.Schema With {.Name = strName, .Key = strName}))
+            Next
+            panel.SaveAsXml(Main.CONFIG_DOCKPANEL.FullName)
+            frmHost.Close()
+        End Using
+
+        ' Each closed tab's error message is answered as the user would.
+        Using frm As New frmMain, tmr As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub() Application.OpenForms.OfType(Of frmMessage).ToList.ForEach(Sub(f) f.Close())
+            tmr.Start()
+            GetType(frmMain).GetMethod("frmMain_Shown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, {frm, EventArgs.Empty})
+            tmr.Stop()
+            Dim panel As DockPanel = CType(GetType(frmMain).GetProperty("dockPanel", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), DockPanel)
+            Assert.Empty(panel.Contents)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ModuleStatus_AvailableOnlyWhenNotLockedAndNotExpired()
         Dim m As New Main.ModuleStatus("Test")
         Assert.False(m.Available)
