@@ -150,4 +150,22 @@ Public Class DataModelTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ServiceAreaAndPositionDialogs_RefuseANumberTooLargeToConvert()
+        Using dlg As New frmSA
+            dlg.Initialize(New List(Of String) From {"1"}, New ITUAPI.GIMS.ServiceArea_Data With {.Name = "SA", .Number = "2"}, "Add Service Area")
+            Dim btnOK As Control = dlg.Controls.Find("btnOK", True)(0)
+            Assert.True(btnOK.Enabled)
+            dlg.Controls.Find("txtNumber", True)(0).Text = "99999999999"
+            Assert.False(btnOK.Enabled)
+        End Using
+        Using dlg As New frmSatellitePosition
+            dlg.Initialize(13)
+            Dim btnOK As Control = dlg.Controls.Find("btnOK", True)(0)
+            Assert.True(btnOK.Enabled)
+            dlg.Controls.Find("txtPos", True)(0).Text = "1E+40"
+            Assert.False(btnOK.Enabled)
+        End Using
+    End Sub
+
 End Class
