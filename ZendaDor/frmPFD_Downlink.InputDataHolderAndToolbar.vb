@@ -127,7 +127,11 @@ Partial Public Class frmPFD_Downlink
             Dim sa As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
             If obj.vGroup.SANumber.HasValue Then
                 sa = obj.vGroup.Parent.Diagrams.FindSA(obj.vGroup.SANumber.Value, True)
-                Me.vSA = New bServiceAreaData(sa, dblOrbPos, sa.SAName(), sa.SANumber(), True)
+                If sa Is Nothing Then
+                    Me.vSA = New bServiceAreaData(sa, dblOrbPos, "SA", "1", True)
+                Else
+                    Me.vSA = New bServiceAreaData(sa, dblOrbPos, sa.SAName(), sa.SANumber(), True)
+                End If
             Else
                 Me.vSA = New bServiceAreaData(sa, dblOrbPos, "SA", "1", True)
             End If
@@ -164,7 +168,11 @@ Partial Public Class frmPFD_Downlink
             Dim sa As ServiceArea_SpaceStation.interfaceSpaceStationSA = Nothing
             If obj.vGroup.SANumber.HasValue Then
                 sa = obj.vGroup.Parent.Diagrams.FindSA(obj.vGroup.SANumber.Value, True)
-                Me.vSA = New bServiceAreaData(sa, dblOrbPos, sa.SAName(), sa.SANumber(), True)
+                If sa Is Nothing Then
+                    Me.vSA = New bServiceAreaData(sa, dblOrbPos, "SA", "1", True)
+                Else
+                    Me.vSA = New bServiceAreaData(sa, dblOrbPos, sa.SAName(), sa.SANumber(), True)
+                End If
             Else
                 Me.vSA = New bServiceAreaData(sa, dblOrbPos, "SA", "1", True)
             End If
