@@ -139,6 +139,28 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub PFDDownlinkForm_OpensEachResultWhoseVictimServiceAreaIsNotInTheBeamDiagrams()
+        ' The victim group names service area 2; its beam's simple diagrams hold area 1 only.
+        Dim vNotice As New Coordination.Data.cNoticeData With {.OrbitalPosition = 10}
+        Dim vBeam As New Coordination.Data.cBeamData(10), vGroup As New Coordination.Data.cGroupData With {.SANumber = 2}
+        vNotice.AddBeam(vBeam) : vBeam.AddGroup(vGroup)
+        Dim iNotice As New Coordination.Data.cNoticeData With {.OrbitalPosition = 13}
+        Dim iBeam As New Coordination.Data.cBeamData(13), iGroup As New Coordination.Data.cGroupData, iEmiss As New Coordination.Data.cEmissionData
+        iNotice.AddBeam(iBeam) : iBeam.AddGroup(iGroup) : iGroup.AddEmission(iEmiss)
+        Dim res As New Coordination.PFD_DownlinkGSO.Result With {.satLong = 13, .esLocation = New PointF(10, 45), .FiledPower = 10, .NecessaryBandwidth = 1000}
+        Dim lim As New PFD_Downlink_Limits.Appendix30Annex1Case6a
+
+        ' Opened from the coordination requirements (Annex 1, Annex 4, Resolution 554) or from a downlink result,
+        ' each takes the placeholder area, as a group naming no area does.
+        Dim inits = {New frmPFD_Downlink.InitObject(New Coordination.Appendix30_Annex1.ResultData(vGroup, New PointF(10, 45), iEmiss, res, lim)),
+                     New frmPFD_Downlink.InitObject(New Coordination.Appendix30_Annex4.ResultData(vGroup, New PointF(10, 45), iEmiss, res, lim)),
+                     New frmPFD_Downlink.InitObject(New Coordination.Appendix5.Res554Data(vGroup, New PointF(10, 45), iEmiss, res, lim)),
+                     New frmPFD_Downlink.InitObject(New Coordination.PFD_DownlinkGSO.ResultDownlink(vGroup, iEmiss, New Frequencies, lim, res))}
+        Assert.All(inits, Sub(init) Assert.Equal("SA", init.currentData.vSA.SAName))
+        Assert.All(inits, Sub(init) Assert.Null(init.currentData.vSA.SA))
+    End Sub
+
+    <Fact>
     Public Sub Appendix8Analysis_FailsAboveTheSixPercentOfAppendix8()
         Dim frm As New frmAnalysis_Appendix8
         frm.Initialize(New frmAnalysis_Appendix8.InitObject)
