@@ -324,8 +324,8 @@ Partial Public Module Main
         End Try
     End Function
 
-    ''' <summary>An RTF picture group (PNG) of the image, shown at the given size in twips.</summary>
-    Public Function ToRTFImageString(ByVal img As Image, ByVal intWidthTwips As Integer, ByVal intHeightTwips As Integer) As String
+    ''' <summary>An RTF picture group (PNG) of the image, shown at the given size in twips. blnDispose disposes the image once read.</summary>
+    Public Function ToRTFImageString(ByVal img As Image, ByVal intWidthTwips As Integer, ByVal intHeightTwips As Integer, Optional ByVal blnDispose As Boolean = False) As String
         Dim bytes As Byte()
         Using ms As New MemoryStream
             img.Save(ms, Imaging.ImageFormat.Png)
@@ -333,6 +333,7 @@ Partial Public Module Main
         End Using
         Dim sb As New System.Text.StringBuilder
         sb.Append("{\pict\pngblip\picw" & img.Width & "\pich" & img.Height & "\picwgoal" & intWidthTwips & "\pichgoal" & intHeightTwips & " ")
+        If blnDispose Then img.Dispose()
         For Each b As Byte In bytes
             sb.Append(b.ToString("x2"))
         Next
