@@ -451,9 +451,9 @@ Partial Public Class frmAnalysis_TLE
         Dim ds As New Dictionary(Of String, String)
 
         'Add the images to the report.
-        ds.Add("IMAGE", Main.ToRTFImageString(ctrlBeamPlot.ToImage(650, 650), 9750, 9750))
-        ds.Add("IMAGESMALL", Main.ToRTFImageString(ctrlBeamPlot.ToImage(325, 325), 4875, 4875))
-        ds.Add("IMAGELARGE", Main.ToRTFImageString(ctrlBeamPlot.ToImage(1300, 1300), 19500, 19500))
+        ds.Add("IMAGE", Main.ToRTFImageString(ctrlBeamPlot.ToImage(650, 650), 9750, 9750, True))
+        ds.Add("IMAGESMALL", Main.ToRTFImageString(ctrlBeamPlot.ToImage(325, 325), 4875, 4875, True))
+        ds.Add("IMAGELARGE", Main.ToRTFImageString(ctrlBeamPlot.ToImage(1300, 1300), 19500, 19500, True))
 
         Dim bmpChart As Image = ChartToImage()
         Dim iWidth As Int32

@@ -463,9 +463,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
         End If
 
         'setup bitmap text strings
-        ConstructLocalVariables.Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-        ConstructLocalVariables.Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-        ConstructLocalVariables.Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        ConstructLocalVariables.Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+        ConstructLocalVariables.Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+        ConstructLocalVariables.Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
         If blnTempBeamViewer Then cBeamDataViewer.Dispose()
 
         'setup freq plot viewer
@@ -476,9 +476,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
         End If
 
         'setup bitmap text strings
-        ConstructLocalVariables.Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
-        ConstructLocalVariables.Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-        ConstructLocalVariables.Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        ConstructLocalVariables.Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
+        ConstructLocalVariables.Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+        ConstructLocalVariables.Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
         If blnTempFreqViewer Then cFreqPlotViewer.Dispose()
 
         'add associated data

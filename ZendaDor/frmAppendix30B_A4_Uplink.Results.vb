@@ -336,9 +336,9 @@ Partial Public Class frmAppendix30B_A4_Uplink
         ' Each twips pair is 15 times the pixel size, for example 650 to 9750 and 325 to 4875.
         ' Keeping that ratio for every size keeps the small, normal and large images at the same
         ' scale.
-        locals.Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-        locals.Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-        locals.Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        locals.Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+        locals.Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+        locals.Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
         If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
         'plot
         Dim blnOwnFreqViewer As Boolean = cFreqPlotViewer Is Nothing
@@ -346,9 +346,9 @@ Partial Public Class frmAppendix30B_A4_Uplink
             cFreqPlotViewer = New ctrlFreqPlotViewer
             ShowFreqData(obj, cFreqPlotViewer)
         End If
-        locals.Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
-        locals.Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-        locals.Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        locals.Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
+        locals.Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+        locals.Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
         If blnOwnFreqViewer Then cFreqPlotViewer.Dispose()
         'data
         If Not obj.vData Is Nothing Then

@@ -1823,9 +1823,9 @@ Public Class frmAppendix8_Bi
 
         ' The second size pair is 15 times the pixel size (650 to 9750, 325 to 4875, 1300 to
         ' 19500). Keep this ratio when adding sizes so all variants share one scale.
-        dict.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-        dict.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-        dict.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        dict.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+        dict.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+        dict.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
         If blnOwnBeamViewer Then
             cBeamDataViewer.Dispose()
         End If
@@ -1838,9 +1838,9 @@ Public Class frmAppendix8_Bi
             ShowFreqData(obj, cFreqPlotViewer)
         End If
 
-        dict.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
-        dict.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-        dict.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        dict.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
+        dict.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+        dict.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
         If blnOwnFreqPlot Then
             cFreqPlotViewer.Dispose()
         End If

@@ -357,9 +357,9 @@ Partial Public Class frmAppendix8_Downlink
         End If
         ' The second size pair is 15 times the pixel size (650 × 15 = 9750). The three sizes keep
         ' the same ratio.
-        objVariables.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-        objVariables.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-        objVariables.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        objVariables.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+        objVariables.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+        objVariables.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
         If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
         ' Add the frequency plot variable.
@@ -369,9 +369,9 @@ Partial Public Class frmAppendix8_Downlink
             blnOwnFreqPlot = True
             Call ShowFreqData(obj, cFreqPlotViewer)
         End If
-        objVariables.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
-        objVariables.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-        objVariables.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        objVariables.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
+        objVariables.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+        objVariables.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
         If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
 
         ' Retrieve the values from the enumerations.

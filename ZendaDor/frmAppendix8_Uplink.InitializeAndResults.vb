@@ -353,9 +353,9 @@ Partial Public Class frmAppendix8_Uplink
         ' Every image keeps 15 twips per pixel (650 px to 9750, 325 to 4875, 1300 to 19500), so
         ' all three sizes print at the same density. The frequency plots keep the same ratio (300
         ' px to 4500).
-        vars.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750)) '9750, 9750 are 15cm x 15cm in twips (twentieths of points) 650 is 10cm internal resolution
-        vars.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875)) '4875, 4875 are 7.5cm x 7.5cm in twips (twentieths of points) 325 is 5cm internal resolution
-        vars.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500)) '19500, 19500 are 30cm x 30cm in twips (twentieths of points) 1300 is 20cm internal resolution
+        vars.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True)) '9750, 9750 are 15cm x 15cm in twips (twentieths of points) 650 is 10cm internal resolution
+        vars.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True)) '4875, 4875 are 7.5cm x 7.5cm in twips (twentieths of points) 325 is 5cm internal resolution
+        vars.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True)) '19500, 19500 are 30cm x 30cm in twips (twentieths of points) 1300 is 20cm internal resolution
         If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
         'Add Frequency Plot
@@ -365,9 +365,9 @@ Partial Public Class frmAppendix8_Uplink
             blnOwnFreqPlot = True
             ShowFreqData(obj, cFreqPlotViewer)
         End If
-        vars.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500)) '9750 is 15cm internal resolution 4500 is 7cm
-        vars.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000)) '325 is 5cm internal resolution 3000 is 4.67cm
-        vars.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000)) '1300 is 20cm internal resolution 9000 is 14cm
+        vars.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True)) '9750 is 15cm internal resolution 4500 is 7cm
+        vars.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True)) '325 is 5cm internal resolution 3000 is 4.67cm
+        vars.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True)) '1300 is 20cm internal resolution 9000 is 14cm
         If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
 
         'Add input data items
