@@ -388,7 +388,11 @@ Partial Public Class frmAppendix30B_A4_Downlink
             ' names "SA" and "1".
             If obj.vES.Parent.SANumber.HasValue = True Then
                 refSADef = obj.vES.Parent.Parent.Diagrams.FindSA(obj.vES.Parent.SANumber.Value, True)
-                vSA = New BeamDataObjects.bServiceAreaData(refSADef, dVictimLongitude, refSADef.SAName(), refSADef.SANumber(), True)
+                If refSADef Is Nothing Then
+                    vSA = New BeamDataObjects.bServiceAreaData(refSADef, dVictimLongitude, "SA", "1", True)
+                Else
+                    vSA = New BeamDataObjects.bServiceAreaData(refSADef, dVictimLongitude, refSADef.SAName(), refSADef.SANumber(), True)
+                End If
             Else
                 vSA = New BeamDataObjects.bServiceAreaData(refSADef, dVictimLongitude, "SA", "1", True)
             End If

@@ -510,7 +510,11 @@ Partial Public Class frmAppendix30B_A4_Uplink
                 ' The service area is looked up by the group's SA number, and its own name and
                 ' number are used for the display object.
                 objSA = obj.iES.Parent.Parent.Diagrams.FindSA(obj.iES.Parent.SANumber.Value, True)
-                iSA = New bServiceAreaData(objSA, sngInterfererOrbitalPosition, objSA.SAName, objSA.SANumber, True)
+                If objSA Is Nothing Then
+                    iSA = New bServiceAreaData(objSA, sngInterfererOrbitalPosition, "SA", "1", True)
+                Else
+                    iSA = New bServiceAreaData(objSA, sngInterfererOrbitalPosition, objSA.SAName, objSA.SANumber, True)
+                End If
             Else
                 ' Without an SA number, objSA stays Nothing, and the placeholder name "SA" and
                 ' number "1" are used.

@@ -254,7 +254,11 @@ Partial Class frmAppendix8_Downlink
                 vSA = New bServiceAreaData(vCCData, dblVictimOrbitalPosition, "SA", "1", True)
             Else
                 vCCData = obj.vES.Parent.Parent.Diagrams.FindSA(obj.vES.Parent.SANumber, True)
-                vSA = New bServiceAreaData(vCCData, dblVictimOrbitalPosition, vCCData.SAName, vCCData.SANumber, True)
+                If vCCData Is Nothing Then
+                    vSA = New bServiceAreaData(vCCData, dblVictimOrbitalPosition, "SA", "1", True)
+                Else
+                    vSA = New bServiceAreaData(vCCData, dblVictimOrbitalPosition, vCCData.SAName, vCCData.SANumber, True)
+                End If
             End If
             vTP = New bEarthStationList("Victim Test Points", obj.vES.Parent, dblVictimOrbitalPosition)
             ' vES is left Nothing when the result has no ES location.

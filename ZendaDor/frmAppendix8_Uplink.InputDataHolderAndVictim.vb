@@ -232,7 +232,11 @@ Partial Public Class frmAppendix8_Uplink
             ' placeholder name "SA" and number "1".
             If obj.iES.Parent.SANumber.HasValue = True Then
                 sa = obj.iES.Parent.Parent.Diagrams.FindSA(obj.iES.Parent.SANumber.Value, True)
-                iSA = New bServiceAreaData(sa, sngInterfererOrbitalPosition, sa.SAName, sa.SANumber, True)
+                If sa Is Nothing Then
+                    iSA = New bServiceAreaData(sa, sngInterfererOrbitalPosition, "SA", "1", True)
+                Else
+                    iSA = New bServiceAreaData(sa, sngInterfererOrbitalPosition, sa.SAName, sa.SANumber, True)
+                End If
             Else
                 iSA = New bServiceAreaData(sa, sngInterfererOrbitalPosition, "SA", "1", True)
             End If
