@@ -415,9 +415,9 @@ Partial Public Class frmCI_Bi
 
             ' The second size pair is always 15 times the pixel size (650 × 15 = 9750), so each
             ' image keeps its pixel aspect ratio.
-            .Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-            .Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-            .Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+            .Add("IMAGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+            .Add("IMAGESMALL", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+            .Add("IMAGELARGE", Main.ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
             If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
             ' When no plot viewer is passed, a new one is filled from obj.
             Dim blnOwnFreqPlot As Boolean = False
@@ -428,10 +428,10 @@ Partial Public Class frmCI_Bi
                 ShowFreqData(obj, cFreqPlotViewer)
             End If
 
-            .Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
+            .Add("FREQPLOT", Main.ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
 
-            .Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-            .Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+            .Add("FREQPLOTSMALL", Main.ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+            .Add("FREQPLOTLARGE", Main.ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
             If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
         End With
 

@@ -369,16 +369,16 @@ Partial Public Class frmCI_Downlink
         If cBeamDataViewer Is Nothing Then cBeamDataViewer = New ctrlBeamDataViewer() : cBeamDataViewer.Initialize(Nothing) : InitializeBeamData(obj, cBeamDataViewer) : cBeamDataViewer.RefreshDisplay(True)
         ' Images are sized in pixels and in RTF twips at 15 twips per pixel. For example, 650 px
         ' becomes 9750 twips, which is 1440 twips per inch at 96 dpi.
-        retVal.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-        retVal.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-        retVal.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        retVal.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+        retVal.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+        retVal.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
         If blnTempBeamViewer Then cBeamDataViewer.Dispose()
 
         Dim blnTempFreqViewer As Boolean = (cFreqPlotViewer Is Nothing)
         If cFreqPlotViewer Is Nothing Then cFreqPlotViewer = New ctrlFreqPlotViewer() : ShowFreqData(obj, cFreqPlotViewer)
-        retVal.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
-        retVal.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-        retVal.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        retVal.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
+        retVal.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+        retVal.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
         If blnTempFreqViewer Then cFreqPlotViewer.Dispose()
 
         ' The first value added for a key wins. So the location and image keys override victim

@@ -33,9 +33,9 @@ Partial Public Class frmCI_Uplink
 
         ' Each second size pair is 15 times the pixel size (650 px gives 9750), the same as for
         ' the frequency plots. Keep that ratio when adding sizes.
-        LocalVariableRoutines.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750))
-        LocalVariableRoutines.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875))
-        LocalVariableRoutines.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500))
+        LocalVariableRoutines.Add("IMAGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(650, 650), 9750, 9750, True))
+        LocalVariableRoutines.Add("IMAGESMALL", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(325, 325), 4875, 4875, True))
+        LocalVariableRoutines.Add("IMAGELARGE", ToRTFImageString(cBeamDataViewer.beamViewer.ToImage(1300, 1300), 19500, 19500, True))
         If blnOwnBeamViewer Then cBeamDataViewer.Dispose()
 
         Dim blnOwnFreqPlot As Boolean = False
@@ -46,9 +46,9 @@ Partial Public Class frmCI_Uplink
             ShowFreqData(obj, cFreqPlotViewer)
         End If
 
-        LocalVariableRoutines.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500))
-        LocalVariableRoutines.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000))
-        LocalVariableRoutines.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000))
+        LocalVariableRoutines.Add("FREQPLOT", ToRTFImageString(cFreqPlotViewer.ToImage(650, 300), 9750, 4500, True))
+        LocalVariableRoutines.Add("FREQPLOTSMALL", ToRTFImageString(cFreqPlotViewer.ToImage(325, 200), 4875, 3000, True))
+        LocalVariableRoutines.Add("FREQPLOTLARGE", ToRTFImageString(cFreqPlotViewer.ToImage(1300, 600), 19500, 9000, True))
         If blnOwnFreqPlot Then cFreqPlotViewer.Dispose()
 
         If Not obj.vData Is Nothing Then
