@@ -174,6 +174,7 @@ Public Class frmWebBrowser
         Else
             ' Use the favicon for the form
             Me.Icon = ResizeIcon(image, SystemInformation.SmallIconSize)
+            image.Dispose()
 
             ' Make sure the form’s tab gets updated with the new icon
             DockPanel.Refresh()
