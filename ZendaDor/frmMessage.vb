@@ -130,6 +130,8 @@ Public Class frmMessage
                 Image = System.Drawing.SystemIcons.Information.ToBitmap()
             Case enumMessage.typQuestion
                 Image = System.Drawing.SystemIcons.Question.ToBitmap()
+            Case enumMessage.typWarning
+                Image = System.Drawing.SystemIcons.Warning.ToBitmap()
             Case enumMessage.typNone
                 Image = Nothing
         End Select
