@@ -448,6 +448,7 @@ Public Class frmDatabaseSchema
         toolLinksAdd.Enabled = False
         toolLinksRemove.Enabled = False
         toolTableLinksRename.Enabled = False
+        toolTableLinksLinkingTable.Enabled = False
         toolTableLinksTableA.Enabled = False
         toolTableLinksTableB.Enabled = False
         toolTableLinksIgnore.Enabled = False
