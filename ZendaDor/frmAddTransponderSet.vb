@@ -31,6 +31,8 @@ Public Class frmAddTransponderSet
         err.SetError(txtCentre, If(Decimal.TryParse(txtCentre.Text, dCentre) AndAlso dCentre > 0, "", "Enter the first centre frequency in MHz."))
         err.SetError(txtBandwidth, If(Decimal.TryParse(txtBandwidth.Text, dBW) AndAlso dBW > 0, "", "Enter a bandwidth above 0 MHz."))
         err.SetError(txtSpacing, If(Decimal.TryParse(txtSpacing.Text, dSpacing) AndAlso dSpacing >= 0, "", "Enter the spacing in MHz."))
+        ' The top edge of the last transponder must fit a Frequency, which holds Hz in a Long.
+        If Not ((CDbl(dCentre) + CDbl(numCount.Value - 1) * CDbl(dSpacing) + CDbl(dBW) / 2) * 1000000.0 < Long.MaxValue) Then err.SetError(txtCentre, "The set reaches above the highest frequency.")
         If err.GetError(txtCentre) <> "" OrElse err.GetError(txtBandwidth) <> "" OrElse err.GetError(txtSpacing) <> "" Then Return
         Dim typDir = If(cmbDirection.SelectedIndex = 1, ITUAPI.GIMS.Direction.Downlink, ITUAPI.GIMS.Direction.Uplink)
         Data.Clear()

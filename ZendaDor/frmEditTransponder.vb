@@ -56,7 +56,7 @@ Public Class frmEditTransponder
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Dim dMin, dMax As Decimal
         err.SetError(txtMin, If(Decimal.TryParse(txtMin.Text, dMin) AndAlso dMin >= 0, "", "Enter the start frequency in MHz."))
-        err.SetError(txtMax, If(Decimal.TryParse(txtMax.Text, dMax) AndAlso dMax > dMin, "", "Enter a stop frequency in MHz above the start."))
+        err.SetError(txtMax, If(Decimal.TryParse(txtMax.Text, dMax) AndAlso dMax > dMin, If(dMax < Long.MaxValue / 1000000D, "", "The stop frequency is too large."), "Enter a stop frequency in MHz above the start."))
         If err.GetError(txtMin) <> "" OrElse err.GetError(txtMax) <> "" Then Return
         objTransponder.Name = TransponderName
         objTransponder.Data = Frequency

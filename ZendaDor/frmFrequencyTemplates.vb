@@ -50,7 +50,7 @@ Public Class frmFrequencyTemplates
                     Case "R" : eDir = FilingData.BeamData.typEmissionDirection.Uplink
                 End Select
             End If
-            If eDir <> FilingData.BeamData.typEmissionDirection.None AndAlso Double.TryParse(parts(1), dblStart) AndAlso Double.TryParse(parts(2), dblStop) AndAlso dblStart < dblStop Then
+            If eDir <> FilingData.BeamData.typEmissionDirection.None AndAlso Double.TryParse(parts(1), dblStart) AndAlso Double.TryParse(parts(2), dblStop) AndAlso dblStart < dblStop AndAlso dblStart * 1000000.0 > Long.MinValue AndAlso dblStop * 1000000.0 < Long.MaxValue Then
                 template.Data.Add(New Tuple(Of Frequency, FilingData.BeamData.typEmissionDirection)(New Frequency(CLng(dblStart * 1000000.0), CLng(dblStop * 1000000.0)), eDir))
             ElseIf i = 0 Then
                 template.Name = strLine
