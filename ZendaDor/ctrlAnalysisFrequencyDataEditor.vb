@@ -137,7 +137,7 @@ Public Class ctrlAnalysisFrequencyDataEditor
             ' which is how the bandwidth is validated.
             Dim d As Single = txtBandwidth.Text
             If Not blnInitializing Then DisplayDataInPlot()
-        Catch ex As InvalidCastException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             err.SetError(Me.txtBandwidth, "Unable to convert '" & Me.txtBandwidth.Text & "' to numeric data.")
         Finally
             UpdateButtons()

@@ -140,7 +140,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
     Try
       Dim Value As Single = PFD1
       Data.PFD1 = Value
-    Catch ex As InvalidCastException
+    Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtPFD1, "Unable to convert '" & txtPFD1.Text & "' to numeric data.")
     End Try
 
@@ -149,7 +149,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
     Try
       Dim Value As Single = PFD2
       Data.PFD2 = Value
-    Catch ex As InvalidCastException
+    Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtPFD2, "Unable to convert '" & txtPFD2.Text & "' to numeric data.")
     End Try
 
@@ -159,7 +159,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
       If Value < 0 OrElse Value > 90 Then err.SetError(txtAngle1, "Angle must be between 0 and 90")
       ' The value is stored even when out of range; callers must check IsError.
       Data.Angle1 = Value
-    Catch ex As InvalidCastException
+    Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtAngle1, "Unable to convert '" & txtAngle1.Text & "' to numeric data.")
     End Try
 
@@ -171,7 +171,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
       ' parsed again here, and the order check is skipped when its text is not numeric.
       If IsNumeric(txtAngle1.Text) AndAlso Value < Angle1 Then err.SetError(txtAngle2, "Angle must be greatr than the first angle specified")
       Data.Angle2 = Value
-    Catch ex As InvalidCastException
+    Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtAngle2, "Unable to convert '" & txtAngle2.Text & "' to numeric data.")
     End Try
 
@@ -179,7 +179,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
     Try
       Dim Value As Single = ReferenceBW
       Data.PFD_ReferenceBandwidth = Value
-    Catch ex As InvalidCastException
+    Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtRefBW, "Unable to convert '" & txtRefBW.Text & "' to numeric data.")
     End Try
 

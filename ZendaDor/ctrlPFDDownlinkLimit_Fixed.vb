@@ -80,7 +80,7 @@ Public Class ctrlPFDDownlinkLimit_Fixed
         Try
             ' On a failed conversion Data.PFD keeps its previous value.
             Data.PFD = Me.PFD
-        Catch ex As InvalidCastException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             Me.err.SetError(Me.txtPFD, "Unable to convert '" & txtPFD.Text & "' to numeric data.")
         End Try
 
@@ -88,7 +88,7 @@ Public Class ctrlPFDDownlinkLimit_Fixed
         Me.err.SetError(Me.txtRefBW, "")
         Try
             Data.PFD_ReferenceBandwidth = Me.ReferenceBW
-        Catch ex As InvalidCastException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             Me.err.SetError(Me.txtRefBW, "Unable to convert '" & txtRefBW.Text & "' to numeric data.")
         End Try
     End Sub
