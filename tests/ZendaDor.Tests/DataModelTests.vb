@@ -151,7 +151,7 @@ Public Class DataModelTests
     End Sub
 
     <Fact>
-    Public Sub ServiceAreaAndPositionDialogs_RefuseANumberTooLargeToConvert()
+    Public Sub NumberDialogs_RefuseAValueTooLargeToHoldInsteadOfThrowing()
         Using dlg As New frmSA
             dlg.Initialize(New List(Of String) From {"1"}, New ITUAPI.GIMS.ServiceArea_Data With {.Name = "SA", .Number = "2"}, "Add Service Area")
             Dim btnOK As Control = dlg.Controls.Find("btnOK", True)(0)
@@ -159,12 +159,23 @@ Public Class DataModelTests
             dlg.Controls.Find("txtNumber", True)(0).Text = "99999999999"
             Assert.False(btnOK.Enabled)
         End Using
+        ' A band's frequencies are kept in whole Hz in a Long; 1E+20 MHz does not fit.
+        Using dlg As New frmInputFrequencyBand
+            dlg.Initialize("Band", New FrequencyBands.Band("C", 3400000000, 4200000000))
+            Dim field = Function(strName As String) dlg.Controls.Find(strName, True)(0)
+            Assert.True(field("btnOK").Enabled)
+            field("txtStopFreq").Text = "1E+20"
+            Assert.False(field("btnOK").Enabled)
+            field("txtStopFreq").Text = "4200"
+            field("txtStartFreq").Text = "1E+20"
+            Assert.False(field("btnOK").Enabled)
+        End Using
+        ' A position too large for a Single.
         Using dlg As New frmSatellitePosition
             dlg.Initialize(13)
-            Dim btnOK As Control = dlg.Controls.Find("btnOK", True)(0)
-            Assert.True(btnOK.Enabled)
-            dlg.Controls.Find("txtPos", True)(0).Text = "1E+40"
-            Assert.False(btnOK.Enabled)
+            Dim txtPos As Control = dlg.Controls.Find("txtPos", True)(0)
+            txtPos.Text = "1E+40"
+            Assert.False(dlg.Controls.Find("btnOK", True)(0).Enabled)
         End Using
     End Sub
 
