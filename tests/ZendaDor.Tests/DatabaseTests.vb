@@ -86,6 +86,47 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub SchemaEditor_RenameLeftUnchangedAndTableLinkSectionsKeepTheLinks()
+        Dim schema As New Schema
+        schema.TableFields.Add(New Schema.TableField("com_el", "sat_name", System.Data.OleDb.OleDbType.WChar, True, 20))
+        Dim link As New Schema.Link With {.Name = "Satellite"}
+        link.TableFields.Add("com_el.sat_name")
+        schema.Links.Add(link)
+        Dim linkTable As New Schema.LinkTable With {.Name = "Groups", .strTableToAdd = "grp"}
+        linkTable.lstTableA.Add("com_el")
+        linkTable.lstTableB.Add("freq")
+        schema.LinkingTables.Add(linkTable)
+        Using frm As New frmDatabaseSchema
+            frm.Initialize(New frmDatabaseSchema.InitObject(schema))
+            Dim find = Function(strName As String) frm.GetType.GetProperty(strName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+            Dim treeFields As TreeView = find("treeFields"), treeLinks As TreeView = find("treeLinks"), treeTableLinks As TreeView = find("treeTableLinks")
+            Dim btnRemove As ToolStripButton = find("toolTableLinksRemove")
+            Dim handler = Function(strName As String) frm.GetType.GetMethod(strName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            Dim selectNode = Sub(tree As TreeView, n As TreeNode)
+                                 tree.SelectedNode = n
+                                 handler("tree_AfterSelect").Invoke(frm, {tree, New TreeViewEventArgs(n)})
+                             End Sub
+
+            ' A rename ended by Enter on the unchanged text, or by Escape, comes with no label.
+            handler("tree_AfterLabelEdit").Invoke(frm, {treeLinks, New NodeLabelEditEventArgs(treeLinks.Nodes(0), Nothing)})
+
+            ' A link can be removed, its sections (read by position) cannot, a table listed in one can.
+            selectNode(treeTableLinks, treeTableLinks.Nodes(0))
+            Assert.True(btnRemove.Enabled)
+            selectNode(treeTableLinks, treeTableLinks.Nodes(0).Nodes(1))
+            Assert.False(btnRemove.Enabled)
+            selectNode(treeFields, treeFields.Nodes(0))
+            selectNode(treeTableLinks, treeTableLinks.Nodes(0).Nodes(1).Nodes(0))
+            Assert.True(btnRemove.Enabled)
+
+            Dim saved As Schema = CType(frm.SaveData(), frmDatabaseSchema.InitObject).objSchema
+            Assert.Equal("Satellite", saved.Links.Single.Name)
+            Assert.Equal({"com_el"}, saved.LinkingTables.Single.lstTableA)
+            Assert.Equal({"freq"}, saved.LinkingTables.Single.lstTableB)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub JetSql_FormsTheProgramSends()
         Dim db As New AccessDatabase(Path.Combine(data.Folder, Guid.NewGuid.ToString("N") & ".mdb"))
         Assert.True(db.Create())
