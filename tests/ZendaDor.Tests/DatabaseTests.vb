@@ -225,6 +225,31 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub Properties_SearchDataHeadingsCanBeSelected()
+        ' An output's properties list its search as OUTPUT and CRITERIA headings, which carry no Tag.
+        Dim objSearch As New Search
+        objSearch.Output.Add(New SQLExpression("Satellite", "[com_el].[sat_name]", typExpression.typString))
+        objSearch.Criteria = New SQLCriteria(New SQLExpression("Name", "[com_el].[sat_name]", typExpression.typString), SQLCriteria.typCompOperator.equals, New SQLValue("SAMPLESAT-13E", typExpression.typString))
+        Using tv As New TreeView With {.ImageList = New ImageList}, frm As New frmProperties
+            Dim node As TreeNode = tv.Nodes.Add("SAMPLESAT-13E")
+            node.Tag = New OutputTreeObjects.OutputItem("SAMPLESAT-13E") With {.Search = objSearch}
+            Assert.True(frm.Initialize(node, "SNS7_0", Nothing))
+            Dim tree As TreeView = frm.Controls.Find("treeSearchData", True)(0)
+            Dim btnDescription As Control = frm.Controls.Find("btnSearchDataDescription", True)(0)
+            Dim selectNode = Sub(n As TreeNode)
+                                 tree.SelectedNode = n
+                                 GetType(frmProperties).GetMethod("treeSearchData_AfterSelect", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, {tree, New TreeViewEventArgs(n)})
+                             End Sub
+            selectNode(tree.Nodes(0).Nodes(0))
+            Assert.True(btnDescription.Enabled)
+            For Each heading As TreeNode In tree.Nodes
+                selectNode(heading)
+                Assert.False(btnDescription.Enabled)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Criteria_ValueJustTypedIsWhatTheSearchFormValidates()
         ' The search form enables OK from ValidateData on DataChanged, which the criteria's label edit raises
         ' before the tree applies the new label (the tree's own OnAfterLabelEdit raises the edit here).
