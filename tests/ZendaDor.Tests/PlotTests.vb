@@ -119,4 +119,26 @@ Public Class PlotTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SortDialog_RemovingTheOnlySavedSortLeavesRenameAndRemoveOff()
+        Dim strKey As String = "PlotTests.Sort." & Guid.NewGuid.ToString("N")
+        Main.APP_SETTINGS.SaveSetting(strKey & ".savedsorts", New List(Of frmSort.SavedSort) From {New frmSort.SavedSort("By frequency", New Dictionary(Of Integer, SortOrder) From {{1, SortOrder.Descending}})})
+        Using lv As New ctrlListViewExtended, frm As New frmSort
+            lv.Columns.Add("Network") : lv.Columns.Add("Frequency")
+            frm.Initialize(strKey, lv)
+            Dim tree As TreeView = CType(Member(frm, "treeSaved"), TreeView)
+            Dim btnRename As ToolStripButton = CType(Member(frm, "toolSavedRename"), ToolStripButton)
+            Dim btnRemove As ToolStripButton = CType(Member(frm, "toolSavedRemove"), ToolStripButton)
+            tree.SelectedNode = tree.Nodes(0)
+            frm.GetType.GetMethod("treeSaved_AfterSelect", Flags).Invoke(frm, New Object() {tree, New TreeViewEventArgs(tree.Nodes(0))})
+            Assert.True(btnRemove.Enabled)
+
+            Invoke(frm, "toolSaved_Click", btnRemove)
+            Assert.Empty(tree.Nodes)
+            ' Nothing is selected now, so a further click would find no node.
+            Assert.False(btnRename.Enabled)
+            Assert.False(btnRemove.Enabled)
+        End Using
+    End Sub
+
 End Class
