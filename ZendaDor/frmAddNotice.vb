@@ -116,9 +116,7 @@ Public Class frmAddNotice
         Dim sngOrbLoc As Single
         Try
             sngOrbLoc = OrbitalLocation
-        Catch ex As InvalidCastException
-            err.SetError(txtOrbitalLocation, "Unable to convert '" & txtOrbitalLocation.Text & "' to an orbital location.")
-        Catch ex As OverflowException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             err.SetError(txtOrbitalLocation, "Unable to convert '" & txtOrbitalLocation.Text & "' to an orbital location.")
         End Try
 
