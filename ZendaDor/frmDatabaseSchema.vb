@@ -206,8 +206,7 @@ Public Class frmDatabaseSchema
             Me.Cursor = Cursors.WaitCursor
             ' Keeps the imported tables and fields but replaces all links and linking tables with
             ' the file's contents. Without a loaded schema it starts from an empty one.
-            Dim objNewSchema As New SQL.Schema
-            If objInit.objSchema IsNot Nothing Then objNewSchema = objInit.objSchema.Clone
+            Dim objNewSchema As SQL.Schema = If(objInit.objSchema, New SQL.Schema).Clone
             objNewSchema.Links.Clear()
             objNewSchema.LinkingTables.Clear()
 
