@@ -1854,30 +1854,30 @@ namespace brivodex.br.utils
                 }
                 else
                 {
-                    // In this branch no segment crosses either edge inward. "entirelyToTheWest" is
-                    // true when every point is at or east of xMax, and the test below checks for
-                    // every point at or west of xMin. Either way nothing lies inside.
-                    bool entirelyToTheWest = true;
+                    // In this branch no segment crosses either edge inward. The tests below check
+                    // for every point at or east of xMax, then for every point at or west of xMin.
+                    // Either way nothing lies inside.
+                    bool entirelyToTheEast = true;
                     for (int k = 0; k < _list.Count; k++)
                     {
                         if (_list[k].X < e.xMax)
                         {
-                            entirelyToTheWest = false;
+                            entirelyToTheEast = false;
                             break;
                         }
                     }
-                    if (!entirelyToTheWest)
+                    if (!entirelyToTheEast)
                     {
-                        bool entirelyToTheEast = true;
+                        bool entirelyToTheWest = true;
                         for (int k = 0; k < _list.Count; k++)
                         {
                             if (_list[k].X > e.xMin)
                             {
-                                entirelyToTheEast = false;
+                                entirelyToTheWest = false;
                                 break;
                             }
                         }
-                        if (entirelyToTheEast)
+                        if (entirelyToTheWest)
                         {
                             // Returns one null piece, not an empty list. The contour-level
                             // overload filters it out with its null check.
