@@ -275,7 +275,7 @@ namespace brivodex.br.utils
 
         /// <summary>
         /// A first longitude below -199 marks the multi-part layout. Any other value is read as one
-        /// plain pair list. numPts here is the number of parts, not the number of points.
+        /// plain pair list.
         /// </summary>
         public static List<DoublesAndBytes[]> UnpackToArrays(byte[] b)
         {
@@ -283,10 +283,10 @@ namespace brivodex.br.utils
             DoublesAndBytes db = Read(b, 0);
             if (db.lon < -199.0)
             {
-                int numPts = (int)Math.Round(db.lat);
+                int numParts = (int)Math.Round(db.lat);
                 // Data starts right after the header pair and the one length pair for each part.
-                int start = 16 * (numPts + 1);
-                for (int k = 0; k < numPts; k++)
+                int start = 16 * (numParts + 1);
+                for (int k = 0; k < numParts; k++)
                 {
                     db = Read(b, k + 1);
                     // The stored lengths are in bytes, not in pairs.
