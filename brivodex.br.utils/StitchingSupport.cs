@@ -175,12 +175,12 @@ namespace brivodex.br.utils
         {
             List<WideGeoPointSansBearing> result = new List<WideGeoPointSansBearing>();
             result.AddRange(m_contour);
-            foreach (List<WideGeoPointSansBearing> cutoutAtE_or_S in m_cutouts.Values)
+            foreach (List<WideGeoPointSansBearing> cutout in m_cutouts.Values)
             {
                 // Removing the repeated joining point changes the caller's cutout list in place.
-                if ((cutoutAtE_or_S[0].X == result[result.Count - 1].X) && (cutoutAtE_or_S[0].Y == result[result.Count - 1].Y))
-                    cutoutAtE_or_S.RemoveAt(0);
-                result.AddRange(cutoutAtE_or_S);
+                if ((cutout[0].X == result[result.Count - 1].X) && (cutout[0].Y == result[result.Count - 1].Y))
+                    cutout.RemoveAt(0);
+                result.AddRange(cutout);
             }
             if ((result[0].X == result[result.Count - 1].X) && (result[0].Y == result[result.Count - 1].Y))
                 result.RemoveAt(result.Count - 1);
