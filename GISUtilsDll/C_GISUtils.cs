@@ -573,9 +573,7 @@ namespace GISUtilsDll
             ProjectedContour pro1 = new ProjectedContour(wide1);
             ProjectedContour pro2 = new ProjectedContour(wide2);
 
-            WideGeoContourSansBearing intersection = new WideGeoContourSansBearing(GISUtilsTatukExternal.Intersect(pro1, pro2));
-
-            return intersection;
+            return new WideGeoContourSansBearing(GISUtilsTatukExternal.Intersect(pro1, pro2));
         }
 
         private static WideGeoContourSansBearing Union(WideGeoContourSansBearing wide1, WideGeoContourSansBearing wide2)
@@ -584,9 +582,7 @@ namespace GISUtilsDll
             ProjectedContour pro1 = new ProjectedContour(wide1);
             ProjectedContour pro2 = new ProjectedContour(wide2);
 
-            WideGeoContourSansBearing union = new WideGeoContourSansBearing(GISUtilsTatukExternal.Union(pro1, pro2));
-
-            return union;
+            return new WideGeoContourSansBearing(GISUtilsTatukExternal.Union(pro1, pro2));
         }
 
         /// <summary>

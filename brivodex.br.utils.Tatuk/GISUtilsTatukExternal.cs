@@ -51,8 +51,7 @@ namespace brivodex.br.utils
             var shps = CreateShapes(new[] { c1, c2 }, out origins);
             // The toolkit may return null for an empty result; GetContour turns that into an empty
             // contour.
-            var result = GetContour(PerformOperation(shps[0], shps[1], op), origins);
-            return result;
+            return GetContour(PerformOperation(shps[0], shps[1], op), origins);
         }
 
         private static TatukGIS.NDK.TGIS_Topology _t_do_not_use_directly = null;
