@@ -19,11 +19,11 @@ Namespace ADODB
         Public Sub Open(Optional strConnection As String = "", Optional UserID As String = "", Optional Password As String = "", Optional Options As Integer = -1)
             If strConnection <> "" Then ConnectionString = strConnection
             If Not File.Exists(Path) Then Throw New COMException("Could not find file '" & Path & "'.", -2147467259)
-            State = 1
+            State = ObjectStateEnum.adStateOpen
         End Sub
 
         Public Sub Close()
-            State = 0
+            State = ObjectStateEnum.adStateClosed
         End Sub
 
         Public Property State As Integer
