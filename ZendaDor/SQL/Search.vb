@@ -12,8 +12,8 @@ Namespace SQL
             Output = New List(Of SQLExpression)
         End Sub
         ''' <summary>
-        ''' Builds one SELECT DISTINCT statement, or two joined by UNION. From the schema, lstLink
-        ''' gets the tables for FROM and lstTable the join conditions for WHERE.
+        ''' Builds one SELECT DISTINCT statement, or two joined by UNION. From the schema, lstTables
+        ''' gets the tables for FROM and lstLinks the join conditions for WHERE.
         ''' </summary>
         Public Function ToSQL(ByVal schema As Schema) As String
             Dim outputSQL As String
@@ -23,16 +23,16 @@ Namespace SQL
             For Each tableField In lstTableField
                 lstSchemaTableField.Add(schema.FindTableField(tableField))
             Next
-            Dim lstLink As New HashSet(Of String)
-            Dim lstTable As New HashSet(Of String)
-            schema.ConstructLinking(lstSchemaTableField, lstLink, lstTable, "")
+            Dim lstTables As New HashSet(Of String)
+            Dim lstLinks As New HashSet(Of String)
+            schema.ConstructLinking(lstSchemaTableField, lstTables, lstLinks, "")
 
-            'check each lstTable if it contains an "|" character
+            'check each link in lstLinks if it contains an "|" character
             Dim booRepeatingFields As Boolean = False
             ' A condition holding "|" carries two alternatives, written as "first|second". One
             ' such entry is enough to turn the search into two queries joined by UNION.
-            For Each strTable In lstTable
-                If strTable.Contains("|") Then
+            For Each strLink In lstLinks
+                If strLink.Contains("|") Then
                     booRepeatingFields = True
                 End If
             Next
@@ -44,24 +44,24 @@ Namespace SQL
                 ' The first query takes the text before "|" from each alternative, and entries
                 ' without "|" go into both queries. For example, "a|b" together with "c" gives {a,
                 ' c} here and {b, c} for the second part.
-                For Each strTable In lstTable
-                    If strTable.Contains("|") Then
-                        lstOutput.Add(Split(strTable, "|")(0))
+                For Each strLink In lstLinks
+                    If strLink.Contains("|") Then
+                        lstOutput.Add(Split(strLink, "|")(0))
                     Else
-                        lstOutput.Add(strTable)
+                        lstOutput.Add(strLink)
                     End If
                 Next
-                Dim firstPart As String = ToSQL(lstLink, lstOutput)
+                Dim firstPart As String = ToSQL(lstTables, lstOutput)
 
                 lstOutput = New HashSet(Of String)
-                For Each strTable In lstTable
-                    If strTable.Contains("|") Then
-                        lstOutput.Add(Split(strTable, "|")(1))
+                For Each strLink In lstLinks
+                    If strLink.Contains("|") Then
+                        lstOutput.Add(Split(strLink, "|")(1))
                     Else
-                        lstOutput.Add(strTable)
+                        lstOutput.Add(strLink)
                     End If
                 Next
-                Dim secondPart As String = ToSQL(lstLink, lstOutput)
+                Dim secondPart As String = ToSQL(lstTables, lstOutput)
 
                 ' The first statement's trailing ";" is cut off so that the two parts form a
                 ' single statement ending in the second part's ";". Both parts are built from the
@@ -74,73 +74,73 @@ Namespace SQL
                 'check the existence of the s_beam.[f_all_orbit]
                 If schema.FindTableField("s_beam", "f_all_orbit") IsNot Nothing Then
                     'implementation of the "All Orbit Satellites" flag
-                    If lstLink.Contains("sat_lnk") OrElse (lstLink.Contains("orbit") AndAlso (lstLink.Contains("s_beam") OrElse lstLink.Contains("grp"))) Then
+                    If lstTables.Contains("sat_lnk") OrElse (lstTables.Contains("orbit") AndAlso (lstTables.Contains("s_beam") OrElse lstTables.Contains("grp"))) Then
                         ' Data needs to be duplicated for both "Y" and "N" flag
-                        If Not lstLink.Contains("s_beam") Then
+                        If Not lstTables.Contains("s_beam") Then
                             ' Both parts below filter on [s_beam].[f_all_orbit]. So s_beam is
                             ' linked in here when the chosen fields did not already bring it.
-                            schema.ConstructLinking(lstSchemaTableField, lstLink, lstTable, "s_beam")
+                            schema.ConstructLinking(lstSchemaTableField, lstTables, lstLinks, "s_beam")
                         End If
 
                         'firstpart is the "Y" part
-                        Dim firstlinkPart As New HashSet(Of String)
+                        Dim firsttablePart As New HashSet(Of String)
                         ' The "Y" part leaves out the orbit_lnk and sat_lnk tables altogether.
-                        For Each table In lstLink
+                        For Each table In lstTables
                             If table <> "orbit_lnk" AndAlso table <> "sat_lnk" Then
-                                firstlinkPart.Add(table)
+                                firsttablePart.Add(table)
                             End If
                         Next
 
-                        Dim firsttablePart As New HashSet(Of String)
-                        For Each strCriteriaTable In lstTable
+                        Dim firstlinkPart As New HashSet(Of String)
+                        For Each strLink In lstLinks
                             ' This is a substring test, so any condition that mentions orbit_lnk
                             ' or sat_lnk anywhere in its text is dropped from the "Y" part. That
                             ' keeps the WHERE clause from naming a table that is missing from
                             ' FROM.
-                            If Not strCriteriaTable.Contains("orbit_lnk") AndAlso Not strCriteriaTable.Contains("sat_lnk") Then
-                                firsttablePart.Add(strCriteriaTable)
+                            If Not strLink.Contains("orbit_lnk") AndAlso Not strLink.Contains("sat_lnk") Then
+                                firstlinkPart.Add(strLink)
                             End If
                         Next
 
-                        firsttablePart.Add("[s_beam].[f_all_orbit]='Y'")
-                        Dim firstPart As String = ToSQL(firstlinkPart, firsttablePart)
+                        firstlinkPart.Add("[s_beam].[f_all_orbit]='Y'")
+                        Dim firstPart As String = ToSQL(firsttablePart, firstlinkPart)
 
                         'second part is the "N" part 
-                        Dim secondlinkPart As New HashSet(Of String)
-                        ' These are fresh copies, so adding the "N" filter does not change lstLink
-                        ' or lstTable.
-                        For Each table In lstLink
-                            secondlinkPart.Add(table)
+                        Dim secondtablePart As New HashSet(Of String)
+                        ' These are fresh copies, so adding the "N" filter does not change lstTables
+                        ' or lstLinks.
+                        For Each table In lstTables
+                            secondtablePart.Add(table)
                         Next
 
-                        Dim secondtablePart As New HashSet(Of String)
-                        For Each strCriteriaTable In lstTable
-                            secondtablePart.Add(strCriteriaTable)
+                        Dim secondlinkPart As New HashSet(Of String)
+                        For Each strLink In lstLinks
+                            secondlinkPart.Add(strLink)
                         Next
 
                         ' The "N" part keeps every table and condition, including the orbit and
                         ' satellite links that the "Y" part drops.
-                        secondtablePart.Add("[s_beam].[f_all_orbit]='N'")
-                        Dim secondPart As String = ToSQL(secondlinkPart, secondtablePart)
+                        secondlinkPart.Add("[s_beam].[f_all_orbit]='N'")
+                        Dim secondPart As String = ToSQL(secondtablePart, secondlinkPart)
 
                         ' The ";" is cut for the same reason as in the repeating-field branch. The
                         ' "Y" rows and the "N" rows come from different table sets but share the
                         ' same output columns.
                         outputSQL = firstPart.Substring(0, firstPart.Length - 1) & " UNION " & secondPart
                     Else
-                        outputSQL = ToSQL(lstLink, lstTable)
+                        outputSQL = ToSQL(lstTables, lstLinks)
                     End If
                 Else
-                    outputSQL = ToSQL(lstLink, lstTable)
+                    outputSQL = ToSQL(lstTables, lstLinks)
                 End If
 
             End If
             Return outputSQL
         End Function
         ''' <summary>
-        ''' Go by position, not by parameter name: the first set fills the FROM list and the second
-        ''' set is ANDed into the WHERE clause after the criteria. The public ToSQL therefore passes
-        ''' the linked tables first and the join conditions second.
+        ''' The first set fills the FROM list and the second set is ANDed into the WHERE clause after
+        ''' the criteria. The public ToSQL therefore passes the linked tables first and the join
+        ''' conditions second.
         ''' </summary>
         Private Function ToSQL(ByVal lstTables As HashSet(Of String), ByVal lstLinks As HashSet(Of String)) As String
             Dim OutputList As New List(Of String)
