@@ -266,17 +266,17 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <returns>True if sucessful, otherwise False</returns>
     Private Function OpenDatabaseFromFile(strPath As String, Optional strTitle As String = "") As Boolean
-        Dim strErrMsg As String = ""
-        ' strErrMsg, as left by ValidateSRSDatabase, is handed to the DataSourceItem along with
+        Dim strSchemaKey As String = ""
+        ' strSchemaKey, as left by ValidateSRSDatabase, is handed to the DataSourceItem along with
         ' the opened database. Nothing is opened when validation fails.
-        If Main.ValidateSRSDatabase(Me, strPath, strErrMsg, False) Then
+        If Main.ValidateSRSDatabase(Me, strPath, strSchemaKey, False) Then
 
             ' An empty title falls back to the file name without extension.
             If strTitle = "" Then strTitle = IO.Path.GetFileNameWithoutExtension(strPath)
 
             Dim frmNew As New frmDatabaseBrowser()
             frmNew.Text = strTitle
-            Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(New DataSourceItem(strTitle, New Database.AccessDatabase(strPath), strErrMsg), Nothing))
+            Call Main.OpenFormInDockPanel(dockPanel, frmNew, New frmDatabaseBrowser.InitObject(New DataSourceItem(strTitle, New Database.AccessDatabase(strPath), strSchemaKey), Nothing))
             Return True
         Else
             Return False
