@@ -764,9 +764,9 @@ Public Class ctrlSearchTree
     Private Sub tree_KeyDown(sender As Object, e As KeyEventArgs) Handles tree.KeyDown
         If e.KeyCode = Keys.F1 Then
             If tree.SelectedNode IsNot Nothing AndAlso tree.SelectedNode.Tag IsNot Nothing AndAlso TypeOf tree.SelectedNode.Tag Is SearchTreeObjects.SearchItem Then
-                Dim node As SearchTreeObjects.SearchItem = CType(tree.SelectedNode.Tag, SearchTreeObjects.SearchItem)
-                If node.Data.Output IsNot Nothing AndAlso node.Data.Output.Count = 1 Then
-                    OpenHelp(Me.ParentForm, SCHEMAKEY, node.Data.Output.Item(0))
+                Dim search As SearchTreeObjects.SearchItem = CType(tree.SelectedNode.Tag, SearchTreeObjects.SearchItem)
+                If search.Data.Output IsNot Nothing AndAlso search.Data.Output.Count = 1 Then
+                    OpenHelp(Me.ParentForm, SCHEMAKEY, search.Data.Output.Item(0))
                 End If
             End If
         End If
