@@ -367,9 +367,9 @@ Namespace Database
 
                         Dim objParts As List(Of String) = Split(strRecord, ",").ToList
 
-                        Dim strLine1 As String = "",
-                            strLine2 As String = "",
-                            strLine3 As String = ""
+                        Dim strLine0 As String = "",
+                            strLine1 As String = "",
+                            strLine2 As String = ""
 
                         For Each strPart As String In objParts
                             Dim strPartList As String() = Split(strPart, ":", 2)
@@ -477,13 +477,13 @@ Namespace Database
                                             InsertValueIntoRow(intValue, objRow, strName) 'Integer
                                     Case "TLE_LINE0"
                                         InsertValueIntoRow(strValue, objRow, strName) 'Text
-                                        strLine1 = strValue
+                                        strLine0 = strValue
                                     Case "TLE_LINE1"
                                         InsertValueIntoRow(strValue, objRow, strName) 'Text
-                                        strLine2 = strValue
+                                        strLine1 = strValue
                                     Case "TLE_LINE2"
                                         InsertValueIntoRow(strValue, objRow, strName) 'Text
-                                        strLine3 = strValue
+                                        strLine2 = strValue
                                     Case "OBJECT_ID"
                                         InsertValueIntoRow(strValue, objRow, strName) 'Text
                                     Case "OBJECT_NUMBER"
@@ -494,7 +494,7 @@ Namespace Database
                             End If
                         Next
 
-                        Dim objStart As New TLEModel.TLE(strLine1, strLine2, strLine3)
+                        Dim objStart As New TLEModel.TLE(strLine0, strLine1, strLine2)
                         Dim objTLEData As New TLEModel.Data(objStart)
                         ' LONG_NOM does not come from the service. It is computed locally and only
                         ' for geostationary sets, at the set's own epoch. All other rows leave it
