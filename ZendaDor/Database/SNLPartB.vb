@@ -166,7 +166,7 @@ Namespace Database
                             AccessDatabase.InsertValueIntoRow(lstLine(2).Trim, newRow, "ntwk_org")
                             ' This holds the href of the satellite-name cell, not the name. An
                             ' empty string means the cell had no link.
-                            Dim satName = RetrieveHyperLink(lstLine(3))
+                            Dim strSatNameLink = RetrieveHyperLink(lstLine(3))
                             AccessDatabase.InsertValueIntoRow(RemoveHyperLink(lstLine(3)), newRow, "sat_name")
                             AccessDatabase.InsertValueIntoRow(lstLine(4).Trim, newRow, "stn_name")
                             Dim longTest As Single
@@ -227,10 +227,10 @@ Namespace Database
                             ' hyperlink, or is built locally when that cell has no link or the
                             ' reference is RES35.
                             If lstLine(11) = "" Then
-                                If satName = "" OrElse lstLine(7).Trim = "RES35" Then
+                                If strSatNameLink = "" OrElse lstLine(7).Trim = "RES35" Then
                                     AccessDatabase.InsertValueIntoRow(ConstructPDFPath(newRow), newRow, "pdf_path")
                                 Else
-                                    AccessDatabase.InsertValueIntoRow(satName, newRow, "pdf_path")
+                                    AccessDatabase.InsertValueIntoRow(strSatNameLink, newRow, "pdf_path")
                                 End If
                             Else
                                 AccessDatabase.InsertValueIntoRow(ConstructRemovalLink(intNoticeID), newRow, "pdf_path")
