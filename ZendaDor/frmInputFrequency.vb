@@ -22,7 +22,7 @@ Public Class frmInputFrequency
     End Property
 
     Public Event ValidateData As EventHandler(Of ValidateEventArgs)
-    Public Sub Initialize(strTitle As String, strLabelTitle As String, strDefaultValue As Frequency, Optional typFreq As Frequency.enumType = Frequency.enumType.MHz, Optional strKey As String = "")
+    Public Sub Initialize(strTitle As String, strLabelTitle As String, freqDefault As Frequency, Optional typFreq As Frequency.enumType = Frequency.enumType.MHz, Optional strKey As String = "")
         KEY = strKey
         Me.Text = strTitle
         lbl.Text = strLabelTitle
@@ -30,8 +30,8 @@ Public Class frmInputFrequency
         lblUnit.Text = Frequency.FreqTypeToString(typ)
         ' Setting each box raises TextChanged, so validation first runs here. Subscribe to
         ' ValidateData before calling Initialize.
-        txtMin.Text = strDefaultValue(typ).ToString()
-        txtMax.Text = strDefaultValue.Maximum(typ).ToString()
+        txtMin.Text = freqDefault(typ).ToString()
+        txtMax.Text = freqDefault.Maximum(typ).ToString()
 
     End Sub
     Protected Overridable Sub OnValidateData(e As ValidateEventArgs)

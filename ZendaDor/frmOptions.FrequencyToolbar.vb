@@ -122,20 +122,20 @@ Partial Public Class frmOptions
         Dim p As New Progress(Of Database.UpdateDatabaseProgress)
         AddHandler p.ProgressChanged, AddressOf SNLB_ProgressChanged
         Dim dtStart As Date = Now
-        Dim strTempFile = FileOperations.ConstructTempFileName("snlpartc", "mdb")
+        Dim fiTempFile = FileOperations.ConstructTempFileName("snlpartc", "mdb")
         Try
             ' Item1 and Item2 bound the IFIC range added. When Item1 is greater than Item2,
             ' nothing was added and Item2 is the IFIC the database already holds. For example,
             ' 2951 and 2950 means no new IFICs, 2950 and 2950 means one was added, and 2948 and
             ' 2950 means three were added.
-            Dim Data = Await Task.Run(Function() DB_SNLB.UpdateDatabase(p, csSNLB, strTempFile))
+            Dim Data = Await Task.Run(Function() DB_SNLB.UpdateDatabase(p, csSNLB, fiTempFile))
             If Data.Item1 > Data.Item2 Then
                 'no updates - copy temp db to proper location
-                strTempFile.CopyTo(DB_SNLB.objPath.FullName, True)
+                fiTempFile.CopyTo(DB_SNLB.objPath.FullName, True)
                 lblSNLBFinished.Text = "Completed, no new IFICs found. Updated to IFIC " & Data.Item2.ToString & ", time taken: " & TimeSpanToString(New TimeSpan(Now.Ticks - dtStart.Ticks))
             Else
                 'copy temp db to proper location
-                strTempFile.CopyTo(DB_SNLB.objPath.FullName, True)
+                fiTempFile.CopyTo(DB_SNLB.objPath.FullName, True)
                 If Data.Item1 = Data.Item2 Then
                     lblSNLBFinished.Text = "Completed. Added IFIC" & Data.Item1.ToString & ", time taken: " & TimeSpanToString(New TimeSpan(Now.Ticks - dtStart.Ticks))
                 Else
@@ -202,14 +202,14 @@ Partial Public Class frmOptions
         Dim p As New Progress(Of Database.UpdateDatabaseProgress)
         AddHandler p.ProgressChanged, AddressOf SNLC_ProgressChanged
         Dim dtStart As Date = Now
-        Dim strTempFile = FileOperations.ConstructTempFileName("snlpartc", "mdb")
+        Dim fiTempFile = FileOperations.ConstructTempFileName("snlpartc", "mdb")
         Try
             ' The update writes to the temp file. The live database is overwritten only after the
             ' update returns without throwing.
-            Dim RecordsUpdated As Integer = Await Task.Run(Function() DB_SNLC.UpdateDatabase(p, csSNLC, strTempFile))
+            Dim RecordsUpdated As Integer = Await Task.Run(Function() DB_SNLC.UpdateDatabase(p, csSNLC, fiTempFile))
 
             'copy temp db to proper location
-            strTempFile.CopyTo(DB_SNLC.objPath.FullName, True)
+            fiTempFile.CopyTo(DB_SNLC.objPath.FullName, True)
 
             lblSNLCFinished.Visible = True : lblSNLCFinished.Text = "Completed, records added: " & RecordsUpdated & ", time taken: " & TimeSpanToString(New TimeSpan(Now.Ticks - dtStart.Ticks))
 
@@ -257,14 +257,14 @@ Partial Public Class frmOptions
         Dim p As New Progress(Of Database.UpdateDatabaseProgress)
         AddHandler p.ProgressChanged, AddressOf SNLBIU_ProgressChanged
         Dim dtStart As Date = Now
-        Dim strTempFile = FileOperations.ConstructTempFileName("snlbiu", "mdb")
+        Dim fiTempFile = FileOperations.ConstructTempFileName("snlbiu", "mdb")
         Try
             ' On failure or cancellation the copy below is skipped, and the live database stays as
             ' it was.
-            Dim RecordsUpdated As Integer = Await Task.Run(Function() DB_SNL_BIU.UpdateDatabase(p, csSNLBIU, strTempFile))
+            Dim RecordsUpdated As Integer = Await Task.Run(Function() DB_SNL_BIU.UpdateDatabase(p, csSNLBIU, fiTempFile))
 
             'copy temp db to proper location
-            strTempFile.CopyTo(DB_SNL_BIU.objPath.FullName, True)
+            fiTempFile.CopyTo(DB_SNL_BIU.objPath.FullName, True)
 
             lblSNLBIUFinished.Visible = True : lblSNLBIUFinished.Text = "Completed, records added: " & RecordsUpdated & ", time taken: " & TimeSpanToString(New TimeSpan(Now.Ticks - dtStart.Ticks))
 

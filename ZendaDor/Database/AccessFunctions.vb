@@ -354,11 +354,11 @@ Namespace Database
         Public Shared Function PerformQuery(ByVal SQL As String, ByVal ParamArray DB() As AccessDatabase) As DataTable
 
             Dim DT As New DataTable
-            For Each strDB As AccessDatabase In DB
+            For Each objDB As AccessDatabase In DB
                 ' A database whose file is missing is skipped without error. If none exist, the
                 ' result is an empty table with no columns. Merge expects the result sets to have
                 ' compatible columns.
-                If File.Exists(strDB.Path) Then DT.Merge(strDB.PerformQuery(SQL))
+                If File.Exists(objDB.Path) Then DT.Merge(objDB.PerformQuery(SQL))
             Next
 
             ' This counts the databases passed in, not the ones whose file exists. Two paths with

@@ -109,8 +109,8 @@ Namespace Database
                             Dim strValue As String = astrNew(intColumn).Trim
                             ' Header names are compared trimmed and lowercased, so "Notice ID"
                             ' matches "notice id".
-                            Dim astrColumn As String = astrColumns(intColumn).Trim.ToLower
-                            Select Case astrColumn
+                            Dim strColumn As String = astrColumns(intColumn).Trim.ToLower
+                            Select Case strColumn
                                 Case "notice id"
                                     Dim intVal As Integer
                                     If Integer.TryParse(strValue, intVal) Then AccessDatabase.InsertValueIntoRow(intVal, objNewRow, "ntc_id")
@@ -178,8 +178,8 @@ Namespace Database
 
                         For intColumn As Integer = 0 To Math.Min(astrNew.Count, astrColumns.Length) - 1
                             Dim strValue As String = astrNew(intColumn).Trim
-                            Dim astrColumn As String = astrColumns(intColumn).Trim.ToLower
-                            Select Case astrColumn
+                            Dim strColumn As String = astrColumns(intColumn).Trim.ToLower
+                            Select Case strColumn
                                 Case "notice id"
                                     Dim intVal As Integer
                                     If Integer.TryParse(strValue, intVal) Then AccessDatabase.InsertValueIntoRow(intVal, objNewRow, "ntc_id")

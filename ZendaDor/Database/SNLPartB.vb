@@ -460,11 +460,11 @@ Namespace Database
                     ' the revision text and number. Example: "AP30B/A6A" with number 12 and no
                     ' revision gives "AP30B-A6A0012".
                     output = Replace(strSSNRef.ToString, "/", "-")
-                    Dim strSSNNo As Integer = 0
+                    Dim intNumber As Integer = 0
                     If intSSNNo IsNot Nothing Then
-                        strSSNNo = intSSNNo.ToString
+                        intNumber = intSSNNo.ToString
                     End If
-                    output = output & strSSNNo.ToString("D4")
+                    output = output & intNumber.ToString("D4")
                     If strSSNRev IsNot Nothing Then
                         output = output & strSSNRev.ToString
                     End If
@@ -473,11 +473,11 @@ Namespace Database
                     End If
                 ElseIf strSSNRef.ToString.Length > 5 AndAlso Left(strSSNRef.ToString, 6) = "SPA-AA" Then
                     output = Replace(strSSNRef.ToString, "-", "_")
-                    Dim strSSNNo As Integer = 0
+                    Dim intNumber As Integer = 0
                     If intSSNNo IsNot Nothing AndAlso intSSNNo.ToString <> "" Then
-                        strSSNNo = intSSNNo.ToString
+                        intNumber = intSSNNo.ToString
                     End If
-                    output = output & strSSNNo.ToString("D4")
+                    output = output & intNumber.ToString("D4")
                     If strSSNRev IsNot Nothing Then
                         output = output & strSSNRev.ToString
                     End If
@@ -488,11 +488,11 @@ Namespace Database
                     ' Other references drop "/" and pad the number, so "API/A" with number 45
                     ' gives "APIA0045". A missing number gives "0000".
                     output = Replace(strSSNRef.ToString, "/", "")
-                    Dim strSSNNo As Integer = 0
+                    Dim intNumber As Integer = 0
                     If intSSNNo IsNot Nothing AndAlso intSSNNo.ToString <> "" Then
-                        strSSNNo = intSSNNo.ToString
+                        intNumber = intSSNNo.ToString
                     End If
-                    output = output & strSSNNo.ToString("D4")
+                    output = output & intNumber.ToString("D4")
                     If strSSNRev IsNot Nothing Then
                         output = output & strSSNRev.ToString
                     End If

@@ -248,13 +248,13 @@ Public Class OutputItem
         Return ToString(DELIMITER)
     End Function
     Public Overloads Function ToString(strDelimiter As String) As String
-        Dim datValues As New List(Of String)
+        Dim lstValues As New List(Of String)
 
         For Each objData In Data
-            datValues.Add(objData.ToString)
+            lstValues.Add(objData.ToString)
         Next
 
-        Return Join(datValues.ToArray, strDelimiter)
+        Return Join(lstValues.ToArray, strDelimiter)
     End Function
 
     ''' <summary>
