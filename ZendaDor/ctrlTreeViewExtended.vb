@@ -664,19 +664,19 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
     ''' </summary>
     Private Sub PerformItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs)
         Dim treeNode As TreeNode = CType(e.Item, TreeNode)
-        Dim treeDestination As TreeView = CType(sender, TreeView)
+        Dim treeSource As TreeView = CType(sender, TreeView)
 
         ' Selects the dragged node so it is highlighted while carried.
-        treeDestination.SelectedNode = treeNode
+        treeSource.SelectedNode = treeNode
 
         If blnCursor = True Then
             ilDrag.Images.Clear()
             ' The drag image list is capped at 256 pixels wide.
             ilDrag.ImageSize = New Size( _
-                        Math.Min(treeNode.Bounds.Size.Width + treeDestination.Indent, 256), _
+                        Math.Min(treeNode.Bounds.Size.Width + treeSource.Indent, 256), _
                         treeNode.Bounds.Height)
 
-            Dim bmp As New Bitmap(treeNode.Bounds.Width + treeDestination.Indent, _
+            Dim bmp As New Bitmap(treeNode.Bounds.Width + treeSource.Indent, _
                             treeNode.Bounds.Height)
 
             Dim gr As Graphics = Graphics.FromImage(bmp)
@@ -685,31 +685,31 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
             ' Indent pixels to the right.
             If Not Me.ImageList Is Nothing AndAlso Me.ImageList.Images.Count > 0 Then
                 'draw node icon into the bitmap
-                If treeDestination.ImageList.Images.ContainsKey(treeNode.ImageKey) Then
-                    gr.DrawImage(treeDestination.ImageList.Images(treeNode.ImageKey), 0, 0)
+                If treeSource.ImageList.Images.ContainsKey(treeNode.ImageKey) Then
+                    gr.DrawImage(treeSource.ImageList.Images(treeNode.ImageKey), 0, 0)
                 Else
-                    gr.DrawImage(treeDestination.ImageList.Images(0), 0, 0)
+                    gr.DrawImage(treeSource.ImageList.Images(0), 0, 0)
                 End If
             End If
             'draw node label into bitmap
-            Using drawBrush As New SolidBrush(treeDestination.ForeColor)
-                gr.DrawString(treeNode.Text, treeDestination.Font, drawBrush, treeDestination.Indent, 1.0F)
+            Using drawBrush As New SolidBrush(treeSource.ForeColor)
+                gr.DrawString(treeNode.Text, treeSource.Font, drawBrush, treeSource.Indent, 1.0F)
             End Using
 
             ilDrag.Images.Add(bmp)
 
-            Dim x As Integer = -treeDestination.Left - 20
-            Dim y As Integer = -treeDestination.Top - 20
+            Dim x As Integer = -treeSource.Left - 20
+            Dim y As Integer = -treeSource.Top - 20
 
             ' DoDragDrop blocks until the drop or cancel, so EndDrag runs after the whole drag. If
             ' BeginDrag fails, no drag starts.
             If (NativeMethods.DragHelper.ImageList_BeginDrag(ilDrag.Handle, 0, x, y) = True) Then
-                treeDestination.DoDragDrop(e.Item, DragDropEffects.Move)
+                treeSource.DoDragDrop(e.Item, DragDropEffects.Move)
                 NativeMethods.DragHelper.ImageList_EndDrag()
             End If
         Else
             ' Without the drag image the drag starts directly, with no ImageList calls.
-            treeDestination.DoDragDrop(e.Item, DragDropEffects.Move)
+            treeSource.DoDragDrop(e.Item, DragDropEffects.Move)
         End If
     End Sub
 
@@ -732,7 +732,7 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
 
     Private Sub DrawAddToFolderPlaceholder(ByVal NodeOver As TreeNode)
         NodeOver.TreeView.Refresh()
-        Dim e As Graphics = NodeOver.TreeView.CreateGraphics
+        Dim gr As Graphics = NodeOver.TreeView.CreateGraphics
         Dim startPoint As Integer = (NodeOver.Bounds.Right + 0)
         Dim stPoints(2) As Point
 
@@ -742,8 +742,8 @@ Public Class ctrlTreeViewExtended : Inherits TreeView
         stPoints(1) = New Point(startPoint + 4, CInt(NodeOver.Bounds.Y + (NodeOver.Bounds.Height / 2)) - 4)
         stPoints(2) = New Point(startPoint + 4, CInt(NodeOver.Bounds.Y + (NodeOver.Bounds.Height / 2)) + 4)
 
-        e.FillPolygon(Brushes.Blue, stPoints)
-        e.Dispose()
+        gr.FillPolygon(Brushes.Blue, stPoints)
+        gr.Dispose()
     End Sub
 
 #End Region
