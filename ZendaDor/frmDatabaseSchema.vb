@@ -81,8 +81,8 @@ Public Class frmDatabaseSchema
                 tn.Tag = link.Name
                 ' Each linking-table node always gets exactly four children in this order: linking
                 ' table, list A, list B, ignore. ConstructData reads them by index 0 to 3.
-                Dim lyrLink As TreeNode = tn.Nodes.Add("Linking Table: " & link.strTableToAdd)
-                lyrLink.Tag = link.strTableToAdd
+                Dim nodeLinkingTable As TreeNode = tn.Nodes.Add("Linking Table: " & link.strTableToAdd)
+                nodeLinkingTable.Tag = link.strTableToAdd
                 ' The list header nodes have no Tag. Only their children carry table names.
                 Dim ln As TreeNode = tn.Nodes.Add("Table List A")
                 For Each table As String In link.lstTableA
@@ -92,8 +92,8 @@ Public Class frmDatabaseSchema
                 For Each table As String In link.lstTableB
                     ln2.Nodes.Add(table).Tag = table
                 Next
-                Dim layer As TreeNode = tn.Nodes.Add("Ignore If Included: " & link.strTableIgnoreIfIncluded)
-                layer.Tag = link.strTableIgnoreIfIncluded
+                Dim nodeIgnore As TreeNode = tn.Nodes.Add("Ignore If Included: " & link.strTableIgnoreIfIncluded)
+                nodeIgnore.Tag = link.strTableIgnoreIfIncluded
             Next
         End If
 
