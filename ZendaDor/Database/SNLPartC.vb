@@ -138,11 +138,11 @@ Namespace Database
 				' When a chunk has no <table> tag, SearchString is empty and IndexOf returns 0, so
 				' the chunk (such as the text after the last table) fails the > 0 test and is
 				' skipped.
-				Dim nIndexofTABEL As Integer = strTable.IndexOf(SearchString)
-				If nIndexofTABEL > 0 Then
+				Dim nIndexOfTable As Integer = strTable.IndexOf(SearchString)
+				If nIndexOfTable > 0 Then
 					' Keeps only what follows the opening tag; the chunk already ends where the
 					' table closed.
-					Dim strNewTable As String = strTable.Substring(nIndexofTABEL + SearchString.Length, strTable.Length - nIndexofTABEL - SearchString.Length)
+					Dim strNewTable As String = strTable.Substring(nIndexOfTable + SearchString.Length, strTable.Length - nIndexOfTable - SearchString.Length)
 					lstNewTables.Add(StripTableHTML(strNewTable))
 				End If
 			Next
@@ -335,8 +335,8 @@ Namespace Database
 				If lstNewTables.Count > 3 Then
 					' Frequency rows come in two layouts: two cells (from, to) or three cells
 					' (emission/reception flag, from, to).
-					Dim strTables As String() = Split(lstNewTables(3), vbNewLine)
-					For Each strRow As String In strTables
+					Dim strRows As String() = Split(lstNewTables(3), vbNewLine)
+					For Each strRow As String In strRows
 						ct.ThrowIfCancellationRequested()
 
 						Dim drFreq As DataRow = Nothing
