@@ -76,8 +76,8 @@ Public Class frmNORADDateRange
         Public Property strErrorNorad As String
         Public Property strErrorDate As String
 
-        Public Sub New(_strNorad As String, _strErrorDate As String)
-            strErrorNorad = _strNorad
+        Public Sub New(_strErrorNorad As String, _strErrorDate As String)
+            strErrorNorad = _strErrorNorad
             strErrorDate = _strErrorDate
         End Sub
     End Class
