@@ -50,7 +50,7 @@ Partial Public Class frmOptions
             Select Case ex.intCode
                 ' Only code 1 offers a support request. The button's Tag holds the subject and
                 ' body for it, and every other code just shows the message.
-                Case 1
+                Case HandledError.ErrorType.URLNotAvailable
                     Dim strSupportSubject As String = "ZendaDor Support Request"
                     Dim strSupportBody As String = ex.strMessage & vbNewLine & "Data: " & ex.objData.ToString
                     btnSNLSUSSupport.Tag = New Tuple(Of String, String)(strSupportSubject, strSupportBody)
@@ -123,7 +123,7 @@ Partial Public Class frmOptions
             End If
         Catch ex As HandledError
             Select Case ex.intCode
-                Case 1
+                Case HandledError.ErrorType.URLNotAvailable
                     Dim strSupportSubject As String = "ZendaDor Support Request"
                     Dim strSupportBody As String = ex.strMessage & vbNewLine & "Data: " & ex.objData.ToString
                     btnSNLRes40Support.Tag = New Tuple(Of String, String)(strSupportSubject, strSupportBody)

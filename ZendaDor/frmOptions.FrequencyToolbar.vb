@@ -216,7 +216,7 @@ Partial Public Class frmOptions
             If DB_SNLC.Exists Then btnUpdateSNLC.Text = "Update SNL Part-C Database" Else btnUpdateSNLC.Text = "Create SNL Part-C Database"
         Catch ex As ErrorHandling.HandledError
             Select Case ex.intCode
-                Case 1
+                Case ErrorHandling.HandledError.ErrorType.URLNotAvailable
                     'add support button
 
                     btnSNLCSupport.Tag = New Tuple(Of String, String)("ZendaDor Support Request", ex.strMessage & vbCrLf & "Data: " & ex.objData.ToString)
@@ -271,7 +271,7 @@ Partial Public Class frmOptions
             If DB_SNL_BIU.Exists Then btnUpdateSNLBIU.Text = "Update SNL BIU Database" Else btnUpdateSNLBIU.Text = "Create SNL BIU Database"
         Catch ex As ErrorHandling.HandledError
             Select Case ex.intCode
-                Case 1
+                Case ErrorHandling.HandledError.ErrorType.URLNotAvailable
                     'add support button
 
                     btnSNLBIUSupport.Tag = New Tuple(Of String, String)("ZendaDor Support Request", ex.strMessage & vbCrLf & "Data: " & ex.objData.ToString)

@@ -278,11 +278,11 @@ Namespace Database
                     ' A reply with an error status is reported with code 1, and a failed
                     ' connection with code 0; this error is not an HttpRequestException, so the
                     ' catch below does not replace it.
-                    Throw New HandledError(1, "The requested URL could not be found, please contact support for more help.", URL_UNPLANNED)
+                    Throw New HandledError(HandledError.ErrorType.URLNotAvailable, "The requested URL could not be found, please contact support for more help.", URL_UNPLANNED)
                 End If
                 End Using
             Catch ex As HttpRequestException
-                Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_UNPLANNED)
+                Throw New HandledError(HandledError.ErrorType.ITUConnectionError, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_UNPLANNED)
             End Try
 
             ct.ThrowIfCancellationRequested()
@@ -293,11 +293,11 @@ Namespace Database
                     Dim strHTML As String = Await objReponse.Content.ReadAsStringAsync
                     AddDataFromHTML_Planned(DT, strHTML, "Plan Pending", ct)
                 Else
-                    Throw New HandledError(1, "The requested URL could Not be found, please contact support For more help.", URL_PLANNED)
+                    Throw New HandledError(HandledError.ErrorType.URLNotAvailable, "The requested URL could Not be found, please contact support For more help.", URL_PLANNED)
                 End If
                 End Using
             Catch ex As HttpRequestException
-                Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_PLANNED)
+                Throw New HandledError(HandledError.ErrorType.ITUConnectionError, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_PLANNED)
             End Try
 
             ct.ThrowIfCancellationRequested()

@@ -663,11 +663,11 @@ Namespace Database
                         Integer.TryParse(Mid(result, loc + Len("Last update: IFIC "), 4), intLatestIFICOnline)
                     End If
                 Else
-                    Throw New ZendaDor.ErrorHandling.HandledError(1, "The requested URL could not be found, please contact support for more help.", URL_ROOT)
+                    Throw New ZendaDor.ErrorHandling.HandledError(ZendaDor.ErrorHandling.HandledError.ErrorType.URLNotAvailable, "The requested URL could not be found, please contact support for more help.", URL_ROOT)
                 End If
                 End Using
             Catch ex As Net.Http.HttpRequestException
-                Throw New ZendaDor.ErrorHandling.HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_ROOT)
+                Throw New ZendaDor.ErrorHandling.HandledError(ZendaDor.ErrorHandling.HandledError.ErrorType.ITUConnectionError, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_ROOT)
             End Try
 
             ct.ThrowIfCancellationRequested()
@@ -701,11 +701,11 @@ Namespace Database
                             Dim result As String = Await response.Content.ReadAsStringAsync()
                             lstHTMLtxt = Split(result, vbLf).ToList
                         Else
-                            Throw New ZendaDor.ErrorHandling.HandledError(1, "The requested URL could not be found, please contact support For more help.", strURL)
+                            Throw New ZendaDor.ErrorHandling.HandledError(ZendaDor.ErrorHandling.HandledError.ErrorType.URLNotAvailable, "The requested URL could not be found, please contact support For more help.", strURL)
                         End If
                         End Using
                     Catch ex As Net.Http.HttpRequestException
-                        Throw New ZendaDor.ErrorHandling.HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", strURL)
+                        Throw New ZendaDor.ErrorHandling.HandledError(ZendaDor.ErrorHandling.HandledError.ErrorType.ITUConnectionError, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", strURL)
                     End Try
 
 
@@ -725,12 +725,12 @@ MoreData:
                                 GoTo NoMoreData
                             End If
                         Else
-                            Throw New ZendaDor.ErrorHandling.HandledError(1, "The requested URL could not be found, please contact support For more help.", strURLNxt)
+                            Throw New ZendaDor.ErrorHandling.HandledError(ZendaDor.ErrorHandling.HandledError.ErrorType.URLNotAvailable, "The requested URL could not be found, please contact support For more help.", strURLNxt)
                         End If
 
                         End Using
                     Catch ex As Net.Http.HttpRequestException
-                        Throw New ZendaDor.ErrorHandling.HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", strURLNxt)
+                        Throw New ZendaDor.ErrorHandling.HandledError(ZendaDor.ErrorHandling.HandledError.ErrorType.ITUConnectionError, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", strURLNxt)
                     Catch ex As OperationCanceledException
                         Throw
                     Catch ex As ZendaDor.ErrorHandling.HandledError

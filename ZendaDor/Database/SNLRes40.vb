@@ -167,11 +167,11 @@ Namespace Database
                     Dim strHTML As String = Await HTTPResponse.Content.ReadAsStringAsync
                     AddDataFromHTML(SNLRes40DT, strHTML, ct)
                 Else
-                    Throw New HandledError(1, "The requested URL could not be found, please contact support for more help.", URL_DATA)
+                    Throw New HandledError(HandledError.ErrorType.URLNotAvailable, "The requested URL could not be found, please contact support for more help.", URL_DATA)
                 End If
                 End Using
             Catch ex As HttpRequestException
-                Throw New HandledError(0, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_DATA)
+                Throw New HandledError(HandledError.ErrorType.ITUConnectionError, "The requested data could not be retrieved. Please ensure that you have a working connection to the internet, and that the ITU's website is currently active.", URL_DATA)
             End Try
             ct.ThrowIfCancellationRequested()
             objProgress.Report(New UpdateDatabaseProgress(-1, "Updating SNL Resolution 40 Database..."))

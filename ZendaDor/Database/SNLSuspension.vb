@@ -218,12 +218,12 @@ Namespace Database
 					AddDataFromHTML(DT, strContent, ct)
 
 				Else
-					Throw New HandledError(1, "The requested URL could Not be found, please contact support For more help.", URL)
+					Throw New HandledError(HandledError.ErrorType.URLNotAvailable, "The requested URL could Not be found, please contact support For more help.", URL)
 				End If
 			End Using
 
 		Catch exHTTP As HttpRequestException
-			Throw New HandledError(0, "The requested data could Not be retrieved. Please ensure that you have a working connection To the internet, And that the ITU's website is currently active.", URL)
+			Throw New HandledError(HandledError.ErrorType.ITUConnectionError, "The requested data could Not be retrieved. Please ensure that you have a working connection To the internet, And that the ITU's website is currently active.", URL)
 		End Try
 
 		ct.ThrowIfCancellationRequested()
