@@ -147,7 +147,6 @@ Namespace Database
         End Sub
 
         Public Async Function Update(ByVal objFile As IO.FileInfo, ByVal objProgress As IProgress(Of UpdateDatabaseProgress), ByVal ct As CancellationToken) As Task(Of Integer)
-            Dim intCount As Integer
             ' Any existing file is removed first, so every update rebuilds the database from
             ' scratch.
             If objFile.Exists Then objFile.Delete()
@@ -179,8 +178,7 @@ Namespace Database
             objAccessDB.UpdateData("SELECT * from res40", SNLRes40DT)
             ct.ThrowIfCancellationRequested()
             ' The returned count is the number of rows inserted.
-            intCount = SNLRes40DT.Rows.Count
-            Return intCount
+            Return SNLRes40DT.Rows.Count
         End Function
     End Class
 End Namespace

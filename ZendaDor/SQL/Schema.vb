@@ -170,8 +170,7 @@ Namespace SQL
                     writer.WriteLine("FOLDER" & "|" & table_string)
                     Dim this_fields = FieldList(table_string)
                     For Each field In this_fields
-                        Dim newline As String = "SEARCH" & "|" & field.ToString() & "|" & field.Type & "|Name"
-                        writer.WriteLine(newline)
+                        writer.WriteLine("SEARCH" & "|" & field.ToString() & "|" & field.Type & "|Name")
                     Next
                     writer.WriteLine("")
                 Next
