@@ -145,8 +145,8 @@ Partial Public Class frmOptions
                                         ' ignored, and lines without a separator are skipped.
                                         Dim data As String() = Split(s, System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator)
                                         If data.Length > 1 Then
-                                            Dim key As String = CStr(data(0))
-                                            Dim val As String = CStr(data(1))
+                                            Dim key As String = data(0)
+                                            Dim val As String = data(1)
 
                                             ' On a duplicate name, the first occurrence in the
                                             ' file wins.

@@ -431,7 +431,7 @@ Namespace Database
                 ' The Part S references are named from the notice ID, falling back to the target
                 ' notice ID, for example "part1s_" followed by the ID. The longer "PART II-S" does
                 ' not match this eight-character test, so the order of these checks is safe.
-                If strSSNRef.ToString.Length > 7 AndAlso Left(strSSNRef.ToString, 8) = "PART I-S" Then
+                If strSSNRef.Length > 7 AndAlso Left(strSSNRef, 8) = "PART I-S" Then
                     'ITU part1s database uses notice IDs
                     output = "part1s_"
                     If ntc_id IsNot Nothing Then
@@ -439,7 +439,7 @@ Namespace Database
                     ElseIf tgt_ntc_id IsNot Nothing Then
                         output = output & tgt_ntc_id.ToString
                     End If
-                ElseIf strSSNRef.ToString.Length > 8 AndAlso Left(strSSNRef.ToString, 9) = "PART II-S" Then
+                ElseIf strSSNRef.Length > 8 AndAlso Left(strSSNRef, 9) = "PART II-S" Then
                     'ITU part2s database uses notice IDs
                     output = "part2s_"
                     If ntc_id IsNot Nothing Then
@@ -447,7 +447,7 @@ Namespace Database
                     ElseIf tgt_ntc_id IsNot Nothing Then
                         output = output & tgt_ntc_id.ToString
                     End If
-                ElseIf strSSNRef.ToString.Length > 9 AndAlso Left(strSSNRef.ToString, 10) = "PART III-S" Then
+                ElseIf strSSNRef.Length > 9 AndAlso Left(strSSNRef, 10) = "PART III-S" Then
                     'ITU part3s database uses notice IDs
                     output = "part3s_"
                     If ntc_id IsNot Nothing Then
@@ -455,31 +455,31 @@ Namespace Database
                     ElseIf tgt_ntc_id IsNot Nothing Then
                         output = output & tgt_ntc_id.ToString
                     End If
-                ElseIf strSSNRef.ToString.Length > 5 AndAlso Left(strSSNRef.ToString, 5) = "AP30B" Then
+                ElseIf strSSNRef.Length > 5 AndAlso Left(strSSNRef, 5) = "AP30B" Then
                     ' AP30B titles swap "/" for "-" and pad the number to four digits, then append
                     ' the revision text and number. Example: "AP30B/A6A" with number 12 and no
                     ' revision gives "AP30B-A6A0012".
-                    output = Replace(strSSNRef.ToString, "/", "-")
+                    output = Replace(strSSNRef, "/", "-")
                     Dim intNumber As Integer = 0
                     If intSSNNo IsNot Nothing Then
                         intNumber = intSSNNo.ToString
                     End If
                     output = output & intNumber.ToString("D4")
                     If strSSNRev IsNot Nothing Then
-                        output = output & strSSNRev.ToString
+                        output = output & strSSNRev
                     End If
                     If intSSNRevNum IsNot Nothing Then
                         output = output & intSSNRevNum.ToString
                     End If
-                ElseIf strSSNRef.ToString.Length > 5 AndAlso Left(strSSNRef.ToString, 6) = "SPA-AA" Then
-                    output = Replace(strSSNRef.ToString, "-", "_")
+                ElseIf strSSNRef.Length > 5 AndAlso Left(strSSNRef, 6) = "SPA-AA" Then
+                    output = Replace(strSSNRef, "-", "_")
                     Dim intNumber As Integer = 0
                     If intSSNNo IsNot Nothing AndAlso intSSNNo.ToString <> "" Then
                         intNumber = intSSNNo.ToString
                     End If
                     output = output & intNumber.ToString("D4")
                     If strSSNRev IsNot Nothing Then
-                        output = output & strSSNRev.ToString
+                        output = output & strSSNRev
                     End If
                     If intSSNRevNum IsNot Nothing Then
                         output = output & intSSNRevNum.ToString
@@ -487,14 +487,14 @@ Namespace Database
                 Else
                     ' Other references drop "/" and pad the number, so "API/A" with number 45
                     ' gives "APIA0045". A missing number gives "0000".
-                    output = Replace(strSSNRef.ToString, "/", "")
+                    output = Replace(strSSNRef, "/", "")
                     Dim intNumber As Integer = 0
                     If intSSNNo IsNot Nothing AndAlso intSSNNo.ToString <> "" Then
                         intNumber = intSSNNo.ToString
                     End If
                     output = output & intNumber.ToString("D4")
                     If strSSNRev IsNot Nothing Then
-                        output = output & strSSNRev.ToString
+                        output = output & strSSNRev
                     End If
                     If intSSNRevNum IsNot Nothing Then
                         output = output & intSSNRevNum.ToString

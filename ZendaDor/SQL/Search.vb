@@ -778,7 +778,7 @@ Namespace SQL
                         End If
                     Case typExpression.typString
                         If TypeOf Value Is String Then
-                            Return Replace(CType(Value, String).ToString, "'", "''")
+                            Return Replace(CType(Value, String), "'", "''")
                         Else
                             Throw New Exception("Invalid value type")
                         End If
@@ -826,7 +826,7 @@ Namespace SQL
                         If TypeOf Value Is String Then
                             ' Surrounding spaces are trimmed and single quotes are doubled. For
                             ' example, it's becomes 'it''s'.
-                            Return "'" & Replace(CType(Value, String).ToString.Trim, "'", "''") & "'"
+                            Return "'" & Replace(CType(Value, String).Trim, "'", "''") & "'"
                         Else
                             Throw New Exception("Invalid value type")
                         End If
