@@ -357,7 +357,7 @@ Public Class ctrlMessageList
                 End Using
                 ' The file is opened only when the control sits on a frmDock.
                 If Me.ParentForm IsNot Nothing AndAlso TypeOf Me.ParentForm Is frmDock Then
-                    Main.OpenLink(CType(Me.ParentForm, frmDock), outFile.FullName)
+                    Main.OpenLink(Me.ParentForm, outFile.FullName)
                 End If
             Case toolExportCSV.Name
                 ' The separator follows the user's culture, e.g. ";" where the comma is the
@@ -368,7 +368,7 @@ Public Class ctrlMessageList
                     outStream.Write(Join(outList.ToArray, vbCrLf))
                 End Using
                 If Me.ParentForm IsNot Nothing AndAlso TypeOf Me.ParentForm Is frmDock Then
-                    Main.OpenLink(CType(Me.ParentForm, frmDock), outFile.FullName)
+                    Main.OpenLink(Me.ParentForm, outFile.FullName)
                 End If
         End Select
 

@@ -314,7 +314,7 @@ Partial Public Class ctrlOutputTree
           Using FILE_TEXT As New StreamWriter(file.FullName)
             FILE_TEXT.Write(Join(lstStrings.ToArray, vbNewLine))
           End Using
-          If TypeOf Me.ParentForm Is frmDock Then OpenLink(DirectCast(Me.ParentForm, frmDock), file.FullName)
+          If TypeOf Me.ParentForm Is frmDock Then OpenLink(Me.ParentForm, file.FullName)
         Case toolEditExportCSV.Name
           Dim lstStrings As New List(Of String)
           ' CSV fields use the user's regional list separator, for example "," in en-US and ";" in
@@ -324,7 +324,7 @@ Partial Public Class ctrlOutputTree
           Using FILE_TEXT As New StreamWriter(file.FullName)
             FILE_TEXT.Write(Join(lstStrings.ToArray, vbNewLine))
           End Using
-          If TypeOf Me.ParentForm Is frmDock Then OpenLink(DirectCast(Me.ParentForm, frmDock), file.FullName)
+          If TypeOf Me.ParentForm Is frmDock Then OpenLink(Me.ParentForm, file.FullName)
       End Select
     End If
 
