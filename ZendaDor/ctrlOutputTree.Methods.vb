@@ -122,13 +122,13 @@ Partial Public Class ctrlOutputTree
 
         tree.ImageList = il
 
-        Dim nhistroot As TreeNode
-        nhistroot = objDataSource.ToNode()
+        Dim nodeRoot As TreeNode
+        nodeRoot = objDataSource.ToNode()
 
-        tree.Nodes.Add(nhistroot)
+        tree.Nodes.Add(nodeRoot)
 
-        _rootNode = nhistroot
-        tree.SelectedNode = nhistroot
+        _rootNode = nodeRoot
+        tree.SelectedNode = nodeRoot
 
     End Sub
 

@@ -98,7 +98,7 @@ Public Class frmSort
         LoadSavedTree(APP_SETTINGS.LoadSetting(Of List(Of SavedSort))(Key & ".savedsorts", Nothing))
 
         'Add in all valid columns from the listview.
-        Dim lstLvi As New List(Of ToolStripMenuItem)
+        Dim lstMnuItems As New List(Of ToolStripMenuItem)
         For Each colX As ColumnHeader In objLV.Columns
             ' Columns with empty header text are left out of the add menu and get no name.
             If colX.Text <> "" Then
@@ -115,17 +115,17 @@ Public Class frmSort
                         dictTypes.Add(colX.Index, typEnum.typDate)
                     End If
                 End If
-                Dim lvi As New ToolStripMenuItem(colX.Text)
+                Dim mnuItem As New ToolStripMenuItem(colX.Text)
                 ' The column index stored here is read back by the click and drop-down handlers.
-                lvi.Tag = colX.Index
-                AddHandler lvi.Click, AddressOf mnuAddLevelItem_Click
-                lstLvi.Add(lvi)
+                mnuItem.Tag = colX.Index
+                AddHandler mnuItem.Click, AddressOf mnuAddLevelItem_Click
+                lstMnuItems.Add(mnuItem)
             End If
         Next
 
         ' Clears the designer's placeholder item before the real columns are added.
         toolAddLevel.DropDownItems.Clear()
-        If lstLvi.Count > 0 Then toolAddLevel.DropDownItems.AddRange(lstLvi.ToArray)
+        If lstMnuItems.Count > 0 Then toolAddLevel.DropDownItems.AddRange(lstMnuItems.ToArray)
 
         'Current sort.
         Dim dictData As Dictionary(Of Integer, SortOrder) = objLV.RetrieveSort

@@ -79,18 +79,18 @@ Namespace Database
 	Private Sub AddDataFromHTML(ByVal DT As DataTable, ByVal strHTML As String, ByVal ct As CancellationToken)
 		' Splits on LF only and drops empty lines. A trailing CR stays on the last field until
 		' that field's Trim removes it.
-		Dim strLine As List(Of String) = strHTML.Split(New String() {Chr(10)}, StringSplitOptions.RemoveEmptyEntries).ToList
+		Dim strLines As List(Of String) = strHTML.Split(New String() {Chr(10)}, StringSplitOptions.RemoveEmptyEntries).ToList
 		Dim strTitles As List(Of String)
 		Dim strValues As List(Of String)
 
-		If strLine Is Nothing OrElse strLine.Count <= 0 Then Exit Sub
+		If strLines Is Nothing OrElse strLines.Count <= 0 Then Exit Sub
 
-		strTitles = Split(strLine(0), ",").ToList
+		strTitles = Split(strLines(0), ",").ToList
 
-		For i As Integer = 1 To strLine.Count - 1
+		For i As Integer = 1 To strLines.Count - 1
 			ct.ThrowIfCancellationRequested()
 
-			strValues = strLine(i).Split(New String() {","}, StringSplitOptions.None).ToList
+			strValues = strLines(i).Split(New String() {","}, StringSplitOptions.None).ToList
 
 			' Lines with fewer than 11 fields are skipped. A line with exactly 11 fields leaves
 			' provision unset, so its link takes the non-11.49 form.
