@@ -669,11 +669,7 @@ Partial Public Class frmOptions
     Private Sub chkAnalysisAP30B_A4ConfirmityRR_CheckedChanged(sender As Object, e As EventArgs) Handles chkAnalysisAP30B_A4ConfirmityRR.CheckedChanged
         Options.Options.AnalysisAP30B_A4CheckConformityRR = chkAnalysisAP30B_A4ConfirmityRR.Checked
     End Sub
-    ''' <summary>
-    ''' The method name differs from the control it handles. The Handles clause alone ties it to
-    ''' chkAnalysisAP30B_A4CR355ROP.
-    ''' </summary>
-    Private Sub chkAnalysisAP30B_A4WRC2014ROP_CheckedChanged(sender As Object, e As EventArgs) Handles chkAnalysisAP30B_A4CR355ROP.CheckedChanged
+    Private Sub chkAnalysisAP30B_A4CR355ROP_CheckedChanged(sender As Object, e As EventArgs) Handles chkAnalysisAP30B_A4CR355ROP.CheckedChanged
         Options.Options.AnalysisAP30B_A4UseCR355ROP = chkAnalysisAP30B_A4CR355ROP.Checked
     End Sub
 
