@@ -769,12 +769,12 @@ Public Class PFD_DownlinkGSO
                     vBeam.Parent = vNotice
                 End If
                 .iEmiss = iEmiss.Clone
-                Dim iBeam = iEmiss.Parent.Clone
-                Dim iNotice = iEmiss.Parent.Parent.Clone
-                Dim iSatW = iEmiss.Parent.Parent.Parent.Clone
-                .iEmiss.Parent = iBeam
+                Dim iGroup = iEmiss.Parent.Clone
+                Dim iBeam = iEmiss.Parent.Parent.Clone
+                Dim iNotice = iEmiss.Parent.Parent.Parent.Clone
+                .iEmiss.Parent = iGroup
+                iGroup.Parent = iBeam
                 iBeam.Parent = iNotice
-                iNotice.Parent = iSatW
 
                 .iPointing = iPointing
                 .overlap = overlap.Clone
