@@ -194,10 +194,10 @@ Namespace Coordination
                 ESRes.vGroup = vGroup.Clone
                 ' A victim group has two parent levels (beam, notice), one fewer than an earth
                 ' station.
-                Dim ESBeam As cBeamData = vGroup.Parent.Clone
-                Dim ESNotice As cNoticeData = vGroup.Parent.Parent.Clone
-                ESRes.vGroup.Parent = ESBeam
-                ESBeam.Parent = ESNotice
+                Dim vBeam As cBeamData = vGroup.Parent.Clone
+                Dim vNotice As cNoticeData = vGroup.Parent.Parent.Clone
+                ESRes.vGroup.Parent = vBeam
+                vBeam.Parent = vNotice
 
                 ESRes.iEmiss = iEmiss.Clone
                 ESRes.iES = iES.Clone
@@ -205,12 +205,12 @@ Namespace Coordination
                 ' therefore assumes both belong to one group, which holds for every caller here
                 ' because both are taken from the same iGroup.
                 Dim iGroup As cGroupData = iEmiss.Parent.Clone
-                Dim iESBeam As cBeamData = iEmiss.Parent.Parent.Clone
+                Dim iBeam As cBeamData = iEmiss.Parent.Parent.Clone
                 Dim iNotice As cNoticeData = iEmiss.Parent.Parent.Parent.Clone
                 ESRes.iES.Parent = iGroup
                 ESRes.iEmiss.Parent = iGroup
-                iGroup.Parent = iESBeam
-                iESBeam.Parent = iNotice
+                iGroup.Parent = iBeam
+                iBeam.Parent = iNotice
 
                 ESRes.iESLocation = iESLocation
                 ESRes.freq = freq.Clone
@@ -310,18 +310,18 @@ Namespace Coordination
             Public Function Clone() As ResultOutput Implements ResultOutput.Clone
                 Dim ESRes As New ResultCaseII
                 ESRes.vGroup = vGroup.Clone
-                Dim ESBeam As cBeamData = vGroup.Parent.Clone
-                Dim ESNotice As cNoticeData = vGroup.Parent.Parent.Clone
-                ESRes.vGroup.Parent = ESBeam
-                ESBeam.Parent = ESNotice
+                Dim vBeam As cBeamData = vGroup.Parent.Clone
+                Dim vNotice As cNoticeData = vGroup.Parent.Parent.Clone
+                ESRes.vGroup.Parent = vBeam
+                vBeam.Parent = vNotice
 
                 ESRes.iEmiss = iEmiss.Clone
                 Dim iGroup As cGroupData = iEmiss.Parent.Clone
-                Dim iESBeam As cBeamData = iEmiss.Parent.Parent.Clone
+                Dim iBeam As cBeamData = iEmiss.Parent.Parent.Clone
                 Dim iNotice As cNoticeData = iEmiss.Parent.Parent.Parent.Clone
                 ESRes.iEmiss.Parent = iGroup
-                iGroup.Parent = iESBeam
-                iESBeam.Parent = iNotice
+                iGroup.Parent = iBeam
+                iBeam.Parent = iNotice
 
                 ESRes.freq = freq.Clone
 
