@@ -249,7 +249,7 @@ Public Class Appendix30B_Annex4
             Dim objCIAccepted As Nullable(Of Single) = objResult.CIAccepted
             ' The uplink reference is the smallest of 30, the accepted C/I, and C/N + 9. Example:
             ' C/N 18 gives 27, which is below the cap of 30.
-            Dim dblCN As Single = CType(objResult.CoverN + 9, Single)
+            Dim dblCN As Single = objResult.CoverN + 9
             If objCIAccepted.HasValue Then
                 Return Math.Min(Math.Min(dblAnswer, objCIAccepted.Value), dblCN)
             Else
@@ -1409,12 +1409,12 @@ Public Class Appendix30B_Annex4
                                         Dim objESvictimWanted = Retrieve_ESPoint(objGroupES, vGroup.Parent, typGain.Wanted)
                                         Dim objESinterfererInterferer As Appendix30B_Annex4.DataCache.ESPoint
                                         If objESvictimWanted IsNot Nothing AndAlso objESvictimWanted.gain.HasValue Then
-                                            Dim EIRP As Single = CType(vGroup.Parent.Gain.Value + objESvictimWanted.gain.Value, Single)
+                                            Dim EIRP As Single = vGroup.Parent.Gain.Value + objESvictimWanted.gain.Value
                                             ' The interferer beam's pattern is evaluated toward
                                             ' the victim test point, not its own service area.
                                             objESinterfererInterferer = Retrieve_ESPoint(objGroupES, iGroup.Parent, typGain.Interferer)
                                             If objESinterfererInterferer IsNot Nothing AndAlso objESinterfererInterferer.gain.HasValue Then
-                                                Dim EIRP2 As Single = CType(iGroup.Parent.Gain.Value + objESinterfererInterferer.gain.Value, Single)
+                                                Dim EIRP2 As Single = iGroup.Parent.Gain.Value + objESinterfererInterferer.gain.Value
                                                 ' The orbital positions of both notices must have
                                                 ' values here, or .Value throws. Both distances end
                                                 ' at the same victim test point.
@@ -1561,8 +1561,8 @@ Public Class Appendix30B_Annex4
                                     End If
                                     ' The grid-point gains come from the aligned cached lists, so
                                     ' the same index must select the point and both gains.
-                                    Dim EIRP As Single = CType(vGroup.Parent.Gain.Value + ESgain, Single)
-                                    Dim EIRP2 As Single = CType(iGroup.Parent.Gain.Value + ESgain2, Single)
+                                    Dim EIRP As Single = vGroup.Parent.Gain.Value + ESgain
+                                    Dim EIRP2 As Single = iGroup.Parent.Gain.Value + ESgain2
                                     Dim dist1 = CommonRoutines.DistanceEStoSat(vGroup.Parent.Parent.OrbitalPosition.Value, objGridPoint)
                                     Dim dist2 = CommonRoutines.DistanceEStoSat(iGroup.Parent.Parent.OrbitalPosition.Value, objGridPoint)
                                     Dim topAngle = CommonRoutines.TopocentricAngle(dist1, dist2, geoAngle.Value)
@@ -1671,7 +1671,7 @@ Public Class Appendix30B_Annex4
                                     ' satellite, not the earth station's.
                                     Dim objESvictimWanted = Retrieve_ESPoint(objGroupES, vGroup.Parent, typGain.Wanted)
                                     If objESvictimWanted IsNot Nothing AndAlso objESvictimWanted.gain.HasValue Then
-                                        Dim EIRP As Single = CType(vGroup.Parent.Gain.Value + objESvictimWanted.gain.Value, Single)
+                                        Dim EIRP As Single = vGroup.Parent.Gain.Value + objESvictimWanted.gain.Value
                                         Dim dist1 = CommonRoutines.DistanceEStoSat(vGroup.Parent.Parent.OrbitalPosition.Value, objGroupES.Location.Value)
                                         Dim FSL1 = CommonRoutines.FreeSpaceLoss(vFreq, dist1)
                                         For Each objGroupES2 In iGroup.AssociatedEarthStations 'Loop through possible interfering earth station locations in group
@@ -1683,7 +1683,7 @@ Public Class Appendix30B_Annex4
                                                         ' pointing and rotational error.
                                                         Dim objESvictimInterferer2 = Retrieve_ESPoint(objGroupES2, vGroup.Parent, typGain.IgnorePointingAndRotationalError)
                                                         If objESvictimInterferer2 IsNot Nothing AndAlso objESvictimInterferer2.gain.HasValue Then
-                                                            Dim EIRP2 As Single = CType(vGroup.Parent.Gain.Value + objESvictimInterferer2.gain.Value, Single)
+                                                            Dim EIRP2 As Single = vGroup.Parent.Gain.Value + objESvictimInterferer2.gain.Value
                                                             ' dist1b is the interfering station's path to its
                                                             ' own satellite and dist2 its path to the victim
                                                             ' satellite. The topocentric angle between the two
@@ -2328,7 +2328,7 @@ Public Class Appendix30B_Annex4
                         Dim ptiToRad = ZendaDor.Antenna.GlobalRoutines.PtDegToRad(objGroupES.Location.Value)
                         Dim R As Single = ITU_IDWM.CalculateDistanceBetweenPoints(ptiToRad, ptTorad)
                         Dim geo As New Geometry
-                        Dim Ri = CType(geo.DistanceBetweenPointsOnEarth(ptiToRad, ptTorad), Double)
+                        Dim Ri = geo.DistanceBetweenPointsOnEarth(ptiToRad, ptTorad)
                         Dim Power2 As Double = Math.Pow(CType(R, Double), -2)
                         UpperPart += tmpSEREF_i * Power2
                         LowerPart += Power2
