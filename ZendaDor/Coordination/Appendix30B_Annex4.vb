@@ -845,7 +845,6 @@ Public Class Appendix30B_Annex4
                     MyBase.Add(objLookup)
                     Return objLookup
                 Else
-                    'Bug 4666 Lookup on incorrect value
                     If objLookup.data.Result.CoverI > data.Result.CoverI Then
                         objLookup.data = data
                     End If
@@ -884,7 +883,6 @@ Public Class Appendix30B_Annex4
                     MyBase.Add(objLookup)
                     Return objLookup
                 Else
-                    'Bug 4666 Lookup on incorrect value
                     If objLookup.data.Result.CoverI > data.Result.CoverI Then
                         objLookup.data = data
                     End If
@@ -927,7 +925,6 @@ Public Class Appendix30B_Annex4
                     MyBase.Add(objLookup)
                     Return objLookup
                 Else
-                    'Bug 4666 Lookup on incorrect value
                     If objLookup.data.CoverI > data.CoverI Then
                         objLookup.data = data
                     End If
@@ -2237,7 +2234,6 @@ Public Class Appendix30B_Annex4
         ElseIf objResultUp IsNot Nothing Then
             vESNumber = vESUpNumber
         End If
-        'Bug 6034 & 6035
         Dim FreqBand As String = ""
         ' The band label must equal the stored FreqBand text exactly. C-band always gives "6/4".
         ' Otherwise the downlink overlap frequency decides: for example 10800 MHz gives "13/10"
