@@ -21,7 +21,7 @@ Public Class Contouring
 
 
   Private Sub Conrec(z As Double(,), x As Double(), y As Double(), contourLevel As Double, ByRef lstLineStart As List(Of PointF), ByRef lstLineEnd As List(Of PointF))
-    Dim Interpolate_x As Double, Interpolate_y As Double, End_x As Double, End_y As Double
+    Dim Start_x As Double, Start_y As Double, End_x As Double, End_y As Double
 
     lstLineStart.Clear()
     lstLineEnd.Clear()
@@ -129,51 +129,51 @@ Public Class Contouring
             case_code = case_value(sh(im) + 1, sh(jm) + 1, sh(mp) + 1)
             Select Case case_code
               Case 1
-                Interpolate_x = xh(im)
-                Interpolate_y = yh(im)
+                Start_x = xh(im)
+                Start_y = yh(im)
                 End_x = xh(jm)
                 End_y = yh(jm)
               Case 2
-                Interpolate_x = xh(jm)
-                Interpolate_y = yh(jm)
+                Start_x = xh(jm)
+                Start_y = yh(jm)
                 End_x = xh(mp)
                 End_y = yh(mp)
               Case 3
-                Interpolate_x = xh(mp)
-                Interpolate_y = yh(mp)
+                Start_x = xh(mp)
+                Start_y = yh(mp)
                 End_x = xh(im)
                 End_y = yh(im)
               Case 4
-                Interpolate_x = xh(im)
-                Interpolate_y = yh(im)
+                Start_x = xh(im)
+                Start_y = yh(im)
                 ' Linear interpolation to where h is zero along an edge. For example, with
                 ' h(jm)=-1, h(mp)=3, xh(jm)=0 and xh(mp)=4, this gives (0+4)/4 = 1, a quarter of
                 ' the way along.
                 End_x = (h(mp) * xh(jm) - h(jm) * xh(mp)) / (h(mp) - h(jm))
                 End_y = (h(mp) * yh(jm) - h(jm) * yh(mp)) / (h(mp) - h(jm))
               Case 5
-                Interpolate_x = xh(jm)
-                Interpolate_y = yh(jm)
+                Start_x = xh(jm)
+                Start_y = yh(jm)
                 End_x = (h(im) * xh(mp) - h(mp) * xh(im)) / (h(im) - h(mp))
                 End_y = (h(im) * yh(mp) - h(mp) * yh(im)) / (h(im) - h(mp))
               Case 6
-                Interpolate_x = xh(mp)
-                Interpolate_y = yh(mp)
+                Start_x = xh(mp)
+                Start_y = yh(mp)
                 End_x = (h(jm) * xh(im) - h(im) * xh(jm)) / (h(jm) - h(im))
                 End_y = (h(jm) * yh(im) - h(im) * yh(jm)) / (h(jm) - h(im))
               Case 7
-                Interpolate_x = (h(jm) * xh(im) - h(im) * xh(jm)) / (h(jm) - h(im))
-                Interpolate_y = (h(jm) * yh(im) - h(im) * yh(jm)) / (h(jm) - h(im))
+                Start_x = (h(jm) * xh(im) - h(im) * xh(jm)) / (h(jm) - h(im))
+                Start_y = (h(jm) * yh(im) - h(im) * yh(jm)) / (h(jm) - h(im))
                 End_x = (h(mp) * xh(jm) - h(jm) * xh(mp)) / (h(mp) - h(jm))
                 End_y = (h(mp) * yh(jm) - h(jm) * yh(mp)) / (h(mp) - h(jm))
               Case 8
-                Interpolate_x = (h(mp) * xh(jm) - h(jm) * xh(mp)) / (h(mp) - h(jm))
-                Interpolate_y = (h(mp) * yh(jm) - h(jm) * yh(mp)) / (h(mp) - h(jm))
+                Start_x = (h(mp) * xh(jm) - h(jm) * xh(mp)) / (h(mp) - h(jm))
+                Start_y = (h(mp) * yh(jm) - h(jm) * yh(mp)) / (h(mp) - h(jm))
                 End_x = (h(im) * xh(mp) - h(mp) * xh(im)) / (h(im) - h(mp))
                 End_y = (h(im) * yh(mp) - h(mp) * yh(im)) / (h(im) - h(mp))
               Case 9
-                Interpolate_x = (h(im) * xh(mp) - h(mp) * xh(im)) / (h(im) - h(mp))
-                Interpolate_y = (h(im) * yh(mp) - h(mp) * yh(im)) / (h(im) - h(mp))
+                Start_x = (h(im) * xh(mp) - h(mp) * xh(im)) / (h(im) - h(mp))
+                Start_y = (h(im) * yh(mp) - h(mp) * yh(im)) / (h(im) - h(mp))
                 End_x = (h(jm) * xh(im) - h(im) * xh(jm)) / (h(jm) - h(im))
                 End_y = (h(jm) * yh(im) - h(im) * yh(jm)) / (h(jm) - h(im))
               ' Skips the add so that coordinates left over from the previous triangle are not
@@ -184,7 +184,7 @@ Public Class Contouring
 
             ' The start and end lists stay parallel. Entry k of each forms one segment, and
             ' ConRecToContour relies on this.
-            lstLineStart.Add(New PointF(CSng(Interpolate_x), CSng(Interpolate_y)))
+            lstLineStart.Add(New PointF(CSng(Start_x), CSng(Start_y)))
             lstLineEnd.Add(New PointF(CSng(End_x), CSng(End_y)))
 
           Next
