@@ -66,15 +66,15 @@ Namespace Coordination
         ''' or i was received strictly earlier. Equal dates, or a missing i date, favour v.
         ''' </summary>
         Public Shared Function HasPriority(ByVal vGroup As Data.cGroupData, ByVal iGroup As Data.cGroupData) As Boolean
-            Dim vNotice As FilingData.NoticeData.typNotificationReason = vGroup.Parent.Parent.NotificationReason
-            Dim iNotice As FilingData.NoticeData.typNotificationReason = iGroup.Parent.Parent.NotificationReason
+            Dim vReason As FilingData.NoticeData.typNotificationReason = vGroup.Parent.Parent.NotificationReason
+            Dim iReason As FilingData.NoticeData.typNotificationReason = iGroup.Parent.Parent.NotificationReason
 
             Dim DateReceiptValue As Date? = vGroup.RegulatoryDateReceipt, ICDateReceiptValue As Date? = iGroup.RegulatoryDateReceipt
             If Not DateReceiptValue.HasValue Then
                 'v does not have priority 
                 Return False
             Else
-                If vNotice = FilingData.NoticeData.typNotificationReason.Null OrElse vNotice = FilingData.NoticeData.typNotificationReason.U Then
+                If vReason = FilingData.NoticeData.typNotificationReason.Null OrElse vReason = FilingData.NoticeData.typNotificationReason.U Then
                     'unprotected ( equal to something not valid or unknown)
                     Return False
                 Else
