@@ -730,11 +730,11 @@ Public Class Appendix30B_Annex4
                 ' Only test points with a location are used, so grid indexes do not match
                 ' AssociatedEarthStations positions.
                 If saGroup.AssociatedEarthStations IsNot Nothing Then
-                    For Each objGroup In saGroup.AssociatedEarthStations
-                        Select Case objGroup.Type
+                    For Each objES In saGroup.AssociatedEarthStations
+                        Select Case objES.Type
                             Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint
-                                If objGroup.Location.HasValue Then
-                                    tmpGrid.Add(objGroup.Location.Value)
+                                If objES.Location.HasValue Then
+                                    tmpGrid.Add(objES.Location.Value)
                                 End If
                         End Select
                     Next
@@ -1829,13 +1829,13 @@ Public Class Appendix30B_Annex4
                                             ' aggregate may degrade by up to 0.25 before failing.
                                             ' Unstrapped downlink aggregates below keep the 0.05
                                             ' constructor default.
-                                            Dim assoverlapTolerance As Single = 0.25
+                                            Dim aggTolerance As Single = 0.25
                                             If objPlanStraps.AggTolerance.HasValue Then
-                                                assoverlapTolerance = objPlanStraps.AggTolerance.Value
+                                                aggTolerance = objPlanStraps.AggTolerance.Value
                                             ElseIf vGroup.Parent.Parent.PlanCode = ZendaDor.FilingData.NoticeExtraData.typPlanCode.R13List OrElse vGroup.Parent.Parent.PlanCode = NoticeExtraData.typPlanCode.R2Mod Then
-                                                assoverlapTolerance = 0.25
+                                                aggTolerance = 0.25
                                             End If
-                                            Dim objOutput As New ResultAggregate(objResDown.data, objResUp.data, tmpRefSitAgg, assoverlapTolerance)
+                                            Dim objOutput As New ResultAggregate(objResDown.data, objResUp.data, tmpRefSitAgg, aggTolerance)
                                             OnPerformedCalculation_Aggregate(New ResultEventArgs(objOutput, Prov))
                                         End If
                                     Next
