@@ -2309,13 +2309,12 @@ Namespace Coordination
                                 ' uses d1.
                                 Dim FSL As Single = AP8_FreeSpaceLoss(freqMHz, d1)
 
-                                Dim receiveGain As Nullable(Of Single) = Retrieve_OffAxisGain(iES, offaxisAngle)
+                                Dim transmitGain As Nullable(Of Single) = Retrieve_OffAxisGain(iES, offaxisAngle)
                                 ' The earth station's off-axis gain toward the victim satellite is
-                                ' the transmit term, even though the local variable is named
-                                ' receiveGain. The victim beam's peak gain plus the relative
+                                ' the transmit term. The victim beam's peak gain plus the relative
                                 ' pattern value is the receive term.
                                 Dim coRes As New Result(_iPSD:=iEmiss.MaxPSD.Value,
-                                                        _iTransmitGain:=receiveGain.Value,
+                                                        _iTransmitGain:=transmitGain.Value,
                                                         _vReceiveGain:=(MaxGain.Value + relGain),
                                                         _topoAngle:=offaxisAngle,
                                                         _FSL:=FSL,
@@ -2751,8 +2750,8 @@ DEFAULT_PATTERN:
             Try
                 ' The default pattern is built from the earth station's GainMax. A failure here is
                 ' the only path that abandons the case.
-                Dim az As New Antenna_EarthStation.BuiltIn(Antenna_EarthStation.BuiltIn.typAntenna.AP8_DEFAULT, es.CoAntenna.GainMax, Nothing, Nothing, Nothing)
-                Return az.Gain(offaxisAngle)
+                Dim defaultAntenna As New Antenna_EarthStation.BuiltIn(Antenna_EarthStation.BuiltIn.typAntenna.AP8_DEFAULT, es.CoAntenna.GainMax, Nothing, Nothing, Nothing)
+                Return defaultAntenna.Gain(offaxisAngle)
 
             Catch ex As Antenna_EarthStation.Antenna_EarthStationException
                 OnErrorOccurred(New InterfaceDataEventArgs(es, "Unable to retrieve earth station off axis gain through the default pattern, error code: " & ex.Message & ", so this case has been ignored."))
