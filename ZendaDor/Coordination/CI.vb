@@ -1177,12 +1177,12 @@ Public Class CI
                 Dim iPathLength As Single = CommonRoutines.DistanceEStoSat(vGroup.Parent.Parent.OrbitalPosition.Value, grid.grid(intCount))
                 Dim GammaAngle As Single = CommonRoutines.TopocentricAngle(iESPathLength, iPathLength, geoAngle)
                 Dim iFSL As Single = CommonRoutines.FreeSpaceLoss(freq, iPathLength)
-                Dim receiveGain As Single? = Retrieve_OffAxisGain(iES, GammaAngle) 'RA 12e
+                Dim transmitGain As Single? = Retrieve_OffAxisGain(iES, GammaAngle) 'RA 12e
                 ' Without an off-axis gain the scan stops at this point and the best point so far
                 ' is kept. If this is the first point, the index stays Nothing and the caller
                 ' reports that no worst location was found. The result is cached either way.
-                If receiveGain Is Nothing Then Exit For
-                Dim vTI As Single = grid.gain(intCount) + receiveGain.Value - iFSL
+                If transmitGain Is Nothing Then Exit For
+                Dim vTI As Single = grid.gain(intCount) + transmitGain.Value - iFSL
                 If minISL Is Nothing OrElse vTI > minISL.Value Then
                     minISL = vTI
                     minISLPoint = intCount
@@ -1602,14 +1602,14 @@ Public Class CI
                 Case FilingData.EmissionData.typCarrier.Digital
                     Select Case iEmissionType
                         Case FilingData.EmissionData.typCarrier.Analogue, FilingData.EmissionData.typCarrier.Other
-                            ' iBW holds the victim's necessary bandwidth. With 2000 the
-                            ' requirement is C/N + 5.5 + 3.5·log10(2) ≈ C/N + 6.55. When iBW is
+                            ' vBW holds the victim's necessary bandwidth. With 2000 the
+                            ' requirement is C/N + 5.5 + 3.5·log10(2) ≈ C/N + 6.55. When vBW is
                             ' wider than the interferer's equivalent bandwidth, the requirement is
                             ' C/N + 12.2.
-                            Dim iBW As Single = vNecessaryBandwidth
+                            Dim vBW As Single = vNecessaryBandwidth
                             Dim iEBW As Single = FilingData.EmissionData.EquivalentBandwidth(iPower, iPSD)
-                            If iBW <= iEBW Then
-                                Return obj + 5.5 + 3.5 * Math.Log10(iBW / 1000)
+                            If vBW <= iEBW Then
+                                Return obj + 5.5 + 3.5 * Math.Log10(vBW / 1000)
                             Else
                                 Return obj + 12.2
                             End If
@@ -1621,17 +1621,17 @@ Public Class CI
                 Case FilingData.EmissionData.typCarrier.Analogue 'RA Attachment 2 Section 1 (c) (ii)
                     Select Case iEmissionType
                         Case FilingData.EmissionData.typCarrier.Analogue, FilingData.EmissionData.typCarrier.Other
-                            Dim iBW As Single = vNecessaryBandwidth
+                            Dim vBW As Single = vNecessaryBandwidth
                             ' Bandwidth 1000 gives 11.4, and 10000 gives 13.4.
-                            Return 11.4 + 2 * Math.Log10(iBW / 1000)
+                            Return 11.4 + 2 * Math.Log10(vBW / 1000)
                         Case FilingData.EmissionData.typCarrier.Digital, FilingData.EmissionData.typCarrier.TVFM
                             Return obj + 12.2
                     End Select
                 Case FilingData.EmissionData.typCarrier.Other
                     Select Case iEmissionType
                         Case FilingData.EmissionData.typCarrier.Analogue, FilingData.EmissionData.typCarrier.Other
-                            Dim iBW As Single = vNecessaryBandwidth
-                            Return 11.4 + 2 * Math.Log10(iBW / 1000)
+                            Dim vBW As Single = vNecessaryBandwidth
+                            Return 11.4 + 2 * Math.Log10(vBW / 1000)
                         Case FilingData.EmissionData.typCarrier.Digital, FilingData.EmissionData.typCarrier.TVFM
                             Return obj + 14
                     End Select
@@ -1665,14 +1665,14 @@ Public Class CI
         ''' -6.02.
         ''' </summary>
         Private Function AdjustmentFactor_Digital() As Single
-            Dim iBW As Single = vNecessaryBandwidth
+            Dim vBW As Single = vNecessaryBandwidth
             Dim iEBW As Single = FilingData.EmissionData.EquivalentBandwidth(iPower, iPSD)
-            If iBW > Me.iNecessaryBandwidth Then
-                Return 10 * Math.Log10(iBW / Me.iNecessaryBandwidth)
-            ElseIf iBW > iEBW Then
+            If vBW > Me.iNecessaryBandwidth Then
+                Return 10 * Math.Log10(vBW / Me.iNecessaryBandwidth)
+            ElseIf vBW > iEBW Then
                 Return 0
             Else
-                Return 10 * Math.Log10(iBW / iEBW)
+                Return 10 * Math.Log10(vBW / iEBW)
             End If
         End Function
         ''' <summary>
@@ -1681,12 +1681,12 @@ Public Class CI
         ''' than the equivalent width gives 0.
         ''' </summary>
         Private Function AdjustmentFactor_FMTV() As Single
-            Dim iBW As Single = vNecessaryBandwidth
+            Dim vBW As Single = vNecessaryBandwidth
             Dim iEBW As Single = FilingData.EmissionData.EquivalentBandwidth(iPower, iPSD)
-            If iBW > Me.iNecessaryBandwidth Then
-                Return 10 * Math.Log10(iBW / Me.iNecessaryBandwidth)
-            ElseIf iBW > iEBW Then
-                Return 10 * Math.Log10(iBW / Me.iNecessaryBandwidth)
+            If vBW > Me.iNecessaryBandwidth Then
+                Return 10 * Math.Log10(vBW / Me.iNecessaryBandwidth)
+            ElseIf vBW > iEBW Then
+                Return 10 * Math.Log10(vBW / Me.iNecessaryBandwidth)
             Else
                 Return 0
             End If
