@@ -100,14 +100,14 @@ Public Class PFD_DownlinkGSO
         'Perform interferer only calculations
         Dim j As Integer = 0
         If lstILimits.Count > 0 Then
-            For Each vNotice In iNotices
+            For Each iNotice In iNotices
                 If objProgress IsNot Nothing Then
-                    objProgress.Report(New ProgressEventArgs((j * 100) / intTotalActions, "Calculating: " & vNotice.ToString))
+                    objProgress.Report(New ProgressEventArgs((j * 100) / intTotalActions, "Calculating: " & iNotice.ToString))
                 End If
 
                 ' Each notice gets the slice from j/total to (j+1)/total of the bar, which the
                 ' nested Run subdivides by beam and group.
-                Run(vNotice, lstILimits, (100 * j) / intTotalActions, (100 * (j + 1)) / intTotalActions)
+                Run(iNotice, lstILimits, (100 * j) / intTotalActions, (100 * (j + 1)) / intTotalActions)
 
                 ct.ThrowIfCancellationRequested()
                 j += 1 'increment progress iterator
@@ -653,24 +653,24 @@ Public Class PFD_DownlinkGSO
         ' The beam must have a gain here, or Value throws.
         Dim sngGainMax As Single = iEmiss.Parent.Parent.Gain.Value 'Satellite maximum gain of interfering beam
 
-        Dim maxPointIndex As Integer? = Nothing 'Index of the pointing coordinate with the worst limit value
+        Dim maxPointingIndex As Integer? = Nothing 'Index of the pointing coordinate with the worst limit value
         Dim maxPointingMargin As Double? = Nothing 'Limit value compare with link
-        Dim maxPointingIndex As Integer? = Nothing 'Index of the earth station with the worst limit value
+        Dim maxPointIndex As Integer? = Nothing 'Index of the earth station with the worst limit value
         Dim maxGainRel As Single? = Nothing 'satellite relative gain (dB) towards ES with worst pointing
         For x = 0 To objGridP.grid.Count - 1 'Search all pointing directions
             Dim dblMarginVal As Double? = Nothing
-            Dim pointCoord As PointF = objGridP.grid(x)
+            Dim pointingCoord As PointF = objGridP.grid(x)
             If dblMarginVal Is Nothing OrElse dblMarginVal.Value > 0 Then
-                objAntenna.boresight = pointCoord
+                objAntenna.boresight = pointingCoord
                 Dim lstGainAbs = objAntenna.lstGain(sngGainMax, objGrid.grid, Antenna_SpaceStation.typGain.IgnorePointingAndRotationalError, Nothing, ct) 'Create a list of ABSOLUTE gains for the earth station location grid prior to applying Art21
 
                 Dim curPointIndex As Integer? = Nothing
                 Dim curPointingMargin As Double? = Nothing
                 Dim sngCurGainRel As Single? = Nothing
                 For y = 0 To objGrid.grid.Count - 1 'loop through earth station location
-                    Dim pointingCoord As PointF = objGrid.grid(y)
+                    Dim pointCoord As PointF = objGrid.grid(y)
                     Dim sngGainPointRel As Single = Article21AntennaGainLookup(objGrid.gain(y), sngGainMax, lstGainAbs(y)) 'Apply Earth Station Antenna gain cap as per Art21
-                    Dim res As New Result(pointingCoord, iEmiss.Parent.Parent.Parent.OrbitalPosition, sngGainMax + sngGainPointRel, iEmiss.MaxPower, iEmiss.MaxPSD, iEmiss.NecessaryBandwidth)
+                    Dim res As New Result(pointCoord, iEmiss.Parent.Parent.Parent.OrbitalPosition, sngGainMax + sngGainPointRel, iEmiss.MaxPower, iEmiss.MaxPSD, iEmiss.NecessaryBandwidth)
                     dblMarginVal = objLimit.Delta(vGroup, iEmiss.Parent, res) 'Determine margin value
                     ' The earth station with the smallest margin is the limiting one for this
                     ' boresight. Its capped relative gain is kept for the result.
@@ -688,23 +688,21 @@ Public Class PFD_DownlinkGSO
                     ' largest is kept; with True, the smallest. Example: pointings with limiting
                     ' margins -2, 1 and 4 give 4 when False and -2 when True. Ties keep the
                     ' earlier pointing because both comparisons are strict.
-                    If maxPointingIndex Is Nothing OrElse (blnWorstCase AndAlso curPointingMargin.Value < maxPointingMargin.Value) OrElse (Not blnWorstCase AndAlso curPointingMargin.Value > maxPointingMargin.Value) Then
+                    If maxPointIndex Is Nothing OrElse (blnWorstCase AndAlso curPointingMargin.Value < maxPointingMargin.Value) OrElse (Not blnWorstCase AndAlso curPointingMargin.Value > maxPointingMargin.Value) Then
                         maxGainRel = sngCurGainRel
-                        maxPointingIndex = curPointIndex
+                        maxPointIndex = curPointIndex
                         maxPointingMargin = curPointingMargin
-                        maxPointIndex = x
+                        maxPointingIndex = x
                     End If
                 End If
             End If
             ct.ThrowIfCancellationRequested()
         Next
 
-        If maxPointIndex IsNot Nothing Then
-            ' Argument order is crossed with the local names. maxPointingIndex holds an
-            ' earth-station index and becomes pointIndex. maxPointIndex holds the pointing index x
-            ' and becomes pointingIndex. Callers index objGrid with pointIndex and objGridP with
-            ' pointingIndex, so swapping these breaks both lookups.
-            Return New DataCache.WorstESLocationWithPointing(objGrid, objGridP, maxPointingIndex, maxPointIndex, maxGainRel, objLimit)
+        If maxPointingIndex IsNot Nothing Then
+            ' Callers index objGrid with pointIndex and objGridP with pointingIndex, so swapping
+            ' these breaks both lookups.
+            Return New DataCache.WorstESLocationWithPointing(objGrid, objGridP, maxPointIndex, maxPointingIndex, maxGainRel, objLimit)
         End If
 
         Return Nothing
