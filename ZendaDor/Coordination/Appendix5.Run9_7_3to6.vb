@@ -29,8 +29,8 @@ Namespace Coordination
                 Dim COMPUTE_3V As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim COMPUTE_3I As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
-                Dim PERMIT_03V As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_03I As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_03V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_03I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_3V.Intersect(PERMIT_03V).ToList
@@ -79,8 +79,8 @@ Namespace Coordination
                 Dim COMPUTE_3V As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim COMPUTE_3I As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
-                Dim PERMIT_03V As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_03I As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_03V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_03I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_3V.Intersect(PERMIT_03V).ToList
@@ -117,8 +117,8 @@ Namespace Coordination
                 Dim COMPUTE_3V As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim COMPUTE_3I As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
-                Dim PERMIT_03V As New List(Of FilingData.ServiceClassData.typClass) From {CType(5, FilingData.ServiceClassData.typClass), CType(7, FilingData.ServiceClassData.typClass), CType(27, FilingData.ServiceClassData.typClass), CType(26, FilingData.ServiceClassData.typClass), CType(8, FilingData.ServiceClassData.typClass), CType(6, FilingData.ServiceClassData.typClass), CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_03I As New List(Of FilingData.ServiceClassData.typClass) From {CType(5, FilingData.ServiceClassData.typClass), CType(7, FilingData.ServiceClassData.typClass), CType(27, FilingData.ServiceClassData.typClass), CType(26, FilingData.ServiceClassData.typClass), CType(8, FilingData.ServiceClassData.typClass), CType(6, FilingData.ServiceClassData.typClass), CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_03V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_03I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.MSS, FilingData.ServiceClassData.typClass.MSS_Aeronautical, FilingData.ServiceClassData.typClass.MSS_Aeronautical_OR, FilingData.ServiceClassData.typClass.MSS_Aeronautical_R, FilingData.ServiceClassData.typClass.MSS_Land, FilingData.ServiceClassData.typClass.MSS_Maritime, FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_3V.Intersect(PERMIT_03V).ToList
@@ -155,15 +155,15 @@ Namespace Coordination
                 Dim COMPUTE_4V As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim COMPUTE_4I As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
-                Dim PERMIT_04V As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_04I As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_04V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_04I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_4V.Intersect(PERMIT_04V).ToList
                 Dim scVar2 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_4I.Intersect(PERMIT_04I).ToList
 
-                Dim PERMIT_04variant_V As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_04variant_I As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_04variant_V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_04variant_I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1_variant As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_4V.Intersect(PERMIT_04variant_V).ToList
@@ -194,8 +194,8 @@ Namespace Coordination
                 End If
 
                 ' The "8" test uses its own class lists and ignores whether "4" matched.
-                Dim PERMIT_08V As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_08I As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_08V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV}
+                Dim PERMIT_08I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1_08 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_4V.Intersect(PERMIT_08V).ToList
@@ -237,8 +237,8 @@ Namespace Coordination
                 Dim COMPUTE_5I As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
                 'these represent service classes for "Computed" values without testing orbital separation. Orbsep is <= 8
-                Dim PERMIT_05V As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_05I As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_05V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_05I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_5V.Intersect(PERMIT_05V).ToList
@@ -247,19 +247,19 @@ Namespace Coordination
                 'these represent 9.7 application values assuming Orb Sep <= 8
                 'more strict due to equality in 9.7.5
                 Dim PERMIT_05V_9_7 As New List(Of FilingData.ServiceClassData.typClass)
-                PERMIT_05V_9_7.Add(CType(2, FilingData.ServiceClassData.typClass))
-                PERMIT_05V_9_7.Add(CType(9, FilingData.ServiceClassData.typClass))
-                PERMIT_05V_9_7.Add(CType(10, FilingData.ServiceClassData.typClass))
-                PERMIT_05V_9_7.Add(CType(12, FilingData.ServiceClassData.typClass))
-                PERMIT_05V_9_7.Add(CType(11, FilingData.ServiceClassData.typClass))
+                PERMIT_05V_9_7.Add(FilingData.ServiceClassData.typClass.FSS)
+                PERMIT_05V_9_7.Add(FilingData.ServiceClassData.typClass.SpaceOperations)
+                PERMIT_05V_9_7.Add(FilingData.ServiceClassData.typClass.Space_Telecommand)
+                PERMIT_05V_9_7.Add(FilingData.ServiceClassData.typClass.Space_Telemetry)
+                PERMIT_05V_9_7.Add(FilingData.ServiceClassData.typClass.Space_Tracking)
 
                 Dim PERMIT_05I_9_7 As New List(Of FilingData.ServiceClassData.typClass)
-                PERMIT_05I_9_7.Add(CType(0, FilingData.ServiceClassData.typClass))
-                PERMIT_05I_9_7.Add(CType(1, FilingData.ServiceClassData.typClass))
-                PERMIT_05I_9_7.Add(CType(9, FilingData.ServiceClassData.typClass))
-                PERMIT_05I_9_7.Add(CType(10, FilingData.ServiceClassData.typClass))
-                PERMIT_05I_9_7.Add(CType(12, FilingData.ServiceClassData.typClass))
-                PERMIT_05I_9_7.Add(CType(11, FilingData.ServiceClassData.typClass))
+                PERMIT_05I_9_7.Add(FilingData.ServiceClassData.typClass.BSS_Sound)
+                PERMIT_05I_9_7.Add(FilingData.ServiceClassData.typClass.BSS_TV)
+                PERMIT_05I_9_7.Add(FilingData.ServiceClassData.typClass.SpaceOperations)
+                PERMIT_05I_9_7.Add(FilingData.ServiceClassData.typClass.Space_Telecommand)
+                PERMIT_05I_9_7.Add(FilingData.ServiceClassData.typClass.Space_Telemetry)
+                PERMIT_05I_9_7.Add(FilingData.ServiceClassData.typClass.Space_Tracking)
 
                 Dim scVar1_9_7 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_5V.Intersect(PERMIT_05V_9_7).ToList
                 Dim scVar2_9_7 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_5I.Intersect(PERMIT_05I_9_7).ToList
@@ -312,8 +312,8 @@ Namespace Coordination
                 Dim COMPUTE_6V As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim COMPUTE_6I As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
-                Dim PERMIT_06V As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(4, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_06I As New List(Of FilingData.ServiceClassData.typClass) From {CType(2, FilingData.ServiceClassData.typClass), CType(4, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_06V As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.Metereological, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_06I As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.FSS, FilingData.ServiceClassData.typClass.Metereological, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_6V.Intersect(PERMIT_06V).ToList
@@ -351,8 +351,8 @@ Namespace Coordination
                 Dim COMPUTE_6bisV As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim COMPUTE_6bisI As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
 
-                Dim PERMIT_06bisV As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
-                Dim PERMIT_06bisI As New List(Of FilingData.ServiceClassData.typClass) From {CType(0, FilingData.ServiceClassData.typClass), CType(1, FilingData.ServiceClassData.typClass), CType(9, FilingData.ServiceClassData.typClass), CType(10, FilingData.ServiceClassData.typClass), CType(12, FilingData.ServiceClassData.typClass), CType(11, FilingData.ServiceClassData.typClass)}
+                Dim PERMIT_06bisV As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
+                Dim PERMIT_06bisI As New List(Of FilingData.ServiceClassData.typClass) From {FilingData.ServiceClassData.typClass.BSS_Sound, FilingData.ServiceClassData.typClass.BSS_TV, FilingData.ServiceClassData.typClass.SpaceOperations, FilingData.ServiceClassData.typClass.Space_Telecommand, FilingData.ServiceClassData.typClass.Space_Telemetry, FilingData.ServiceClassData.typClass.Space_Tracking}
 
                 'intersect the two lists for vGroup and iGroup
                 Dim scVar1 As List(Of FilingData.ServiceClassData.typClass) = COMPUTE_6bisV.Intersect(PERMIT_06bisV).ToList
