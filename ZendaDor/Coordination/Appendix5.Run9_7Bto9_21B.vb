@@ -107,7 +107,7 @@ Partial Public Class Appendix5
             'Continue only if the causing notice is non-geo
             If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo Then
                 'Continue only if both notices are both in Plan(1) or non-Plan(0) bands
-                If vNotice.PlanID = 0 AndAlso iNotice.PlanID = 0 Then
+                If vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
                     ' Only pairs where both PlanID values are 0 reach here. A nonzero PlanID on
                     ' either notice skips the whole pair.
                     For Each vBeam In vNotice.Beams
@@ -172,7 +172,7 @@ Partial Public Class Appendix5
             'Continue only if the causing notice is non-geo
             If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo Then
                 'Continue only if both notices are both in Plan(1) or non-Plan(0) bands
-                If vNotice.PlanID = 0 AndAlso iNotice.PlanID = 0 Then
+                If vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
                     For Each vBeam In vNotice.Beams
                         For Each iBeam In iNotice.Beams
                             'Continue only if the causing beam frequencies overlap the victim beam freqs
@@ -229,7 +229,7 @@ Partial Public Class Appendix5
             'Continue only if the causing notice is geo
             If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo Then
                 'Continue only if both notices are both in Plan(1) or non-Plan(0) bands
-                If vNotice.PlanID = 0 AndAlso iNotice.PlanID = 0 Then
+                If vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
                     For Each vBeam In vNotice.Beams
                         For Each iBeam In iNotice.Beams
                             'Continue only if the causing beam frequencies overlap the victim beam freqs
@@ -291,7 +291,7 @@ Partial Public Class Appendix5
                 ' pair must yield an angle.
                 Dim GeoAngle As Single? = vNotice.CalculateGeoCentricAngle(iNotice)
                 'Continue only if they are both in non-Plan bands
-                If vNotice.PlanID = 0 AndAlso iNotice.PlanID = 0 Then
+                If vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
                     For Each vBeam In vNotice.Beams
                         For Each iBeam In iNotice.Beams
                             'Continue only if the causing beam frequencies overlap the victim beam freqs
@@ -367,7 +367,7 @@ Partial Public Class Appendix5
             'Continue only if the causing notice is GSO or NGSO
             If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.Geo OrElse iNotice.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo Then
                 'Continue only if they are both in non-Plan bands
-                If vNotice.PlanID = 0 AndAlso iNotice.PlanID = 0 Then
+                If vNotice.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iNotice.PlanID = FilingData.NoticeData.typPlanID.None Then
                     For Each vBeam In vNotice.Beams
                         For Each iBeam In iNotice.Beams
                             'Continue only if the causing beam frequencies overlap the victim beam freqs

@@ -226,7 +226,7 @@ Namespace Coordination
                 ' This check is skipped unless the filing two levels above both groups has a
                 ' PlanID of 0. When it is skipped, the residual "9" runs below are skipped as
                 ' well.
-                If vGroup.Parent.Parent.PlanID = 0 AndAlso iGroup.Parent.Parent.PlanID = 0 Then
+                If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 
                     Dim vClass As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                     Dim iClass As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
@@ -306,7 +306,7 @@ Namespace Coordination
             oLap = gOverlap.Intersect(fA)
 
             If oLap.Data.Count > 0 Then
-                If vGroup.Parent.Parent.PlanID = 0 AndAlso iGroup.Parent.Parent.PlanID = 0 Then
+                If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 
                     Dim vClass As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                     Dim iClass As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
@@ -382,7 +382,7 @@ Namespace Coordination
             oLap = gOverlap.Intersect(fB)
 
             If oLap.Data.Count > 0 Then
-                If vGroup.Parent.Parent.PlanID = 0 AndAlso iGroup.Parent.Parent.PlanID = 0 Then
+                If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 
                     Dim vClass As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                     Dim iClass As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses
@@ -460,7 +460,7 @@ Namespace Coordination
             oLap = gOverlap.Intersect(fbis)
 
             If oLap.Data.Count > 0 Then
-                If vGroup.Parent.Parent.PlanID = 0 AndAlso iGroup.Parent.Parent.PlanID = 0 Then
+                If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 
                     Dim vClass As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                     Dim iClass As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses

@@ -66,7 +66,7 @@ Partial Public Class Appendix5
         If fOverlap.Data.Count > 0 Then
             ' Both notices must have PlanID 0. Otherwise neither 9.7.8 nor the embedded 9.7.9
             ' check runs.
-            If vGroup.Parent.Parent.PlanID = 0 AndAlso iGroup.Parent.Parent.PlanID = 0 Then
+            If vGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None AndAlso iGroup.Parent.Parent.PlanID = FilingData.NoticeData.typPlanID.None Then
 
                 Dim vsc As List(Of FilingData.ServiceClassData.typClass) = vGroup.ServiceClasses
                 Dim isc As List(Of FilingData.ServiceClassData.typClass) = iGroup.ServiceClasses

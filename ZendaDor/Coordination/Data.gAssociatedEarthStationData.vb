@@ -544,7 +544,7 @@ Partial Public Class Data
             Select Case ESType
                 ' A zero (unset) type is treated like Typical here and hides Location whatever
                 ' showLocation says.
-                Case CType(0, FilingData.AssociatedEarthStationData.typAssociatedEarthStation), FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Typical
+                Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.None, FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Typical
                     Call CommonRoutines.PropertyBrowsable(Me, "Location", False)
                 Case Else
                     Call CommonRoutines.PropertyBrowsable(Me, "Location", showLocation)
