@@ -270,8 +270,7 @@ Public Class Constraint
         ''' where this applies.
         ''' </summary>
         Public Function Scope() As List(Of Scope.iScope) Implements iCondition.Scope
-            Dim objScopes As New List(Of Scope.iScope)
-            Return objScopes
+            Return New List(Of Scope.iScope)
         End Function
         Public Function Priority() As Byte Implements iCondition.Priority
             Return 0  'Highest priority
@@ -1260,8 +1259,7 @@ Public Class Constraint
         ''' narrows it.
         ''' </summary>
         Public Function Scope() As List(Of Scope.iScope) Implements iCondition.Scope
-            Dim objScopes As New List(Of Scope.iScope)
-            Return objScopes
+            Return New List(Of Scope.iScope)
         End Function
         Public Function Priority() As Byte Implements iCondition.Priority
             Return 0  'Highest priority
@@ -1336,8 +1334,7 @@ Public Class Constraint
             End If
         End Sub
         Public Function Scope() As List(Of Scope.iScope) Implements iCondition.Scope
-            Dim objScopes As New List(Of Scope.iScope)
-            Return objScopes
+            Return New List(Of Scope.iScope)
         End Function
         Public Function Priority() As Byte Implements iCondition.Priority
             Return 0  'Highest priority

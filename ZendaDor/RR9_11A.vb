@@ -830,9 +830,7 @@ Public Class RR9_11A
     End Function
 
     Private Function Applies29B(ByVal gOverlap As Frequencies, ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData) As List(Of ResultData)
-        Dim lst As New List(Of ResultData)
-
-        Return lst
+        Return New List(Of ResultData)
     End Function
 
     ''' <summary>

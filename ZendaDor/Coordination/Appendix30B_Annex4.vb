@@ -366,8 +366,7 @@ Public Class Appendix30B_Annex4
             End If
 
 
-            Dim objClone As New ResultAggregate(down, up, AcceptedCI, AggTolerance)
-            Return objClone
+            Return New ResultAggregate(down, up, AcceptedCI, AggTolerance)
         End Function
         ''' <summary>
         ''' Aggregate function does accumulation in linear power

@@ -263,8 +263,7 @@ Partial Public Class Appendix5
                                                 If rule.CanApply(vGroup, iGroup, point, "") Then
 
                                                     If rule.CanApply(vGroup, iGroup, curPFD, "") Then
-                                                        Dim res554 As New Res554Data(vGroup, point, Interferer_Emission, curPFD, rule)
-                                                        Return res554
+                                                        Return New Res554Data(vGroup, point, Interferer_Emission, curPFD, rule)
                                                     End If
 
                                                 End If

@@ -312,8 +312,7 @@ Namespace Coordination
             ''' notice.
             ''' </summary>
             Public Function Clone() As cNoticeData
-                Dim cloneObj As New cNoticeData(Me)
-                Return cloneObj
+                Return New cNoticeData(Me)
             End Function
 
 
@@ -502,8 +501,7 @@ Namespace Coordination
             End Function
 
             Public Function Clone() As cAP30BRefSitAggData
-                Dim cloneObj As New cAP30BRefSitAggData(Me)
-                Return cloneObj
+                Return New cAP30BRefSitAggData(Me)
             End Function
 
 
@@ -576,8 +574,7 @@ Namespace Coordination
             End Function
 
             Public Function Clone() As cPlanStrapData
-                Dim cloneObj As New cPlanStrapData(Me)
-                Return cloneObj
+                Return New cPlanStrapData(Me)
             End Function
 
 
@@ -642,8 +639,7 @@ Namespace Coordination
             End Function
 
             Public Function Clone() As cStrapData
-                Dim cloneObj As New cStrapData(Me)
-                Return cloneObj
+                Return New cStrapData(Me)
             End Function
             Public Function ICloneAble_Clone() As Object Implements ICloneable.Clone
                 Return Me.Clone
@@ -721,8 +717,7 @@ Namespace Coordination
             End Function
 
             Public Function Clone() As cNGMAData
-                Dim cloneObj As New cNGMAData(Me)
-                Return cloneObj
+                Return New cNGMAData(Me)
             End Function
 
             Public Function ICloneAble_Clone() As Object Implements ICloneable.Clone
