@@ -426,10 +426,10 @@ Namespace Coordination
         If TypeOf e.Result Is Appendix8.ResultCaseI_Downlink Then
             With CType(e.Result, Appendix8.ResultCaseI_Downlink)
                 If .Result.blnUpperbound = False Then
-                    ' Only results that are not upper-bound results and whose strData(3) is False
+                    ' Only results that are not upper-bound results and whose NoCoordNoAction flag is False
                     ' are passed on. Each carries the Tag set before the Appendix8 run, or Nothing
                     ' if the Tag is of another type.
-                    If .Result.strData(3) = False Then
+                    If .Result.strData(Appendix8.ResultData.DegBit.NoCoordNoAction) = False Then
                         Dim Tag As DataAP30Annex1 = Nothing
                         If TypeOf Me.clsAP8.Tag Is DataAP30Annex1 Then Tag = CType(Me.clsAP8.Tag, DataAP30Annex1)
                         ' RaiseEvent is used directly, so an override of
@@ -444,7 +444,7 @@ Namespace Coordination
         If TypeOf e.Result Is Appendix8.ResultCaseI_Uplink Then
             With CType(e.Result, Appendix8.ResultCaseI_Uplink)
                 If .Result.blnUpperbound = False Then
-                    If .Result.strData(3) = False Then
+                    If .Result.strData(Appendix8.ResultData.DegBit.NoCoordNoAction) = False Then
                         Dim Tag As DataAP30Annex1 = Nothing
                         If TypeOf Me.clsAP8.Tag Is DataAP30Annex1 Then Tag = CType(Me.clsAP8.Tag, DataAP30Annex1)
                         ' Raised directly, bypassing OnPerformedCalculation_CaseI_Uplink.
@@ -457,8 +457,8 @@ Namespace Coordination
     Private Sub clsAP8_PerformedCalculation_CaseII(sender As Object, e As Appendix8.ResultEventArgs) Handles clsAP8.PerformedCalculation_CaseII
         If TypeOf e.Result Is Appendix8.ResultCaseII Then
             With CType(e.Result, Appendix8.ResultCaseII)
-                ' Case II results have no upper-bound test here; only strData(3) decides.
-                If .Result.strData(3) = False Then
+                ' Case II results have no upper-bound test here; only the NoCoordNoAction flag decides.
+                If .Result.strData(Appendix8.ResultData.DegBit.NoCoordNoAction) = False Then
                     Dim Tag As DataAP30Annex1 = Nothing
                     If TypeOf Me.clsAP8.Tag Is DataAP30Annex1 Then Tag = CType(Me.clsAP8.Tag, DataAP30Annex1)
                     RaiseEvent PerformedCalculation_CaseII(Me, New AP8ResultEventArgs(e.Result, Tag))
@@ -470,9 +470,9 @@ Namespace Coordination
     Private Sub clsAP8_PerformedUpperBoundCheck_CaseI_Downlink(sender As Object, e As Appendix8.ResultEventArgs) Handles clsAP8.PerformedUpperBoundCheck_CaseI_Downlink
         If TypeOf e.Result Is Appendix8.ResultCaseI_Downlink Then
             With CType(e.Result, Appendix8.ResultCaseI_Downlink)
-                ' Results with strData(3) True are marked skipped here, which matches the filters
+                ' Results with the NoCoordNoAction flag True are marked skipped here, which matches the filters
                 ' above that never forward them.
-                If .Result.strData(3) = True Then
+                If .Result.strData(Appendix8.ResultData.DegBit.NoCoordNoAction) = True Then
                     e.blnSkip = True
                 End If
             End With
@@ -481,7 +481,7 @@ Namespace Coordination
     Private Sub clsAP8_PerformedUpperBoundCheck_CaseI_Uplink(sender As Object, e As Appendix8.ResultEventArgs) Handles clsAP8.PerformedUpperBoundCheck_CaseI_Uplink
         If TypeOf e.Result Is Appendix8.ResultCaseI_Uplink Then
             With CType(e.Result, Appendix8.ResultCaseI_Uplink)
-                If .Result.strData(3) = True Then
+                If .Result.strData(Appendix8.ResultData.DegBit.NoCoordNoAction) = True Then
                     e.blnSkip = True
                 End If
             End With
