@@ -32,46 +32,46 @@ Public Class API_ResolutionOfDifficulties
         Dim NbCalc As Integer = vNotice.Beams.Count * iNotice.Beams.Count
 
 		' calculations
-		For Each iBeam In vNotice.Beams
-			For Each vBeam In iNotice.Beams
+		For Each vBeam In vNotice.Beams
+			For Each iBeam In iNotice.Beams
 				' Progress is reported before CalcID is counted, so the last value is
 				' (NbCalc-1)/NbCalc. For example, pair 3 of 8 gives 37.5, which CInt rounds to 38.
 				If Not objProgress Is Nothing Then objProgress.Report(New ProgressEventArgs(CInt(100 * CalcID / NbCalc), ""))
-				If iBeam.ToFrequencies.IsOverlap(vBeam.ToFrequencies) Then
-					For Each iGroup In iBeam.Groups
-						For Each vGroup In vBeam.Groups
+				If vBeam.ToFrequencies.IsOverlap(iBeam.ToFrequencies) Then
+					For Each vGroup In vBeam.Groups
+						For Each iGroup In iBeam.Groups
 							' Provisions are read only from the group on the iNotice side.
-							Dim With9_3 As Boolean = vGroup.Provision.Contains("9.1/IA")
-							Dim With9_5B As Boolean = vGroup.Provision.Contains("9.1/IB")
+							Dim With9_3 As Boolean = iGroup.Provision.Contains("9.1/IA")
+							Dim With9_5B As Boolean = iGroup.Provision.Contains("9.1/IB")
 							If (With9_3 AndAlso Me.Include9_3) OrElse (With9_5B AndAlso Me.Include9_5B) Then
 								' DoNot is set only for 9.1/IA groups, but it also suppresses the
 								' 9.5B report when a group carries both provisions.
 								Dim DoNot As Boolean = False
 								If With9_3 Then
 									If Me.IgnoreIncumbent44NewNot Then
-										If iGroup.Is4_4 AndAlso Not vGroup.Is4_4 Then DoNot = True
+										If vGroup.Is4_4 AndAlso Not iGroup.Is4_4 Then DoNot = True
 									End If
 									If Me.IgnoreNew44IncumbentNot Then
-										If Not iGroup.Is4_4 AndAlso vGroup.Is4_4 Then DoNot = True
+										If Not vGroup.Is4_4 AndAlso iGroup.Is4_4 Then DoNot = True
 									End If
 								End If
 								If Not DoNot Then
-									Dim freq As Frequencies = iGroup.ToFrequencies(True).Intersect(vGroup.ToFrequencies(True))
+									Dim freq As Frequencies = vGroup.ToFrequencies(True).Intersect(iGroup.ToFrequencies(True))
 									If freq.Data.Count > 0 Then
 										' Both reports share the same freq instance.
-										If With9_3 AndAlso Me.Include9_3 AndAlso Not Me.ReceiveOnlyCase(vBeam, vGroup) Then OnNo9_3(New ResultEventArgs(vNotice, iBeam, iGroup, iNotice, vBeam, vGroup, freq))
-										If With9_5B AndAlso Me.Include9_5B AndAlso Not Me.ReceiveOnlyCase(vBeam, vGroup) Then OnNo9_5B(New ResultEventArgs(vNotice, iBeam, iGroup, iNotice, vBeam, vGroup, freq))
+										If With9_3 AndAlso Me.Include9_3 AndAlso Not Me.ReceiveOnlyCase(iBeam, iGroup) Then OnNo9_3(New ResultEventArgs(vNotice, vBeam, vGroup, iNotice, iBeam, iGroup, freq))
+										If With9_5B AndAlso Me.Include9_5B AndAlso Not Me.ReceiveOnlyCase(iBeam, iGroup) Then OnNo9_5B(New ResultEventArgs(vNotice, vBeam, vGroup, iNotice, iBeam, iGroup, freq))
 									End If
 								End If
 								ct.ThrowIfCancellationRequested()
 							End If
-						Next vGroup
-					Next iGroup
+						Next iGroup
+					Next vGroup
 				End If
 				CalcID += 1
 				ct.ThrowIfCancellationRequested()
-			Next vBeam
-		Next iBeam
+			Next iBeam
+		Next vBeam
 		Return True
 	End Function
 
@@ -114,9 +114,6 @@ Public Class API_ResolutionOfDifficulties
 		Public Property iBeam As FilingData.BeamData
 		Public Property iGroup As FilingData.GroupData
 		Public Property freq As Frequencies
-		''' <summary>
-		''' Arguments are positional, so the caller's iBeam and iGroup land in vBeam and vGroup.
-		''' </summary>
 		Public Sub New(ByVal _vNotice As FilingData.NoticeData, ByVal _vBeam As FilingData.BeamData, ByVal _vGroup As FilingData.GroupData, ByVal _iNotice As FilingData.NoticeData, ByVal _iBeam As FilingData.BeamData, ByVal _iGroup As FilingData.GroupData, ByVal _freq As Frequencies)
 			Me.vNotice = _vNotice
 			Me.vBeam = _vBeam

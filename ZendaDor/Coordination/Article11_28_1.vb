@@ -21,27 +21,24 @@ Public Class Article11_28_1
 
 		' calculations
 		If iNotice.NoticeType = FilingData.NoticeData.typNoticeType.NonGeo AndAlso iNotice.NoticeExtraData.ProvisionDescription = "" Then
-			' iBeam comes from vNotice and vBeam from iNotice.
-			For Each iBeam In vNotice.Beams
-				For Each vBeam In iNotice.Beams
+			For Each vBeam In vNotice.Beams
+				For Each iBeam In iNotice.Beams
 					' The last report is (NbCalc-1)/NbCalc. Empty beam lists skip the loop, so a
 					' zero NbCalc is never divided by.
 					If Not objProgress Is Nothing Then objProgress.Report(New ProgressEventArgs(CInt(100 * CalcID / NbCalc), ""))
-					If iBeam.ToFrequencies.IsOverlap(vBeam.ToFrequencies) Then
-						For Each iGroup In iBeam.Groups
-							For Each vGroup In vBeam.Groups
-								Dim freq As Frequencies = iGroup.ToFrequencies(True).Intersect(vGroup.ToFrequencies(True))
-								' Arguments are positional, so iBeam and iGroup fill vBeam and
-								' vGroup.
-								If freq.Data.Count > 0 Then OnNo11_28_1(New ResultEventArgs(vNotice, iBeam, iGroup, iNotice, vBeam, vGroup, freq))
+					If vBeam.ToFrequencies.IsOverlap(iBeam.ToFrequencies) Then
+						For Each vGroup In vBeam.Groups
+							For Each iGroup In iBeam.Groups
+								Dim freq As Frequencies = vGroup.ToFrequencies(True).Intersect(iGroup.ToFrequencies(True))
+								If freq.Data.Count > 0 Then OnNo11_28_1(New ResultEventArgs(vNotice, vBeam, vGroup, iNotice, iBeam, iGroup, freq))
 								ct.ThrowIfCancellationRequested()
-							Next vGroup
-						Next iGroup
+							Next iGroup
+						Next vGroup
 					End If
 					CalcID += 1
 					ct.ThrowIfCancellationRequested()
-				Next vBeam
-			Next iBeam
+				Next iBeam
+			Next vBeam
 		End If
 		Return True
 	End Function
