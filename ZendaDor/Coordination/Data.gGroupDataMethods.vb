@@ -178,17 +178,17 @@ Partial Public Class Data
                 .Findings = Nothing
                 If Me.Findings IsNot Nothing Then
                     .Findings = New List(Of cFindingData)
-                    For Each ser As cFindingData In Me.Findings
+                    For Each finding As cFindingData In Me.Findings
                         ' Findings are cloned item by item, so edits to a finding in the copy do
                         ' not reach the original.
-                        .Findings.Add(ser.Clone)
+                        .Findings.Add(finding.Clone)
                     Next
                 End If
                 .Findings_Default = Nothing
                 If Me.Findings_Default IsNot Nothing Then
                     .Findings_Default = New List(Of cFindingData)
-                    For Each ser As cFindingData In Me.Findings_Default
-                        .Findings_Default.Add(ser.Clone)
+                    For Each finding As cFindingData In Me.Findings_Default
+                        .Findings_Default.Add(finding.Clone)
                     Next
                 End If
             End With
