@@ -128,21 +128,21 @@ Public Class ctrlAnalysisNGMADataEditor
             Dim txt As TextBox = DirectCast(sender, TextBox)
             Me.err.SetError(txt, "")
             If blnInitializing Then Exit Sub
-            Dim nNMGAID As Integer
+            Dim intValue As Integer
             ' Strap IDs and noise temperatures take whole numbers only, so "12.5" or empty text is
             ' flagged and the entry keeps its last valid value.
-            If Integer.TryParse(txt.Text, nNMGAID) = True Then
+            If Integer.TryParse(txt.Text, intValue) = True Then
 
                 If TypeOf Me.tree.SelectedNode.Tag Is Coordination.Data.cNGMAData Then
                     Select Case txt.Name
                         Case Me.txtStrapID_From.Name
-                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).StrapID_From = nNMGAID
+                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).StrapID_From = intValue
                         Case Me.txtStrapID_To.Name
-                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).StrapID_To = nNMGAID
+                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).StrapID_To = intValue
                         Case Me.txtNoiseLow.Name
-                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).NoiseTemperature_Low = nNMGAID
+                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).NoiseTemperature_Low = intValue
                         Case Me.txtNoiseHigh.Name
-                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).NoiseTemperature_High = nNMGAID
+                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).NoiseTemperature_High = intValue
                     End Select
                     CreateDataFromForm()
                 End If
@@ -157,16 +157,16 @@ Public Class ctrlAnalysisNGMADataEditor
             Dim txt As TextBox = DirectCast(sender, TextBox)
             Me.err.SetError(txt, "")
             If blnInitializing Then Exit Sub
-            Dim dblNMGAID As Single
+            Dim sngValue As Single
             ' Gains take decimals, parsed with the current culture settings.
-            If Single.TryParse(txt.Text, dblNMGAID) = True Then
+            If Single.TryParse(txt.Text, sngValue) = True Then
 
                 If TypeOf Me.tree.SelectedNode.Tag Is Coordination.Data.cNGMAData Then
                     Select Case txt.Name
                         Case Me.txtGainLow.Name
-                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).Gain_Low = dblNMGAID
+                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).Gain_Low = sngValue
                         Case Me.txtGainHigh.Name
-                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).Gain_High = dblNMGAID
+                            DirectCast(Me.tree.SelectedNode.Tag, Coordination.Data.cNGMAData).Gain_High = sngValue
                     End Select
                     CreateDataFromForm()
                 End If
