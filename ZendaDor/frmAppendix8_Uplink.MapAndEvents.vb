@@ -451,7 +451,7 @@ Partial Public Class frmAppendix8_Uplink
     ''' interferer transponder does the reverse. Clicking an overlap uses it directly.
     ''' </summary>
     Private Sub freqPlot_SelectedObjectChanged(ByVal sender As Object, ByVal e As ctrlFreqPlotViewer.SelectEventArgs) Handles freqPlot.SelectedObjectChanged
-        Dim strAnalysisFrequency As Single? = Nothing
+        Dim sngFreq As Single? = Nothing
         Dim assOverlap As AssignmentOverlapData = Nothing
 
         If e.obj IsNot Nothing Then
@@ -459,58 +459,58 @@ Partial Public Class frmAppendix8_Uplink
                 Case GetType(ctrlFreqPlot.Transponder)
                     ' Data(0) is the victim diagram because ShowFreqData adds it first.
                     If freqPlot.Data(0).Data.Contains(CType(e.obj, ctrlFreqPlot.Transponder)) Then
-                        Dim intList As New List(Of AssignmentOverlapData)
+                        Dim lstFreq As New List(Of AssignmentOverlapData)
                         For Each freq As Frequency In objInit.currentData.iData.FreqData.Data
                             If CType(e.obj, ctrlFreqPlot.Transponder).Data.IsOverlap(freq) Then
                                 Dim ovrlp As Frequency = CType(e.obj, ctrlFreqPlot.Transponder).Data.Intersect(freq)
-                                intList.Add(New AssignmentOverlapData(CType(e.obj, ctrlFreqPlot.Transponder).Data, freq, ovrlp))
+                                lstFreq.Add(New AssignmentOverlapData(CType(e.obj, ctrlFreqPlot.Transponder).Data, freq, ovrlp))
                             End If
                         Next
                         ' When several frequencies overlap, the first after sorting with
                         ' FreqOverlapDataSorterByAssigned becomes the assigned pair. With no
                         ' overlap, nothing changes.
-                        If intList.Count > 0 Then
-                            intList.Sort(New AssignmentOverlapData.FreqOverlapDataSorterByAssigned)
-                            assOverlap = intList(0)
+                        If lstFreq.Count > 0 Then
+                            lstFreq.Sort(New AssignmentOverlapData.FreqOverlapDataSorterByAssigned)
+                            assOverlap = lstFreq(0)
 
                             ' The analysed frequency is the overlap value in MHz, not the
                             ' transponder's own frequency.
-                            strAnalysisFrequency = intList(0).overlap(Frequency.enumType.MHz)
-                            Dim BW As Single? = intList(0).overlap.Bandwidth(Frequency.enumType.kHz)
+                            sngFreq = lstFreq(0).overlap(Frequency.enumType.MHz)
+                            Dim BW As Single? = lstFreq(0).overlap.Bandwidth(Frequency.enumType.kHz)
                         End If
                     ElseIf freqPlot.Data(1).Data.Contains(CType(e.obj, ctrlFreqPlot.Transponder)) Then
-                        Dim intList As New List(Of AssignmentOverlapData)
+                        Dim lstFreq As New List(Of AssignmentOverlapData)
                         For Each freq As Frequency In objInit.currentData.vData.FreqData.Data
                             If CType(e.obj, ctrlFreqPlot.Transponder).Data.IsOverlap(freq) Then
                                 Dim ovrlp As Frequency = CType(e.obj, ctrlFreqPlot.Transponder).Data.Intersect(freq)
-                                intList.Add(New AssignmentOverlapData(freq, CType(e.obj, ctrlFreqPlot.Transponder).Data, ovrlp))
+                                lstFreq.Add(New AssignmentOverlapData(freq, CType(e.obj, ctrlFreqPlot.Transponder).Data, ovrlp))
                             End If
                         Next
-                        If intList.Count > 0 Then
-                            intList.Sort(New AssignmentOverlapData.FreqOverlapDataSorterByAssigned)
-                            assOverlap = intList(0)
+                        If lstFreq.Count > 0 Then
+                            lstFreq.Sort(New AssignmentOverlapData.FreqOverlapDataSorterByAssigned)
+                            assOverlap = lstFreq(0)
 
-                            strAnalysisFrequency = intList(0).overlap(Frequency.enumType.MHz)
-                            Dim BW As Single? = intList(0).overlap.Bandwidth(Frequency.enumType.kHz)
+                            sngFreq = lstFreq(0).overlap(Frequency.enumType.MHz)
+                            Dim BW As Single? = lstFreq(0).overlap.Bandwidth(Frequency.enumType.kHz)
                         End If
                     End If
                 ' An overlap selection changes only the analysed frequency and leaves assData as
                 ' it was.
                 Case GetType(ctrlFreqPlot.Overlap)
-                    strAnalysisFrequency = CType(e.obj, ctrlFreqPlot.Overlap).Data(Frequency.enumType.MHz)
+                    sngFreq = CType(e.obj, ctrlFreqPlot.Overlap).Data(Frequency.enumType.MHz)
                     Dim BW As Single? = CType(e.obj, ctrlFreqPlot.Overlap).Data.Bandwidth(Frequency.enumType.kHz)
             End Select
         End If
 
         ' Clicks that yield no frequency are ignored and leave no undo entry.
-        If strAnalysisFrequency IsNot Nothing Then
+        If sngFreq IsNot Nothing Then
             prevData = objInit.currentData.Clone
             objInit.AddUndoOperation("Modify Analysed Frequency", prevData)
 
             ' Freq holds the text form and Freq_Value the number. Both are set so they stay
             ' consistent.
-            objInit.currentData.vData.Freq = strAnalysisFrequency.ToString
-            objInit.currentData.vData.Freq_Value = strAnalysisFrequency
+            objInit.currentData.vData.Freq = sngFreq.ToString
+            objInit.currentData.vData.Freq_Value = sngFreq
 
             If assOverlap IsNot Nothing Then objInit.currentData.assData = assOverlap
             pgInputVictim.Refresh()
