@@ -377,8 +377,8 @@ Partial Public Class frmAppendix8_Downlink
         ' Retrieve the values from the enumerations.
         With obj
             If Not .vData Is Nothing Then
-                Dim objVQ As Dictionary(Of String, String) = .vData.ReportVariables
-                For Each kvp As KeyValuePair(Of String, String) In objVQ
+                Dim noticeVariables As Dictionary(Of String, String) = .vData.ReportVariables
+                For Each kvp As KeyValuePair(Of String, String) In noticeVariables
                     ' Keys already present are kept, so victim values take precedence over
                     ' interferer and result values of the same name.
                     If Not objVariables.ContainsKey(kvp.Key) Then
@@ -390,8 +390,8 @@ Partial Public Class frmAppendix8_Downlink
 
         With obj
             If Not .iData Is Nothing Then
-                Dim objVQ As Dictionary(Of String, String) = .iData.ReportVariables
-                For Each kvp As KeyValuePair(Of String, String) In objVQ
+                Dim noticeVariables As Dictionary(Of String, String) = .iData.ReportVariables
+                For Each kvp As KeyValuePair(Of String, String) In noticeVariables
                     If Not objVariables.ContainsKey(kvp.Key) Then
                         objVariables.Add(kvp.Key, kvp.Value)
                     End If
@@ -404,8 +404,8 @@ Partial Public Class frmAppendix8_Downlink
             If Not .vData.Freq_Value Is Nothing Then
                 Dim objResult As New gResult(ConstructResult(obj, strError), .vData.Freq_Value.Value)
                 If objResult Is Nothing = False AndAlso strError = "" Then
-                    Dim objDT6Vars As Dictionary(Of String, String) = objResult.ReportVariables
-                    For Each kvp As KeyValuePair(Of String, String) In objDT6Vars
+                    Dim resultVariables As Dictionary(Of String, String) = objResult.ReportVariables
+                    For Each kvp As KeyValuePair(Of String, String) In resultVariables
                         If Not objVariables.ContainsKey(kvp.Key) Then
                             objVariables.Add(kvp.Key, kvp.Value)
                         End If
