@@ -273,8 +273,8 @@ Partial Class frmAppendix8_Downlink
             ' The interferer's orbital position and antenna come from the emission's own notice
             ' and beam, independent of the victim's.
             Dim dblInterfererOrbitalPosition As Single = obj.iEmiss.Parent.Parent.Parent.OrbitalPosition
-            Dim vCO As Antenna_SpaceStation.interfaceSpaceStationAntenna = obj.iEmiss.Parent.Parent.Diagrams.antennaCO
-            iCO = New bContourData(vCO, dblInterfererOrbitalPosition, True)
+            Dim objICOAntenna As Antenna_SpaceStation.interfaceSpaceStationAntenna = obj.iEmiss.Parent.Parent.Diagrams.antennaCO
+            iCO = New bContourData(objICOAntenna, dblInterfererOrbitalPosition, True)
 
             assData = obj.freq
 
