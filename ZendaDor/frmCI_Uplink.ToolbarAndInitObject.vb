@@ -400,25 +400,25 @@ Partial Public Class frmCI_Uplink
 	''' </summary>
 	Private Sub toolFindESLocation_DropDownOpening(sender As Object, e As EventArgs) Handles toolFindESLocation.DropDownOpening
 		'Update the test point options
-		Dim blnExclude As Boolean = NeedVictimTestPoints(objInit.currentData)
+		Dim blnNeedTP As Boolean = NeedVictimTestPoints(objInit.currentData)
 		Dim blnTP As Boolean = (objInit.currentData.vTP IsNot Nothing AndAlso objInit.currentData.vTP.Data IsNot Nothing _
 		   AndAlso objInit.currentData.vTP.Data.Count > 0)
 		Dim blnSA As Boolean = (objInit.currentData.vSA IsNot Nothing AndAlso objInit.currentData.vSA.SA IsNot Nothing)
 		mnuBestCaseESLocationV.Enabled = blnSA
 		mnuWorstCaseESLocationV.Enabled = blnSA
-		mnuBestCaseESLocationTPV.Visible = blnExclude
-		mnuWorstCaseESLocationTPV.Visible = blnExclude
+		mnuBestCaseESLocationTPV.Visible = blnNeedTP
+		mnuWorstCaseESLocationTPV.Visible = blnNeedTP
 		mnuBestCaseESLocationTPV.Enabled = blnTP
 		mnuWorstCaseESLocationTPV.Enabled = blnTP
 
-		blnExclude = NeedInterfererTestPoints(objInit.currentData)
+		blnNeedTP = NeedInterfererTestPoints(objInit.currentData)
 		blnTP = (objInit.currentData.iTP IsNot Nothing AndAlso objInit.currentData.iTP.Data IsNot Nothing _
 		   AndAlso objInit.currentData.iTP.Data.Count > 0)
 		blnSA = (objInit.currentData.iSA IsNot Nothing AndAlso objInit.currentData.iSA.SA IsNot Nothing)
 		mnuBestCaseESLocationI.Enabled = blnSA
 		mnuWorstCaseESLocationI.Enabled = blnSA
-		mnuBestCaseESLocationTPI.Visible = blnExclude
-		mnuWorstCaseESLocationTPI.Visible = blnExclude
+		mnuBestCaseESLocationTPI.Visible = blnNeedTP
+		mnuWorstCaseESLocationTPI.Visible = blnNeedTP
 		mnuBestCaseESLocationTPI.Enabled = blnTP
 		mnuWorstCaseESLocationTPI.Enabled = blnTP
 	End Sub
