@@ -665,9 +665,9 @@ Partial Public Class frmCI_Uplink
     ''' </summary>
     Private Sub AddMap(ByVal blnVictim As Boolean)
         Call RemoveMap(blnVictim)
-        Dim ndNewMap As New bCIUplinkMap(objInit.currentData, blnVictim)
-        If ndNewMap.GenerateMap Then
-            Dim nd As TreeNode = ndNewMap.ToNode(cBeamDataViewer)
+        Dim newMap As New bCIUplinkMap(objInit.currentData, blnVictim)
+        If newMap.GenerateMap Then
+            Dim nd As TreeNode = newMap.ToNode(cBeamDataViewer)
 
             Dim ndSA As TreeNode = Nothing
             If blnVictim Then
