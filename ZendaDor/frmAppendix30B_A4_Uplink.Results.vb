@@ -83,17 +83,17 @@ Partial Public Class frmAppendix30B_A4_Uplink
                                                                             Return Nothing
                                                                         End Try
                                                                         'path lengths and free space losses
-                                                                        Dim vPathLoss As Single = Coordination.CommonRoutines.DistanceEStoSat(vNotice.OrbitalPosition.Value, .vES.Location)
-                                                                        Dim vFSL As Single = Coordination.CommonRoutines.FreeSpaceLoss(.vData.Freq_Value.Value, vPathLoss)
+                                                                        Dim vPathLength As Single = Coordination.CommonRoutines.DistanceEStoSat(vNotice.OrbitalPosition.Value, .vES.Location)
+                                                                        Dim vFSL As Single = Coordination.CommonRoutines.FreeSpaceLoss(.vData.Freq_Value.Value, vPathLength)
                                                                         ' Measured to the victim satellite as well, since on
                                                                         ' the uplink the interference arrives at the victim
                                                                         ' receiver.
-                                                                        Dim iPathLoss As Single = Coordination.CommonRoutines.DistanceEStoSat(vNotice.OrbitalPosition.Value, .iES.Location)
-                                                                        Dim iFSL As Single = Coordination.CommonRoutines.FreeSpaceLoss(.vData.Freq_Value.Value, iPathLoss)
+                                                                        Dim iPathLength As Single = Coordination.CommonRoutines.DistanceEStoSat(vNotice.OrbitalPosition.Value, .iES.Location)
+                                                                        Dim iFSL As Single = Coordination.CommonRoutines.FreeSpaceLoss(.vData.Freq_Value.Value, iPathLength)
                                                                         'off axis angle
                                                                         Dim offAxisAngle As Single = Coordination.CommonRoutines.TopocentricAngle( _
                                                                             Coordination.CommonRoutines.DistanceEStoSat(iNotice.OrbitalPosition.Value, .iES.Location), _
-                                                                            iPathLoss, _
+                                                                            iPathLength, _
                                                                             orbitalSeparation.Value)
                                                                         'offaxisgain
                                                                         Dim offAxisGain As Single? = Lookup_OffAxisGain(iAssEarthStation, offAxisAngle, strError)
@@ -107,11 +107,11 @@ Partial Public Class frmAppendix30B_A4_Uplink
                                                                             CSng(vGroup.Noise.Value), _
                                                                             vBeam.Gain.Value + vRecGain.Value, _
                                                                             vFSL, _
-                                                                            vPathLoss, _
+                                                                            vPathLength, _
                                                                             offAxisGain.Value, _
                                                                             vBeam.Gain.Value + iRecGain.Value, _
                                                                             iFSL, _
-                                                                            iPathLoss, _
+                                                                            iPathLength, _
                                                                             offAxisAngle, refText)
                                                                     Else
                                                                         strError = "Victim Beam Antenna is not defined."
@@ -227,11 +227,11 @@ Partial Public Class frmAppendix30B_A4_Uplink
                                                                     For idx As Integer = 0 To pts.Count - 1
                                                                         If Not vGain(idx) Is Nothing Then
                                                                             'shortcut names
-                                                                            Dim vPathLoss As Single = Coordination.CommonRoutines.DistanceEStoSat(vNotice.OrbitalPosition.Value, pts(idx))
-                                                                            Dim vfsl As Single = Coordination.CommonRoutines.FreeSpaceLoss(.vData.Freq_Value.Value, vPathLoss)
+                                                                            Dim iPathLength As Single = Coordination.CommonRoutines.DistanceEStoSat(vNotice.OrbitalPosition.Value, pts(idx))
+                                                                            Dim iFSL As Single = Coordination.CommonRoutines.FreeSpaceLoss(.vData.Freq_Value.Value, iPathLength)
 
                                                                             Dim offAxisAngle As Single = Coordination.CommonRoutines.TopocentricAngle( _
-                                                                                Coordination.CommonRoutines.DistanceEStoSat(iNotice.OrbitalPosition.Value, pts(idx)), vPathLoss, orbitalSeparation.Value)
+                                                                                Coordination.CommonRoutines.DistanceEStoSat(iNotice.OrbitalPosition.Value, pts(idx)), iPathLength, orbitalSeparation.Value)
                                                                             ' Any off-axis gain error aborts the whole list and
                                                                             ' returns Nothing, not a partial result.
                                                                             Dim offAxisGain As Single? = Lookup_OffAxisGain(iAssEarthStation, offAxisAngle, strError)
@@ -252,7 +252,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
                                                                             ' relative gain there.
                                                                             Dim iGain As Single = vBeam.Gain.Value + vGain(idx).Value
                                                                             'create new result
-                                                                            Dim res As New Coordination.Appendix30B_Annex4.Result(vp, ip, vTransmitGain, vNoise, vr, vfspl, vpath, ito, iGain, vfsl, vPathLoss, offAxisAngle, refsit.refsitSE)
+                                                                            Dim res As New Coordination.Appendix30B_Annex4.Result(vp, ip, vTransmitGain, vNoise, vr, vfspl, vpath, ito, iGain, iFSL, iPathLength, offAxisAngle, refsit.refsitSE)
                                                                             results.Add(res)
                                                                         Else
                                                                             results.Add(Nothing)
