@@ -144,7 +144,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                     If Not .vES Is Nothing Then
                         'check that interferer emission has a psd
                         Dim vtPt As PointF = .vES.Location
-                        Dim ciAccepted As Single? = CType(Nothing, Single?)
+                        Dim ciAccepted As Single? = Nothing
                         ' The test point lookup runs before the completeness checks, but its
                         ' result is used only after all of them pass.
                         Dim blnCISet As Boolean = LookupRefSitSELocationTestPoint(vtPt, obj.vTP, ciAccepted)
@@ -382,7 +382,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                                                                 Dim EarthSatE As Single = offAxis
 
                                                                 Dim result As New Coordination.Appendix30B_Annex4.Result(p, pI, Go, Tr, Gor, Lo_1, doc, Gdr_prim, Gd, Lod_1, dod, EarthSatE, CType(Nothing, Single?))
-                                                                Dim ciAccepted As Single? = CType(Nothing, Single?)
+                                                                Dim ciAccepted As Single? = Nothing
                                                                 If LookupRefSitSELocationTestPoint(pts(ctr), obj.vTP, ciAccepted) Then result.CIAccepted = ciAccepted Else result.CIAccepted = Coordination.Appendix30B_Annex4.CalculateRefSitSE_Grid(cachedData, pts(ctr), vGroupData, .vData.Freq_Value, iGroupData, result, .AssumptionUseCR355ROP)
 
                                                                 res.Add(result)

@@ -376,9 +376,8 @@ Partial Public Class frmAppendix30B_A4_Downlink
         Public Sub New(ByVal obj As Coordination.Appendix30B_Annex4.ResultDownlink)
 
             ' The victim longitude is the orbital position of the space station three parent
-            ' levels above the earth station. The cast throws if that ancestor is not a
-            ' gAssociatedSpaceStationData.
-            Dim dVictimLongitude As Single = CType(obj.vES.Parent.Parent.Parent, Coordination.Data.cNoticeData).OrbitalPosition.Value
+            ' levels above the earth station.
+            Dim dVictimLongitude As Single = obj.vES.Parent.Parent.Parent.OrbitalPosition.Value
 
             vData = New gInputDataVictim(obj)
 
@@ -402,7 +401,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
 
             iData = New gInputDataInterferer(obj)
 
-            Dim dIntLongitude As Single = CType(obj.iEmiss.Parent.Parent.Parent, Coordination.Data.cNoticeData).OrbitalPosition.Value
+            Dim dIntLongitude As Single = obj.iEmiss.Parent.Parent.Parent.OrbitalPosition.Value
             Dim refIntANT As Antenna_SpaceStation.interfaceSpaceStationAntenna = obj.iEmiss.Parent.Parent.Diagrams.antennaCO
             iCO = New BeamDataObjects.bContourData(refIntANT, dIntLongitude, True)
 

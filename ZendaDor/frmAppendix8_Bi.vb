@@ -1640,12 +1640,12 @@ Public Class frmAppendix8_Bi
                     Me.settingsForm.LoadFormSettings(Me, "", False)
                 End If
 
-                toolShowInput.Checked = CType(objInit, InitObject).blnShowInput
-                toolShowResult.Checked = CType(objInit, InitObject).blnShowResult
-                toolShowBeam.Checked = CType(objInit, InitObject).blnShowBeam
-                toolShowFreq.Checked = CType(objInit, InitObject).blnShowFreq
+                toolShowInput.Checked = objInit.blnShowInput
+                toolShowResult.Checked = objInit.blnShowResult
+                toolShowBeam.Checked = objInit.blnShowBeam
+                toolShowFreq.Checked = objInit.blnShowFreq
 
-                toolUsePolarisation.Checked = CType(objInit, InitObject).currentData.blnUsePolarisation
+                toolUsePolarisation.Checked = objInit.currentData.blnUsePolarisation
 
                 ' A side collapses only when both of its views are off. When all four views are
                 ' off, splitMain is hidden instead, because a SplitContainer cannot have both
@@ -1660,15 +1660,15 @@ Public Class frmAppendix8_Bi
 
                 splitMain.Visible = toolShowInput.Checked OrElse toolShowResult.Checked OrElse toolShowBeam.Checked OrElse toolShowFreq.Checked
 
-                ShowFreqData(CType(objInit, InitObject).currentData, freqPlot)
+                ShowFreqData(objInit.currentData, freqPlot)
 
                 ' On first open, the viewer's default layout is captured so that SaveData has
                 ' something to store.
-                If CType(objInit, InitObject).cBeamData Is Nothing Then
-                    CType(objInit, InitObject).cBeamData = New ctrlBeamDataViewer.SaveData(cBeamDataViewer)
+                If objInit.cBeamData Is Nothing Then
+                    objInit.cBeamData = New ctrlBeamDataViewer.SaveData(cBeamDataViewer)
                 End If
 
-                cBeamDataViewer.Initialize(CType(objInit, InitObject).cBeamData)
+                cBeamDataViewer.Initialize(objInit.cBeamData)
 
                 'call data display
                 DisplayData()
@@ -1701,7 +1701,7 @@ Public Class frmAppendix8_Bi
     ''' </summary>
     Public Function SaveData() As Object Implements frmDockInterface.SaveData
         If Me.IsInitialized Then
-            CType(objInit, InitObject).cBeamData = New ctrlBeamDataViewer.SaveData(cBeamDataViewer)
+            objInit.cBeamData = New ctrlBeamDataViewer.SaveData(cBeamDataViewer)
         End If
 
         Return objInit
@@ -2501,25 +2501,25 @@ Public Class frmAppendix8_Bi
                     splitMain.Panel1Collapsed = Not toolShowInput.Checked AndAlso Not toolShowResult.Checked
                     splitMain.Visible = toolShowInput.Checked OrElse toolShowResult.Checked OrElse toolShowBeam.Checked OrElse toolShowFreq.Checked
 
-                    CType(objInit, InitObject).blnShowInput = toolShowInput.Checked
+                    objInit.blnShowInput = toolShowInput.Checked
                 Case Me.toolShowResult.Name
                     splitLeft.Panel2Collapsed = Not toolShowResult.Checked
                     splitMain.Panel1Collapsed = Not toolShowInput.Checked AndAlso Not toolShowResult.Checked
                     splitMain.Visible = toolShowInput.Checked OrElse toolShowResult.Checked OrElse toolShowBeam.Checked OrElse toolShowFreq.Checked
 
-                    CType(objInit, InitObject).blnShowResult = toolShowResult.Checked
+                    objInit.blnShowResult = toolShowResult.Checked
                 Case Me.toolShowBeam.Name
                     splitRight.Panel1Collapsed = Not toolShowBeam.Checked
                     splitMain.Panel2Collapsed = Not toolShowBeam.Checked AndAlso Not toolShowFreq.Checked
                     splitMain.Visible = toolShowInput.Checked OrElse toolShowResult.Checked OrElse toolShowBeam.Checked OrElse toolShowFreq.Checked
 
-                    CType(objInit, InitObject).blnShowBeam = toolShowBeam.Checked
+                    objInit.blnShowBeam = toolShowBeam.Checked
                 Case Me.toolShowFreq.Name
                     splitRight.Panel2Collapsed = Not toolShowFreq.Checked
                     splitMain.Panel2Collapsed = Not toolShowBeam.Checked AndAlso Not toolShowFreq.Checked
                     splitMain.Visible = toolShowInput.Checked OrElse toolShowResult.Checked OrElse toolShowBeam.Checked OrElse toolShowFreq.Checked
 
-                    CType(objInit, InitObject).blnShowFreq = toolShowFreq.Checked
+                    objInit.blnShowFreq = toolShowFreq.Checked
                 ' Not recorded as its own undo step. The flag lives in currentData, so undoing a
                 ' later edit restores the setting held in that snapshot.
                 Case Me.toolUsePolarisation.Name

@@ -79,7 +79,7 @@ Partial Public Class frmCI_Uplink
         obj.vTP.DiagramName = "Victim Test Points"
         ' A test points node is only added for these four plan IDs. It goes before the ES node, so
         ' the ES node is the last child.
-        Select Case CType(obj.vData.Notice.PlanID, FilingData.NoticeData.typPlanID)
+        Select Case obj.vData.Notice.PlanID
             Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 cVictimServiceArea.Nodes.Add(obj.vTP.ToNode(cViewer))
         End Select
@@ -98,7 +98,7 @@ Partial Public Class frmCI_Uplink
         obj.iTP.AllowRemove = False
         obj.iTP.DiagramName = "Interferer Test Points"
         obj.iTP.DiagramColor = Color.Red
-        Select Case CType(obj.iData.Notice.PlanID, FilingData.NoticeData.typPlanID)
+        Select Case obj.iData.Notice.PlanID
             Case FilingData.NoticeData.typPlanID.AP30, FilingData.NoticeData.typPlanID.AP30A, FilingData.NoticeData.typPlanID.AP30_A_R2, FilingData.NoticeData.typPlanID.AP30B
                 cInterfererServiceArea.Nodes.Add(obj.iTP.ToNode(cViewer))
         End Select
