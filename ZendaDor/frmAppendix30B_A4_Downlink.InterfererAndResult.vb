@@ -286,7 +286,7 @@ Partial Public Class frmAppendix30B_A4_Downlink
                 {"CNFULL", Me.result.CoverN.ToString},
                 {"TOPOANGLE", Me.I.ReceiveGain.TopocentricAngle},
                 {"TOPOANGLEFULL", Me.result.topoAngle.ToString},
-                {"K", Math.Round(10 * Math.Log10(1.38E-23), 2).ToString}
+                {"K", Math.Round(10 * Math.Log10(Coordination.Appendix30B_Annex4.Result.k), 2).ToString}
                 }
             Return res
         End Function

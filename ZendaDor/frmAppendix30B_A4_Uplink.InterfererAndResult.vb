@@ -332,7 +332,7 @@ Partial Public Class frmAppendix30B_A4_Uplink
 
             ' Boltzmann's constant in dB: 10*log10(1.38e-23) = -228.6 after rounding to two
             ' places.
-            list.Add("K", System.Math.Round(10 * System.Math.Log10(1.38 * (10 ^ -23)), 2).ToString)
+            list.Add("K", System.Math.Round(10 * System.Math.Log10(Coordination.Appendix30B_Annex4.Result.k), 2).ToString)
             Return list
 
         End Function

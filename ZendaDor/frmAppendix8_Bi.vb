@@ -1537,7 +1537,7 @@ Public Class frmAppendix8_Bi
 
                 ' Boltzmann's constant in dB: 10·log10(1.38E-23) = -228.6012, which rounds to
                 ' -228.6.
-                k = Math.Round(10 * Math.Log10(1.38E-23), 2)
+                k = Math.Round(10 * Math.Log10(Coordination.Appendix8.Result.k), 2)
                 ' Linear factor converted to dB. A factor of 1 (polarisation off) gives 0 dB; 0.5
                 ' gives -3.01 dB.
                 PolIsolation = Math.Round(10 * Math.Log10(result.polIsolation), 2)

@@ -62,7 +62,7 @@ Partial Public Class frmAppendix8_Downlink
 
                 ' Boltzmann's constant in dB: 10 × log10(1.38E-23) = 10 × (-22.860) = -228.60
                 ' dBW/K/Hz.
-                k = Math.Round(10 * Math.Log10(1.38E-23), 2)
+                k = Math.Round(10 * Math.Log10(Coordination.Appendix8.Result.k), 2)
 
                 ' Converts the linear isolation to dB, e.g. 0.5 gives -3.01. Zero or negative
                 ' input behaves as for ΔT below.

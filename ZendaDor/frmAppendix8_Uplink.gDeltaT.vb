@@ -85,7 +85,7 @@ Partial Public Class frmAppendix8_Uplink
                 Me.ReceiveGain = Math.Round(result.vReceiveGain, 2)
                 ' Boltzmann's constant in dB: 10·log10(1.38E-23) ≈ -228.60, the value added when
                 ' the ΔT budget is summed in dB.
-                Me._k = Math.Round(10 * Math.Log10(1.38E-23), 2)
+                Me._k = Math.Round(10 * Math.Log10(Coordination.Appendix8.Result.k), 2)
                 ' The same dB conversion applies here, so result.polIsolation must also be
                 ' positive.
                 Me._PolIsolation = Math.Round(10 * Math.Log10(result.polIsolation), 2)
