@@ -606,12 +606,12 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Dim vtNode As TreeNode = Nothing
             BeamDataObjects.GlobalRoutines.FindChildByType(vtSelNode.Nodes(0), GetType(BeamDataObjects.bContourData), vtNode)
             If vtNode IsNot Nothing AndAlso TypeOf vtNode.Tag Is BeamDataObjects.bContourData Then
-                Dim cBeamNode As BeamDataObjects.bContourData = CType(vtNode.Tag, BeamDataObjects.bContourData)
-                cBeamNode.UpdateMe(obj.vCO)
+                Dim vContour As BeamDataObjects.bContourData = CType(vtNode.Tag, BeamDataObjects.bContourData)
+                vContour.UpdateMe(obj.vCO)
                 ' After the node is updated from obj.vCO, obj takes the node's instance. From here
                 ' on the input holder and the tree share one object; the same applies to each item
                 ' below.
-                obj.vCO = cBeamNode
+                obj.vCO = vContour
             Else
                 ' A False return can leave items found earlier already rebound in obj. The caller
                 ' then builds the tree afresh with InitializeBeamData.
@@ -622,9 +622,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Dim vsaNode As TreeNode = Nothing
             BeamDataObjects.GlobalRoutines.FindChildByType(vtSelNode.Nodes(0), GetType(BeamDataObjects.bServiceAreaData), vsaNode)
             If vsaNode IsNot Nothing AndAlso TypeOf vsaNode.Tag Is BeamDataObjects.bServiceAreaData Then
-                Dim cBeamNode As BeamDataObjects.bServiceAreaData = CType(vsaNode.Tag, BeamDataObjects.bServiceAreaData)
-                cBeamNode.UpdateMe(obj.vSA)
-                obj.vSA = cBeamNode
+                Dim vServiceArea As BeamDataObjects.bServiceAreaData = CType(vsaNode.Tag, BeamDataObjects.bServiceAreaData)
+                vServiceArea.UpdateMe(obj.vSA)
+                obj.vSA = vServiceArea
             Else
                 Return False
             End If
@@ -643,9 +643,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Dim vteNode As TreeNode = Nothing
             BeamDataObjects.GlobalRoutines.FindChildByType(vtSelNode.Nodes(0), GetType(BeamDataObjects.bEarthStationList), vteNode)
             If vteNode IsNot Nothing AndAlso TypeOf vteNode.Tag Is BeamDataObjects.bEarthStationList Then
-                Dim cBeamNode As BeamDataObjects.bEarthStationList = CType(vteNode.Tag, BeamDataObjects.bEarthStationList)
-                cBeamNode.UpdateMe(obj.vTP)
-                obj.vTP = cBeamNode
+                Dim vTestPoints As BeamDataObjects.bEarthStationList = CType(vteNode.Tag, BeamDataObjects.bEarthStationList)
+                vTestPoints.UpdateMe(obj.vTP)
+                obj.vTP = vTestPoints
             Else
                 Return False
             End If
@@ -654,9 +654,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Dim veNode As TreeNode = Nothing
             BeamDataObjects.GlobalRoutines.FindChildByType(vtSelNode.Nodes(0), GetType(BeamDataObjects.bEarthStationData), veNode)
             If veNode IsNot Nothing AndAlso TypeOf veNode.Tag Is BeamDataObjects.bEarthStationData Then
-                Dim cBeamNode As BeamDataObjects.bEarthStationData = CType(veNode.Tag, BeamDataObjects.bEarthStationData)
-                cBeamNode.UpdateMe(obj.vES)
-                obj.vES = cBeamNode
+                Dim vEarthStation As BeamDataObjects.bEarthStationData = CType(veNode.Tag, BeamDataObjects.bEarthStationData)
+                vEarthStation.UpdateMe(obj.vES)
+                obj.vES = vEarthStation
             Else
                 Return False
             End If
@@ -665,9 +665,9 @@ Partial Public Class frmAppendix30B_A4_Downlink
             Dim inNode As TreeNode = Nothing
             BeamDataObjects.GlobalRoutines.FindChildByType(vtSelNode.Nodes(1), GetType(BeamDataObjects.bContourData), inNode)
             If inNode IsNot Nothing AndAlso TypeOf inNode.Tag Is BeamDataObjects.bContourData Then
-                Dim cBeamNode As BeamDataObjects.bContourData = CType(inNode.Tag, BeamDataObjects.bContourData)
-                cBeamNode.UpdateMe(obj.iCO)
-                obj.iCO = cBeamNode
+                Dim iContour As BeamDataObjects.bContourData = CType(inNode.Tag, BeamDataObjects.bContourData)
+                iContour.UpdateMe(obj.iCO)
+                obj.iCO = iContour
             Else
                 Return False
             End If
