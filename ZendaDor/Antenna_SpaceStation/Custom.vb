@@ -84,17 +84,17 @@ Namespace Antenna_SpaceStation
         ''' missing Data values count as equal, but one missing does not.
         ''' </summary>
         Public Overrides Function Equals(obj As Object) As Boolean
-            Dim typZ As Custom
+            Dim other As Custom
             If TypeOf obj Is Custom Then
-                typZ = CType(obj, Custom)
-                If blnCoPolar <> typZ.blnCoPolar Then
+                other = CType(obj, Custom)
+                If blnCoPolar <> other.blnCoPolar Then
                     Return False
-                ElseIf blnUseGXTGainLookup <> typZ.blnUseGXTGainLookup Then
+                ElseIf blnUseGXTGainLookup <> other.blnUseGXTGainLookup Then
                     Return False
                 Else
-                    If Data IsNot Nothing AndAlso typZ.Data IsNot Nothing Then
-                        If Data.Equals(typZ.Data) = False Then Return False
-                    ElseIf Data IsNot Nothing OrElse typZ.Data IsNot Nothing Then
+                    If Data IsNot Nothing AndAlso other.Data IsNot Nothing Then
+                        If Data.Equals(other.Data) = False Then Return False
+                    ElseIf Data IsNot Nothing OrElse other.Data IsNot Nothing Then
                         Return False
                     End If
                     Return True
@@ -133,7 +133,7 @@ Namespace Antenna_SpaceStation
                 End If
 
                 Dim pts As New List(Of PointF)
-                Dim radius As Single() = {0}
+                Dim gains As Single() = {0}
                 Dim bad As Integer() = {0}
 
                 For x As Integer = 0 To CHUNK_SIZE - 1
@@ -143,12 +143,12 @@ Namespace Antenna_SpaceStation
                 Next
 
 
-                ITU_SHAPEDBEAM.AntGainGXT(strGXTFile, objWanted, pts.ToArray, radius, bad)
+                ITU_SHAPEDBEAM.AntGainGXT(strGXTFile, objWanted, pts.ToArray, gains, bad)
                 For y As Integer = 0 To pts.Count - 1
                     ' A nonzero bad flag marks a point without a result. Adding Nothing keeps the
                     ' output aligned one-to-one with the input points.
                     If bad(y) = 0 Then
-                        lstGain.Add(radius(y))
+                        lstGain.Add(gains(y))
                     Else
                         lstGain.Add(Nothing)
                     End If
@@ -356,16 +356,16 @@ Namespace Antenna_SpaceStation
                     End Using
 
                     Dim pt() As PointF = {location}
-                    Dim radius() As Single = {0}
+                    Dim gains() As Single = {0}
                     Dim bad() As Integer = {0}
 
                     Try
                         ITU_SHAPEDBEAM.Open()
                         Select Case typ
                             Case typGain.Wanted
-                                ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Wanted, pt, radius, bad)
+                                ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Wanted, pt, gains, bad)
                             Case typGain.Interferer
-                                ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Interferer, pt, radius, bad)
+                                ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Interferer, pt, gains, bad)
                         End Select
                     Catch ex As Exception
                         ' Any failure, including Open, is reported with the same message. The
@@ -378,7 +378,7 @@ Namespace Antenna_SpaceStation
                     End Try
 
                     If bad(0) = 0 Then
-                        sngGainBase = radius(0)
+                        sngGainBase = gains(0)
                     Else
                         sngGainBase = Nothing
                     End If
@@ -407,21 +407,21 @@ Namespace Antenna_SpaceStation
             If blnUseGXTGainLookup Then
                 Dim objFI As IO.FileInfo = ConstructGXTFile()
                 Dim pt() As PointF = points.ToArray()
-                Dim radius() As Single = {0}
+                Dim gains() As Single = {0}
                 Dim bad() As Integer = {0}
 
                 Try
                     ITU_SHAPEDBEAM.Open()
                     Select Case typ
                         Case typGain.Wanted
-                            ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Wanted, pt, radius, bad)
+                            ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Wanted, pt, gains, bad)
                         Case typGain.Interferer
-                            ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Interferer, pt, radius, bad)
+                            ITU_SHAPEDBEAM.AntGainGXT(objFI.FullName, SHAPEDBEAM.Wanted.Interferer, pt, gains, bad)
                     End Select
 
                     For x As Integer = 0 To pt.Count - 1
                         If bad(x) = 0 Then
-                            lstResult.Add(radius(x))
+                            lstResult.Add(gains(x))
                         Else
                             lstResult.Add(Nothing)
                         End If
