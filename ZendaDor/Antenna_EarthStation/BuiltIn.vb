@@ -372,27 +372,27 @@ Namespace Antenna_EarthStation
         ''' </summary>
         Private Function REC_S580_6_CO(ByVal offaxisAngle As Single) As Single?
 
-            Dim MainLobeGainToAverageSideLobe As Double = Math.Sqrt((10 ^ (sngGainMax.Value / 10)) / (sngEfficiency.Value * Math.PI ^ 2))
+            Dim DOverLambda As Double = Math.Sqrt((10 ^ (sngGainMax.Value / 10)) / (sngEfficiency.Value * Math.PI ^ 2))
             Dim GM1 As Double
-            Select Case MainLobeGainToAverageSideLobe
-                Case Is < 50 : GM1 = 2 + 15 * Math.Log10(MainLobeGainToAverageSideLobe)
-                Case Is >= 100 : GM1 = -1 + 15 * Math.Log10(MainLobeGainToAverageSideLobe)
-                Case Else : GM1 = -21 + 25 * Math.Log10(MainLobeGainToAverageSideLobe)
+            Select Case DOverLambda
+                Case Is < 50 : GM1 = 2 + 15 * Math.Log10(DOverLambda)
+                Case Is >= 100 : GM1 = -1 + 15 * Math.Log10(DOverLambda)
+                Case Else : GM1 = -21 + 25 * Math.Log10(DOverLambda)
             End Select
-            Dim PRecommendedBreakpoint As Double = 20 / MainLobeGainToAverageSideLobe * Math.Sqrt(sngGainMax.Value - GM1)
+            Dim PRecommendedBreakpoint As Double = 20 / DOverLambda * Math.Sqrt(sngGainMax.Value - GM1)
 
             Dim TransitionRegionOffAxisAngle As Double
-            If MainLobeGainToAverageSideLobe < 100 Then
-                TransitionRegionOffAxisAngle = 100 / MainLobeGainToAverageSideLobe
+            If DOverLambda < 100 Then
+                TransitionRegionOffAxisAngle = 100 / DOverLambda
             Else
-                TransitionRegionOffAxisAngle = 15.85 * MainLobeGainToAverageSideLobe ^ -0.6
+                TransitionRegionOffAxisAngle = 15.85 * DOverLambda ^ -0.6
             End If
 
             ' From this angle out to 180 degrees the gain is a constant back-lobe level instead of
             ' the sloped sidelobe.
             Dim PSecondBreakpointThreshold As Double = 47.863009232263829 ' Single Sided
 
-            Select Case MainLobeGainToAverageSideLobe
+            Select Case DOverLambda
 
                 Case Is < 50
 
@@ -406,7 +406,7 @@ Namespace Antenna_EarthStation
                         EthLoss = sngGainMax
                         ' The main lobe falls off quadratically from gainMax until it reaches GM1
                         ' at the breakpoint.
-                        EthLoss -= (0.0025 * (MainLobeGainToAverageSideLobe * offaxisAngle) ^ 2)
+                        EthLoss -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
 
                         Return CSng(EthLoss.Value)
 
@@ -416,11 +416,11 @@ Namespace Antenna_EarthStation
 
                     ElseIf offaxisAngle < PSecondBreakpointThreshold Then
 
-                        Return CSng(52 - 10 * Math.Log10(MainLobeGainToAverageSideLobe) - 25 * Math.Log10(offaxisAngle))
+                        Return CSng(52 - 10 * Math.Log10(DOverLambda) - 25 * Math.Log10(offaxisAngle))
 
                     ElseIf offaxisAngle <= 180 Then
 
-                        Return CSng(10 - 10 * Math.Log10(MainLobeGainToAverageSideLobe))
+                        Return CSng(10 - 10 * Math.Log10(DOverLambda))
 
                     End If
 
@@ -434,7 +434,7 @@ Namespace Antenna_EarthStation
 
                         Dim EthLoss As Double?
                         EthLoss = sngGainMax
-                        EthLoss -= (0.0025 * (MainLobeGainToAverageSideLobe * offaxisAngle) ^ 2)
+                        EthLoss -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
 
                         Return CSng(EthLoss.Value)
 
@@ -471,19 +471,19 @@ Namespace Antenna_EarthStation
         ''' </summary>
         Private Function REC_S465_5_CO(ByVal offaxisAngle As Single) As Single?
 
-            Dim MainLobeGainToAverageSideLobe As Double = Math.Sqrt((10 ^ (sngGainMax.Value / 10)) / (sngEfficiency.Value * Math.PI ^ 2))
+            Dim DOverLambda As Double = Math.Sqrt((10 ^ (sngGainMax.Value / 10)) / (sngEfficiency.Value * Math.PI ^ 2))
             Dim PMainLobeUpperBoundGain As Double
             Dim PRecommendedBreakpoint As Double
             Dim TransitionRegionOffAxisAngle As Double
 
-            If MainLobeGainToAverageSideLobe <= 100 Then
-                PMainLobeUpperBoundGain = -18 + 25 * Math.Log10(MainLobeGainToAverageSideLobe)
-                TransitionRegionOffAxisAngle = 100 / MainLobeGainToAverageSideLobe
+            If DOverLambda <= 100 Then
+                PMainLobeUpperBoundGain = -18 + 25 * Math.Log10(DOverLambda)
+                TransitionRegionOffAxisAngle = 100 / DOverLambda
             Else
                 PMainLobeUpperBoundGain = 32
                 TransitionRegionOffAxisAngle = 1
             End If
-            PRecommendedBreakpoint = 20 / MainLobeGainToAverageSideLobe * Math.Sqrt(sngGainMax.Value - PMainLobeUpperBoundGain)
+            PRecommendedBreakpoint = 20 / DOverLambda * Math.Sqrt(sngGainMax.Value - PMainLobeUpperBoundGain)
             Dim PSecondBreakpointThreshold As Double = 47.863009232263829 ' Single Sided
             If offaxisAngle < 0 Then
 
@@ -493,7 +493,7 @@ Namespace Antenna_EarthStation
 
                 Dim EthLoss As Double?
                 EthLoss = sngGainMax
-                EthLoss -= (0.0025 * (MainLobeGainToAverageSideLobe * offaxisAngle) ^ 2)
+                EthLoss -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
 
                 Return CSng(EthLoss.Value)
 
@@ -522,18 +522,18 @@ Namespace Antenna_EarthStation
         ''' </summary>
         Private Function AP8_DefaultES(ByVal offAxisAngle As Single) As Single?
 
-            Dim PGain As Double = 10 ^ ((sngGainMax.Value - 7.7) / 20)
-            If PGain >= 100 Then
+            Dim DOverLambda As Double = 10 ^ ((sngGainMax.Value - 7.7) / 20)
+            If DOverLambda >= 100 Then
 
-                Dim P8847G1 As Double = 2 + 15 * Math.Log10(PGain)
-                Dim P8847X As Double = 20 / PGain * (sngGainMax.Value - P8847G1) ^ 0.5
-                Dim P8847X1 As Double = 15.85 * PGain ^ -0.6
+                Dim P8847G1 As Double = 2 + 15 * Math.Log10(DOverLambda)
+                Dim P8847X As Double = 20 / DOverLambda * (sngGainMax.Value - P8847G1) ^ 0.5
+                Dim P8847X1 As Double = 15.85 * DOverLambda ^ -0.6
 
                 ' Negative angles are not rejected here, unlike in the ITU-R patterns. They fall
                 ' into the main-lobe formula.
                 If offAxisAngle < P8847X Then
 
-                    Return CSng(sngGainMax.Value - 0.0025 * (PGain * offAxisAngle) ^ 2)
+                    Return CSng(sngGainMax.Value - 0.0025 * (DOverLambda * offAxisAngle) ^ 2)
 
                 ElseIf offAxisAngle < P8847X1 Then
 
@@ -551,14 +551,14 @@ Namespace Antenna_EarthStation
 
             Else
 
-                Dim P8847G1 As Double = 2 + 15 * Math.Log10(PGain)
-                Dim P8847X As Double = 20 / PGain * (sngGainMax.Value - P8847G1) ^ 0.5
-                Dim P8847G2 As Double = 52 - 10 * Math.Log10(PGain)
-                Dim P8847X1 As Double = 100 / PGain
+                Dim P8847G1 As Double = 2 + 15 * Math.Log10(DOverLambda)
+                Dim P8847X As Double = 20 / DOverLambda * (sngGainMax.Value - P8847G1) ^ 0.5
+                Dim P8847G2 As Double = 52 - 10 * Math.Log10(DOverLambda)
+                Dim P8847X1 As Double = 100 / DOverLambda
 
                 If offAxisAngle < P8847X Then
 
-                    Return CSng(sngGainMax.Value - 0.0025 * (PGain * offAxisAngle) ^ 2)
+                    Return CSng(sngGainMax.Value - 0.0025 * (DOverLambda * offAxisAngle) ^ 2)
 
                 ElseIf offAxisAngle < P8847X1 Then
 
@@ -570,7 +570,7 @@ Namespace Antenna_EarthStation
 
                 ElseIf offAxisAngle <= 180 Then
 
-                    Return CSng(10 - 10 * Math.Log10(PGain))
+                    Return CSng(10 - 10 * Math.Log10(DOverLambda))
 
                 End If
 
