@@ -402,13 +402,13 @@ Namespace Antenna_EarthStation
 
                     ElseIf offaxisAngle < PRecommendedBreakpoint Then
 
-                        Dim EthLoss As Double?
-                        EthLoss = sngGainMax
+                        Dim mainLobeGain As Double?
+                        mainLobeGain = sngGainMax
                         ' The main lobe falls off quadratically from gainMax until it reaches GM1
                         ' at the breakpoint.
-                        EthLoss -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
+                        mainLobeGain -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
 
-                        Return CSng(EthLoss.Value)
+                        Return CSng(mainLobeGain.Value)
 
                     ElseIf offaxisAngle < TransitionRegionOffAxisAngle Then
 
@@ -432,11 +432,11 @@ Namespace Antenna_EarthStation
 
                     ElseIf offaxisAngle < PRecommendedBreakpoint Then
 
-                        Dim EthLoss As Double?
-                        EthLoss = sngGainMax
-                        EthLoss -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
+                        Dim mainLobeGain As Double?
+                        mainLobeGain = sngGainMax
+                        mainLobeGain -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
 
-                        Return CSng(EthLoss.Value)
+                        Return CSng(mainLobeGain.Value)
 
                     ElseIf offaxisAngle < TransitionRegionOffAxisAngle Then
 
@@ -491,11 +491,11 @@ Namespace Antenna_EarthStation
 
             ElseIf offaxisAngle < PRecommendedBreakpoint Then
 
-                Dim EthLoss As Double?
-                EthLoss = sngGainMax
-                EthLoss -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
+                Dim mainLobeGain As Double?
+                mainLobeGain = sngGainMax
+                mainLobeGain -= (0.0025 * (DOverLambda * offaxisAngle) ^ 2)
 
-                Return CSng(EthLoss.Value)
+                Return CSng(mainLobeGain.Value)
 
             ElseIf offaxisAngle < TransitionRegionOffAxisAngle Then
 
