@@ -341,15 +341,15 @@ Namespace ServiceArea_SpaceStation
         ''' a non-numeric one, and two non-numeric numbers compare equal.
         ''' </summary>
         Public Function CompareTo(other As interfaceSpaceStationSA) As Integer Implements IComparable(Of interfaceSpaceStationSA).CompareTo
-            Dim otherInt As Integer = 0
-            Dim rtn As Integer = 0
+            Dim thisNumber As Integer = 0
+            Dim otherNumber As Integer = 0
 
             'Convert this S/A number into an integer
-            If Integer.TryParse(SANumber(), otherInt) Then
+            If Integer.TryParse(SANumber(), thisNumber) Then
                 'convert other S/A into integer 
-                If Integer.TryParse(other.SANumber(), rtn) Then
+                If Integer.TryParse(other.SANumber(), otherNumber) Then
                     'Got both integers -  just compare them
-                    Return otherInt.CompareTo(rtn)
+                    Return thisNumber.CompareTo(otherNumber)
                 Else
                     'This can be converted but other list item cannot
                     Return 1
@@ -357,7 +357,7 @@ Namespace ServiceArea_SpaceStation
                 End If
             Else
                 'This cannot be converted into an integer so see if other list item can
-                If Integer.TryParse(other.SANumber(), rtn) Then
+                If Integer.TryParse(other.SANumber(), otherNumber) Then
                     Return -1
                 Else
                     'Neither can be converted into an integer
@@ -582,13 +582,13 @@ Namespace ServiceArea_SpaceStation
             Dim totalProgress As Integer = points.Count
             ' Progress is reported about every 1 percent; e.g. 25,000 points report at every 250th
             ' point. Lists of fewer than 150 points report at every point.
-            Dim KeepOn As Integer = CInt(totalProgress / 100)
-            If KeepOn < 1 Then KeepOn = 1
+            Dim reportInterval As Integer = CInt(totalProgress / 100)
+            If reportInterval < 1 Then reportInterval = 1
 
 
             ' An empty list skips the loop, so a totalProgress of zero is never divided by.
             For index As Integer = 0 To points.Count - 1
-                If Not objProgress Is Nothing AndAlso index Mod KeepOn = 0 Then _
+                If Not objProgress Is Nothing AndAlso index Mod reportInterval = 0 Then _
                     objProgress.Report(New ProgressEventArgs(CInt(((100 * index) / totalProgress)), ""))
 
                 If _hodo.IsVisible(PtDegToRad(points.Item(index))) Then _lst.Add(points.Item(index))
@@ -652,15 +652,15 @@ Namespace ServiceArea_SpaceStation
         ''' Uses the same ordering rule as GIMS.CompareTo.
         ''' </summary>
         Public Function CompareTo(other As interfaceSpaceStationSA) As Integer Implements IComparable(Of interfaceSpaceStationSA).CompareTo
-            Dim otherInt As Integer = 0
-            Dim rtn As Integer = 0
+            Dim thisNumber As Integer = 0
+            Dim otherNumber As Integer = 0
 
             'Convert this S/A number into an integer
-            If Integer.TryParse(SANumber(), otherInt) Then
+            If Integer.TryParse(SANumber(), thisNumber) Then
                 'convert other S/A into integer 
-                If Integer.TryParse(other.SANumber(), rtn) Then
+                If Integer.TryParse(other.SANumber(), otherNumber) Then
                     'Got both integers -  just compare them
-                    Return otherInt.CompareTo(rtn)
+                    Return thisNumber.CompareTo(otherNumber)
                 Else
                     'This can be converted but other list item cannot
                     Return 1
@@ -668,7 +668,7 @@ Namespace ServiceArea_SpaceStation
                 End If
             Else
                 'This cannot be converted into an integer so see if other list item can
-                If Integer.TryParse(other.SANumber(), rtn) Then
+                If Integer.TryParse(other.SANumber(), otherNumber) Then
                     Return -1
                 Else
                     'Neither can be converted into an integer
