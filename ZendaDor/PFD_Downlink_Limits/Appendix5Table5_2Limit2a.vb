@@ -47,16 +47,16 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function PFDLimitInsideReferenceBandwidth(ByVal vGroup As ZendaDor.Coordination.Data.cGroupData, ByVal iGroup As ZendaDor.Coordination.Data.cGroupData, ByVal objResult As Coordination.PFD_DownlinkGSO.Result) As Double
             Dim value1 As Double = PFDLimitInsideReferenceBandwidth1(vGroup, iGroup, objResult)
             PFD_ReferenceBandwidth = 4
-            Dim pfd1 As Double = value1 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
+            Dim delta1 As Double = value1 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
             Dim value2 As Double = PFDLimitInsideReferenceBandwidth2(vGroup, iGroup, objResult)
             PFD_ReferenceBandwidth = 1000
-            Dim pfd2 As Double = value2 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
+            Dim delta2 As Double = value2 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
 
             ' The mask with the smaller margin wins, and a tie goes to the 4 mask. The bandwidth is
             ' set again here so that PFD and PFD_ReferenceBandwidth leave this call as a matching
             ' pair. Without this step the bandwidth would stay at 1000 even when the first mask is
             ' returned.
-            If pfd1 <= pfd2 Then
+            If delta1 <= delta2 Then
                 PFD = value1
                 PFD_ReferenceBandwidth = 4
             Else

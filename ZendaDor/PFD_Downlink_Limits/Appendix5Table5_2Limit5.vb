@@ -68,12 +68,12 @@ Namespace PFD_Downlink_Limits
         Public Overrides Function PFDLimitInsideReferenceBandwidth(ByVal vGroup As ZendaDor.Coordination.Data.cGroupData, ByVal iGroup As ZendaDor.Coordination.Data.cGroupData, ByVal objResult As Coordination.PFD_DownlinkGSO.Result) As Double
             Dim value1 As Double = PFDLimitInsideReferenceBandwidth1(vGroup, iGroup, objResult)
             PFD_ReferenceBandwidth = 4
-            Dim pfd1 As Double = value1 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
+            Dim delta1 As Double = value1 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
             Dim value2 As Double = PFDLimitInsideReferenceBandwidth2(vGroup, iGroup, objResult)
             PFD_ReferenceBandwidth = 1000
-            Dim pfd2 As Double = value2 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
+            Dim delta2 As Double = value2 - PFDInsideReferenceBandwidth(vGroup, iGroup, objResult)
 
-            If pfd1 <= pfd2 Then
+            If delta1 <= delta2 Then
                 PFD = value1
                 PFD_ReferenceBandwidth = 4
             Else
