@@ -99,21 +99,21 @@ Public Class LimitList
     ''' whatever this instance holds.
     ''' </summary>
     Public Shadows Function Clone() As LimitList
-        Dim strList1 As New LimitList
+        Dim copy As New LimitList
 
         If Data IsNot Nothing AndAlso Data.Count > 0 Then
             For Each LimitList As interfaceLimitList In Data
-                strList1.Data.Add(LimitList.Clone)
+                copy.Data.Add(LimitList.Clone)
             Next
         End If
 
         If CustomData IsNot Nothing AndAlso CustomData.Count > 0 Then
             For Each Limit As interfaceLimit In CustomData
-                strList1.CustomData.Add(Limit.Clone)
+                copy.CustomData.Add(Limit.Clone)
             Next
         End If
 
-        Return strList1
+        Return copy
     End Function
 #End Region
 
