@@ -254,9 +254,9 @@ Namespace PFD_Downlink_Limits
                 If iGroup IsNot Nothing AndAlso iGroup.Parent IsNot Nothing AndAlso iGroup.Parent.Parent IsNot Nothing Then
                     If iGroup.Parent.Parent.OrbitalPosition.HasValue Then
 
-                        Dim gims As New ServiceArea_SpaceStation.Custom
+                        Dim objRes As New ServiceArea_SpaceStation.Custom
                         Dim o As New ITUAPI.GIMS.ServiceArea_Data
-                        gims.Data = o
+                        objRes.Data = o
                         o.sat_pos = iGroup.Parent.Parent.OrbitalPosition.Value
 
                         Try
@@ -288,7 +288,7 @@ Namespace PFD_Downlink_Limits
 
                             ' Assigned only after all areas are added, so a failure part-way
                             ' leaves the cache empty and the next call tries again.
-                            cachedRegion = gims
+                            cachedRegion = objRes
                             cachedData = o
 
                         Finally
@@ -442,9 +442,9 @@ Namespace PFD_Downlink_Limits
                         Try
                             ITU_IDWM.Lock()
 
-                            Dim gims As New ServiceArea_SpaceStation.Custom
+                            Dim objRes As New ServiceArea_SpaceStation.Custom
                             Dim o As New ITUAPI.GIMS.ServiceArea_Data
-                            gims.Data = o
+                            objRes.Data = o
                             o.sat_pos = iGroup.Parent.Parent.OrbitalPosition.Value
 
                             Dim x1 As New ITUAPI.GIMS.Elements.ServiceArea_Region
@@ -452,7 +452,7 @@ Namespace PFD_Downlink_Limits
                             x1.pos = ZendaDor.BeamDataObjects.GlobalRoutines.PointsRadToDeg(ITU_IDWM.RetrieveCountryWindow("XR3").ToArray).ToArray
                             o.regions = ZendaDor.BeamDataObjects.GlobalRoutines.AddToArray(o.regions, x1)
 
-                            cachedRegion = gims
+                            cachedRegion = objRes
                             cachedData = o
                         Finally
                             ' Released even if the country window lookup throws.
