@@ -355,12 +355,12 @@ Partial Public Class frmPFD_Downlink
     End Sub
 
     Private Sub MoveInterfererOrbitalPosition(ByVal sender As Object, ByVal e As Coordination.Data.gNoticeData.MoveEventArgs)
-        Dim tmpISA As TreeNode = Nothing
+        Dim tmpIBD As TreeNode = Nothing
         ' Interferer moves require the interferer contour node, not a service area node, to be
         ' present.
-        FindChildByType(cBeamDataViewer.treeData.Nodes(0), GetType(bContourData), tmpISA)
+        FindChildByType(cBeamDataViewer.treeData.Nodes(0), GetType(bContourData), tmpIBD)
 
-        If tmpISA IsNot Nothing Then
+        If tmpIBD IsNot Nothing Then
             Dim dblPos As Single
             If Single.TryParse(e.oldSatPos, dblPos) Then
                 prevData = objInit.currentData.Clone

@@ -421,15 +421,15 @@ Partial Public Class frmPFD_Downlink
                     UpdateMap(True)
                 Case Me.toolLimit.Name
                     Using f As New frmPFDDownlinkLimit()
-                        Dim vData As Coordination.Data.cNoticeData = Nothing
+                        Dim vNoticeData As Coordination.Data.cNoticeData = Nothing
                         Dim vBeamData As Coordination.Data.cBeamData = Nothing
                         Dim vGroupData As Coordination.Data.cGroupData = Nothing
-                        objInit.currentData.ToVDataForLimit(vData, vBeamData, vGroupData)
-                        Dim iData As Coordination.Data.cNoticeData = Nothing
+                        objInit.currentData.ToVDataForLimit(vNoticeData, vBeamData, vGroupData)
+                        Dim iNoticeData As Coordination.Data.cNoticeData = Nothing
                         Dim iBeamData As Coordination.Data.cBeamData = Nothing
                         Dim iGroupData As Coordination.Data.cGroupData = Nothing
                         Dim iEmissData As Coordination.Data.cEmissionData = Nothing
-                        objInit.currentData.ToIDataForLimit(iData, iBeamData, iGroupData, iEmissData)
+                        objInit.currentData.ToIDataForLimit(iNoticeData, iBeamData, iGroupData, iEmissData)
 
                         ' The dialog receives the current limit and the group data of both sides.
                         ' The group data is extracted above from the current inputs.
