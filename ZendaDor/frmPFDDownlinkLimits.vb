@@ -38,13 +38,13 @@ Public Class frmPFDDownlinkLimits
                 lvItems.Add(lvItem)
             Next
         End If
-        For Each [interface] As interfaceLimitList In _Data.Data
-            Dim group As ListViewGroup = New ListViewGroup([interface].Name & " (" & [interface].Description & ")")
+        For Each limitList As interfaceLimitList In _Data.Data
+            Dim group As ListViewGroup = New ListViewGroup(limitList.Name & " (" & limitList.Description & ")")
             lv.Groups.Add(group)
             ' Only entries that are a List(Of interfaceLimit) add rows; any other entry shows as
             ' an empty group.
-            If TypeOf ([interface]) Is List(Of interfaceLimit) Then
-                For Each limitItem As interfaceLimit In DirectCast([interface], List(Of interfaceLimit))
+            If TypeOf (limitList) Is List(Of interfaceLimit) Then
+                For Each limitItem As interfaceLimit In DirectCast(limitList, List(Of interfaceLimit))
                     Dim lvItem As ListViewItem = InterfaceLimitToListViewItem(limitItem)
                     lvItem.Group = group
                     lvItems.Add(lvItem)
