@@ -27,9 +27,9 @@ Public Class frmAGGSOEdit
     Public Sub Initialize(ByVal strName As String, ByVal orbitalLocation As Single)
         Dim gsoData As New ITUAPI.GIMS.GSO_Data
         gsoData.sat_pos = orbitalLocation
-        Dim _splat_data As New AGGSO_SpaceStation.Custom(gsoData, True)
-        _splat_data.Name = strName
-        Me.Initialize(_splat_data)
+        Dim customData As New AGGSO_SpaceStation.Custom(gsoData, True)
+        customData.Name = strName
+        Me.Initialize(customData)
     End Sub
 
     Private Sub ValidateData()
