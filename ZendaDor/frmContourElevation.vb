@@ -32,7 +32,7 @@ Public Class frmContourElevation
         'Gain
         err.SetError(txtGain, "")
         Try
-            Dim fVal As Single = CSng(Me.Gain)
+            Dim fVal As Single = Me.Gain
             If fVal < -999 OrElse fVal > 0 Then
                 err.SetError(txtGain, "The specified gain value must be between 0 and -999")
             End If
@@ -43,7 +43,7 @@ Public Class frmContourElevation
         'Elevation
         err.SetError(txtElevation, "")
         Try
-            Dim fVal As Single = CSng(Me.Elevation)
+            Dim fVal As Single = Me.Elevation
             If fVal < 0 OrElse fVal > 90 Then
                 err.SetError(txtElevation, "The specified elevation angle value must be between 0 and 90")
             End If

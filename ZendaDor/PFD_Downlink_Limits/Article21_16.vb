@@ -194,7 +194,7 @@ Public Class StandardFixed
                 ' The density-based value is used only when the total power exceeds the power that
                 ' falls within the reference bandwidth. Otherwise the carrier PFD is already the
                 ' smaller figure.
-                If CDbl(.Power) > CDbl(lngRB_PFD) Then
+                If .Power > lngRB_PFD Then
                     Return .PFDd + 10 * Math.Log10(PFD_ReferenceBandwidth * 1000)
                 Else
                     Return .PFD
