@@ -403,8 +403,7 @@ Namespace AGGSO_SpaceStation
         End Function
 
         Public Function Clone() As interfaceSpaceStationAGGSO Implements interfaceSpaceStationAGGSO.Clone
-            Dim obj As New Ellipse(OrbitalLocation, Data.Clone, maxGain, blnCoPolar)
-            Return obj
+            Return New Ellipse(OrbitalLocation, Data.Clone, maxGain, blnCoPolar)
         End Function
         Public Function GainGSO(longitude As Single) As Single? Implements interfaceSpaceStationAGGSO.GainGSO
             RetrieveCustom()

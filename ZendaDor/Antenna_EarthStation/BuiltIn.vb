@@ -349,9 +349,7 @@ Namespace Antenna_EarthStation
 
             ' Passing Nothing as the token gives the default token, which is never cancelled, and
             ' no progress is reported.
-            Dim a As New Custom With {.Data = lstGain(Nothing, Nothing, 0.01, 180, 100)}
-
-            Return a
+            Return New Custom With {.Data = lstGain(Nothing, Nothing, 0.01, 180, 100)}
 
         End Function
 

@@ -30,12 +30,11 @@ Namespace PFD_Downlink_Limits
         ''' PFD is not copied because the constructor sets it again.
         ''' </summary>
         Public Overrides Function Clone() As interfaceLimit
-            Dim result As New Appendix30Annex1Case1a With {
+            Return New Appendix30Annex1Case1a With {
                 .Name = Name,
                 .Description = Me.Description,
                 .blnEnabled = Me.blnEnabled
             }
-            Return result
         End Function
 
         Public Overrides Function SortOrder() As Integer

@@ -71,12 +71,11 @@ Namespace PFD_Downlink_Limits
             Return True
         End Function
         Public Overrides Function Clone() As interfaceLimit
-            Dim result As New Appendix30Annex1Case1b With {
+            Return New Appendix30Annex1Case1b With {
                 .Name = Me.Name,
                 .Description = Me.Description,
                 .blnEnabled = Me.blnEnabled
             }
-            Return result
         End Function
 
         Public Overrides Function SortOrder() As Integer

@@ -91,13 +91,11 @@ Namespace PFD_Downlink_Limits
         ''' from the constructor, and the cached region is rebuilt on demand.
         ''' </summary>
         Public Overrides Function Clone() As interfaceLimit
-            Dim result As New Appendix5Table5_2Limit1bNote8 With {
+            Return New Appendix5Table5_2Limit1bNote8 With {
                 .Name = Me.Name,
                 .Description = Me.Description,
                 .blnEnabled = Me.blnEnabled
             }
-
-            Return result
         End Function
 
         Public Overrides Function SortOrder() As Integer

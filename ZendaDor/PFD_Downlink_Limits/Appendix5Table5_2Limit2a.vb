@@ -108,13 +108,11 @@ Namespace PFD_Downlink_Limits
         End Function
 
         Public Overrides Function Clone() As interfaceLimit
-            Dim result As New Appendix5Table5_2Limit2a With {
+            Return New Appendix5Table5_2Limit2a With {
                 .Name = Me.Name,
                 .Description = Me.Description,
                 .blnEnabled = Me.blnEnabled
             }
-
-            Return result
         End Function
 
         Public Overrides Function SortOrder() As Integer

@@ -62,12 +62,11 @@ Namespace PFD_Downlink_Limits
         ''' The reference bandwidth is not copied, because the constructor already sets it to 1000.
         ''' </summary>
         Public Overrides Function Clone() As interfaceLimit
-            Dim result As New Appendix5Table5_2Limit2b With {
+            Return New Appendix5Table5_2Limit2b With {
                 .Name = Me.Name,
                 .Description = Me.Description,
                 .blnEnabled = Me.blnEnabled
             }
-            Return result
         End Function
 
         Public Overrides Function SortOrder() As Integer

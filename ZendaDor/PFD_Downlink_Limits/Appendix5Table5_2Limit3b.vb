@@ -53,12 +53,11 @@ Namespace PFD_Downlink_Limits
         ''' The reference bandwidth is left to the constructor rather than copied.
         ''' </summary>
         Public Overrides Function Clone() As interfaceLimit
-            Dim result As New Appendix5Table5_2Limit3b With {
+            Return New Appendix5Table5_2Limit3b With {
                 .Name = Me.Name,
                 .Description = Me.Description,
                 .blnEnabled = Me.blnEnabled
             }
-            Return result
 
         End Function
 
