@@ -138,8 +138,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
     ' Cleared before parsing so a corrected entry loses its old message.
     err.SetError(txtPFD1, "")
     Try
-      Dim Value As Single = PFD1
-      Data.PFD1 = Value
+      Data.PFD1 = PFD1
     Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtPFD1, "Unable to convert '" & txtPFD1.Text & "' to numeric data.")
     End Try
@@ -147,8 +146,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
 
     err.SetError(txtPFD2, "")
     Try
-      Dim Value As Single = PFD2
-      Data.PFD2 = Value
+      Data.PFD2 = PFD2
     Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtPFD2, "Unable to convert '" & txtPFD2.Text & "' to numeric data.")
     End Try
@@ -177,8 +175,7 @@ Public Class ctrlPFDDownlinkLimit_ByArrivalAngle
 
     err.SetError(txtRefBW, "")
     Try
-      Dim Value As Single = ReferenceBW
-      Data.PFD_ReferenceBandwidth = Value
+      Data.PFD_ReferenceBandwidth = ReferenceBW
     Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
       err.SetError(txtRefBW, "Unable to convert '" & txtRefBW.Text & "' to numeric data.")
     End Try

@@ -65,9 +65,7 @@ Public Class frmAGGSOEdit
     Private Sub DisplayData()
         Me.txtData.Text = ""
         If (Not Me.Data.Data Is Nothing AndAlso Not Me.Data.Data.points Is Nothing) Then
-            Dim strResult As String = Me.GSOPointsToString(Me.Data.Data.points.ToList)
-
-            Me.txtData.Text = strResult
+            Me.txtData.Text = Me.GSOPointsToString(Me.Data.Data.points.ToList)
         End If
     End Sub
 
@@ -137,9 +135,7 @@ Public Class frmAGGSOEdit
 
     Public Sub FixPoints()
         Dim lstPoints As List(Of ITUAPI.GIMS.Elements.GSO_Point) = Me.RetrieveDataFromText(Me.txtData.Text)
-        Dim strResult As String = Me.GSOPointsToString(lstPoints)
-
-        Me.txtData.Text = strResult
+        Me.txtData.Text = Me.GSOPointsToString(lstPoints)
     End Sub
 
 

@@ -40,8 +40,7 @@ Public Class frmSA
 
         Try
             ' Check if number exists in list
-            Dim strNum As String = Number
-            If lstNumbers.Contains(strNum) Then err.SetError(txtNumber, "The Service Area Number specified is already included in this database. Please choose a Service Area Number that does not already exist.")
+            If lstNumbers.Contains(Number) Then err.SetError(txtNumber, "The Service Area Number specified is already included in this database. Please choose a Service Area Number that does not already exist.")
 
             ' Catch any conversion error
         Catch ex As System.Exception When TypeOf ex Is System.InvalidCastException OrElse TypeOf ex Is System.OverflowException

@@ -10,8 +10,7 @@ Public Class frmSatellitePosition
         Get
             ' CSng throws InvalidCastException on text that is not numeric, including an empty
             ' box. ValidateData relies on that exception.
-            Dim rVal As Single = CSng(txtPos.Text)
-            Return Correct(rVal)
+            Return Correct(CSng(txtPos.Text))
         End Get
     End Property
 
