@@ -369,7 +369,7 @@ Partial Public Class frmPFD_Downlink
     Private Function AllowArticle21Steerability(objNotice As cNoticeData, objBeam As cBeamData, objLimit As PFD_Downlink_Limits.interfaceLimit) As Boolean
         ' All four conditions must hold. The gain threshold is inclusive, so a beam gain of
         ' exactly 24.4 qualifies and 24.39 does not.
-        Return (objLimit.AllowArticle21SteerableMethod AndAlso objNotice.PlanID <> FilingData.NoticeData.typPlanID.AP30B AndAlso objBeam.IsSteerable AndAlso objBeam.Gain.Value >= 24.4F)
+        Return (objLimit.AllowArticle21SteerableMethod AndAlso objNotice.PlanID <> FilingData.NoticeData.typPlanID.AP30B AndAlso objBeam.IsSteerable AndAlso objBeam.Gain.Value >= PFD_DownlinkGSO.MinSteerableGain)
     End Function
 
 #End Region
