@@ -313,16 +313,16 @@ Namespace PFD_Downlink_Limits
         ''' </summary>
         Public Overrides Function PFDLimitInsideReferenceBandwidth(ByVal vGroup As Coordination.Data.cGroupData, ByVal iGroup As Coordination.Data.cGroupData, ByVal objResult As Coordination.PFD_DownlinkGSO.Result) As Double
 
-            Dim ga As Single? = SharedRoutines.AngleOfArrival(objResult.satLong, objResult.esLocation)
-            If ga.HasValue Then
+            Dim aoa As Single? = SharedRoutines.AngleOfArrival(objResult.satLong, objResult.esLocation)
+            If aoa.HasValue Then
 
-                If ga.Value < 5 Then
+                If aoa.Value < 5 Then
                     Me.PFD = -135
-                ElseIf ga.Value < 25 Then
+                ElseIf aoa.Value < 25 Then
                     ' Linear ramp of 0.5 per degree between 5 and 25 degrees. At 15 degrees it
                     ' gives -135 + 0.5*10 = -130, and at 25 it reaches -125, joining the flat
                     ' upper part.
-                    Me.PFD = -135 + 0.5 * (ga.Value - 5)
+                    Me.PFD = -135 + 0.5 * (aoa.Value - 5)
                 Else
                     Me.PFD = -125
                 End If
