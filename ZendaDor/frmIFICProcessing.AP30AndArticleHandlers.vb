@@ -60,8 +60,8 @@ Partial Public Class frmIFICProcessing
 
             ' Downlink results hold the earth station one level below the group, so one Parent
             ' step reaches the group. The uplink and Case II handlers read res.vGroup directly.
-            Dim vES As cGroupData = res.vES.Parent
-            Dim iEmiss = res.iEmiss.Parent
+            Dim vGroup As cGroupData = res.vES.Parent
+            Dim iGroup = res.iEmiss.Parent
 
             ' The summary gets only the frequencies shared by the victim and the interfering
             ' group, not either full set.
@@ -73,26 +73,26 @@ Partial Public Class frmIFICProcessing
 
             ' The group's Parent supplies the direction, and that Parent's Parent supplies the
             ' notice ID.
-            AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+            AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
 
             Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
 
             ' A notice without an ID gets no notice-level entry, but the summary row above has
             ' already been added.
-            If vES.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
             End If
 
             Dim glflags As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
             ' The average in MHz is divided by 1000 and floored to give the whole GHz band, so an
             ' average of 11725 MHz becomes 11. Math.Floor is needed because assigning a Double to
             ' an Integer rounds to the nearest value, which would give 12.
-            Dim curFreq As Integer = Math.Floor(iEmiss.Freq.Average(Frequency.enumType.MHz) / 1000)
+            Dim curFreq As Integer = Math.Floor(iGroup.Freq.Average(Frequency.enumType.MHz) / 1000)
 
             ' The group-level entry names the interfering emission's group and beam, while the
             ' notice-level entry above uses the victim's notice.
-            If iEmiss.GroupID.HasValue Then
-                AddToGroupLevelData(coordType, iEmiss.Parent.Name, iEmiss.Parent.Direction, iEmiss.GroupID.Value, curFreq, glflags)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(coordType, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, curFreq, glflags)
             End If
         End If
     End Sub
@@ -106,8 +106,8 @@ Partial Public Class frmIFICProcessing
         If TypeOf e.Result Is Coordination.Appendix8.ResultCaseI_Uplink Then
             Dim res As Coordination.Appendix8.ResultCaseI_Uplink = e.Result
 
-            Dim vES As cGroupData = res.vGroup
-            Dim iEmiss = res.iEmiss.Parent
+            Dim vGroup As cGroupData = res.vGroup
+            Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
 
@@ -115,18 +115,18 @@ Partial Public Class frmIFICProcessing
 
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-            AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+            AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
             Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
 
-            If vES.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
             End If
 
             Dim glflags As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim curFreq As Integer = Math.Floor(iEmiss.Freq.Average(Frequency.enumType.MHz) / 1000)
+            Dim curFreq As Integer = Math.Floor(iGroup.Freq.Average(Frequency.enumType.MHz) / 1000)
 
-            If iEmiss.GroupID.HasValue Then
-                AddToGroupLevelData(coordType, iEmiss.Parent.Name, iEmiss.Parent.Direction, iEmiss.GroupID.Value, curFreq, glflags)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(coordType, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, curFreq, glflags)
             End If
         End If
     End Sub
@@ -139,8 +139,8 @@ Partial Public Class frmIFICProcessing
         If TypeOf e.Result Is Coordination.Appendix8.ResultCaseII Then
             Dim res As Coordination.Appendix8.ResultCaseII = e.Result
 
-            Dim vES As cGroupData = res.vGroup
-            Dim iEmiss = res.iEmiss.Parent
+            Dim vGroup As cGroupData = res.vGroup
+            Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
 
@@ -148,19 +148,19 @@ Partial Public Class frmIFICProcessing
 
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-            AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+            AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
 
             Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
 
-            If vES.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
             End If
 
             Dim glflags As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim curFreq As Integer = Math.Floor(iEmiss.Freq.Average(Frequency.enumType.MHz) / 1000)
+            Dim curFreq As Integer = Math.Floor(iGroup.Freq.Average(Frequency.enumType.MHz) / 1000)
 
-            If iEmiss.GroupID.HasValue Then
-                AddToGroupLevelData(coordType, iEmiss.Parent.Name, iEmiss.Parent.Direction, iEmiss.GroupID.Value, curFreq, glflags)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(coordType, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, curFreq, glflags)
             End If
         End If
     End Sub
@@ -192,8 +192,8 @@ Partial Public Class frmIFICProcessing
             Dim res As Coordination.Appendix8.ResultCaseI_Downlink = e.Result
             If curItemTag Is Nothing Then Exit Sub
 
-            Dim vES As cGroupData = res.vES.Parent
-            Dim iEmiss = res.iEmiss.Parent
+            Dim vGroup As cGroupData = res.vES.Parent
+            Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vES.Parent.Freq.Intersect(res.iEmiss.Parent.Freq)
 
@@ -202,20 +202,20 @@ Partial Public Class frmIFICProcessing
             Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-            AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+            AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
 
             ' This differs from the Annex 1 notice flags only in the fourth flag being set.
             Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, True, False, False)
 
-            If vES.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
             End If
 
             Dim glflags As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim curFreq As Integer = Math.Floor(iEmiss.Freq.Average(Frequency.enumType.MHz) / 1000)
+            Dim curFreq As Integer = Math.Floor(iGroup.Freq.Average(Frequency.enumType.MHz) / 1000)
 
-            If iEmiss.GroupID.HasValue Then
-                AddToGroupLevelData(coordType, iEmiss.Parent.Name, iEmiss.Parent.Direction, iEmiss.GroupID.Value, curFreq, glflags)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(coordType, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, curFreq, glflags)
             End If
         End If
     End Sub
@@ -225,26 +225,26 @@ Partial Public Class frmIFICProcessing
             Dim res As Coordination.Appendix8.ResultCaseI_Uplink = e.Result
             If curItemTag Is Nothing Then Exit Sub
 
-            Dim vES As cGroupData = res.vGroup
-            Dim iEmiss = res.iEmiss.Parent
+            Dim vGroup As cGroupData = res.vGroup
+            Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
             ' Fixed provision 16, as in the Annex 4 downlink handler.
             Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-            AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+            AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
             Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, True, False, False)
 
-            If vES.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
             End If
 
             Dim glflags As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim curFreq As Integer = Math.Floor(iEmiss.Freq.Average(Frequency.enumType.MHz) / 1000)
+            Dim curFreq As Integer = Math.Floor(iGroup.Freq.Average(Frequency.enumType.MHz) / 1000)
 
-            If iEmiss.GroupID.HasValue Then
-                AddToGroupLevelData(coordType, iEmiss.Parent.Name, iEmiss.Parent.Direction, iEmiss.GroupID.Value, curFreq, glflags)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(coordType, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, curFreq, glflags)
             End If
         End If
     End Sub
@@ -254,26 +254,26 @@ Partial Public Class frmIFICProcessing
             Dim res As Coordination.Appendix8.ResultCaseII = e.Result
             If curItemTag Is Nothing Then Exit Sub
 
-            Dim vES As cGroupData = res.vGroup
-            Dim iEmiss = res.iEmiss.Parent
+            Dim vGroup As cGroupData = res.vGroup
+            Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
             ' Fixed provision 16, as in the Annex 4 downlink handler.
             Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-            AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+            AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
             Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, True, False, False)
 
-            If vES.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
             End If
 
             Dim glflags As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim curFreq As Integer = Math.Floor(iEmiss.Freq.Average(Frequency.enumType.MHz) / 1000)
+            Dim curFreq As Integer = Math.Floor(iGroup.Freq.Average(Frequency.enumType.MHz) / 1000)
 
-            If iEmiss.GroupID.HasValue Then
-                AddToGroupLevelData(coordType, iEmiss.Parent.Name, iEmiss.Parent.Direction, iEmiss.GroupID.Value, curFreq, glflags)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(coordType, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, curFreq, glflags)
             End If
         End If
     End Sub
@@ -300,8 +300,8 @@ Partial Public Class frmIFICProcessing
         If TypeOf e.Result Is Coordination.Appendix30B_Annex4.ResultDownlink Then
             Dim res As Coordination.Appendix30B_Annex4.ResultDownlink = e.Result
             If Not res.Pass AndAlso curItemTag IsNot Nothing Then
-                Dim vES As cGroupData = res.vES.Parent
-                Dim iEmiss = res.iEmiss.Parent
+                Dim vGroup As cGroupData = res.vES.Parent
+                Dim iGroup = res.iEmiss.Parent
 
                 Dim freqRange As Frequencies = res.vES.Parent.Freq.Intersect(res.iEmiss.Parent.Freq)
 
@@ -309,17 +309,17 @@ Partial Public Class frmIFICProcessing
                 Dim coordType As Space_Coordination_Provision = e.Prov
                 Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-                AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+                AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
 
                 Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
 
-                If vES.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+                If vGroup.Parent.Parent.NoticeID.HasValue Then
+                    AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
                     ' Degradation goes in the third argument here, the fifth for uplink and the
                     ' sixth for aggregate, with the other positions passed Nothing. Keep these
                     ' positions matched to the parameter order of AddToAP30BNoticeLevelData. The
                     ' AP30B notice data is written only when the notice has an ID.
-                    AddToAP30BNoticeLevelData(vES.Parent.Parent.NoticeID.Value, coordType, res.Degradation, Nothing, Nothing, Nothing)
+                    AddToAP30BNoticeLevelData(vGroup.Parent.Parent.NoticeID.Value, coordType, res.Degradation, Nothing, Nothing, Nothing)
                 End If
             End If
         End If
@@ -329,22 +329,22 @@ Partial Public Class frmIFICProcessing
         If TypeOf e.Result Is Coordination.Appendix30B_Annex4.ResultUplink Then
             Dim res As Coordination.Appendix30B_Annex4.ResultUplink = e.Result
             If Not res.Pass AndAlso curItemTag IsNot Nothing Then
-                Dim vES As cGroupData = res.vES.Parent
-                Dim iEmiss = res.iEmiss.Parent
+                Dim vGroup As cGroupData = res.vES.Parent
+                Dim iGroup = res.iEmiss.Parent
 
                 Dim freqRange As Frequencies = res.vES.Parent.Freq.Intersect(res.iEmiss.Parent.Freq)
 
                 Dim coordType As Space_Coordination_Provision = e.Prov
                 Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
-                AddToSummaryData(coordType, "", freqRange, vES.Parent.Direction, False, flags)
+                AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
 
                 Dim nlflags As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
 
-                If vES.Parent.Parent.NoticeID.HasValue Then
-                    AddToNoticeLevelData(coordType, vES.Parent.Parent.NoticeID.Value, nlflags)
+                If vGroup.Parent.Parent.NoticeID.HasValue Then
+                    AddToNoticeLevelData(coordType, vGroup.Parent.Parent.NoticeID.Value, nlflags)
                     ' Uplink degradation goes in the fifth argument.
-                    AddToAP30BNoticeLevelData(vES.Parent.Parent.NoticeID.Value, coordType, Nothing, Nothing, res.Degradation, Nothing)
+                    AddToAP30BNoticeLevelData(vGroup.Parent.Parent.NoticeID.Value, coordType, Nothing, Nothing, res.Degradation, Nothing)
                 End If
             End If
         End If

@@ -422,24 +422,24 @@ Partial Public Class frmIFICProcessing
         '                             8 = 9.12A, 9 = 9.13, A = 9.16, 10 = 9.17A, 11 = 9.21A, 12 = 9.21B, 13 = 9.27, 14 = 9.35, 15 = 4.5.4)
 
         If curItemTag IsNot Nothing Then
-            Dim satInt As Coordination.Data.cGroupData = e.Result.vGroup
-            Dim satCan As Coordination.Data.cGroupData = e.Result.iEmiss.Parent
+            Dim vGroup As Coordination.Data.cGroupData = e.Result.vGroup
+            Dim iGroup As Coordination.Data.cGroupData = e.Result.iEmiss.Parent
 
             ' add data to summary data (all data flag)
             Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
             ' The summary row uses the victim group parent's direction. The group-level row
-            ' further down uses the interferer satCan.
-            AddToSummaryData(e.Data.provision, "", e.Data.freq, satInt.Parent.Direction, False, flgSummaryCode)
+            ' further down uses the interferer iGroup.
+            AddToSummaryData(e.Data.provision, "", e.Data.freq, vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
             Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
-            If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(e.Data.provision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(e.Data.provision, vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
             Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
-            Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
-            If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(e.Data.provision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
+            Dim FreqInGHz As Integer = Math.Floor((iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(e.Data.provision, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -448,29 +448,29 @@ Partial Public Class frmIFICProcessing
     Private Sub ap30_a1_PerformedCalculation_CaseI_Downlink(sender As Object, e As Coordination.Appendix30_Annex1.AP8ResultEventArgs) Handles ap30_a1.PerformedCalculation_CaseI_Downlink
         If curItemTag IsNot Nothing AndAlso TypeOf e.Result Is Coordination.Appendix8.ResultCaseI_Downlink Then
             Dim res As Coordination.Appendix8.ResultCaseI_Downlink = e.Result
-            Dim satInt As Coordination.Data.cGroupData = res.vES.Parent
-            Dim satCan As Coordination.Data.cGroupData = res.iEmiss.Parent
+            Dim vGroup As Coordination.Data.cGroupData = res.vES.Parent
+            Dim iGroup As Coordination.Data.cGroupData = res.iEmiss.Parent
 
-            ' Built from res.vES.Parent and res.iEmiss.Parent, the same groups as satInt and
-            ' satCan.
+            ' Built from res.vES.Parent and res.iEmiss.Parent, the same groups as vGroup and
+            ' iGroup.
             Dim Freqs As Frequencies = res.vES.Parent.Freq.Intersect(res.iEmiss.Parent.Freq)
             Dim CurProvision As Coordination.Space_Coordination_Provision = e.Data.provision
 
             ' add data to summary data (all data flag)
             Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, flgSummaryCode)
+            AddToSummaryData(CurProvision, "", Freqs, vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
             Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
-            If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(CurProvision, vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
             Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
             ' flgGroupCode's third argument is True in the three Appendix 8 handlers of this calculator
             ' and False in ap30_a1_PerformedCalculation.
-            Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
-            If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
+            Dim FreqInGHz As Integer = Math.Floor((iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(CurProvision, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -479,8 +479,8 @@ Partial Public Class frmIFICProcessing
     Private Sub ap30_a1_PerformedCalculation_CaseI_Uplink(sender As Object, e As Coordination.Appendix30_Annex1.AP8ResultEventArgs) Handles ap30_a1.PerformedCalculation_CaseI_Uplink
         If curItemTag IsNot Nothing AndAlso TypeOf e.Result Is Coordination.Appendix8.ResultCaseI_Uplink Then
             Dim res As Coordination.Appendix8.ResultCaseI_Uplink = e.Result
-            Dim satInt As Coordination.Data.cGroupData = res.vGroup
-            Dim satCan As Coordination.Data.cGroupData = res.iEmiss.Parent
+            Dim vGroup As Coordination.Data.cGroupData = res.vGroup
+            Dim iGroup As Coordination.Data.cGroupData = res.iEmiss.Parent
 
             ' The summary frequency is the intersection of the victim and interferer group
             ' frequencies.
@@ -489,17 +489,17 @@ Partial Public Class frmIFICProcessing
 
             ' add data to summary data (all data flag)
             Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, flgSummaryCode)
+            AddToSummaryData(CurProvision, "", Freqs, vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
             Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
-            If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(CurProvision, vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
             Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
-            If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
+            Dim FreqInGHz As Integer = Math.Floor((iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(CurProvision, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -512,25 +512,25 @@ Partial Public Class frmIFICProcessing
     Private Sub ap30_a1_PerformedCalculation_CaseII(sender As Object, e As Coordination.Appendix30_Annex1.AP8ResultEventArgs) Handles ap30_a1.PerformedCalculation_CaseII
         If curItemTag IsNot Nothing AndAlso TypeOf e.Result Is Coordination.Appendix8.ResultCaseII Then
             Dim res As Coordination.Appendix8.ResultCaseII = e.Result
-            Dim satInt As Coordination.Data.cGroupData = res.vGroup
-            Dim satCan As Coordination.Data.cGroupData = res.iEmiss.Parent
+            Dim vGroup As Coordination.Data.cGroupData = res.vGroup
+            Dim iGroup As Coordination.Data.cGroupData = res.iEmiss.Parent
 
             Dim Freqs As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
             Dim CurProvision As Coordination.Space_Coordination_Provision = e.Data.provision
 
             ' add data to summary data (all data flag)
             Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", Freqs, satInt.Parent.Direction, False, flgSummaryCode)
+            AddToSummaryData(CurProvision, "", Freqs, vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
             Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, False, False, False)
-            If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(CurProvision, vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
             Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, True, False, False)
-            Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
-            If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
+            Dim FreqInGHz As Integer = Math.Floor((iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(CurProvision, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
 
@@ -558,24 +558,24 @@ Partial Public Class frmIFICProcessing
     Private Sub ap30_a4_PerformedCalculation(ByVal sender As Object, e As Coordination.Appendix30_Annex4.ResultEventArgs) Handles ap30_a4.PerformedCalculation
         If curItemTag IsNot Nothing Then
 
-            Dim satInt As Coordination.Data.cGroupData = e.Result.vGroup
-            Dim satCan As Coordination.Data.cGroupData = e.Result.iEmiss.Parent
+            Dim vGroup As Coordination.Data.cGroupData = e.Result.vGroup
+            Dim iGroup As Coordination.Data.cGroupData = e.Result.iEmiss.Parent
 
             ' The provision is fixed here rather than read from e.Data.
             Dim CurProvision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No4_5_4)
             Dim flgSummaryCode As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
-            AddToSummaryData(CurProvision, "", e.Data.freq, satInt.Parent.Direction, False, flgSummaryCode)
+            AddToSummaryData(CurProvision, "", e.Data.freq, vGroup.Parent.Direction, False, flgSummaryCode)
             ' add data to notice level data
             Dim flgNoticeCode As IFIC_Processing.NoticeLevelData.Item.flagsCode = SetupNoticeFlag(False, True, False, True, False, False)
             ' flgNoticeCode's fourth argument is True here, unlike the other non-Appendix 8 handlers.
-            If satInt.Parent.Parent.NoticeID.HasValue Then
-                AddToNoticeLevelData(CurProvision, satInt.Parent.Parent.NoticeID.Value, flgNoticeCode)
+            If vGroup.Parent.Parent.NoticeID.HasValue Then
+                AddToNoticeLevelData(CurProvision, vGroup.Parent.Parent.NoticeID.Value, flgNoticeCode)
             End If
             ' add data to group level data
             Dim flgGroupCode As IFIC_Processing.GroupLevelData.Item.flagsCode = SetupGroupFlag(False, True, False, False, False)
-            Dim FreqInGHz As Integer = Math.Floor((satCan.Freq.Average(Frequency.enumType.MHz)) / 1000)
-            If satCan.GroupID.HasValue Then
-                AddToGroupLevelData(CurProvision, satCan.Parent.Name, satCan.Parent.Direction, satCan.GroupID.Value, FreqInGHz, flgGroupCode)
+            Dim FreqInGHz As Integer = Math.Floor((iGroup.Freq.Average(Frequency.enumType.MHz)) / 1000)
+            If iGroup.GroupID.HasValue Then
+                AddToGroupLevelData(CurProvision, iGroup.Parent.Name, iGroup.Parent.Direction, iGroup.GroupID.Value, FreqInGHz, flgGroupCode)
             End If
         End If
     End Sub
