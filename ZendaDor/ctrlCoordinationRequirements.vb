@@ -603,15 +603,15 @@ Public Class ctrlCoordinationRequirements
             Case "API/A", "API/B"
                 ' API sections are tested with notice-level data, not the group-level data used
                 ' for the AP30-30A/F and CR sections.
-                Dim ANetwork As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_3), itemTag)
-                Dim BNetwork As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_5B), itemTag)
+                Dim AffectedNetwork93 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_3), itemTag)
+                Dim AffectedNetwork95B As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_5B), itemTag)
 
-                If ANetwork Then
+                If AffectedNetwork93 Then
                     tabData.TabPages.Add(tab93Networks)
                     ctrl93Networks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_3, itemTag)
                 End If
 
-                If BNetwork Then
+                If AffectedNetwork95B Then
                     tabData.TabPages.Add(tab95BNetworks)
                     ctrl95BNetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_5B, itemTag)
                 End If
@@ -653,10 +653,10 @@ Public Class ctrlCoordinationRequirements
                 ' or the 17G provision is enough for this single AP30 tab.
                 Dim SPSCaseExists As Boolean = SPSNetworkCaseExists(itemTag) AndAlso (SummaryCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_4_1_1AB14G), itemTag) OrElse
                                                                                       SummaryCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_4_1_1AB17G), itemTag))
-                Dim AffectedNetwork_B As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_1_1C), itemTag)
-                Dim AffectedNetwork_C As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_1_1E), itemTag)
-                Dim AffectedNetwork_D As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3A), itemTag)
-                Dim AffectedNetwork_E As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3B), itemTag)
+                Dim AffectedNetwork_AP30411C As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_1_1C), itemTag)
+                Dim AffectedNetwork_AP30411E As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_1_1E), itemTag)
+                Dim AffectedNetwork_AP30423A As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3A), itemTag)
+                Dim AffectedNetwork_AP30423B As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3B), itemTag)
                 ' Drives the AP30#4.2.3C tab from provision AP30_4_2_3Cmspace.
                 Dim SPSCaseExistsAP30423Cmspace As Boolean = SPSNetworkCaseExists(itemTag) AndAlso SummaryCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30_4_2_3Cmspace), itemTag)
                 Dim AffectedNetwork_E6 As Boolean = AffectedNetworkCaseExists(New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3E6), itemTag)
@@ -690,22 +690,22 @@ Public Class ctrlCoordinationRequirements
                     ctrlAP30411ABNetworks.Initialize(_Admin, _NetworkOrganisation, IFIC_Processing.SPSNoticeLevelData.enumFreqBand.None, itemTag)
                 End If
 
-                If AffectedNetwork_B Then
+                If AffectedNetwork_AP30411C Then
                     tabData.TabPages.Add(tabAP30411CNetworks)
                     ctrlAP30411CNetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_1_1C, itemTag)
                 End If
 
-                If AffectedNetwork_C Then
+                If AffectedNetwork_AP30411E Then
                     tabData.TabPages.Add(tabAP30411ENetworks)
                     ctrlAP30411ENetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_1_1E, itemTag)
                 End If
 
-                If AffectedNetwork_D Then
+                If AffectedNetwork_AP30423A Then
                     tabData.TabPages.Add(tabAP30423ANetworks)
                     ctrlAP30423ANetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3A, itemTag)
                 End If
 
-                If AffectedNetwork_E Then
+                If AffectedNetwork_AP30423B Then
                     tabData.TabPages.Add(tabAP30423BNetworks)
                     ctrlAP30423BNetworks.Initialize(_Admin, _NetworkOrganisation, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.AP304_2_3B, itemTag)
                 End If
