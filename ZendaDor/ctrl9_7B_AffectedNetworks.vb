@@ -5,7 +5,7 @@ Public Class ctrl9_7B_AffectedNetworks
     ''' <summary>
     ''' This value only holds until Initialize replaces it.
     ''' </summary>
-    Public Provision As New Coordination.Space_Coordination_Provision(CType(5, Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision))
+    Public Provision As New Coordination.Space_Coordination_Provision(Coordination.Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_7B)
 
     Public data As IFIC_Processing.ItemTag 'received notice data
     Public Property Admin As String Implements IFIC_Processing.CoordinationRequirements.Admin

@@ -197,9 +197,9 @@ Partial Public Class frmIFICProcessing
 
             Dim freqRange As Frequencies = res.vES.Parent.Freq.Intersect(res.iEmiss.Parent.Freq)
 
-            ' Annex 4 always records under provision 16 rather than the provision carried in the
+            ' Annex 4 always records under provision AP30A7_1 rather than the provision carried in the
             ' event data.
-            Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+            Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A7_1)
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
             AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
@@ -229,8 +229,8 @@ Partial Public Class frmIFICProcessing
             Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
-            ' Fixed provision 16, as in the Annex 4 downlink handler.
-            Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+            ' Fixed provision AP30A7_1, as in the Annex 4 downlink handler.
+            Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A7_1)
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
             AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
@@ -258,8 +258,8 @@ Partial Public Class frmIFICProcessing
             Dim iGroup = res.iEmiss.Parent
 
             Dim freqRange As Frequencies = res.vGroup.Freq.Intersect(res.iEmiss.Parent.Freq)
-            ' Fixed provision 16, as in the Annex 4 downlink handler.
-            Dim coordType As New Space_Coordination_Provision(CType(16, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+            ' Fixed provision AP30A7_1, as in the Annex 4 downlink handler.
+            Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30A7_1)
             Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
             AddToSummaryData(coordType, "", freqRange, vGroup.Parent.Direction, False, flags)
@@ -413,13 +413,13 @@ Partial Public Class frmIFICProcessing
 
 #Region "Appendix30B.6.6"
     ''' <summary>
-    ''' Provision 56 is fixed. The summary row is tagged with the affected country and uses the
+    ''' Provision AP30B_6_6 is fixed. The summary row is tagged with the affected country and uses the
     ''' whole group frequency, not an intersection. No notice-level entry is made.
     ''' </summary>
     Private Sub ap30b_66_PerformedCalculation(ByVal sender As Object, ByVal e As Coordination.Appendix30B_6_6.ResultEventArgs) Handles ap30b_66.PerformedCalculation
         If curItemTag Is Nothing Then Exit Sub
 
-        Dim coordType As New Space_Coordination_Provision(CType(56, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+        Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.AP30B_6_6)
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, True, False)
 
         AddToSummaryData(coordType, e.Result.vCountry, e.Result.iGroup.Freq, e.Result.iGroup.Parent.Direction, False, flags)
@@ -450,9 +450,9 @@ Partial Public Class frmIFICProcessing
     Private Sub art23_13B_PerformedCalculation(ByVal sender As Object, ByVal e As Coordination.Article23_13B.ResultEventArgs) Handles art23_13B.PerformedCalculation
         If curItemTag Is Nothing Then Exit Sub
 
-        ' Same steps as the 6.6 handler but with provision 79. The summary uses the third flag
+        ' Same steps as the 6.6 handler but with provision No23_13B. The summary uses the third flag
         ' instead of the second and passes True in the fifth argument.
-        Dim coordType As New Space_Coordination_Provision(CType(79, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+        Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.No23_13B)
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, False, True)
 
         ' The country and group here are read from e.Data, whereas the 6.6 handler reads them from
@@ -482,9 +482,9 @@ Partial Public Class frmIFICProcessing
     Private Sub art11_28_1_No11_28_1(ByVal sender As Object, ByVal e As Coordination.Article11_28_1.ResultEventArgs) Handles art11_28_1.No11_28_1
         If curItemTag Is Nothing Then Exit Sub
 
-        ' Provision 80 is fixed. This handler is identical to the 9.52.1 handler apart from the
+        ' Provision No11_28_1 is fixed. This handler is identical to the 9.52.1 handler apart from the
         ' provision number, so change both together.
-        Dim coordType As New Space_Coordination_Provision(CType(80, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+        Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.No11_28_1)
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, False, True)
 
         ' The frequencies come straight from the event and the direction from the victim beam. No
@@ -525,8 +525,8 @@ Partial Public Class frmIFICProcessing
     Private Sub art9_52_1_No9_52_1(ByVal sender As Object, ByVal e As Coordination.Article9_52_1.ResultEventArgs) Handles art9_52_1.No9_52_1
         If curItemTag Is Nothing Then Exit Sub
 
-        ' Provision 82 is fixed. Apart from this number, the steps match the 11.28.1 handler.
-        Dim coordType As New Space_Coordination_Provision(CType(82, Space_Coordination_Provision.enumSpace_Coordination_Provision))
+        ' Provision No9_52_1 is fixed. Apart from this provision, the steps match the 11.28.1 handler.
+        Dim coordType As New Space_Coordination_Provision(Space_Coordination_Provision.enumSpace_Coordination_Provision.No9_52_1)
         Dim flags As IFIC_Processing.SummaryData.Item.flagsCode = SetupSummaryFlag(False, False, True)
 
         AddToSummaryData(coordType, "", e.freq, e.vBeam.EmissionDirection, True, flags)
