@@ -478,7 +478,7 @@ Public Class ctrlScope
             Dim name As String = DirectCast(sender, ToolStripButton).Name
             If name = toolAdd.Name Then
                 If treeInput.SelectedNode IsNot Nothing AndAlso TypeOf treeInput.SelectedNode.Tag Is iScope Then
-                    Dim data As iScope = DirectCast(DirectCast(treeInput.SelectedNode.Tag, iScope).Clone, iScope)
+                    Dim data As iScope = DirectCast(treeInput.SelectedNode.Tag, iScope).Clone
                     Dim nScope As TreeNode = CreateScopeNode(data)
                     nScope.ExpandAll()
                     treeOutput.Nodes.Add(nScope)

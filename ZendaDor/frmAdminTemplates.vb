@@ -91,7 +91,7 @@ Public Class frmAdminTemplates
         Dim strDatText As String = String.Join(", ", datList.ToArray)
         lvList.Add(New ctrlListViewExtended.SubItem(strDatText, strDatText))
 
-        Dim lvItem As ListViewItem = CType(New ctrlListViewExtended.Item("", lvList), ctrlListViewExtended.Item).ToItem(lv.Font)
+        Dim lvItem As ListViewItem = New ctrlListViewExtended.Item("", lvList).ToItem(lv.Font)
         ' Renames and edits act on the Tag, which holds the result of Clone, not the object passed
         ' to Initialize.
         lvItem.Tag = obj.Clone()
