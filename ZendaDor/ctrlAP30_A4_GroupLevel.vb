@@ -581,8 +581,7 @@ Public Class ctrlAP30_A4_GroupLevel
 
                     curItemCache = CType(objItem.Tag, ItemCache)
 
-                    Dim obj As Task(Of Coordination.Data.cNoticeData) = Task.Run(Function() ConstructGroupNoticeData(intGroupID, csCalculate.Token))
-                    curItemCache.iNotice = Await obj
+                    curItemCache.iNotice = Await Task.Run(Function() ConstructGroupNoticeData(intGroupID, csCalculate.Token))
 
                     If curItemCache.iNotice IsNot Nothing Then
 
@@ -610,13 +609,11 @@ Public Class ctrlAP30_A4_GroupLevel
                                     ' 25%.
                                     ctrlResult.ShowProgress(CInt(count_current * 100 / count_total), "Retrieving data for " & ituIndex.ToString)
 
-                                    Dim obj1 As Task(Of Boolean) = Task.Run(Function() ituIndex.PopulateAppendix30_A_Annex1_4Data(Nothing, csCalculate.Token))
-                                    Await obj1
+                                    Await Task.Run(Function() ituIndex.PopulateAppendix30_A_Annex1_4Data(Nothing, csCalculate.Token))
 
                                     ctrlResult.ShowProgress(CInt(count_current * 100 / count_total), "Performing Appendix 30 Annex 4 Analysis (vs. " & ituIndex.ToString & ")")
 
-                                    Dim obj2 As Task(Of Boolean) = Task.Run(Function() ap30_a4.Run(New Coordination.Data.cNoticeData(ituIndex), curItemCache.iNotice, Nothing, csCalculate.Token))
-                                    Await obj2
+                                    Await Task.Run(Function() ap30_a4.Run(New Coordination.Data.cNoticeData(ituIndex), curItemCache.iNotice, Nothing, csCalculate.Token))
 
                                 End If
 
