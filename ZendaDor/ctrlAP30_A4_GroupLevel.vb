@@ -577,8 +577,6 @@ Public Class ctrlAP30_A4_GroupLevel
                 If TypeOf objItem.Tag Is ItemCache Then
                     ctrlResult.ShowProgress(0, "Retrieving data for group " & intGroupID)
 
-                    'DONE: 2.9.0.0  retrieve all ntf data ONCE avail in FilingData then filter to find each item 
-
                     curItemCache = CType(objItem.Tag, ItemCache)
 
                     curItemCache.iNotice = Await Task.Run(Function() ConstructGroupNoticeData(intGroupID, csCalculate.Token))
