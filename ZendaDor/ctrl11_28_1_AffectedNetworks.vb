@@ -555,9 +555,9 @@ Public Class ctrl11_28_1_AffectedNetworks
                             ' the notice ID and 2 is the network name. Reordering the columns
                             ' changes what is read here and in PerformNetworkAnalysis.
                             Dim strId As String = item.SubItems(7).Text
-                            Dim strAdmin As String = item.SubItems(2).Text
+                            Dim strNetworkName As String = item.SubItems(2).Text
 
-                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, CInt(strId), objCache.Index))
+                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, CInt(strId), objCache.Index))
                         End If
                     End If
             End Select

@@ -454,10 +454,10 @@ Public Class ctrl9_1_AffectedNetworks
 
                 ' These SubItems indexes follow the column order built in InitializeColumns.
                 ' Reordering the columns changes what is read here and in PerformNetworkAnalysis.
-                Dim iNoticeID = objItem.SubItems(7).Text
-                Dim sadm = objItem.SubItems(2).Text
+                Dim strNoticeID = objItem.SubItems(7).Text
+                Dim strNetworkName = objItem.SubItems(2).Text
 
-                OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(sadm, CInt(iNoticeID), cache.Index))
+                OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, CInt(strNoticeID), cache.Index))
             End If
         ElseIf TypeOf (sender) Is ToolStripSplitButton Then
             If CType(sender, ToolStripSplitButton).Name = toolExport.Name Then

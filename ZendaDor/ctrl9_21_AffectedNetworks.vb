@@ -1107,8 +1107,8 @@ Public Class ctrl9_21_AffectedNetworks
 
                             Dim noticeid As String = lvItem.SubItems(7).Text
                             ' Index 2 is the netName column in the order set by InitializeColumns.
-                            Dim strAdmin As String = lvItem.SubItems(2).Text
-                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, CInt(noticeid), index))
+                            Dim strNetworkName As String = lvItem.SubItems(2).Text
+                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, CInt(noticeid), index))
 
                         End If
 

@@ -582,13 +582,13 @@ Public Class ctrl9_21_GroupLevel
         If TypeOf sender Is ToolStripButton Then
             If DirectCast(sender, ToolStripButton).Name = Me.toolBrowseData.Name AndAlso Me.lvData.SelectedItems.Count = 1 Then
                 Dim objItem As ListViewItem = Me.lvData.SelectedItems(0)
-                ' Column 2 is grp_id, so sSAT holds the group ID, and CInt expects it to be
+                ' Column 2 is grp_id, so strGroupID holds the group ID, and CInt expects it to be
                 ' numeric.
-                Dim sSAT As String = objItem.SubItems(2).Text
+                Dim strGroupID As String = objItem.SubItems(2).Text
 
                 Me.OnBrowseToInterfererData(New IFIC_Processing.InterfererDataEventArgs(
                                                     Me.Data.iNotice.SatelliteNetworkName,
-                                                    CInt(sSAT)))
+                                                    CInt(strGroupID)))
             End If
         ElseIf TypeOf sender Is ToolStripSplitButton Then
             If DirectCast(sender, ToolStripSplitButton).Name = Me.toolExport.Name Then

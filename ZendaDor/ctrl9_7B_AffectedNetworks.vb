@@ -591,8 +591,8 @@ Public Class ctrl9_7B_AffectedNetworks
                             ' Reordering the columns changes what is read here and at the parse in
                             ' PerformNetworkAnalysis.
                             Dim ntcID As String = item.SubItems(8).Text
-                            Dim strAdm As String = item.SubItems(2).Text
-                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdm, ntcID, data.Index))
+                            Dim strNetworkName As String = item.SubItems(2).Text
+                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, ntcID, data.Index))
                         End If
                     End If
             End Select

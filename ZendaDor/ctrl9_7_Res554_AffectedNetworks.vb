@@ -491,8 +491,8 @@ Public Class ctrl9_7_Res554_AffectedNetworks
                     If TypeOf lvItem.Tag Is ItemCache Then
                         Dim itag As ItemCache = lvItem.Tag
                         Dim strNoticeID As String = lvItem.SubItems(7).Text
-                        Dim strAdmin As String = lvItem.SubItems(2).Text
-                        OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, strNoticeID, itag.Index))
+                        Dim strNetworkName As String = lvItem.SubItems(2).Text
+                        OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, strNoticeID, itag.Index))
                     End If
                 End If
             End If

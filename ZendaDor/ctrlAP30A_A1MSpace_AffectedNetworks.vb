@@ -492,8 +492,8 @@ Public Class ctrlAP30A_A1MSpace_AffectedNetworks
                             ' apply here; they must stay in step with the column order in
                             ' InitializeColumns.
                             Dim vIDstr As String = lvItem.SubItems(7).Text
-                            Dim vAdmin As String = lvItem.SubItems(2).Text
-                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(vAdmin, CInt(vIDstr), index))
+                            Dim strNetworkName As String = lvItem.SubItems(2).Text
+                            OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, CInt(vIDstr), index))
                             Exit Sub
                         End If
                     End If

@@ -416,9 +416,9 @@ Public Class ctrlAP30A_A1_AffectedNetworks
                     Dim objHome As ListViewItem = lvData.SelectedItems(0)
                     If TypeOf (objHome.Tag) Is ItemCache Then
                         Dim itmCache As ItemCache = objHome.Tag
-                        Dim strRequestType As String = objHome.SubItems(7).Text
-                        Dim strAdmin As String = objHome.SubItems(2).Text
-                        OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strAdmin, New Integer?(CInt(strRequestType)), itmCache.Index))
+                        Dim strNoticeID As String = objHome.SubItems(7).Text
+                        Dim strNetworkName As String = objHome.SubItems(2).Text
+                        OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, New Integer?(CInt(strNoticeID)), itmCache.Index))
                     End If
                 End If
             End If

@@ -755,8 +755,8 @@ Public Class ctrlAP30B_A4_AffectedNetworks
                         Dim cache As ItemCache = TryCast(lvItem.Tag, ItemCache)
                         If cache IsNot Nothing Then
                             Dim strID As String = lvItem.SubItems(5).Text
-                            Dim strAdm As String = lvItem.SubItems(4).Text
-                            OnBrowseToHomeData(New HomeDataEventArgs(strAdm, CInt(strID), cache.Index))
+                            Dim strNetworkName As String = lvItem.SubItems(4).Text
+                            OnBrowseToHomeData(New HomeDataEventArgs(strNetworkName, CInt(strID), cache.Index))
                         End If
                     End If
             End Select

@@ -502,11 +502,11 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
                     Dim cache As ItemCache = CType(item.Tag, ItemCache)
 
                     Dim strNtfID As String = item.SubItems(7).Text
-                    Dim strNTAdmin As String = item.SubItems(2).Text
+                    Dim strNetworkName As String = item.SubItems(2).Text
 
                     ' Column 7 holds NoticeID.ToString from DisplayData, so CInt succeeds for rows
                     ' built there.
-                    OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNTAdmin, CInt(strNtfID), cache.Index))
+                    OnBrowseToHomeData(New IFIC_Processing.HomeDataEventArgs(strNetworkName, CInt(strNtfID), cache.Index))
                 End If
             End If
         ElseIf (TypeOf (sender) Is ToolStripSplitButton) AndAlso (CType(sender, ToolStripSplitButton).Name = toolExport.Name) Then

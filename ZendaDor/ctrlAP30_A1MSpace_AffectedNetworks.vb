@@ -475,8 +475,8 @@ Public Class ctrlAP30_A1MSpace_AffectedNetworks
                         Dim Index As Integer = CInt(.Tag)
                         ' Column 7 is the notice ID. CInt will throw if that text is not numeric.
                         Dim NoticeID As String = .SubItems(7).Text
-                        Dim Administration As String = .SubItems(2).Text
-                        OnBrowseToHomeData(New HomeDataEventArgs(Administration, CInt(NoticeID), Index))
+                        Dim NetworkName As String = .SubItems(2).Text
+                        OnBrowseToHomeData(New HomeDataEventArgs(NetworkName, CInt(NoticeID), Index))
                         Exit Sub
 
                     End If

@@ -557,9 +557,9 @@ Public Class ctrlAP30_A1PFD_AffectedNetworks
                         ' Indices follow InitializeColumns: 7 is "Id. No." and 2 is "Sat.
                         ' Network.". Reordering the columns changes what is passed on here.
                         Dim id_notice As String = item.SubItems(7).Text
-                        Dim ad As String = item.SubItems(2).Text
+                        Dim strNetworkName As String = item.SubItems(2).Text
 
-                        Me.OnBrowseToHomeData(New HomeDataEventArgs(ad, CInt(id_notice), curItemCache.Index))
+                        Me.OnBrowseToHomeData(New HomeDataEventArgs(strNetworkName, CInt(id_notice), curItemCache.Index))
                     End If
 
                 End If

@@ -390,8 +390,8 @@ Public Class ctrlAP30_A4_GroupLevel
                 If lvData.SelectedItems.Count = 1 Then
                     ' SubItems(2) is the "grp_id" column. It only holds the group ID while that
                     ' column stays third in InitializeColumns.
-                    Dim org As String = lvData.SelectedItems(0).SubItems(2).Text
-                    OnBrowseToInterfererData(New IFIC_Processing.InterfererDataEventArgs(Data.iNotice.SatelliteNetworkName, CInt(org)))
+                    Dim strGroupID As String = lvData.SelectedItems(0).SubItems(2).Text
+                    OnBrowseToInterfererData(New IFIC_Processing.InterfererDataEventArgs(Data.iNotice.SatelliteNetworkName, CInt(strGroupID)))
                 End If
             End If
 

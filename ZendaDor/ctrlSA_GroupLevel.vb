@@ -575,8 +575,8 @@ skipItem:
             Select Case DirectCast(sender, ToolStripButton).Name
                 Case toolBrowseData.Name
                     If lvData.SelectedItems.Count = 1 Then
-                        Dim beam As String = lvData.SelectedItems(0).SubItems(2).Text
-                        OnBrowseToInterfererData(New ZendaDor.IFIC_Processing.InterfererDataEventArgs(Data.iNotice.SatelliteNetworkName, CInt(beam)))
+                        Dim strGroupID As String = lvData.SelectedItems(0).SubItems(2).Text
+                        OnBrowseToInterfererData(New ZendaDor.IFIC_Processing.InterfererDataEventArgs(Data.iNotice.SatelliteNetworkName, CInt(strGroupID)))
                     End If
             End Select
 
