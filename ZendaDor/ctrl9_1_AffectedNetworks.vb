@@ -588,13 +588,13 @@ Public Class ctrl9_1_AffectedNetworks
             ctrlResult.ShowLoading(csCalculate)
 
             Try
-                Dim itemSCindex As Integer
-                If Integer.TryParse(objItem.SubItems(7).Text, itemSCindex) AndAlso TypeOf objItem.Tag Is ItemCache Then
+                Dim intNoticeID As Integer
+                If Integer.TryParse(objItem.SubItems(7).Text, intNoticeID) AndAlso TypeOf objItem.Tag Is ItemCache Then
                     curItemCache = CType(objItem.Tag, ItemCache)
 
                     Dim _iNotice As FilingData.NoticeData = Data.iNotice
 
-                    Dim subargs As New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, itemSCindex, Nothing)
+                    Dim subargs As New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, intNoticeID, Nothing)
                     OnRequestHomeData(subargs)
                     Dim _rNotice As FilingData.NoticeData = subargs.Notice
 

@@ -530,19 +530,19 @@ Public Class ctrl9_7_AffectedNetworks
         'if all are selected, generate the analysis form
         If lvData.SelectedItems.Count = 1 Then
             Dim item = lvData.SelectedItems(0)
-            Dim tagInt As Integer
+            Dim intNoticeID As Integer
             ' SubItems(7) is the "Id. No." column. The index follows the column order in
             ' InitializeColumns, so adding or moving a column before it breaks this lookup and the
             ' ones in PerformNetworkAnalysis and tool_Click. Returns False when the Id text is not
             ' an integer.
-            If TypeOf (item.Tag) Is ItemCache AndAlso Integer.TryParse(item.SubItems(7).Text, tagInt) Then
+            If TypeOf (item.Tag) Is ItemCache AndAlso Integer.TryParse(item.SubItems(7).Text, intNoticeID) Then
                 If TypeOf (item.Tag) Is ItemCache Then
 
                     Dim selCache As ItemCache = DirectCast(item.Tag, ItemCache)
                     iNotice = data.iNotice
                     ' The victim notice is requested with the row's cached index and the Id. No.
                     ' value. The interferer is always this filing's own notice.
-                    Dim reqArgsVictim As New RequestHomeDataEventArgs(selCache.Index, tagInt, Nothing)
+                    Dim reqArgsVictim As New RequestHomeDataEventArgs(selCache.Index, intNoticeID, Nothing)
                     OnRequestHomeData(reqArgsVictim)
                     vNotice = reqArgsVictim.Notice
 
@@ -647,11 +647,11 @@ Public Class ctrl9_7_AffectedNetworks
         Me.ctrlResult.ShowLoading(Me.csCalculate)
 
         Try
-            Dim intIndex As Integer
+            Dim intNoticeID As Integer
             ' Uses the same column-7 rule as RetrieveVictimInterfererData. A row without an
             ' integer Id or without an ItemCache tag skips the analysis but still goes through the
             ' Finally cleanup.
-            If Integer.TryParse(objItem.SubItems(7).Text, intIndex) AndAlso TypeOf (objItem.Tag) Is ItemCache Then
+            If Integer.TryParse(objItem.SubItems(7).Text, intNoticeID) AndAlso TypeOf (objItem.Tag) Is ItemCache Then
 
                 'retrieve the victim, interferer [home] and [target] notice
                 Dim iHome As FilingData.NoticeData
@@ -660,7 +660,7 @@ Public Class ctrl9_7_AffectedNetworks
                 'retrieve the cache and the victim notice
                 curItemCache = DirectCast(objItem.Tag, ItemCache)
                 iVic = data.iNotice
-                Dim reqArgsTarget As New RequestHomeDataEventArgs(curItemCache.Index, intIndex, Nothing)
+                Dim reqArgsTarget As New RequestHomeDataEventArgs(curItemCache.Index, intNoticeID, Nothing)
                 OnRequestHomeData(reqArgsTarget)
                 iHome = reqArgsTarget.Notice
 

@@ -438,19 +438,19 @@ Public Class ctrlAP30A_A1MSpace_AffectedNetworks
             'retrieve index and ific # from selected item
             '  this control only calls individual notice data, not ific
             Dim lvItem As ListViewItem = lvData.SelectedItems(0)
-            Dim vIFIC As Integer
+            Dim intNoticeID As Integer
 
             ' SubItems(7) is read as the notice's IFIC number and the Tag as its index. Both
             ' positions follow the column order built in InitializeColumns and the way
             ' ctrlListViewExtended.Item lays out its subitems, so reordering the columns changes
             ' what is read here.
-            If TypeOf (lvItem.Tag) Is Integer AndAlso Integer.TryParse(lvItem.SubItems(7).Text, vIFIC) AndAlso TypeOf (lvItem.Tag) Is Integer Then
+            If TypeOf (lvItem.Tag) Is Integer AndAlso Integer.TryParse(lvItem.SubItems(7).Text, intNoticeID) AndAlso TypeOf (lvItem.Tag) Is Integer Then
 
                 'interfering notice
                 iNotice = Data.iNotice
 
                 'assign different victim notice if required
-                Dim req As New IFIC_Processing.RequestHomeDataEventArgs(CInt(lvItem.Tag), vIFIC, Nothing)
+                Dim req As New IFIC_Processing.RequestHomeDataEventArgs(CInt(lvItem.Tag), intNoticeID, Nothing)
                 OnRequestHomeData(req)
                 ' This may be Nothing even though the result is True, if no handler supplies the
                 ' notice.

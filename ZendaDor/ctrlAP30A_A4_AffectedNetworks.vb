@@ -750,17 +750,17 @@ Public Class ctrlAP30A_A4_AffectedNetworks
             csCalculate = New CancellationTokenSource
             ctrlResult.ShowLoading(csCalculate)
             Try
-                Dim index As Integer
-                ' Here index holds the value of the Id. No. column and is passed on as the notice
+                Dim intNoticeID As Integer
+                ' Here intNoticeID holds the value of the Id. No. column and is passed on as the notice
                 ' ID. The home filing index comes from curItemCache.Index.
-                If Integer.TryParse(objItem.SubItems(7).Text, index) AndAlso
+                If Integer.TryParse(objItem.SubItems(7).Text, intNoticeID) AndAlso
                     TypeOf (objItem.Tag) Is ItemCache Then
 
                     ' The calculation handlers write into curItemCache, so it must point at this
                     ' row's cache before Run starts.
                     curItemCache = CType(objItem.Tag, ItemCache)
                     Dim itemData As FilingData.NoticeData = Data.iNotice
-                    Dim eHomeData As New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, index, Nothing)
+                    Dim eHomeData As New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, intNoticeID, Nothing)
                     OnRequestHomeData(eHomeData)
                     Dim homeData As FilingData.NoticeData = eHomeData.Notice
 

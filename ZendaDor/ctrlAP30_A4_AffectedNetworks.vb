@@ -697,16 +697,16 @@ Public Class ctrlAP30_A4_AffectedNetworks
         ctrlResult.ShowLoading(csCalculate)
 
         Try
-            Dim myItemIndex As Integer
+            Dim intNoticeID As Integer
             Dim objNewHome As IFIC_Processing.RequestHomeDataEventArgs
-            If Integer.TryParse(objItem.SubItems(7).Text, myItemIndex) AndAlso TypeOf objItem.Tag Is ItemCache Then
+            If Integer.TryParse(objItem.SubItems(7).Text, intNoticeID) AndAlso TypeOf objItem.Tag Is ItemCache Then
 
                 'Retrieve the data from the ListView item
                 curItemCache = CType(objItem.Tag, ItemCache)
                 ' The row's network is analysed as the victim (home) against the filed notice as
                 ' the interferer. RetrieveVictimInterfererData uses the same pairing.
                 Dim objNewInter As FilingData.NoticeData = Data.iNotice
-                objNewHome = New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, myItemIndex, Nothing)
+                objNewHome = New IFIC_Processing.RequestHomeDataEventArgs(curItemCache.Index, intNoticeID, Nothing)
                 OnRequestHomeData(objNewHome)
 
                 'Perform the analysis
