@@ -184,29 +184,29 @@ Public Class ctrlAP30A_A1MSpace_AffectedNetworks
         Dim fontItalic = New Font(Me.lvData.Font.Name, Me.lvData.Font.Size, FontStyle.Italic)
 
         'for each master listing
-        For Each ific In ntcList
+        For Each intNoticeID In ntcList
 
-            'retrieve all index data for the provided ific
-            Dim req As New IFIC_Processing.RequestIndexDataEventArgs(ific, New List(Of Integer))
+            'retrieve all index data for the provided notice
+            Dim req As New IFIC_Processing.RequestIndexDataEventArgs(intNoticeID, New List(Of Integer))
             ' The handler is expected to fill req.lstIndex. With no handler the list stays empty
-            ' and this IFIC adds no rows.
+            ' and this notice adds no rows.
             OnRequestIndexData(req)
             Dim lstIndex As List(Of Integer) = req.lstIndex
 
             'retrieve ITU data
             Dim work_itu As IFIC_Processing.SPSNoticeLevelData.Item = Nothing
             If dataITU IsNot Nothing Then
-                work_itu = dataITU.FindItem(ific)
+                work_itu = dataITU.FindItem(intNoticeID)
             End If
 
-            'for each notice within the ific
+            'for each index holding the notice
             For Each idxNtc In lstIndex
 
                 'add notice to listing
                 If work_itu IsNot Nothing Then
 
                     'retrieve filing data
-                    Dim hDataArgs As New IFIC_Processing.RequestHomeDataEventArgs(idxNtc, ific, Nothing)
+                    Dim hDataArgs As New IFIC_Processing.RequestHomeDataEventArgs(idxNtc, intNoticeID, Nothing)
                     ' If no handler supplies a notice, Notice stays Nothing and the row is skipped
                     ' below.
                     OnRequestHomeData(hDataArgs)

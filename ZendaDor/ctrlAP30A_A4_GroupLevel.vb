@@ -265,10 +265,10 @@ Public Class ctrlAP30A_A4_GroupLevel
         Dim objNoticeData As FilingData.NoticeData = Data.iNotice
         If Not (objNoticeData Is Nothing) Then
             objNoticeData.PopulateAppendix30_A_Annex1_4Data(Nothing, ct)
-            Dim objGRXNoticeData As New Coordination.Data.cNoticeData(objNoticeData)
+            Dim objGroupNoticeData As New Coordination.Data.cNoticeData(objNoticeData)
             Dim objBeamTarget As cBeamData = Nothing
             Dim objGroupData As cGroupData = Nothing
-            For Each b As cBeamData In objGRXNoticeData.Beams
+            For Each b As cBeamData In objGroupNoticeData.Beams
                 For Each g As cGroupData In b.Groups
                     ' The loop never exits early, so if the ID appears in more than one group the
                     ' last match is kept.
@@ -282,9 +282,9 @@ Public Class ctrlAP30A_A4_GroupLevel
 
             ' Walks backwards so RemoveAt does not shift entries not yet visited. Afterwards only
             ' the target beam remains, and the next loop leaves only the target group in it.
-            For b As Integer = objGRXNoticeData.Beams.Count - 1 To 0 Step -1
-                If Not (objGRXNoticeData.Beams(b) Is objBeamTarget) Then
-                    objGRXNoticeData.Beams.RemoveAt(b)
+            For b As Integer = objGroupNoticeData.Beams.Count - 1 To 0 Step -1
+                If Not (objGroupNoticeData.Beams(b) Is objBeamTarget) Then
+                    objGroupNoticeData.Beams.RemoveAt(b)
                 End If
             Next
             For g As Integer = objBeamTarget.Groups.Count - 1 To 0 Step -1
@@ -293,7 +293,7 @@ Public Class ctrlAP30A_A4_GroupLevel
                 End If
             Next
 
-            Return objGRXNoticeData
+            Return objGroupNoticeData
         Else
             Return Nothing
         End If

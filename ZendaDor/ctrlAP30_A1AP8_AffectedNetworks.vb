@@ -641,7 +641,7 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
                 ' Create Victim Notice
                 curItemCache = CType(objItem.Tag, ItemCache)
                 Dim vNotice As FilingData.NoticeData
-                Dim intdNotice As FilingData.NoticeData = Me.Data.iNotice
+                Dim iNotice As FilingData.NoticeData = Me.Data.iNotice
 
                 ' Find Data in Database
 
@@ -649,18 +649,18 @@ Public Class ctrlAP30_A1AP8_AffectedNetworks
                 OnRequestHomeData(reqData)
                 vNotice = reqData.Notice
 
-                If (Not (vNotice Is Nothing)) AndAlso (Not (intdNotice Is Nothing)) Then
+                If (Not (vNotice Is Nothing)) AndAlso (Not (iNotice Is Nothing)) Then
                     ctrlResult.ShowProgress(0, "Retrieving data for " & vNotice.ToString)
                     ' Both notices are filled off the UI thread, one after the other, and both
                     ' receive this run's token.
                     Await Task.Run(Function() vNotice.PopulateAppendix30_A_Annex1_4Data(Nothing, csCalculate.Token))
-                    ctrlResult.ShowProgress(0, "Retrieving data for " & intdNotice.ToString)
-                    Await Task.Run(Function() intdNotice.PopulateAppendix30_A_Annex1_4Data(Nothing, csCalculate.Token))
+                    ctrlResult.ShowProgress(0, "Retrieving data for " & iNotice.ToString)
+                    Await Task.Run(Function() iNotice.PopulateAppendix30_A_Annex1_4Data(Nothing, csCalculate.Token))
 
                     ' Performing calculations
-                    ctrlResult.ShowProgress(0, "Performing Appendix 30 Annex 1 Analysis (" & intdNotice.ToString & " vs. " & vNotice.ToString & ")")
+                    ctrlResult.ShowProgress(0, "Performing Appendix 30 Annex 1 Analysis (" & iNotice.ToString & " vs. " & vNotice.ToString & ")")
                     Await Task.Run(Function() ap30_a1.Run(New Coordination.Data.cNoticeData(vNotice), _
-                                                          New Coordination.Data.cNoticeData(intdNotice), _
+                                                          New Coordination.Data.cNoticeData(iNotice), _
                                                           pr, csCalculate.Token))
 
                     ' Results
