@@ -457,19 +457,19 @@ Public Class ctrlAP30B_A4_AffectedNetworks
 
                                 Case "deg"
                                     If objData.NoticeID.HasValue Then
-                                        Dim ap30ItemITITU As AP30BNoticeLevelData.Item = Nothing
-                                        Dim ap30ItemITCNES As AP30BNoticeLevelData.Item = Nothing
+                                        Dim ap30ItemITU As AP30BNoticeLevelData.Item = Nothing
+                                        Dim ap30ItemSC As AP30BNoticeLevelData.Item = Nothing
                                         ' The ITU value is preferred, and the SC value is used
                                         ' only when ITU has none for the chosen direction. The
                                         ' band comes from the provision, and the item is matched
                                         ' on NoticeID.
                                         If Data.ap30bnoticeITU IsNot Nothing Then
                                             Dim ap30Data As AP30BNoticeLevelData = AP30BNoticeLevelData.FindDataByFreqBand(typBand, Data.ap30bnoticeITU)
-                                            If ap30Data IsNot Nothing Then ap30ItemITITU = ap30Data.FindItem(objData.NoticeID)
+                                            If ap30Data IsNot Nothing Then ap30ItemITU = ap30Data.FindItem(objData.NoticeID)
                                         End If
                                         If Data.ap30bnoticeSC IsNot Nothing Then
                                             Dim ap30Data As AP30BNoticeLevelData = AP30BNoticeLevelData.FindDataByFreqBand(typBand, Data.ap30bnoticeSC)
-                                            If ap30Data IsNot Nothing Then ap30ItemITCNES = ap30Data.FindItem(objData.NoticeID)
+                                            If ap30Data IsNot Nothing Then ap30ItemSC = ap30Data.FindItem(objData.NoticeID)
                                         End If
 
                                         Select Case typCase
@@ -477,28 +477,28 @@ Public Class ctrlAP30B_A4_AffectedNetworks
                                                 ' The text is rounded to 3 decimals, e.g. 1.23456
                                                 ' shows as "1.235", while the sort value keeps the
                                                 ' unrounded number.
-                                                If ap30ItemITITU IsNot Nothing AndAlso ap30ItemITITU.degUp.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITITU.degUp), 3).ToString, ap30ItemITITU.degUp)
-                                                ElseIf ap30ItemITCNES IsNot Nothing AndAlso ap30ItemITCNES.degUp.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITCNES.degUp), 3).ToString, ap30ItemITCNES.degUp)
+                                                If ap30ItemITU IsNot Nothing AndAlso ap30ItemITU.degUp.HasValue Then
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITU.degUp), 3).ToString, ap30ItemITU.degUp)
+                                                ElseIf ap30ItemSC IsNot Nothing AndAlso ap30ItemSC.degUp.HasValue Then
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemSC.degUp), 3).ToString, ap30ItemSC.degUp)
                                                 Else
                                                     objSI = New ctrlListViewExtended.SubItem("", "")
                                                 End If
 
                                             Case enumDirectionCase.Downlink
-                                                If ap30ItemITITU IsNot Nothing AndAlso ap30ItemITITU.MaxDown.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITITU.MaxDown), 3).ToString, ap30ItemITITU.MaxDown)
-                                                ElseIf ap30ItemITCNES IsNot Nothing AndAlso ap30ItemITCNES.MaxDown.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITCNES.MaxDown), 3).ToString, ap30ItemITCNES.MaxDown)
+                                                If ap30ItemITU IsNot Nothing AndAlso ap30ItemITU.MaxDown.HasValue Then
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITU.MaxDown), 3).ToString, ap30ItemITU.MaxDown)
+                                                ElseIf ap30ItemSC IsNot Nothing AndAlso ap30ItemSC.MaxDown.HasValue Then
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemSC.MaxDown), 3).ToString, ap30ItemSC.MaxDown)
                                                 Else
                                                     objSI = New ctrlListViewExtended.SubItem("", "")
                                                 End If
 
                                             Case enumDirectionCase.Aggregate
-                                                If ap30ItemITITU IsNot Nothing AndAlso ap30ItemITITU.degAgg.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITITU.degAgg), 3).ToString, ap30ItemITITU.degAgg)
-                                                ElseIf ap30ItemITCNES IsNot Nothing AndAlso ap30ItemITCNES.degAgg.HasValue Then
-                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITCNES.degAgg), 3).ToString, ap30ItemITCNES.degAgg)
+                                                If ap30ItemITU IsNot Nothing AndAlso ap30ItemITU.degAgg.HasValue Then
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemITU.degAgg), 3).ToString, ap30ItemITU.degAgg)
+                                                ElseIf ap30ItemSC IsNot Nothing AndAlso ap30ItemSC.degAgg.HasValue Then
+                                                    objSI = New ctrlListViewExtended.SubItem(Math.Round(CDbl(ap30ItemSC.degAgg), 3).ToString, ap30ItemSC.degAgg)
                                                 Else
                                                     objSI = New ctrlListViewExtended.SubItem("", "")
                                                 End If
