@@ -46,12 +46,12 @@ Partial Public Class frmIFICProcessing
                 'First, all columns of the ListView
                 Dim blnExport As Boolean = False
                 Dim conversionTable = ListViewItemToDictionary(lvItem)
-                Dim strColumnNameITU As String = ""
-                If Not conversionTable("ssn_ref") Is Nothing Then strColumnNameITU = conversionTable("ssn_ref").ToString
+                Dim strSSN_Ref As String = ""
+                If Not conversionTable("ssn_ref") Is Nothing Then strSSN_Ref = conversionTable("ssn_ref").ToString
 
                 ' The ssn_ref value decides whether the row is exported at all. An empty or
                 ' unlisted value falls to Case Else and the row is left out.
-                Select Case strColumnNameITU
+                Select Case strSSN_Ref
                     Case "API/A", "AP30-30A/F/C", "CR/F"
                         'Filed
                         blnExport = tag.RequireComment
