@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports _ITU = ZendaDor.FilingData
 Imports _IFIC = ZendaDor.IFIC_Processing
 Public Class ctrl9_11A_AffectedNetworks
     Implements IFIC_Processing.CoordinationRequirements
@@ -272,7 +271,7 @@ Public Class ctrl9_11A_AffectedNetworks
                 If itemITU IsNot Nothing Or itemSC IsNot Nothing Then
                     Dim homeDataEventArgs = New _IFIC.RequestHomeDataEventArgs(index, New Integer?(noticeID), Nothing)
                     OnRequestHomeData(homeDataEventArgs)
-                    Dim noticeAFF As _ITU.NoticeData = homeDataEventArgs.Notice
+                    Dim noticeAFF As FilingData.NoticeData = homeDataEventArgs.Notice
                     If noticeAFF IsNot Nothing Then
                         Dim lstSubItem As New List(Of ctrlListViewExtended.SubItem)
 
@@ -300,7 +299,7 @@ Public Class ctrl9_11A_AffectedNetworks
                                     Else
                                         subItem = New ctrlListViewExtended.SubItem("-", "-")
                                     End If
-                                Case "ntfRsn" : Dim ntfRsn As _ITU.NoticeData.typNotificationReason = noticeAFF.NotificationReason : subItem = New ctrlListViewExtended.SubItem(ntfRsn.ToString, noticeAFF.NotificationReason)
+                                Case "ntfRsn" : Dim ntfRsn As FilingData.NoticeData.typNotificationReason = noticeAFF.NotificationReason : subItem = New ctrlListViewExtended.SubItem(ntfRsn.ToString, noticeAFF.NotificationReason)
                                 Case "status"
                                     Dim status As String = "T"
                                     Dim numStatus As Integer
@@ -428,7 +427,7 @@ Public Class ctrl9_11A_AffectedNetworks
     ''' interferer is always Data.iNotice. This returns True once the lookup has been made, even if
     ''' vNotice comes back Nothing. It leaves curItemCache alone.
     ''' </summary>
-    Private Function RetrieveVictimInterfererData(ByRef vNotice As _ITU.NoticeData, ByRef iNotice As _ITU.NoticeData) As Boolean
+    Private Function RetrieveVictimInterfererData(ByRef vNotice As FilingData.NoticeData, ByRef iNotice As FilingData.NoticeData) As Boolean
         If lvData.SelectedItems.Count = 1 Then
             Dim lvItem As ListViewItem = lvData.SelectedItems(0)
             Dim intTmp As Integer
@@ -541,8 +540,8 @@ Public Class ctrl9_11A_AffectedNetworks
                     If TypeOf ParentForm Is frmDock Then OpenLink(ParentForm, _fileInfo.FullName)
 
                 Case mnuAnalysisAP8.Name
-                    Dim vNotice As _ITU.NoticeData = Nothing
-                    Dim iNotice As _ITU.NoticeData = Nothing
+                    Dim vNotice As FilingData.NoticeData = Nothing
+                    Dim iNotice As FilingData.NoticeData = Nothing
                     If RetrieveVictimInterfererData(vNotice, iNotice) Then
                         Dim objData As Object = Nothing
                         Dim frm As frmDock = ctrlCoordinationRequirements.GenerateAnalysisForm(vNotice, iNotice, ctrlCoordinationRequirements.enumAnalysis.AP8, objData)
@@ -550,8 +549,8 @@ Public Class ctrl9_11A_AffectedNetworks
                     End If
 
                 Case mnuAnalysisCI.Name
-                    Dim vNotice As _ITU.NoticeData = Nothing
-                    Dim iNotice As _ITU.NoticeData = Nothing
+                    Dim vNotice As FilingData.NoticeData = Nothing
+                    Dim iNotice As FilingData.NoticeData = Nothing
                     If RetrieveVictimInterfererData(vNotice, iNotice) Then
                         Dim objData As Object = Nothing
                         Dim frm As frmDock = ctrlCoordinationRequirements.GenerateAnalysisForm(vNotice, iNotice, ctrlCoordinationRequirements.enumAnalysis.CI, objData)
@@ -559,8 +558,8 @@ Public Class ctrl9_11A_AffectedNetworks
                     End If
 
                 Case mnuAnalysisPFD.Name
-                    Dim vNotice As _ITU.NoticeData = Nothing
-                    Dim iNotice As _ITU.NoticeData = Nothing
+                    Dim vNotice As FilingData.NoticeData = Nothing
+                    Dim iNotice As FilingData.NoticeData = Nothing
                     If RetrieveVictimInterfererData(vNotice, iNotice) Then
                         Dim objData As Object = Nothing
                         Dim frm As frmDock = ctrlCoordinationRequirements.GenerateAnalysisForm(vNotice, iNotice, ctrlCoordinationRequirements.enumAnalysis.PFD, objData)
@@ -642,10 +641,10 @@ Public Class ctrl9_11A_AffectedNetworks
             If Integer.TryParse(objItem.SubItems(7).Text, j) Then
                 If TypeOf objItem.Tag Is ItemCache Then
                     curItemCache = DirectCast(objItem.Tag, ItemCache)
-                    Dim iNotice As _ITU.NoticeData = Data.iNotice
+                    Dim iNotice As FilingData.NoticeData = Data.iNotice
                     Dim homeDataArgs = New _IFIC.RequestHomeDataEventArgs(curItemCache.Index, New Integer?(j), Nothing)
                     OnRequestHomeData(homeDataArgs)
-                    Dim vNotice As _ITU.NoticeData = homeDataArgs.Notice
+                    Dim vNotice As FilingData.NoticeData = homeDataArgs.Notice
 
                     If vNotice IsNot Nothing AndAlso iNotice IsNot Nothing Then
                         ctrlResult.ShowProgress(0, "Retrieving data for " & vNotice.ToString)
