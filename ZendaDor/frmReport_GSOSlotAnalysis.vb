@@ -210,17 +210,17 @@ Public Class frmReport_GSOSlotAnalysis
 
         'End of Orbital Arc
         err.SetError(txtOrbArcStop, "")
-        Dim dOrbArcStart2 As Single
-        If Not Single.TryParse(txtOrbArcStop.Text, dOrbArcStart2) Then
+        Dim dOrbArcStop As Single
+        If Not Single.TryParse(txtOrbArcStop.Text, dOrbArcStop) Then
             err.SetError(txtOrbArcStop, "Please specify a numeric value")
             blnValid = False
-        ElseIf dOrbArcStart2 < -180 OrElse dOrbArcStart2 > 180 Then
+        ElseIf dOrbArcStop < -180 OrElse dOrbArcStop > 180 Then
             err.SetError(txtOrbArcStop, "Please specify a value between -180 and 180")
             blnValid = False
         End If
 
         'Check order
-        If Single.TryParse(txtOrbArcStart.Text, dOrbArcStart) AndAlso Single.TryParse(txtOrbArcStop.Text, dOrbArcStart2) AndAlso dOrbArcStart > dOrbArcStart2 Then
+        If Single.TryParse(txtOrbArcStart.Text, dOrbArcStart) AndAlso Single.TryParse(txtOrbArcStop.Text, dOrbArcStop) AndAlso dOrbArcStart > dOrbArcStop Then
             ' This message replaces any range error on the stop box. Equal ends pass, so 10 to 10
             ' is allowed. An arc that wraps, such as 170 to -170, is rejected.
             err.SetError(txtOrbArcStop, "Please specify a value greater than or equal to the start of the orbital arc")
