@@ -135,15 +135,15 @@ Partial Public Class frmIFICProcessing
 					.processStateITU = IFIC_Processing.ItemTag.enumprocessState.Ignored
 				End If
 
-				Dim boo41 As Boolean = CheckOption(objOptions, OPTION_CRF_AP5, False)
+				Dim bolAP5 As Boolean = CheckOption(objOptions, OPTION_CRF_AP5, False)
 				Dim boo2313b As Boolean = CheckOption(objOptions, OPTION_CRF_SA2313B, False)
 
 				' The SC state is InProcessing if either analysis is selected. Only the data each
 				' selected analysis needs is populated on the item.
-				If boo41 OrElse boo2313b Then
+				If bolAP5 OrElse boo2313b Then
 					.processStateSC = IFIC_Processing.ItemTag.enumprocessState.InProcessing
 
-					If boo41 Then .iNotice.PopulateAppendix5Data(Nothing, ct)
+					If bolAP5 Then .iNotice.PopulateAppendix5Data(Nothing, ct)
 					If boo2313b Then .iNotice.PopulateArt21_13BData(Nothing, ct)
 
 					Dim Ntc As New Coordination.Data.cNoticeData(.iNotice)
@@ -176,7 +176,7 @@ Partial Public Class frmIFICProcessing
 								Case FilingData.NoticeData.typPlanID.None
 									' With only 23.13B selected, the loop still runs to advance i,
 									' but no Appendix 5 analysis is done.
-									If boo41 Then
+									If bolAP5 Then
 										objNotice.PopulateAppendix5Data(Nothing, ct)
 
 										If objProgress IsNot Nothing Then objProgress.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(i, vNoticeCount), "Performing Appendix 5 Analysis (" & .iNotice.ToString & " vs. " & objNotice.ToString & ")"))
@@ -237,13 +237,13 @@ Partial Public Class frmIFICProcessing
 					.processStateITU = IFIC_Processing.ItemTag.enumprocessState.Ignored
 				End If
 
-				Dim bool51 As Boolean = CheckOption(objOptions, OPTION_AP3030AFC_AP5, False)
+				Dim bolAP5 As Boolean = CheckOption(objOptions, OPTION_AP3030AFC_AP5, False)
 				Dim bool304A4 As Boolean = CheckOption(objOptions, OPTION_AP3030AFC_AP3030AA4, False)
 
-				If bool51 OrElse bool304A4 Then
+				If bolAP5 OrElse bool304A4 Then
 					.processStateSC = IFIC_Processing.ItemTag.enumprocessState.InProcessing
 
-					If bool51 Then .iNotice.PopulateAppendix5Data(Nothing, ct)
+					If bolAP5 Then .iNotice.PopulateAppendix5Data(Nothing, ct)
 					If bool304A4 Then .iNotice.PopulateAppendix30_A_Annex1_4Data(Nothing, ct)
 
 					Dim Ntc As New Coordination.Data.cNoticeData(.iNotice)
@@ -305,7 +305,7 @@ Partial Public Class frmIFICProcessing
 										objNotice.UnPopulateAllData()
 									End If
 								Case FilingData.NoticeData.typPlanID.None
-									If bool51 Then
+									If bolAP5 Then
 										objNotice.PopulateAppendix5Data(Nothing, ct)
 
 										If objProgress IsNot Nothing Then objProgress.Report(New Coordination.ProgressEventArgs(ProcessProgressValue(i, vNoticeCount), "Performing Appendix 5 Analysis (" & .iNotice.ToString & " vs. " & objNotice.ToString & ")"))
