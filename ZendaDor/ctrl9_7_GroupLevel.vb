@@ -628,8 +628,6 @@ Public Class ctrl9_7_GroupLevel
         If Me.lvData.SelectedItems.Count = 1 Then
             Dim objItem As ListViewItem = Me.lvData.SelectedItems(0)
             If TypeOf objItem.Tag Is ItemCache Then
-                Dim intCache As ItemCache = DirectCast(objItem.Tag, ItemCache)
-                Dim objCache = New ItemCache
                 'Update ui
                 Me.ctrlResult.ShowLoading()
                 Application.DoEvents()
