@@ -260,9 +260,9 @@ Public Class ctrl9_52_1_AffectedNetworks
 
                     Dim objRequestHomeData As New RequestHomeDataEventArgs(intHomeNet, intIndex, Nothing)
                     OnRequestHomeData(objRequestHomeData)
-                    Dim circData As NoticeData = objRequestHomeData.Notice
+                    Dim homeNotice As NoticeData = objRequestHomeData.Notice
 
-                    If circData IsNot Nothing Then
+                    If homeNotice IsNot Nothing Then
                         Dim lstSub As New List(Of ctrlListViewExtended.SubItem)
 
                         ' Determine the row colour for this record.
@@ -287,36 +287,36 @@ Public Class ctrl9_52_1_AffectedNetworks
                             Dim cell As ctrlListViewExtended.SubItem = Nothing
                             Select Case col.Name
                                 Case "adm"
-                                    cell = New ctrlListViewExtended.SubItem(circData.Admin, circData.Admin)
+                                    cell = New ctrlListViewExtended.SubItem(homeNotice.Admin, homeNotice.Admin)
                                 Case "netOrg"
-                                    cell = New ctrlListViewExtended.SubItem(circData.NetworkOrganisation, circData.NetworkOrganisation)
+                                    cell = New ctrlListViewExtended.SubItem(homeNotice.NetworkOrganisation, homeNotice.NetworkOrganisation)
                                 Case "netName"
-                                    cell = New ctrlListViewExtended.SubItem(circData.SatelliteNetworkName, circData.SatelliteNetworkName)
+                                    cell = New ctrlListViewExtended.SubItem(homeNotice.SatelliteNetworkName, homeNotice.SatelliteNetworkName)
                                 Case "orbPos"
-                                    cell = New ctrlListViewExtended.SubItem(OrbitalPosition(circData.OrbitalPosition), circData.OrbitalPosition)
+                                    cell = New ctrlListViewExtended.SubItem(OrbitalPosition(homeNotice.OrbitalPosition), homeNotice.OrbitalPosition)
                                 Case "orbSep"
                                     ' Separation is shown only when both orbital positions are
                                     ' known. Otherwise the cell holds "-", including for NGSO
                                     ' networks.
-                                    If circData.OrbitalPosition.HasValue AndAlso Data.iNotice.OrbitalPosition.HasValue Then
-                                        Dim dblSep As Single = FilingData.GeoData.OrbitalSeparation(circData.OrbitalPosition.Value, Data.iNotice.OrbitalPosition.Value)
-                                        cell = New ctrlListViewExtended.SubItem(dblSep.ToString, dblSep)
+                                    If homeNotice.OrbitalPosition.HasValue AndAlso Data.iNotice.OrbitalPosition.HasValue Then
+                                        Dim orbSep As Single = FilingData.GeoData.OrbitalSeparation(homeNotice.OrbitalPosition.Value, Data.iNotice.OrbitalPosition.Value)
+                                        cell = New ctrlListViewExtended.SubItem(orbSep.ToString, orbSep)
                                     Else
                                         cell = New ctrlListViewExtended.SubItem("-", "-")
                                     End If
 
                                 Case "ntfRsn"
-                                    Dim ntfRsn As FilingData.NoticeData.typNotificationReason = circData.NotificationReason
-                                    cell = New ctrlListViewExtended.SubItem(ntfRsn.ToString, circData.NotificationReason)
+                                    Dim ntfRsn As FilingData.NoticeData.typNotificationReason = homeNotice.NotificationReason
+                                    cell = New ctrlListViewExtended.SubItem(ntfRsn.ToString, homeNotice.NotificationReason)
                                 Case "status"
                                     Dim status As String = "T"
                                     Dim intStatus As Integer
                                     ' A processing status of exactly 50 shows "A". Any other
                                     ' value, including one that does not parse, shows "T".
-                                    If Integer.TryParse(circData.ProcessingStatus, intStatus) AndAlso intStatus = 50 Then status = "A"
+                                    If Integer.TryParse(homeNotice.ProcessingStatus, intStatus) AndAlso intStatus = 50 Then status = "A"
                                     cell = New ctrlListViewExtended.SubItem(status, status)
                                 Case "ntcID"
-                                    cell = New ctrlListViewExtended.SubItem(circData.NoticeID.ToString, circData.NoticeID)
+                                    cell = New ctrlListViewExtended.SubItem(homeNotice.NoticeID.ToString, homeNotice.NoticeID)
                                 Case "C"
                                     If boolCausingNetwork Then
                                         cell = New ctrlListViewExtended.SubItem("C", "C")
