@@ -99,10 +99,10 @@ Namespace BeamDataObjects
             Else
                 ' Both ancestors are needed: the data set supplies the GIMS database, and the
                 ' notice supplies the notice ID, administration, network and reason.
-                Dim objNode As TreeNode = FindParentByType(node, GetType(bDataSetData))
+                Dim objDataSetNode As TreeNode = FindParentByType(node, GetType(bDataSetData))
                 Dim objNoticeNode As TreeNode = FindParentByType(node, GetType(bNoticeData))
-                If objNode IsNot Nothing AndAlso objNoticeNode IsNot Nothing Then
-                    Dim objData As bDataSetData = objNode.Tag
+                If objDataSetNode IsNot Nothing AndAlso objNoticeNode IsNot Nothing Then
+                    Dim objData As bDataSetData = objDataSetNode.Tag
                     Dim objNoticeData As bNoticeData = objNoticeNode.Tag
                     Try
                         ' The notice's orbital location is passed here, not this beam's own

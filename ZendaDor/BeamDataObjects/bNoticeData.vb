@@ -122,14 +122,13 @@ Namespace BeamDataObjects
                 objBeamData.Direction = dialog.Direction
                 objBeamData.Name = dialog.BeamName
 
-                ' This local objNode hides the field, so the field still refers to the notice's
-                ' node. The new beam node shares this notice's viewer.
-                Dim objNode As TreeNode = objBeamData.ToNode(cBeamDataViewer)
-                node.Nodes.Add(objNode)
+                ' The new beam node shares this notice's viewer.
+                Dim objBeamNode As TreeNode = objBeamData.ToNode(cBeamDataViewer)
+                node.Nodes.Add(objBeamNode)
                 ' Needs a node that is already in a TreeView.
-                node.TreeView.SelectedNode = objNode
-                objNode.EnsureVisible()
-                Return objNode
+                node.TreeView.SelectedNode = objBeamNode
+                objBeamNode.EnsureVisible()
+                Return objBeamNode
             End If
         End Using
         Return Nothing

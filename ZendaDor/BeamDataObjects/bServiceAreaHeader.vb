@@ -107,7 +107,7 @@ Namespace BeamDataObjects
 				' the OrbitalLocation field.
 				Dim objSABuild As New bServiceAreaData(Nothing, GlobalRoutines.LookupOrbitalLocation(Me.objNode), frmDialog.SAName, frmDialog.Number, True)
 
-				Dim objNode As System.Windows.Forms.TreeNode = objSABuild.ToNode(Me.cBeamDataViewer)
+				Dim objSANode As System.Windows.Forms.TreeNode = objSABuild.ToNode(Me.cBeamDataViewer)
 				Dim objInsertNode As System.Windows.Forms.TreeNode = Nothing
 				' The new node goes before the first service area whose number is greater than the
 				' new one. For example, with children 1, 3 and 7, adding 5 inserts it before 7.
@@ -126,14 +126,14 @@ Namespace BeamDataObjects
 				' The new node is appended when no child has a larger number, or when the dialog
 				' number doesn't parse as an integer.
 				If objInsertNode Is Nothing Then
-					Me.objNode.Nodes.Add(objNode)
+					Me.objNode.Nodes.Add(objSANode)
 				Else
-					Me.objNode.Nodes.Insert(objInsertNode.Index, objNode)
+					Me.objNode.Nodes.Insert(objInsertNode.Index, objSANode)
 				End If
 				' TreeView is only set once the node belongs to a tree, so selection must come
 				' after the Add or Insert above.
-				Me.objNode.TreeView.SelectedNode = objNode
-				objNode.EnsureVisible()
+				Me.objNode.TreeView.SelectedNode = objSANode
+				objSANode.EnsureVisible()
 
 				Return True
 			End If
