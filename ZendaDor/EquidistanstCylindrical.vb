@@ -42,13 +42,13 @@ Public Class EquidistanstCylindrical
         pt = New PointF(pt.X / SCALE_FACTOR, pt.Y / SCALE_FACTOR)
         Dim φ1 As Double = p
         Dim λ0 As Double = Origin.X
-        Dim λ1 As Double = CDbl(Origin.Y) + pt.Y
+        Dim φ As Double = CDbl(Origin.Y) + pt.Y
         Dim λ As Double = λ0 + pt.X / Math.Cos(φ1)
         If λ < -Math.PI Then λ += factor
         If λ > Math.PI Then λ -= factor
-        If λ1 < -Math.PI Then λ1 += factor
-        If λ1 > Math.PI Then λ1 -= factor
-        Return New PointF(λ, λ1)
+        If φ < -Math.PI Then φ += factor
+        If φ > Math.PI Then φ -= factor
+        Return New PointF(λ, φ)
     End Function
 
 

@@ -44,13 +44,13 @@ Partial Public Class frmFreqPlotter
                             ' The tree root's children are assumed to be in the same order as
                             ' plot.Data, so the diagram's index in plot.Data picks its tree node.
                             ' A diagram missing from plot.Data gives -1 and the lookup throws.
-                            Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                            Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
                             ' The existing diagram node is kept and only its children are
                             ' replaced. The new children come from a freshly built node, so they
                             ' follow the sorted Data order.
-                            intDiagram.Nodes.Clear()
+                            nodeDiagram.Nodes.Clear()
                             For Each tn As TreeNode In objTreeNode.Nodes
-                                intDiagram.Nodes.Add(tn)
+                                nodeDiagram.Nodes.Add(tn)
                             Next
                             Me.GenerateOverlaps()
                         End If
@@ -66,10 +66,10 @@ Partial Public Class frmFreqPlotter
                             ' so the plot does not keep drawing the pre-import set.
                             If objDiagram.blnShowMerged Then objDiagram.GenerateMerge()
                             Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
-                            Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
-                            intDiagram.Nodes.Clear()
+                            Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                            nodeDiagram.Nodes.Clear()
                             For Each tn As TreeNode In objTreeNode.Nodes
-                                intDiagram.Nodes.Add(tn)
+                                nodeDiagram.Nodes.Add(tn)
                             Next
                             Me.GenerateOverlaps()
                         End If
@@ -83,10 +83,10 @@ Partial Public Class frmFreqPlotter
                         objDiagram.Data.Sort()
                         If objDiagram.blnShowMerged Then objDiagram.GenerateMerge()
                         Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
-                        Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
-                        intDiagram.Nodes.Clear()
+                        Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                        nodeDiagram.Nodes.Clear()
                         For Each tn As TreeNode In objTreeNode.Nodes
-                            intDiagram.Nodes.Add(tn)
+                            nodeDiagram.Nodes.Add(tn)
                         Next
                         Me.GenerateOverlaps()
                     End If
@@ -115,10 +115,10 @@ Partial Public Class frmFreqPlotter
                     ' plotting transponders that are no longer in Data.
                     If objDiagram.blnShowMerged Then objDiagram.Merged.Clear()
                     Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
-                    Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
-                    intDiagram.Nodes.Clear()
+                    Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                    nodeDiagram.Nodes.Clear()
                     For Each tn As TreeNode In objTreeNode.Nodes
-                        intDiagram.Nodes.Add(tn)
+                        nodeDiagram.Nodes.Add(tn)
                     Next
                     Me.GenerateOverlaps()
                 ' Names, positions and labels are set on Data only, never on the merged list.
@@ -305,10 +305,10 @@ Partial Public Class frmFreqPlotter
                                 Dim objDiagram = Me.FindDiagram(objTransponder, blnIsMerged)
                                 If Not blnIsMerged Then objDiagram.Data.Sort()
                                 Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
-                                Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
-                                intDiagram.Nodes.Clear()
+                                Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                                nodeDiagram.Nodes.Clear()
                                 For Each tn As TreeNode In objTreeNode.Nodes
-                                    intDiagram.Nodes.Add(tn)
+                                    nodeDiagram.Nodes.Add(tn)
                                 Next
 
                                 ' The rebuild discarded the old nodes, so the transponder is
@@ -356,10 +356,10 @@ Partial Public Class frmFreqPlotter
                         ' children, then reselects the transponder.
                         If Not IsMerged Then objDiagram.Data.Sort()
                         Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
-                        Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
-                        intDiagram.Nodes.Clear()
+                        Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                        nodeDiagram.Nodes.Clear()
                         For Each tn As TreeNode In objTreeNode.Nodes
-                            intDiagram.Nodes.Add(tn)
+                            nodeDiagram.Nodes.Add(tn)
                         Next
                         Me.SelectObject(tree.Nodes(0), objTransponder)
                     Case Me.toolTransponderDownlink.Name
@@ -368,10 +368,10 @@ Partial Public Class frmFreqPlotter
                         Dim objDiagram = Me.FindDiagram(objTransponder, IsMerged)
                         If Not IsMerged Then objDiagram.Data.Sort()
                         Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
-                        Dim intDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
-                        intDiagram.Nodes.Clear()
+                        Dim nodeDiagram As TreeNode = Me.tree.Nodes(0).Nodes(plot.Data.IndexOf(objDiagram))
+                        nodeDiagram.Nodes.Clear()
                         For Each tn As TreeNode In objTreeNode.Nodes
-                            intDiagram.Nodes.Add(tn)
+                            nodeDiagram.Nodes.Add(tn)
                         Next
                         Me.SelectObject(tree.Nodes(0), objTransponder)
                     Case Me.toolTransponderPosAuto.Name

@@ -88,17 +88,17 @@ Public Class bDataSetData
 	Private Function AddNotice(ByVal node As TreeNode) As TreeNode
 		Using objAddNoticeForm As New frmAddNotice
 			Dim newNotice As New bNoticeData
-			Dim gGroupIDs As New List(Of Integer)
+			Dim lstNoticeIDs As New List(Of Integer)
 			' The notice IDs already under this dataset are passed to the form; children whose Tag
 			' is not bNoticeData are skipped.
 			For Each objChildNode As TreeNode In node.Nodes
 				If objChildNode.Tag IsNot Nothing AndAlso TypeOf objChildNode.Tag Is bNoticeData Then
 					Dim objNoticeData As bNoticeData = DirectCast(objChildNode.Tag, bNoticeData)
-					gGroupIDs.Add(objNoticeData.NoticeID)
+					lstNoticeIDs.Add(objNoticeData.NoticeID)
 				End If
 			Next
 
-			objAddNoticeForm.Initialize(gGroupIDs, newNotice)
+			objAddNoticeForm.Initialize(lstNoticeIDs, newNotice)
 			If (objAddNoticeForm.ShowDialog() = DialogResult.OK) Then
 				newNotice.NoticeID = objAddNoticeForm.NoticeID
 				newNotice.Admin = objAddNoticeForm.Admin
