@@ -171,7 +171,7 @@ Public Class Hodocentric
         ' Truncating to 10 decimals keeps maxOffset at or below the computed limb angle. At elev 0
         ' this stops rounding from pushing alpha - Denominator below zero, where Sqrt gives NaN.
         maxOffset = Math.Floor(maxOffset * (10 ^ 10)) / (10 ^ 10)
-        Dim veg As New List(Of PointF)
+        Dim contour As New List(Of PointF)
         Dim AngIncrement As Double = Math.PI / resolution
 
         ' Traces the upper half of a circle of radius maxOffset in unscaled view angles, with
@@ -207,20 +207,20 @@ Public Class Hodocentric
             End If
 
             Dim newPt As PointF = New PointF(CSng(Gamma), CSng(Lat))
-            veg.Add(newPt)
+            contour.Add(newPt)
         Next
 
         'translate returned points to bottom of contour
-        If veg.Count > 1 Then
+        If contour.Count > 1 Then
             ' Mirrors the points in latitude, walking back from Count-2 so the turning point is
             ' not doubled. The last point added mirrors theta = 0 and closes the loop.
-            For i As Integer = veg.Count - 2 To 0 Step -1
-                Dim pt As PointF = veg(i)
-                veg.Add(New PointF(pt.X, -pt.Y))
+            For i As Integer = contour.Count - 2 To 0 Step -1
+                Dim pt As PointF = contour(i)
+                contour.Add(New PointF(pt.X, -pt.Y))
             Next
         End If
 
-        Return veg
+        Return contour
     End Function
 
     Public Function ElevationAngle(pt1Rad As PointF) As Double?
@@ -366,13 +366,13 @@ Public Class Hodocentric
         End Select
 
         'get major and minor axis in terms of radians
-        Dim wlm As Double = objEllipse.major * toRad
-        Dim wlm2 As Double = objEllipse.minor * toRad
+        Dim major As Double = objEllipse.major * toRad
+        Dim minor As Double = objEllipse.minor * toRad
 
         'calculate length along line provided in question
         'http://math.stackexchange.com/questions/432902/how-to-get-the-radius-of-an-ellipse-at-a-specific-angle-by-knowing-its-semi-majo
         'http://sites.gsu.edu/math2200/files/2011/10/12_44-2.pdf
-        Return (wlm * wlm2) / Math.Sqrt((Math.Pow((wlm2 * Math.Cos(theta)), 2) + Math.Pow((wlm * Math.Sin(theta)), 2)))
+        Return (major * minor) / Math.Sqrt((Math.Pow((minor * Math.Cos(theta)), 2) + Math.Pow((major * Math.Sin(theta)), 2)))
     End Function
 
 End Class

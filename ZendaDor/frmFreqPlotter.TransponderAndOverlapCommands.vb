@@ -75,11 +75,11 @@ Partial Public Class frmFreqPlotter
                         End If
                     End Using
                 Case Me.mnuTranspondersImport.Name
-                    Dim bsi = Me.ImportTranspondersFromFile()
+                    Dim lstTransponders = Me.ImportTranspondersFromFile()
                     ' An import that yields nothing, such as a cancelled or empty file, leaves the
                     ' diagram, tree and overlaps untouched.
-                    If bsi.Count > 0 Then
-                        objDiagram.Data.AddRange(bsi)
+                    If lstTransponders.Count > 0 Then
+                        objDiagram.Data.AddRange(lstTransponders)
                         objDiagram.Data.Sort()
                         If objDiagram.blnShowMerged Then objDiagram.GenerateMerge()
                         Dim objTreeNode As TreeNode = Me.DiagramToNode(objDiagram, True)
