@@ -78,7 +78,7 @@ Public Class frmTLEOrbPosAnalysis
         ' Both values are parsed again so the order check only runs when both are numbers. Running
         ' after the range check, its message replaces any earlier one on the stop box. Equal start
         ' and stop are allowed.
-        If Single.TryParse(txtOrbArcStart.Text, val1) AndAlso Single.TryParse(txtOrbArcStop.Text, val2) AndAlso CSng(val1) > CSng(val2) Then
+        If Single.TryParse(txtOrbArcStart.Text, val1) AndAlso Single.TryParse(txtOrbArcStop.Text, val2) AndAlso val1 > val2 Then
             err.SetError(txtOrbArcStop, "Please specify a value greater than or equal to the start of the orbital arc")
             ValidateData = False
         End If

@@ -19,7 +19,7 @@ Namespace BeamDataObjects
     Protected Overrides Function Calculate(ByVal pts As List(Of PointF), ByRef strError As String) As List(Of Single?)
         Dim res = frmAppendix30B_A4_Uplink.ConstructResults(Data, pts, strError, Nothing, Threading.CancellationToken.None)
         If res Is Nothing Then Return Nothing
-        Return res.Select(Function(r) If(r Is Nothing, CType(Nothing, Single?), CSng(r.CoverI))).ToList
+        Return res.Select(Function(r) If(r Is Nothing, CType(Nothing, Single?), r.CoverI)).ToList
     End Function
 
     Protected Overrides ReadOnly Property Unit As String
