@@ -34,8 +34,7 @@ Public Class EquidistanstCylindrical
         cosP = Math.Cos(p)
 
         ' Make the origin at the prime meridian and prime parallel with the equator
-        Dim org As New PointF(originLongitude, 0)
-        Origin = org
+        Origin = New PointF(originLongitude, 0)
     End Sub
 
     Public Function DeProject(pt As PointF) As PointF Implements CoordinateSystem.DeProject

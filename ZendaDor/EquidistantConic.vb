@@ -32,8 +32,7 @@ Public Class EquidistantConic
         MyBase.New
 
         ' Make the origin at the prime meridian and prime parallel with the equator
-        Dim org As New PointF(originLongitude, originLatitude)
-        Origin = org
+        Origin = New PointF(originLongitude, originLatitude)
         p1 = parellelLat1
         p2 = parellelLat2
     End Sub
