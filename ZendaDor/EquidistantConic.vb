@@ -166,20 +166,20 @@ Public Class EquidistantConic
 
         ' VB Mod on doubles keeps the sign of the dividend. The result falls in (-2π, 2π), and one
         ' step brings it into [-π, π].
-        Dim x1 As Single = (pt1.X - origLng) Mod (2 * Math.PI)
+        Dim x1 As Single = (pt1.X - origLng) Mod factor
         ' Center the x coordinate
         If x1 < -Math.PI Then
-            x1 += CSng(2 * Math.PI)
+            x1 += CSng(factor)
         ElseIf x1 > Math.PI Then
-            x1 -= CSng(2 * Math.PI)
+            x1 -= CSng(factor)
         End If
 
-        Dim x2 As Single = (pt2.X - origLng) Mod (2 * Math.PI)
+        Dim x2 As Single = (pt2.X - origLng) Mod factor
         ' Center the x coordinate
         If x2 < -Math.PI Then
-            x2 += CSng(2 * Math.PI)
+            x2 += CSng(factor)
         ElseIf x2 > Math.PI Then
-            x2 -= CSng(2 * Math.PI)
+            x2 -= CSng(factor)
         End If
 
         ' Now check
