@@ -1,7 +1,6 @@
 ''' <summary>
-''' Exports the gain contour diagrams of a beam data subtree. The GIMS stand-in cannot create a
-''' GIMS database, so each diagram is written in the GIMS exchange format (GXT) beside the chosen
-''' database file, named after it and the diagram.
+''' Exports the gain contour diagrams of a beam data subtree: each diagram is written in the GIMS
+''' exchange format (GXT) beside the chosen database file, named after it and the diagram.
 ''' </summary>
 Public Class frmExportToGIMS
     Inherits frmValueDialog
