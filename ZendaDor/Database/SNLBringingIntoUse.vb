@@ -233,13 +233,13 @@ Namespace Database
             ' parameter added to the link.
             If strProvision = "A30B#8.1" OrElse strProvision = "5.1.6" OrElse strProvision = "5.1.2" OrElse strProvision = "5.1.2/5.1.6" Then
                 If Not dblLongNom.HasValue Then
-                    Return URL_SNS_GSO_ROOT & intNoticeID.ToString & "&plan_id=plan"
+                    Return URL_SNS_NGSO_ROOT & intNoticeID.ToString & "&plan_id=plan"
                 Else
                     Return URL_SNS_GSO_ROOT & intNoticeID.ToString & "&plan_id=plan"
                 End If
             Else
                 If Not dblLongNom.HasValue Then
-                    Return URL_SNS_GSO_ROOT & intNoticeID.ToString
+                    Return URL_SNS_NGSO_ROOT & intNoticeID.ToString
                 Else
                     Return URL_SNS_GSO_ROOT & intNoticeID.ToString
                 End If
