@@ -230,10 +230,12 @@ namespace brivodex.br.utils
                 }
                 case GISOperation.difference:
                 {
-                    // Equal shapes and shapes that do not meet both give null here, and the caller
-                    // turns null into an empty contour.
+                    // Shapes that do not meet give shp1 unchanged; equal shapes give null here,
+                    // and the caller turns null into an empty contour.
                     if (!are_shapes_equal && ( same_position_overlap || intersection || contains ))
                         return DifferenceBfromAShapesPoly(shp1, shp2);
+                    else if (disjoint)
+                        return shp1;
                     else
                         return null;
                 }

@@ -63,6 +63,19 @@ namespace GISUtils.Tests
         }
 
         [Fact]
+        public void Difference_DisjointSquares_ReturnsFirstUnchanged()
+        {
+            // The second square is turned 45 degrees beside the first's corner (20, 20): their
+            // extents overlap, but the squares do not meet.
+            string text = "nb_parts=1\nnb_points=4\n10;10;0\n10;20;88.2861\n20;20;180\n20;10;270.8704\n"
+                + "nb_parts=1\nnb_points=4\n19;23;41.3576\n23;27;136.9503\n27;23;223.7675\n23;19;317.6674\n";
+
+            var part = SinglePart(new C_GISUtils().DifferenceIntOp3(text, ResolutionKm));
+
+            Assert.True(HasVertex(part, 10, 10) && HasVertex(part, 10, 20) && HasVertex(part, 20, 20) && HasVertex(part, 20, 10));
+        }
+
+        [Fact]
         public void Union_Text_ReturnsOneOutline()
         {
             var part = SinglePart(new C_GISUtils().UnionIntOp3(File.ReadAllText(Example), ResolutionKm));
