@@ -42,8 +42,8 @@ Public Class Filters
         ' A filter whose data source is Victim or Interferer only acts on one of the two notices.
         For Each objFilter In Me
             If objFilter.blnEnabled Then
-                objFilter.ApplyVictim(vNotice)
-                objFilter.ApplyInterferer(iNotice)
+                If vNotice IsNot Nothing Then objFilter.ApplyVictim(vNotice)
+                If iNotice IsNot Nothing Then objFilter.ApplyInterferer(iNotice)
             End If
         Next
     End Sub

@@ -109,6 +109,18 @@ Public Class DataModelTests
     End Sub
 
     <Fact>
+    Public Sub Filters_AfterOneEmptiesTheVictimTheNextSkipsIt()
+        ' The first filter drops the only (downlink) beam, so the victim comes back as Nothing.
+        Dim v As New Coordination.Data.cNoticeData, i As New Coordination.Data.cNoticeData
+        v.AddBeam(New Coordination.Data.cBeamData)
+        Dim uplinkOnly As New Scope.ScopeList From {New Scope.ScopeDirection(FilingData.BeamData.typEmissionDirection.Uplink)}
+        Dim lst As New Filters From {New Filter With {.objDataSource = enumDataSource.Victim, .objScope = uplinkOnly},
+                                     New Filter With {.objDataSource = enumDataSource.Victim, .objScope = New Scope.ScopeList}}
+        lst.Apply(v, i)
+        Assert.Null(v)
+    End Sub
+
+    <Fact>
     Public Sub EarthStationCopy_KeepsItsOwnLocationRows()
         ' An input snapshot clones the earth station; the grid then edits the Longitude row of the
         ' live one.
