@@ -3031,8 +3031,8 @@ DEFAULT_PATTERN:
                                 objStrap.FreqDown = Convert.ToSingle(vFreq.Assigned(Frequency.enumType.MHz)) Then
                                     For Each objNGMAtoUse As cNGMAData In vGroup.Parent.Parent.NGMAs
                                         If objNGMAtoUse.StrapID_From IsNot Nothing AndAlso objNGMAtoUse.StrapID_To IsNot Nothing AndAlso
-                                        objNGMAtoUse.StrapID_From >= objStrap.StrapID AndAlso
-                                        objNGMAtoUse.StrapID_To <= objStrap.StrapID Then
+                                        objNGMAtoUse.StrapID_From <= objStrap.StrapID AndAlso
+                                        objNGMAtoUse.StrapID_To >= objStrap.StrapID Then
                                             objNGMA = objNGMAtoUse
                                             Exit For
                                         End If

@@ -75,6 +75,20 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
+    Public Sub Appendix8Assignments_DownlinkStrapInsideAnNGMARange_CarriesThatNGMA()
+        ' Strap 3 ties the victim's 3400 MHz downlink (the strap's default beam and frequency) to the NGMA of straps 1 to 5,
+        ' whose noise temperature and gain the Case I overall result then uses.
+        Dim vNotice As New cNoticeData, vBeam As New cBeamData, vGroup As New cGroupData, iGroup As New cGroupData
+        Dim ngma As New cNGMAData With {.StrapID_From = 1, .StrapID_To = 5}
+        vNotice.AddBeam(vBeam) : vBeam.AddGroup(vGroup) : vNotice.AddStrap(New cStrapData With {.StrapID = 3}) : vNotice.AddNGMA(ngma)
+        vGroup.Freq = New Frequencies(New List(Of Frequency) From {New Frequency("3399", "3401")}, False)
+        iGroup.Freq = New Frequencies(New List(Of Frequency) From {New Frequency("3390", "3410")}, False)
+        Dim assignment As Coordination.Appendix8.AssignmentData = Assert.Single(Coordination.Appendix8.AP8_AssignmentData(vGroup, iGroup))
+        Assert.Same(ngma, assignment.objNGMA)
+        Assert.Equal(3, assignment.objStrap.StrapID)
+    End Sub
+
+    <Fact>
     Public Sub Appendix30BAnnex4UplinkReport_GivesTheUplinkDegradationInFull()
         ' C -170 dBW/Hz (PSD -50, gains 50 + 30, FSL 200), I -185 dBW/Hz: C/I 15 dB. 500 K: C/N 31.6 dB, so the
         ' uplink reference is its cap of 30 dB (the downlink one would be 26.65), a degradation of 15 dB.
