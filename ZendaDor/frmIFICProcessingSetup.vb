@@ -592,22 +592,26 @@ Public Class frmIFICProcessingSetup
 
     ''' <summary>
     ''' Runs on both OK and Cancel, so the last selections are remembered and the template file is
-    ''' rewritten from the tree every time the dialog closes. Adding, copying, editing, renaming or
-    ''' removing a template only reaches disk here.
+    ''' rewritten from the tree every time the dialog closes after Initialize passed its checks.
+    ''' Adding, copying, editing, renaming or removing a template only reaches disk here.
     ''' </summary>
     Private Sub frm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If DialogResult = DialogResult.OK Then _Data = Data
-        If cmbIFIC.SelectedItem IsNot Nothing AndAlso TypeOf cmbIFIC.SelectedItem Is IFICInformation Then
-            APP_SETTINGS.SaveSetting(Me.Name & ":IFICNumber", DirectCast(cmbIFIC.SelectedItem, IFICInformation).Number, False)
-        Else
-            APP_SETTINGS.SaveSetting(Me.Name & ":IFICNumber", Nothing, False)
+        ' After a failed check the combo and the tree were never filled, so the stored selections
+        ' and templates stay as they are.
+        If Not blnIsInitializing Then
+            If cmbIFIC.SelectedItem IsNot Nothing AndAlso TypeOf cmbIFIC.SelectedItem Is IFICInformation Then
+                APP_SETTINGS.SaveSetting(Me.Name & ":IFICNumber", DirectCast(cmbIFIC.SelectedItem, IFICInformation).Number, False)
+            Else
+                APP_SETTINGS.SaveSetting(Me.Name & ":IFICNumber", Nothing, False)
+            End If
+            If tree.SelectedNode IsNot Nothing AndAlso TypeOf tree.SelectedNode.Tag Is IFICTemplate Then
+                APP_SETTINGS.SaveSetting(Me.Name & ":Template", DirectCast(tree.SelectedNode.Tag, IFICTemplate).Key, False)
+            Else
+                APP_SETTINGS.SaveSetting(Me.Name & ":Template", "", False)
+            End If
+            SaveIFICTemplates()
         End If
-        If tree.SelectedNode IsNot Nothing AndAlso TypeOf tree.SelectedNode.Tag Is IFICTemplate Then
-            APP_SETTINGS.SaveSetting(Me.Name & ":Template", DirectCast(tree.SelectedNode.Tag, IFICTemplate).Key, False)
-        Else
-            APP_SETTINGS.SaveSetting(Me.Name & ":Template", "", False)
-        End If
-        SaveIFICTemplates()
 
         APP_SETTINGS.SaveFormSettings(Me, Me.Name, False, False)
     End Sub

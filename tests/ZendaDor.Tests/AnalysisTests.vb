@@ -269,6 +269,24 @@ Public Class AnalysisTests
         End Try
     End Sub
 
+    ''' <summary>The IFIC setup closed after a failed check (the SNL module is locked) leaves the stored templates as they were.</summary>
+    <Fact>
+    Public Sub IFICSetup_ClosedAfterAFailedCheck_KeepsTheStoredTemplates()
+        Main.IFIC_TEMPLATES = New FileInfo(Path.GetTempFileName)
+        Try
+            Main.SaveToSerialization(Main.IFIC_TEMPLATES.FullName, New List(Of IFIC_Processing.IFICTemplate) From {New IFIC_Processing.IFICTemplate With {.Name = "France sample"}})
+            Using frm As New frmIFICProcessingSetup
+                frm.Initialize()
+                frm.Show()
+                frm.Close()
+            End Using
+            Dim lst = CType(Main.LoadFromSerialization(Main.IFIC_TEMPLATES.FullName, Nothing), List(Of IFIC_Processing.IFICTemplate))
+            Assert.Equal("France sample", Assert.Single(lst).Name)
+        Finally
+            Main.IFIC_TEMPLATES.Delete()
+        End Try
+    End Sub
+
     ''' <summary>An item asked for while a worker is busy waits in the queue; once the queue has run it, asking for it again runs it again.</summary>
     <Fact>
     Public Sub IFICProcessing_AnItemRunFromTheQueue_RunsAgainWhenAskedAgain()
