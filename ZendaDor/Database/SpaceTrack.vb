@@ -552,8 +552,8 @@ Namespace Database
 
             Dim client As HttpClient = Nothing
             Try
-                ' Login returns Nothing on a rejected login without throwing. The catches below
-                ' only cover transport errors and HandledError.
+                ' Login throws a HandledError on a rejected login. The catches below cover
+                ' transport errors and HandledError.
                 client = Await Login(ct)
             Catch ex As HttpRequestException
                 ' client is still Nothing here. Logout accepts Nothing.
@@ -757,7 +757,7 @@ Namespace Database
 
         ''' <summary>
         ''' Posts the stored credentials as the form fields identity and password. A non-success
-        ''' status returns Nothing instead of throwing. Only transport failures raise
+        ''' status throws a HandledError for invalid credentials. Only transport failures raise
         ''' HttpRequestException.
         ''' </summary>
         Private Async Function Login(ct As CancellationToken) As Task(Of HttpClient)
@@ -783,7 +783,9 @@ Namespace Database
                     'Website login okay, continue to retrieve information...
                     Return client
                 Else
-                    Return Nothing
+                    Throw New ErrorHandling.HandledError(HttpError.USERNAME_PASSWORD_NOT_VALID,
+                                                         "The Space-Track Username and Password are not valid.",
+                                                         URL_LOGIN)
                 End If
 
             End Using

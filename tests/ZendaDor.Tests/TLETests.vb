@@ -93,6 +93,13 @@ Public Class TLETests
             Dim objError = Assert.IsType(Of ErrorHandling.HandledError)(ex.InnerException)
             Assert.Contains("Username and Password", objError.strMessage)
         End Using
+        ' A server that refuses the login itself (no Space-Track site here, so 404) is reported the same way.
+        Using objServer As New WebServer.Server(WebServer.Server.FreePort())
+            objServer.Start()
+            Options.Options.SpaceTrackAddress = objServer.Address
+            Dim ex = Assert.Throws(Of AggregateException)(Function() New Database.SpaceTrack().RetrieveTLE("25544", CancellationToken.None).Result)
+            Assert.Contains("Username and Password", Assert.IsType(Of ErrorHandling.HandledError)(ex.InnerException).strMessage)
+        End Using
     End Sub
 
     <Fact>
