@@ -158,6 +158,8 @@ Public Class Filter
     'This function applies the filter to the objNotice.
     'Any changes made to the objNotice are reflected outside the function.
     Private Sub PerformFilter(ByRef objNotice As Coordination.Data.cNoticeData)
+        ' A filter whose scope was never set counts as the empty list, "(all)" as its list row shows.
+        Dim objScope As Scope.ScopeList = If(Me.objScope, New Scope.ScopeList)
         ' An out-of-scope notice loses all its beams and skips the per-beam work.
         If objScope.Applies(objNotice) = Scope.enumScopeApplies.No Then
             objNotice.Beams.Clear()

@@ -121,6 +121,15 @@ Public Class DataModelTests
     End Sub
 
     <Fact>
+    Public Sub Filter_WithoutAScope_FiltersAsTheEmptyAllScope()
+        ' Its list row shows "(all)"; like the empty scope it drops a beam that has no groups.
+        Dim v As New Coordination.Data.cNoticeData
+        v.AddBeam(New Coordination.Data.cBeamData)
+        Call New Filter With {.objDataSource = enumDataSource.Victim}.ApplyVictim(v)
+        Assert.Null(v)
+    End Sub
+
+    <Fact>
     Public Sub EarthStationCopy_KeepsItsOwnLocationRows()
         ' An input snapshot clones the earth station; the grid then edits the Longitude row of the
         ' live one.
