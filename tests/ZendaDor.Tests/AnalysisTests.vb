@@ -26,6 +26,32 @@ Public Class AnalysisTests
         Return New OutputTreeObjects.DataSourceItem("SRS sample", New Database.AccessDatabase(SampleSRS), "SNS7_0")
     End Function
 
+    ''' <summary>
+    ''' The SNL Part-B reference made from the sample as the README says, written to strSNL and set
+    ''' in the options, and the setup as the IFIC setup hands it on: the IFIC in which it publishes
+    ''' SAMPLESAT-13E, the sample IFIC database and a template of France's networks in the sample SRS
+    ''' database.
+    ''' </summary>
+    Private Shared Function SampleIFICSetup(ByVal strSNL As String) As IFIC_Processing.IFICSetupData
+        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until File.Exists(Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql")) : dir = dir.Parent : Loop
+        Using p = Process.Start(New ProcessStartInfo("sh", "-c ""sqlite3 '" & strSNL & "' < '" & Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql") & "'""") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+        Options.Options.SNLPartBLocation = strSNL
+        Main.PATH_USER = New DirectoryInfo(Path.GetTempPath)
+        Main.DB_SNLB = New Database.SNLPartB
+        Main.SCHEMAS("SNL_B") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNL_B.schema.txt")))
+        SampleSource()
+        Dim setup As New IFIC_Processing.IFICSetupData
+        setup.IFICData = New IFIC_Processing.IFICInformation(New Database.AccessDatabase(strSNL).PerformQuery("SELECT wic_no, d_wic FROM publication WHERE ntc_id = 100001").Rows(0))
+        setup.IFICDatabase = New IFIC_Processing.DatabaseData("SNS7_0", Path.Combine(DataDir, "Samples", "IFIC2900.mdb"), Nothing)
+        setup.Template = New IFIC_Processing.IFICTemplate With {.Name = "France sample"}
+        setup.Template.Admin = New IFIC_Processing.AdminInformation(New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")).PerformQuery("SELECT * FROM adm WHERE adm = 'F'").Rows(0))
+        setup.Template.lstData.Add(New IFIC_Processing.DatabaseData("SNS7_0", SampleSRS, Nothing))
+        Return setup
+    End Function
+
     ' Written to a file and read back by the program's own serialization, as File > Exit and the next start do.
     Private Shared Function ThroughTabFile(Of T)(ByVal obj As T) As T
         Dim strFile As String = Path.GetTempFileName
@@ -222,27 +248,9 @@ Public Class AnalysisTests
 
     <Fact>
     Public Sub IFICProcessing_OfTheSNLPartBSampleIFIC_GivesThe9_7RowsOfItsFiling()
-        ' The SNL Part-B reference made from the sample as the README says, the IFIC in which it publishes SAMPLESAT-13E.
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until File.Exists(Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql")) : dir = dir.Parent : Loop
         Dim strSNL As String = Path.GetTempFileName
-        Using p = Process.Start(New ProcessStartInfo("sh", "-c ""sqlite3 '" & strSNL & "' < '" & Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql") & "'""") With {.UseShellExecute = False})
-            p.WaitForExit()
-        End Using
         Dim strOldSNL As String = Options.Options.SNLPartBLocation
-        Options.Options.SNLPartBLocation = strSNL
-        Main.PATH_USER = New DirectoryInfo(Path.GetTempPath)
-        Main.DB_SNLB = New Database.SNLPartB
-        Main.SCHEMAS("SNL_B") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNL_B.schema.txt")))
-        SampleSource()
-
-        ' As the setup hands it on: that IFIC, the sample IFIC database and a template of France's networks in the sample SRS database.
-        Dim setup As New IFIC_Processing.IFICSetupData
-        setup.IFICData = New IFIC_Processing.IFICInformation(New Database.AccessDatabase(strSNL).PerformQuery("SELECT wic_no, d_wic FROM publication WHERE ntc_id = 100001").Rows(0))
-        setup.IFICDatabase = New IFIC_Processing.DatabaseData("SNS7_0", Path.Combine(DataDir, "Samples", "IFIC2900.mdb"), Nothing)
-        setup.Template = New IFIC_Processing.IFICTemplate With {.Name = "France sample"}
-        setup.Template.Admin = New IFIC_Processing.AdminInformation(New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")).PerformQuery("SELECT * FROM adm WHERE adm = 'F'").Rows(0))
-        setup.Template.lstData.Add(New IFIC_Processing.DatabaseData("SNS7_0", SampleSRS, Nothing))
+        Dim setup As IFIC_Processing.IFICSetupData = SampleIFICSetup(strSNL)
 
         Dim frm As New frmIFICProcessing
         Try
@@ -290,24 +298,9 @@ Public Class AnalysisTests
     ''' <summary>An item asked for while a worker is busy waits in the queue; once the queue has run it, asking for it again runs it again.</summary>
     <Fact>
     Public Sub IFICProcessing_AnItemRunFromTheQueue_RunsAgainWhenAskedAgain()
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until File.Exists(Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql")) : dir = dir.Parent : Loop
         Dim strSNL As String = Path.GetTempFileName
-        Using p = Process.Start(New ProcessStartInfo("sh", "-c ""sqlite3 '" & strSNL & "' < '" & Path.Combine(dir.FullName, "stubs", "WebServer", "Data", "snl-fin.sql") & "'""") With {.UseShellExecute = False})
-            p.WaitForExit()
-        End Using
         Dim strOldSNL As String = Options.Options.SNLPartBLocation
-        Options.Options.SNLPartBLocation = strSNL
-        Main.PATH_USER = New DirectoryInfo(Path.GetTempPath)
-        Main.DB_SNLB = New Database.SNLPartB
-        Main.SCHEMAS("SNL_B") = Main.LoadSchemaText(New FileInfo(Path.Combine(DataDir, "SNL_B.schema.txt")))
-        SampleSource()
-        Dim setup As New IFIC_Processing.IFICSetupData
-        setup.IFICData = New IFIC_Processing.IFICInformation(New Database.AccessDatabase(strSNL).PerformQuery("SELECT wic_no, d_wic FROM publication WHERE ntc_id = 100001").Rows(0))
-        setup.IFICDatabase = New IFIC_Processing.DatabaseData("SNS7_0", Path.Combine(DataDir, "Samples", "IFIC2900.mdb"), Nothing)
-        setup.Template = New IFIC_Processing.IFICTemplate With {.Name = "France sample"}
-        setup.Template.Admin = New IFIC_Processing.AdminInformation(New Database.AccessDatabase(Path.Combine(DataDir, "Samples", "SpaceRefdb.mdb")).PerformQuery("SELECT * FROM adm WHERE adm = 'F'").Rows(0))
-        setup.Template.lstData.Add(New IFIC_Processing.DatabaseData("SNS7_0", SampleSRS, Nothing))
+        Dim setup As IFIC_Processing.IFICSetupData = SampleIFICSetup(strSNL)
 
         Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
         Dim t As Type = GetType(frmIFICProcessing)
