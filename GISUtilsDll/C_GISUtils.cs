@@ -51,25 +51,25 @@ namespace GISUtilsDll
         }
 
         /// <summary>
-        /// Writes the result beside the input file and returns only "ok", even when the result text
-        /// written to the file is an error message.
+        /// Writes the result beside the input file and returns "ok", or the "ERROR:..." message when
+        /// the operation fails.
         /// </summary>
         public string DifferenceIntOp(string fileName, double resolution)
         {
-            Difference(fileName, resolution);
-            return "ok";
+            _PerformOperation(fileName, GISOperation.difference, resolution, true, out string fileResult);
+            return fileResult.StartsWith("ERROR:") ? fileResult : "ok";
         }
 
         public string IntersectIntOp(string fileName, double resolution)
         {
-            Intersect(fileName, resolution);
-            return "ok";
+            _PerformOperation(fileName, GISOperation.intersect, resolution, true, out string fileResult);
+            return fileResult.StartsWith("ERROR:") ? fileResult : "ok";
         }
 
         public string UnionIntOp(string fileName, double resolution)
         {
-            Union(fileName, resolution);
-            return "ok";
+            _PerformOperation(fileName, GISOperation.union, resolution, true, out string fileResult);
+            return fileResult.StartsWith("ERROR:") ? fileResult : "ok";
         }
 
         /// <summary>

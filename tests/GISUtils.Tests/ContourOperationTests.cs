@@ -54,6 +54,12 @@ namespace GISUtils.Tests
         }
 
         [Fact]
+        public void Intersect_MissingFile_ReturnsError()
+        {
+            Assert.StartsWith("ERROR:", new C_GISUtils().IntersectIntOp(Example + ".missing", ResolutionKm));
+        }
+
+        [Fact]
         public void Difference_ExampleFile_ReturnsFirstLessSecond()
         {
             var part = SinglePart(new C_GISUtils().DifferenceIntOp2(Example, ResolutionKm));
