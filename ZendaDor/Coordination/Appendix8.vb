@@ -1334,7 +1334,7 @@ Namespace Coordination
                         Return item
                     Else
                         'Update results if the results obtained gives a worse case:
-                        If item.data.Result.DeltaT > data.Result.DeltaT Then
+                        If item.data.Result.DeltaT < data.Result.DeltaT Then
                             item.data = data
                         End If
                         Return item
@@ -1391,7 +1391,7 @@ Namespace Coordination
                         Return item
                     Else
                         'Update results if the results obtained gives a worse case:
-                        If item.data.Result.DeltaT > data.Result.DeltaT Then
+                        If item.data.Result.DeltaT < data.Result.DeltaT Then
                             item.data = data
                         End If
                         Return item

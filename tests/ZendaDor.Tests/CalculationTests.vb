@@ -89,6 +89,20 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
+    Public Sub Appendix8StrapCache_KeepsTheLargerDeltaTOfABeamAndFrequency()
+        ' Two strap scan results for beam "B" at 3400 MHz: iPSD -200 gives about 724 K, -210 about 72 K.
+        Dim result = Function(sngPSD As Single) New Coordination.Appendix8.Result With {.iPSD = sngPSD, .Noise = 500}
+        Dim up As New Coordination.Appendix8.DataCache.StrappedUplinkList
+        up.Add("B", 3400, New Coordination.Appendix8.ResultCaseI_Uplink With {.Result = result(-210)})
+        Dim worstUp As New Coordination.Appendix8.ResultCaseI_Uplink With {.Result = result(-200)}
+        Assert.Same(worstUp, up.Add("B", 3400, worstUp).data)
+        Dim down As New Coordination.Appendix8.DataCache.StrappedDownlinkList
+        Dim worstDown As New Coordination.Appendix8.ResultCaseI_Downlink With {.Result = result(-200)}
+        down.Add("B", 3400, worstDown)
+        Assert.Same(worstDown, down.Add("B", 3400, New Coordination.Appendix8.ResultCaseI_Downlink With {.Result = result(-210)}).data)
+    End Sub
+
+    <Fact>
     Public Sub Appendix30BAnnex4UplinkReport_GivesTheUplinkDegradationInFull()
         ' C -170 dBW/Hz (PSD -50, gains 50 + 30, FSL 200), I -185 dBW/Hz: C/I 15 dB. 500 K: C/N 31.6 dB, so the
         ' uplink reference is its cap of 30 dB (the downlink one would be 26.65), a degradation of 15 dB.
