@@ -2018,6 +2018,7 @@ Namespace Coordination
                                 Dim FSL As Single = AP8_FreeSpaceLoss(freqMHz, d2)
 
                                 Dim receiveGain As Nullable(Of Single) = Retrieve_OffAxisGain(vES, offaxisAngle)
+                                If receiveGain Is Nothing Then Return Nothing
 
                                 ' relGain is added in dB to the interfering beam's peak gain, so
                                 ' it is relative to that peak. Example: a 40 dBi peak and -3 dB at
@@ -2748,8 +2749,8 @@ Namespace Coordination
 
 DEFAULT_PATTERN:
             Try
-                ' The default pattern is built from the earth station's GainMax. A failure here is
-                ' the only path that abandons the case.
+                ' The default pattern is built from the earth station's GainMax. A failure here
+                ' abandons the case.
                 Dim defaultAntenna As New Antenna_EarthStation.BuiltIn(Antenna_EarthStation.BuiltIn.typAntenna.AP8_DEFAULT, es.CoAntenna.GainMax, Nothing, Nothing, Nothing)
                 Return defaultAntenna.Gain(offaxisAngle)
 
