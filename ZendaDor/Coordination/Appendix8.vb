@@ -2311,6 +2311,7 @@ Namespace Coordination
                                 Dim FSL As Single = AP8_FreeSpaceLoss(freqMHz, d1)
 
                                 Dim transmitGain As Nullable(Of Single) = Retrieve_OffAxisGain(iES, offaxisAngle)
+                                If transmitGain Is Nothing Then Return Nothing
                                 ' The earth station's off-axis gain toward the victim satellite is
                                 ' the transmit term. The victim beam's peak gain plus the relative
                                 ' pattern value is the receive term.
