@@ -208,6 +208,7 @@ Public Class Filter
                         If objScope.Applies(objEmission) = Scope.enumScopeApplies.No Then
                             'the object does not meet the requirements of the filter, out it goes
                             objGroup.Emissions.Remove(objEmission)
+                            If objSplittedGroup IsNot Nothing Then objSplittedGroup.Emissions.RemoveAt(iEm)
                         ElseIf objFreqScope.IsEmpty Then
                             'the object does not meet the requirements of the filter, out it goes
                             objGroup.Emissions.Remove(objEmission)
@@ -217,16 +218,17 @@ Public Class Filter
                             objGroup.Freq = objFreqScope
                         Else
                             ' Only one split copy is made per group. It is cloned here with the
-                            ' in-scope frequencies, and the original keeps the out-of-scope range
-                            ' and loses the matched item.
+                            ' in-scope frequencies, and the original loses the matched item. The
+                            ' original takes the out-of-scope range after the loop, so the emissions
+                            ' still to be checked are judged on the in-scope range.
                             If objSplittedGroup Is Nothing Then
                                 objSplittedGroup = objGroup.Clone
                                 objSplittedGroup.Freq = objFreqScope
                             End If
-                            objGroup.Freq = objFreqOutofScope
                             objGroup.Emissions.Remove(objEmission)
                         End If
                     Next
+                    If objSplittedGroup IsNot Nothing Then objGroup.Freq = objFreqOutofScope
 
                     ' A group with no emissions left is dropped, and its earth stations are then
                     ' not checked.

@@ -130,6 +130,22 @@ Public Class DataModelTests
     End Sub
 
     <Fact>
+    Public Sub Filter_SplittingAGroupAtTheBandEdge_KeepsOnlyItsInScopeEmissions()
+        ' The upper transponder lies outside the filter's band, so the kept copy holds the lower one.
+        Dim v As New Coordination.Data.cNoticeData, beam As New Coordination.Data.cBeamData, grp As New Coordination.Data.cGroupData
+        v.AddBeam(beam) : beam.AddGroup(grp)
+        grp.Freq = New Frequencies(New List(Of Frequency) From {New Frequency("10700", "10800"), New Frequency("12500", "12600")}, False)
+        For Each strName In {"2M00G7W", "1M00G7W", "1M00G7W"}
+            grp.AddEmission(New Coordination.Data.cEmissionData With {.Name = strName})
+        Next
+        Dim band As New Frequencies(New List(Of Frequency) From {New Frequency("10700", "11700")}, False)
+        Call New Filter With {.objDataSource = enumDataSource.Victim, .objScope = New Scope.ScopeList From {New Scope.ScopeFrequencyRange(band), New Scope.ScopeEmissionName("1M00G7W")}}.ApplyVictim(v)
+        Dim kept As Coordination.Data.cGroupData = v.Beams(0).Groups.Single
+        Assert.Equal({"1M00G7W", "1M00G7W"}, kept.Emissions.Select(Function(e) e.Name))
+        Assert.Equal(10800D, kept.Freq.Maximum(Frequency.enumType.MHz))
+    End Sub
+
+    <Fact>
     Public Sub EarthStationCopy_KeepsItsOwnLocationRows()
         ' An input snapshot clones the earth station; the grid then edits the Longitude row of the
         ' live one.
