@@ -219,8 +219,9 @@ Public Class Filter
                         Else
                             ' Only one split copy is made per group. It is cloned here with the
                             ' in-scope frequencies, and the original loses the matched item. The
-                            ' original takes the out-of-scope range after the loop, so the emissions
-                            ' still to be checked are judged on the in-scope range.
+                            ' original takes the out-of-scope range after its earth stations are
+                            ' checked, so the items still to be checked are judged on the in-scope
+                            ' range.
                             If objSplittedGroup Is Nothing Then
                                 objSplittedGroup = objGroup.Clone
                                 objSplittedGroup.Freq = objFreqScope
@@ -228,10 +229,9 @@ Public Class Filter
                             objGroup.Emissions.Remove(objEmission)
                         End If
                     Next
-                    If objSplittedGroup IsNot Nothing Then objGroup.Freq = objFreqOutofScope
 
                     ' A group with no emissions left is dropped, and its earth stations are then
-                    ' not checked.
+                    ' checked only for its split copy.
                     If objGroup.Emissions.Count = 0 Then
                         'the group does not meet the requirements of the filter, out it goes
                         blnRemoveGroup = True
@@ -239,13 +239,14 @@ Public Class Filter
                 End If
 
                 Dim iES As Integer
-                If blnRemoveGroup = False Then
+                If blnRemoveGroup = False OrElse objSplittedGroup IsNot Nothing Then
                     'filter subgroups
                     For iES = objGroup.AssociatedEarthStations.Count - 1 To 0 Step -1
                         Dim objES As Coordination.Data.cAssociatedEarthStationData = objGroup.AssociatedEarthStations(iES)
                         If objScope.Applies(objES) = Scope.enumScopeApplies.No Then
                             'the object does not meet the requirements of the filter, out it goes
                             objGroup.AssociatedEarthStations.Remove(objES)
+                            If objSplittedGroup IsNot Nothing Then objSplittedGroup.AssociatedEarthStations.RemoveAt(iES)
                         ElseIf objFreqScope.IsEmpty Then
                             'the object does not meet the requirements of the filter, out it goes
                             objGroup.AssociatedEarthStations.Remove(objES)
@@ -258,10 +259,10 @@ Public Class Filter
                                 objSplittedGroup = objGroup.Clone
                                 objSplittedGroup.Freq = objFreqScope
                             End If
-                            objGroup.Freq = objFreqOutofScope
                             objGroup.AssociatedEarthStations.Remove(objES)
                         End If
                     Next
+                    If objSplittedGroup IsNot Nothing Then objGroup.Freq = objFreqOutofScope
 
                     If objGroup.AssociatedEarthStations.Count = 0 Then
                         'the group does not meet the requirements of the filter, out it goes

@@ -130,7 +130,7 @@ Public Class DataModelTests
     End Sub
 
     <Fact>
-    Public Sub Filter_SplittingAGroupAtTheBandEdge_KeepsOnlyItsInScopeEmissions()
+    Public Sub Filter_SplittingAGroupAtTheBandEdge_KeepsOnlyItsInScopeEmissionsAndEarthStations()
         ' The upper transponder lies outside the filter's band, so the kept copy holds the lower one.
         Dim v As New Coordination.Data.cNoticeData, beam As New Coordination.Data.cBeamData, grp As New Coordination.Data.cGroupData
         v.AddBeam(beam) : beam.AddGroup(grp)
@@ -138,10 +138,13 @@ Public Class DataModelTests
         For Each strName In {"2M00G7W", "1M00G7W", "1M00G7W"}
             grp.AddEmission(New Coordination.Data.cEmissionData With {.Name = strName})
         Next
+        grp.AddAssociatedEarthStation(New Coordination.Data.cAssociatedEarthStationData With {.Name = "OUT"})
+        grp.AddAssociatedEarthStation(New Coordination.Data.cAssociatedEarthStationData With {.Name = "IN"})
         Dim band As New Frequencies(New List(Of Frequency) From {New Frequency("10700", "11700")}, False)
-        Call New Filter With {.objDataSource = enumDataSource.Victim, .objScope = New Scope.ScopeList From {New Scope.ScopeFrequencyRange(band), New Scope.ScopeEmissionName("1M00G7W")}}.ApplyVictim(v)
+        Call New Filter With {.objDataSource = enumDataSource.Victim, .objScope = New Scope.ScopeList From {New Scope.ScopeFrequencyRange(band), New Scope.ScopeEmissionName("1M00G7W"), New Scope.ScopeAssociatedEarthStationName("IN")}}.ApplyVictim(v)
         Dim kept As Coordination.Data.cGroupData = v.Beams(0).Groups.Single
         Assert.Equal({"1M00G7W", "1M00G7W"}, kept.Emissions.Select(Function(e) e.Name))
+        Assert.Equal({"IN"}, kept.AssociatedEarthStations.Select(Function(e) e.Name))
         Assert.Equal(10800D, kept.Freq.Maximum(Frequency.enumType.MHz))
     End Sub
 
