@@ -151,15 +151,24 @@ Public Class frmWebBrowser
         End If
     End Sub
 
-    Private Sub browser_Navigated(ByVal sender As Object, ByVal e As WebBrowserNavigatedEventArgs) Handles browser.Navigated
+    Private Async Sub browser_Navigated(ByVal sender As Object, ByVal e As WebBrowserNavigatedEventArgs) Handles browser.Navigated
         ' URL follows every completed navigation, including redirects, so SaveData stores the page
         ' actually shown.
-        URL = browser.Url.ToString
+        Dim objUrl As Uri = browser.Url
+        URL = objUrl.ToString
 
         ' Show the actual navigated URL in the ToolStrip textbox
         toolAddress.Text = URL
 
-        Dim image As Image = GetFavIcon()
+        ' The favicon is fetched off the UI thread, so a slow host does not hold up the window.
+        Dim image As Image = Await Task.Run(Function() GetFavIcon(objUrl))
+
+        ' The form may have been closed, or have gone on to another page that sets its own icon,
+        ' while the favicon was fetched.
+        If IsDisposed OrElse Not objUrl.Equals(browser.Url) Then
+            If Not image Is Nothing Then image.Dispose()
+            Return
+        End If
 
         If image Is Nothing Then
             Dim Extension As String = Path.GetExtension(URL).ToUpper
@@ -187,10 +196,10 @@ Public Class frmWebBrowser
         toolForward.Enabled = browser.CanGoForward
     End Sub
 
-    Private Function GetFavIcon() As Image
+    Private Function GetFavIcon(ByVal objUrl As Uri) As Image
         ' Create a new WebRequest to get the URL http(s)://host[:port]/favicon.ico
         Try
-            Using response As WebResponse = WebRequest.Create(If(browser.Url.Scheme = Uri.UriSchemeHttps, "https://", "http://") + browser.Url.Authority + "/favicon.ico").GetResponse()
+            Using response As WebResponse = WebRequest.Create(If(objUrl.Scheme = Uri.UriSchemeHttps, "https://", "http://") + objUrl.Authority + "/favicon.ico").GetResponse()
                 Using stream As Stream = response.GetResponseStream()
                     Using img As Image = Image.FromStream(stream)
                         Return New Bitmap(img)

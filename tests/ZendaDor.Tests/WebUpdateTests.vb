@@ -186,4 +186,34 @@ Public Class WebUpdateTests
         End Using
     End Sub
 
+    ''' <summary>Holds each request until released (at most 5 s), then answers 404.</summary>
+    Private Class HeldSite
+        Implements WebServer.ISite
+        Public ReadOnly gate As New ManualResetEventSlim
+        Public blnAnswered As Boolean
+        Public Function Handle(context As Net.HttpListenerContext) As Boolean Implements WebServer.ISite.Handle
+            gate.Wait(5000)
+            blnAnswered = True
+            WebServer.Server.Reply(context, 404, "text/plain", "")
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub WebBrowser_NavigatedReturnsWhileTheFavIconIsStillLoading()
+        Dim objSite As New HeldSite
+        Using objServer As New WebServer.Server(WebServer.Server.FreePort())
+            objServer.Add(objSite).Start()
+            Dim frm As New frmWebBrowser
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim browser = CType(GetType(frmWebBrowser).GetField("_browser", flags).GetValue(frm), WebBrowser)
+            ' Mono has no browser engine here; Url gives back the WebBrowser's own url field.
+            GetType(WebBrowser).GetField("url", flags).SetValue(browser, objServer.Address)
+            GetType(frmWebBrowser).GetMethod("browser_Navigated", flags).Invoke(frm, {browser, New WebBrowserNavigatedEventArgs(browser.Url)})
+            Assert.False(objSite.blnAnswered)
+            frm.Dispose()
+            objSite.gate.Set()
+        End Using
+    End Sub
+
 End Class
