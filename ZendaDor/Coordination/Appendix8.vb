@@ -2168,9 +2168,10 @@ Namespace Coordination
                     Case FilingData.AssociatedEarthStationData.typAssociatedEarthStation.Specific, FilingData.AssociatedEarthStationData.typAssociatedEarthStation.TestPoint
                         If iES.Location IsNot Nothing Then
 
-                            ' Gain of the victim beam at the interfering earth station's location.
-                            ' Stations without a gain there are skipped without a message.
-                            Dim esPoint As ESPoint = Retrieve_ESPoint(iES, vGroup.Parent, False)
+                            ' Wanted gain of the victim beam at the interfering earth station's location,
+                            ' as for the typical grid below. Stations without a gain there are skipped
+                            ' without a message.
+                            Dim esPoint As ESPoint = Retrieve_ESPoint(iES, vGroup.Parent, True)
                             If esPoint.gain.HasValue Then
                                 AP8_CASEI_Uplink(vGroup,
                                          iES,

@@ -198,6 +198,20 @@ Public Class AnalysisTests
         ' Each ΔT/T passes up to 6 %; SAMPLESAT-16E's downlink raises 13E's earth station noise well above it.
         Assert.All(rows, Sub(r) Assert.Equal(r.Value.Value <= 6, r.Pass.Value))
         Assert.Contains(rows, Function(r) r.Victim.Contains("SAMPLESAT-13E") AndAlso r.Interferer.Contains("SAMPLESAT-16E") AndAlso r.Value > 6 AndAlso Not r.Pass.Value)
+
+        ' An uplink result at a specific earth station (13E's PARIS into its own UK1 beam, which has a
+        ' pointing error) gives the ΔT/T that its Appendix 8 uplink tab gives when opened from it.
+        Dim ap8 As New Coordination.Appendix8 With {.UsePriority = False}
+        Dim uplinks As New List(Of Coordination.Appendix8.ResultCaseI_Uplink)
+        AddHandler ap8.PerformedCalculation_CaseI_Uplink, Sub(s, e) uplinks.Add(CType(e.Result, Coordination.Appendix8.ResultCaseI_Uplink))
+        WithModule(Main.MODULE_AP8, Function()
+                                        ap8.Run(frm.LoadNotices(SampleSource(), Nothing), frm.LoadNotices(SampleSource(), Nothing), Nothing, Threading.CancellationToken.None)
+                                        Return uplinks
+                                    End Function)
+        Dim strError As String = ""
+        Dim tab As Coordination.Appendix8.Result = frmAppendix8_Uplink.ConstructResult(New frmAppendix8_Uplink.InitObject(uplinks.Single).currentData, strError)
+        Assert.Equal("", strError)
+        Assert.Equal(tab.DeltaToverT, uplinks.Single.Result.DeltaToverT, 6)
     End Sub
 
     <Fact>
